@@ -1,0 +1,50 @@
+Partial Class FrmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents F8ProdFin As System.Windows.Forms.Button
+    Friend WithEvents txtProdFin As System.Windows.Forms.TextBox
+    Friend WithEvents F8ProdIni As System.Windows.Forms.Button
+    Friend WithEvents txtProdIni As System.Windows.Forms.TextBox
+    Friend WithEvents F8TipoProd As System.Windows.Forms.Button
+    Friend WithEvents TxtTipoProd As System.Windows.Forms.TextBox
+    Friend WithEvents F8NroDoctoFin As System.Windows.Forms.Button
+    Friend WithEvents TxtNroDoctoFin As System.Windows.Forms.TextBox
+    Friend WithEvents F8NroDoctoIni As System.Windows.Forms.Button
+    Friend WithEvents TxtNroDoctoIni As System.Windows.Forms.TextBox
+    Friend WithEvents F8Cliprov As System.Windows.Forms.Button
+    Friend WithEvents txtCliProv As System.Windows.Forms.TextBox
+    Friend WithEvents F8ClaseFol As System.Windows.Forms.Button
+    Friend WithEvents TxtClaseFol As System.Windows.Forms.TextBox
+    Friend WithEvents F8TipoDocto As System.Windows.Forms.Button
+    Friend WithEvents TxtTipoDocto As System.Windows.Forms.TextBox
+    Friend WithEvents F8VendIni As System.Windows.Forms.Button
+    Friend WithEvents F8CentroCini As System.Windows.Forms.Button
+    Friend WithEvents TxtVendIni As System.Windows.Forms.TextBox
+    Friend WithEvents TxtCentroCini As System.Windows.Forms.TextBox
+    Friend WithEvents F8CompraIni As System.Windows.Forms.Button
+    Friend WithEvents F8LocalIni As System.Windows.Forms.Button
+    Friend WithEvents TxtCompraIni As System.Windows.Forms.TextBox
+    Friend WithEvents TxtLocalIni As System.Windows.Forms.TextBox
+    Friend WithEvents TxtZonaIni As System.Windows.Forms.TextBox
+    Friend WithEvents F8ZonaIni As System.Windows.Forms.Button
+    Friend WithEvents TxtCompraFin As System.Windows.Forms.TextBox
+    Friend WithEvents F8LocalFin As System.Windows.Forms.Button
+    Friend WithEvents F8CompraFin As System.Windows.Forms.Button
+    Friend WithEvents TxtZonaFin As System.Windows.Forms.TextBox
+    Friend WithEvents F8ZonaFin As System.Windows.Forms.Button
+    Friend WithEvents F8CentroCFin As System.Windows.Forms.Button
+    Friend WithEvents TxtCentroCFin As System.Windows.Forms.TextBox
+    Friend WithEvents TxtVendFin As System.Windows.Forms.TextBox
+    Friend WithEvents F8VendFin As System.Windows.Forms.Button
+    Friend WithEvents TxtLocalFin As System.Windows.Forms.TextBox
+    Friend WithEvents F8ProvIni As System.Windows.Forms.Button
+    Friend WithEvents TxtProvIni As System.Windows.Forms.TextBox
+    Friend WithEvents F8CtacteIni As System.Windows.Forms.Button
+    Friend WithEvents TxtCtacteIni As System.Windows.Forms.TextBox
+    Friend WithEvents F8ProvFin As System.Windows.Forms.Button
+    Friend WithEvents F8CtacteFin As System.Windows.Forms.Button
+    Friend WithEvents TxtProvFin As System.Windows.Forms.TextBox
+    Friend WithEvents TxtCtacteFin As System.Windows.Forms.TextBox
+    Friend WithEvents CmdPreView As System.Windows.Forms.Button
+    Friend WithEvents CmdImprimir As System.Windows.Forms.Button
+End Class

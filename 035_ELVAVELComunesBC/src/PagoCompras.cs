@@ -1,0 +1,21 @@
+using SYSADEX.Framework.ICommon;
+using SYSADEX.Framework.Data.DA;
+using SYSADEX.Framework.Common;
+using ELVAVEL.Comunes.Common.Auxiliares;
+using ELVAVEL.Comunes.Data.DA.Pago_Compras;
+using ELVAVEL.Comunes.BC.Productos.DA;
+
+namespace ELVAVEL.Comunes.BC
+{
+    /// <summary>
+    /// Row over FilaVirtual that adds only a private session field.
+    /// </summary>
+    public class PagoCompras : FilaVirtual
+    {
+        private ISession moSession;
+
+        public PagoCompras(ISession oSession)
+        {
+        }
+    }
+}

@@ -1,0 +1,21 @@
+using SYSADEX.Framework.ICommon;
+using ELVAVEL.Comunes.BC.Auxiliares;
+using ELVAVEL.Comunes.Data.DA;
+using ELVAVEL.Comunes.Data.DA.Productos;
+using ELVAVEL.Comunes.BC.Productos.DA;
+using ELVAVEL.Comunes.Common.DTO;
+
+namespace ELVAVEL.Comunes.BC
+{
+    /// <summary>
+    /// Concept over ConceptoContableComercial that adds only a private session field.
+    /// </summary>
+    public class Procedencia : ConceptoContableComercial
+    {
+        private ISession moSession;
+
+        public Procedencia(ISession oSession)
+        {
+        }
+    }
+}

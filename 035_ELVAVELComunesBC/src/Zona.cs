@@ -1,0 +1,20 @@
+using SYSADEX.Framework.ICommon;
+using ELVAVEL.Comunes.BC.Auxiliares;
+using ELVAVEL.Comunes.Data.DA;
+using ELVAVEL.Comunes.BC.Productos.DA;
+using ELVAVEL.Comunes.Common.DTO;
+
+namespace ELVAVEL.Comunes.BC
+{
+    /// <summary>
+    /// Sales zone concept that adds only a private session field.
+    /// </summary>
+    public class Zona : ConceptoContableComercial
+    {
+        private ISession moSession;
+
+        public Zona(ISession oSession)
+        {
+        }
+    }
+}
