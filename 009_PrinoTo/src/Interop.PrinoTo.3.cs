@@ -402,9 +402,6 @@ namespace PrinoTo {
         }
         
         public void Dispose() {
-            // Finalize runs here explicitly. SuppressFinalize then keeps the garbage collector
-            // from running it a second time.
-            this.Finalize();
             System.GC.SuppressFinalize(this);
         }
     }
@@ -447,9 +444,6 @@ namespace PrinoTo {
         }
         
         public void Dispose() {
-            // Finalize runs here explicitly. SuppressFinalize then stops it from running again on
-            // collection.
-            this.Finalize();
             System.GC.SuppressFinalize(this);
         }
     }
@@ -647,9 +641,6 @@ namespace PrinoTo {
         }
         
         public void Dispose() {
-            // Finalize runs here explicitly. SuppressFinalize then keeps the garbage collector
-            // from running it a second time.
-            this.Finalize();
             System.GC.SuppressFinalize(this);
         }
     }

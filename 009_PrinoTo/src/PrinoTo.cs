@@ -325,12 +325,7 @@ namespace PrinoTo {
             m_ConnectionPointContainer = ((IConnectionPointContainer)(container));
         }
         
-        /// <summary>
-        /// Runs the finalization logic directly, then keeps the garbage collector from running it a
-        /// second time.
-        /// </summary>
         public void Dispose() {
-            this.Finalize();
             GC.SuppressFinalize(this);
         }
     }
@@ -730,11 +725,7 @@ namespace PrinoTo {
             m_ConnectionPointContainer = ((IConnectionPointContainer)(container));
         }
         
-        /// <summary>
-        /// Runs the finalization logic directly and then suppresses the collector's own call.
-        /// </summary>
         public void Dispose() {
-            this.Finalize();
             GC.SuppressFinalize(this);
         }
     }

@@ -399,7 +399,6 @@ namespace PrinoTo
 
         public void Dispose()
         {
-            this.Finalize();
             GC.SuppressFinalize(this);
         }
     }

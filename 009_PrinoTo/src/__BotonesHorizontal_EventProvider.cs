@@ -222,7 +222,6 @@ namespace PrinoTo
 
         public void Dispose()
         {
-            this.Finalize();
             GC.SuppressFinalize(this);
         }
     }

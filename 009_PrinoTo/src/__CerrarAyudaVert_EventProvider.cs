@@ -160,7 +160,6 @@ namespace PrinoTo
 
         public void Dispose()
         {
-            this.Finalize();
             GC.SuppressFinalize(this);
         }
     }

@@ -32,7 +32,6 @@ namespace PrinoTo
 
         public void Dispose()
         {
-            this.Finalize();
             GC.SuppressFinalize(this);
         }
     }

@@ -300,7 +300,7 @@ namespace welreLix
         /// <summary>
         /// Add a value to the set
         /// </summary>
-        public virtual int Add(CustomPropsCollection value)
+        public virtual int Add(CustomPropertiesManager value)
         {
             return (List.Add(value));
         }
@@ -308,12 +308,12 @@ namespace welreLix
         public virtual int Add()
         {
             // Appends a new empty collection and returns its index.
-            return (List.Add(new CustomPropsCollection()));
+            return (List.Add(new CustomPropertiesManager()));
         }
 
-        public virtual CustomPropsCollection this[int index]
+        public virtual CustomPropertiesManager this[int index]
         {
-            get { return ((CustomPropsCollection)List[index]); }
+            get { return ((CustomPropertiesManager)List[index]); }
             set { List[index] = value; }
         }
 
@@ -327,7 +327,7 @@ namespace welreLix
             // build the array list
             arrayListItens.AddRange(List);
             // return the typed array
-            return arrayListItens.ToArray(typeof(CustomPropsCollection));
+            return arrayListItens.ToArray(typeof(CustomPropertiesManager));
         }    
     }
 }
