@@ -15,7 +15,7 @@ Imports System.Text
 ''' ConexionGL, ParamDec and MaxDec, before calling CR_ProcessReport.
 ''' </summary>
 Public Class elvavelCommonReport
-    Private OBD As New SQL
+    Private OBD As New VSQL
     Private oRs1 As SqlDataReader
     Private TSql As New StringBuilder
     Private Psql As String
@@ -38,6 +38,7 @@ Public Class elvavelCommonReport
     Public Sql_Ubound As String
     Public ParamDec(,) As Integer
     Public MaxDec As Integer
+    Public Empresa As String
 
     ''' <summary>
     ''' Report is replaced only when the query returns rows. With no rows it is left untouched and
@@ -59,9 +60,9 @@ Public Class elvavelCommonReport
         CrRs = CrCn.Execute(Sql_Report)
         CrDdt = New DataTable("Recordset")
         Adp = New OleDbDataAdapter
-        ' This overload copies the ADODB recordset into the DataTable that becomes the report
-        ' source.
-        Adp.Fill(CrDdt, CrRs)
+        ' Copies the recordset into the DataTable that becomes the report source (Mono's
+        ' OleDbDataAdapter cannot fill from a recordset).
+        CrDdt.Merge(CrRs)
         If Not IsNothing(CrDdt) Then 'Se pudo lee la consulta
             If CrDdt.Rows.Count > 0 Then
                 'Cargando el reporte

@@ -1,0 +1,8 @@
+' Stand-in for ADODB.Recordset (no COM here): the rows that Connection.Execute read, held as a
+' DataTable. Mono's OleDbDataAdapter.Fill(DataTable, recordset) is not implemented, so callers copy
+' the rows with DataTable.Merge(recordset).
+Imports System.Data
+
+Public Class Recordset
+    Inherits DataTable
+End Class
