@@ -71,7 +71,7 @@ Public Class cCampo
     ''' <summary>
     ''' Retorna Este campo de la tabla Padre
     ''' </summary>
-    Public ReadOnly Property NombreCualif(Optional ByVal sNombreCualific As String = "") As String
+    Default Public ReadOnly Property NombreCualif(ByVal sNombreCualific As String) As String
         Get
             If _oParent IsNot Nothing Then
                 ' The qualifier defaults to the parent table's name. For example, parent "T" and

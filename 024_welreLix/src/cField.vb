@@ -1,5 +1,5 @@
 Option Explicit On
-Imports welreLix.elvavelUtils.Enumeraciones
+Imports welreLix.valsaVik.Enumeraciones
 ''' <summary>
 ''' A single value padded or formatted to a fixed length by its type.
 ''' </summary>
@@ -36,7 +36,7 @@ Public Class cField
         End Get
     End Property
 
-    Public Function SetValue(ByVal strValue As String, Optional ByVal iType As eTypes = eTypes.NONE, Optional ByVal iLen As Short = 0, Optional ByVal JustLeft As Boolean = True, Optional ByVal iTypeForce As Short = -1) As Short Implements welreLix.ISchemaField.SetValue
+    Public Function SetValue(ByVal strValue As String, Optional ByVal iType As eTypes = eTypes.eUndef, Optional ByVal iLen As Short = 0, Optional ByVal JustLeft As Boolean = True, Optional ByVal iTypeForce As Short = -1) As Short Implements welreLix.ISchemaField.SetValue
         Dim iRet As Short
         ' A length of 0 means "keep the stored length". Any other length replaces it.
         If iLen = 0 Then
@@ -47,7 +47,7 @@ Public Class cField
         ' A forced type applies to this call only and is not stored. NONE falls back to the stored
         ' type.
         If iTypeForce = -1 Then
-            If iType = eTypes.NONE Then
+            If iType = eTypes.eUndef Then
                 iType = Me.FieldType
             Else
                 Me.FieldType = iType
@@ -59,22 +59,22 @@ Public Class cField
         ' Every call overwrites the stored justification, including with the default True.
         lJustLeft = JustLeft
         Select Case iType
-            Case eTypes.Integer
-                lValue = elvavelUtils.elvavelUtils.SetFormatNumber(strValue, CType(iLen, Integer), lJustLeft, False)
-            Case eTypes.Decimal
-                lValue = elvavelUtils.elvavelUtils.SetFormatNumber(strValue, CType(iLen, Integer), lJustLeft, True)
-            Case eTypes.String
-                lValue = elvavelUtils.elvavelUtils.SetFormatString(strValue, CType(iLen, Integer), lJustLeft)
-            Case eTypes.[Date]
+            Case eTypes.eNumeric
+                lValue = valsaVik.valsaVik.SetFormatNumber(strValue, CType(iLen, Integer), lJustLeft, False)
+            Case eTypes.eDouble
+                lValue = valsaVik.valsaVik.SetFormatNumber(strValue, CType(iLen, Integer), lJustLeft, True)
+            Case eTypes.eString
+                lValue = valsaVik.valsaVik.SetFormatString(strValue, CType(iLen, Integer), lJustLeft)
+            Case eTypes.eDate
                 ' Dates ignore the length and the justification.
-                lValue = elvavelUtils.elvavelUtils.SetFormatDate(strValue)
-            Case eTypes.Boolean
+                lValue = valsaVik.valsaVik.SetFormatDate(strValue)
+            Case eTypes.eBoolean
                 Dim bVal As Boolean
                 ' Only "TRUE" in any case, or "1", counts as true. Anything else is false.
                 If UCase(strValue) = "TRUE" Or strValue = "1" Then
                     bVal = True
                 End If
-                lValue = elvavelUtils.elvavelUtils.SetFormatFlag(bVal)
+                lValue = valsaVik.valsaVik.SetFormatFlag(bVal)
             ' Other types are stored unchanged, with no padding to the length.
             Case Else
                 lValue = strValue

@@ -1,5 +1,5 @@
 Option Explicit On
-Imports welreLix.elvavelUtils.Enumeraciones
+Imports welreLix.valsaVik.Enumeraciones
 ''' <summary>
 ''' One fixed-width record. Its fields are kept in insertion order and joined into one text line.
 ''' </summary>

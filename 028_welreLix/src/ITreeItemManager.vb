@@ -12,6 +12,7 @@ Public Interface ITreeItemManager
     ReadOnly Property IsRoot() As Boolean
     Function GetXml() As String
     Function SetXmlIdNode(ByVal IdNode As Integer) As Boolean
+    Function SetXmlNode(ByVal oXml As Chilkat.Xml) As Boolean
     ''' <summary>
     ''' The node id and property values come back through ByRef arguments. The Boolean result
     ''' reports success.

@@ -67,6 +67,7 @@ Public Interface ITreeManager
     Function GetItem(ByRef oNode As ITreeItemManager,
                         ByVal Key As String, ByRef IsLeaf As Boolean) As Boolean
 
+    Function GetItemArray(ByVal sKey As String, Optional ByVal bGetAll As Boolean = True) As System.Array
     Function GetNodeByKey(ByRef oNode As ITreeItemManager,
                             ByVal Key As String, Optional ByVal sTagName As String = "") As Boolean
     Function GetRoot(ByRef oNode As ITreeItemManager, Optional ByRef Key As String = "") As Boolean

@@ -243,15 +243,15 @@ Public Class TreeManager
                End If
            End If
        End Function
-       Public Function GetNodeByKey(ByRef oNode As ITreeItemManager, ByVal Key As String, Optional ByVal sTagName As String = "") As Boolean
+       Public Function GetNodeByKey(ByRef oNode As ITreeItemManager, ByVal Key As String, Optional ByVal sTagName As String = "") As Boolean Implements ITreeManager.GetNodeByKey
            GetNodeByKey = False
            GetNodeByKey = GetNodeByAttrValue(oNode, "Key", Key, sTagName)
        End Function
-       Public Function GetNodeByName(ByRef oNode As ITreeItemManager, ByVal Name As String, Optional ByVal sTagName As String = "") As Boolean
+       Public Function GetNodeByName(ByRef oNode As ITreeItemManager, ByVal Name As String, Optional ByVal sTagName As String = "") As Boolean Implements ITreeManager.GetNodeByName
            GetNodeByName = False
            GetNodeByName = GetNodeByAttrValue(oNode, "Name", Name, sTagName)
        End Function
-       Public Function GetNodeByAttrValue(ByRef oNode As ITreeItemManager, ByVal AttrName As String, ByVal AttValue As String, Optional ByVal TagName As String = "") As Boolean
+       Public Function GetNodeByAttrValue(ByRef oNode As ITreeItemManager, ByVal AttrName As String, ByVal AttValue As String, Optional ByVal TagName As String = "") As Boolean Implements ITreeManager.GetNodeByAttrValue
            'Voy a buscar un elemento por clave
            Dim oXmlAux As Chilkat.Xml
            GetNodeByAttrValue = False
