@@ -1475,7 +1475,7 @@ Public Function Vb2Sql(ByVal VbValue As Object, Optional ByVal VbType As Integer
             If VbValue = "01/01/1900" Then
                 Return ""
             Else
-                Return Format(VbValue, "mm\/dd\/yyyy")
+                Return Format(VbValue, "MM\/dd\/yyyy")
             End If
 
         Case Is = 11 'Boolean

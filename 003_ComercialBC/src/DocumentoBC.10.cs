@@ -1,10 +1,10 @@
 using System;
 using System.Collections.Generic;
 using System.Linq;
-using ralvoTec.ComunesObj;
+using static ralvoTec.ComunesObj;
 using System.Data;
 using ComercialDC;
-using ralvoTec.ComercialObj;
+using static ralvoTec.ComercialObj;
 using ComunesBC;
 using System.ComponentModel;
 

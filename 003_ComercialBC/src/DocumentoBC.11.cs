@@ -2,11 +2,10 @@ using System;
 using System.Data;
 using ComercialDC;
 using ralvoTec;
-using ralvoTec.ComercialObj;
-using ralvoTec.ComunesObj;
+using static ralvoTec.ComercialObj;
+using static ralvoTec.ComunesObj;
 using System.Collections.Generic;
 using System.Linq;
-using ralvoTec.OperacionPagosObj;
 using System.Net.Security;
 
 namespace ComercialBC

@@ -5,9 +5,9 @@ using System.Data;
 using System.Linq;
 using System.Text;
 using ComercialDC;
-using ralvoTec.ComercialObj;
+using static ralvoTec.ComercialObj;
 using ComunesBC;
-using ralvoTec.ComunesObj;
+using static ralvoTec.ComunesObj;
 
 namespace ComercialBC
 {

@@ -4,8 +4,8 @@ using System.Data;
 using System.Text;
 using ComercialDC;
 using ComunesBC;
-using ralvoTec.ComercialObj;
-using ralvoTec.ComunesObj;
+using static ralvoTec.ComercialObj;
+using static ralvoTec.ComunesObj;
 using System.Linq;
 
 namespace ComercialBC

@@ -8,7 +8,7 @@ using ComercialBC;
 using ComercialDC;
 using System.Collections.Generic;
 using ComunesBC;
-using ralvoTec.ComercialObj;
+using static ralvoTec.ComercialObj;
 
 namespace ComercialBC
 {

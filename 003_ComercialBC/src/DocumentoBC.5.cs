@@ -9,8 +9,8 @@ using ComercialBC;
 using ComunesBC;
 
 using ralvoTec;
-using ralvoTec.ComercialObj;
-using ralvoTec.ComunesObj;
+using static ralvoTec.ComercialObj;
+using static ralvoTec.ComunesObj;
 using System.Collections;
 
 

@@ -3,7 +3,7 @@ namespace ComercialBC
     using System;
     using System.Data;
     using System.Data.SqlClient;
-    using ralvoTec.ComercialObj;
+    using static ralvoTec.ComercialObj;
     using ComunesBC;
 
     public partial class DocumentoBC

@@ -3,7 +3,7 @@ using System.Collections.Generic;
 using System.Data;
 using System.Data.Common;
 using ralvoTec;
-using ralvoTec.ComercialObj;
+using static ralvoTec.ComercialObj;
 
 namespace ComercialBC
 {

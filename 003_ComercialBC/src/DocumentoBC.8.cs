@@ -4,7 +4,7 @@ namespace ComercialBC
     using System.Collections.Generic;
     using System.Data;
     using System.Data.OleDb;
-    using ralvoTec.ComercialObj;
+    using static ralvoTec.ComercialObj;
     using ComunesBC;
 
     public partial class DocumentoBC

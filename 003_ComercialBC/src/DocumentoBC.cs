@@ -1,15 +1,11 @@
 using System;
 using System.Data;
 
-using CapaDatosPOS;
 using ComercialDC;
 
-using Comercial;
 using ralvoTec;
-using ralvoTec.ComercialObj;
-using ralvoTec.ComunesObj;
-using elvavelSistema.Validacion;
-using DocumentoObj = ralvoTec.ComercialObj.DocumentoObj;
+using static ralvoTec.ComercialObj;
+using static ralvoTec.ComunesObj;
 
 namespace ComercialBC
 {

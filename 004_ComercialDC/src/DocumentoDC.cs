@@ -3,7 +3,7 @@ using System.Collections.Generic;
 using System.Data;
 using System.Data.SqlClient;
 using System.Text;
-using ralvoTec.ComercialObj;
+using static ralvoTec.ComercialObj;
 using syneNia;
 
 namespace ComercialDC

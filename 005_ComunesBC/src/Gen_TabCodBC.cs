@@ -33,7 +33,7 @@ namespace ComunesBC
             try
             {
                 GTD = new Gen_TabCodDC(sConn, sEmpresa);
-                ds = GTD.SelectTipoDoctoFactura(ref Msg);
+                ds = GTD.SelectTipoDoctoFactura(out Msg);
                 // A non-empty message from the data layer is rethrown so the catch below handles
                 // it the same way as a real exception, leaving Msg as the only error channel.
                 if (Msg != "")
@@ -59,7 +59,7 @@ namespace ComunesBC
                 // Unlike the other methods, a message set by the data layer is not rethrown here;
                 // whatever SelectRutexentos returns is passed straight to the caller together with
                 // that message.
-                dt = GTD.SelectRutexentos(ref Msg);
+                dt = GTD.SelectRutexentos(out Msg);
             }
             catch (Exception e)
             {
@@ -76,7 +76,7 @@ namespace ComunesBC
             try
             {
                 GTD = new Gen_TabCodDC(sConn, sEmpresa);
-                Resp = GTD.SelectAnalisis(Analisis, ref Msg);
+                Resp = GTD.SelectAnalisis(Analisis, out Msg);
                 if (Msg != "")
                     throw new Exception(Msg);
             }
@@ -96,7 +96,7 @@ namespace ComunesBC
             try
             {
                 GTD = new Gen_TabCodDC(sConn, sEmpresa);
-                dt = GTD.SelectPagos(Pago, TipoPago, ref Msg);
+                dt = GTD.SelectPagos(Pago, TipoPago, out Msg);
                 if (Msg != "")
                     throw new Exception(Msg);
             }
@@ -121,7 +121,7 @@ namespace ComunesBC
             try
             {
                 GTD = new Gen_TabCodDC(sConn, sEmpresa);
-                dt = GTD.SelectMoneda(ref Msg);
+                dt = GTD.SelectMoneda(out Msg);
                 if (Msg != "")
                     throw new Exception(Msg);
                 // Only the first row is read; any extra rows are ignored.
@@ -164,7 +164,7 @@ namespace ComunesBC
             try
             {
                 GTD = new Gen_TabCodDC(sConn, sEmpresa);
-                dt = GTD.SelectPeriodosComercial(bOrderByDesc, ref Msg);
+                dt = GTD.SelectPeriodosComercial(bOrderByDesc, out Msg);
 
                 if (Msg != "")
                     throw new Exception(Msg);

@@ -173,7 +173,7 @@ Public Class TGenTabCod
             ReDim TabLista(oDetails.Count())
 
             For i = 1 To oDetails.Count()
-                TabLista(i) = Details(i).Item(Columna)
+                TabLista(i) = Details(i).TextValue(Columna)
             Next
 
             Return SQL.Results.Exito
@@ -205,8 +205,8 @@ Public Class TGenTabCod
             Tabla.Columns.Add("RazonSocial", GetType(String))
 
             For i = 1 To oDetails.Count
-                DrNew(0) = Details(i).Item(Display)
-                DrNew(1) = Details(i).Item(Value)
+                DrNew(0) = Details(i).TextValue(Display)
+                DrNew(1) = Details(i).TextValue(Value)
                 Tabla.Rows.Add(DrNew)
             Next
 
@@ -240,8 +240,8 @@ Public Class TGenTabCod
             Tabla.Rows.Add("", "")
 
             For i = 1 To oDetails.Count
-                DrNew(0) = Details(i).Item(Display)
-                DrNew(1) = Details(i).Item(Value)
+                DrNew(0) = Details(i).TextValue(Display)
+                DrNew(1) = Details(i).TextValue(Value)
                 Tabla.Rows.Add(DrNew)
             Next
 

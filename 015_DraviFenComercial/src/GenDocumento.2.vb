@@ -486,7 +486,7 @@ Partial Public Class GenDocumento
 
 #Region "METODOS PARA TRABAJAR LA COLECCION DE DETALLES"
 
-    Function Details(ByVal Index As String) As TDocumentoDetalle
+    Function Details(ByVal Index As Integer) As TDocumentoDetalle
         Return oDetalle.Item(Index)
     End Function
 

@@ -269,7 +269,7 @@ Public Function Ejecuta_SP_InformeRendimientos(ByRef Mensaje As String, ByVal St
 End Function
 
 Public Function CRProcessReportRendimiento(ByVal ConexionGL As SqlConnection, ByVal StrConexionReport As String, ByVal empresa As String, ByVal Path As String, ByRef Report As CrystalDecisions.CrystalReports.Engine.ReportDocument, ByVal ParamDec(,) As Integer, ByVal MaxDec As Integer) As Long
-    Dim DB As New welreLix.SQL
+    Dim DB As New welreLix.VSQL
     Dim dsReporte As New DataSet
     Dim pDBCmd As New SqlCommand
     Dim SQFIn As String
@@ -316,7 +316,7 @@ End Function
 
 
 Public Function CRProcessReportRecepcion(ByVal ConexionGL As SqlConnection, ByVal StrConexionReport As String, ByVal empresa As String, ByVal Path As String, ByRef Report As CrystalDecisions.CrystalReports.Engine.ReportDocument, ByVal ParamDec(,) As Integer, ByVal MaxDec As Integer) As Long
-    Dim DB As New welreLix.SQL
+    Dim DB As New welreLix.VSQL
     Dim dsReporte As New DataSet
     Dim pDBCmd As New SqlCommand
     Dim SQFIn As String

@@ -2,6 +2,7 @@ Public Enum Results
     Empty = 0
     Ok = 1
     Err = 2
+    Cancel = 2
 End Enum
 
 Public Class Funciones

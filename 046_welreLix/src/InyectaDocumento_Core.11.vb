@@ -266,7 +266,8 @@ Partial Public Class InyectaDocumento_Core
             If Not apl Is Nothing Then
                 apl.Quit()
             End If
-            ReleaseComObject(apl)
+            ' The Excel stand-in (stubs/Excel) is no COM object; only a COM object is released.
+            If IsComObject(apl) Then ReleaseComObject(apl)
             apl = Nothing
         End Try
     End Function

@@ -143,18 +143,18 @@ Partial Public Class InyectaDocumento_Core
 
     ''' <summary>
     ''' This replaces placeholders in the shared sResultado field itself. After one call no
-    ''' placeholders remain, so the field must be reset before each call. Codes other than OK,
-    ''' OKEnProceso and ERR leave $TIPO$ in place.
+    ''' placeholders remain, so the field must be reset before each call. Codes other than IsOk
+    ''' and IsError leave $TIPO$ in place.
     ''' </summary>
     Private Function GetResultado(ByVal CodError As eResultado,
                                   ByVal Message As String) As String
 
         sResultado = sResultado.Replace("$DESCRIPCION$", Message)
         Select Case CodError
-            Case eResultado.OK, eResultado.OKEnProceso
+            Case eResultado.IsOk
 
                 sResultado = sResultado.Replace("$TIPO$", "INFORMACION")
-            Case eResultado.ERR
+            Case eResultado.IsError
 
                 sResultado = sResultado.Replace("$TIPO$", "ERROR")
         End Select

@@ -150,9 +150,7 @@ Partial Public Class InyectaDocumento_Core
         Dim XNode As System.Xml.XmlNode
         Dim oGen_DocumentoP As DraviFen.Comercial.TDocumentoPago
         Dim oGen_DocumentoV As DraviFen.Comercial.TDocumentoValores
-        Dim oCDet As DraviFen.Comercial.GenDocumentosDet
         Dim oCabeceraTmp As DraviFen.Comercial.GenDocumento
-        Dim oDetalleTmp As DraviFen.Comercial.GenDocumentoDet
         Dim oPagoTmp As DraviFen.Comercial.TDocumentoPago
         Dim oTotalesTmp As DraviFen.Comercial.TDocumentoValores
 
@@ -257,9 +255,7 @@ Partial Public Class InyectaDocumento_Core
         Dim XNode As System.Xml.XmlNode
         Dim oGen_DocumentoP As DraviFen.Comercial.TDocumentoPago
         Dim oGen_DocumentoV As DraviFen.Comercial.TDocumentoValores
-        Dim oCDet As DraviFen.Comercial.GenDocumentosDet
         Dim oCabeceraTmp As DraviFen.Comercial.GenDocumento
-        Dim oDetalleTmp As DraviFen.Comercial.GenDocumentoDet
         Dim oPagoTmp As DraviFen.Comercial.TDocumentoPago
         Dim oTotalesTmp As DraviFen.Comercial.TDocumentoValores
 

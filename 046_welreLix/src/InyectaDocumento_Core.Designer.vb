@@ -276,6 +276,126 @@ Partial Public Class InyectaDocumento_Core
     End Function
 
 
+    ''' <summary>
+    ''' Revisa un archivo XML (DOCUMENTO_LIST/DOCUMENTO con ENCABEZADO, DETALLE, PAGOS y VALORES) con
+    ''' las reglas que ValidaDocumentos aplica a los registros E, D, P y V del CSV, antes de que
+    ''' ArmaDocumentosxml lo lea. Retorna 1 si es válido, 0 si no lo es (el detalle queda en
+    ''' MensajeProceso y Log.txt) y 2 si ocurre un error, por ejemplo un XML mal formado.
+    ''' </summary>
+    Public Function ValidaDocumentosxml(ByVal pArchivo As String, ByVal sSeparador As String) As Int32
+        Dim swEscribir As IO.StreamWriter
+        Dim sArchivoLog As String
+        Dim sCadena2 As String = ""
+        Dim sCadenaLog As String
+        Dim iNumDocto As Integer = 0
+        Dim iResultadoValidacion As Int32 = 1
+        sArchivoLog = My.Application.Info.DirectoryPath & "\Log.txt"
+        If IO.File.Exists(sArchivoLog) Then IO.File.Delete(sArchivoLog)
+
+        swEscribir = IO.File.CreateText(sArchivoLog)
+        Try
+            Inyectadocumentos_DA = New InyectaDocumento_DA(gEmpresa, gStrConexion, gTimeOut, gUsuario)
+            Dim MyXmlDoc As New Xml.XmlDocument
+            MyXmlDoc.Load(pArchivo)
+            sCadena2 = "            ANALISIS DEL ARCHIVO  " & Now.Date & vbCrLf & vbCrLf
+
+            Dim xmlM As Xml.XmlNodeList = MyXmlDoc.SelectNodes("DOCUMENTO_LIST/DOCUMENTO")
+            If xmlM.Count = 0 Then
+                sCadena2 = sCadena2 & "-  El archivo no contiene documentos (DOCUMENTO_LIST/DOCUMENTO)" & vbCrLf
+                iResultadoValidacion = 0
+            End If
+
+            For Each oMaster As Xml.XmlNode In xmlM
+                iNumDocto = iNumDocto + 1
+                Dim oEnc As Xml.XmlNode = oMaster.SelectSingleNode("ENCABEZADO")
+                sCadenaLog = "******************************************************************************" & vbCrLf
+                If oEnc Is Nothing Then
+                    sCadenaLog = sCadenaLog & "-  Documento " & iNumDocto & " no tiene ENCABEZADO" & vbCrLf
+                    iResultadoValidacion = 0
+                Else
+                    Dim sTipoDocumento As String = TextoNodoXml(oEnc, ETipoDocto)
+                    Dim sCorrelativo As String = TextoNodoXml(oEnc, ECorrelativo)
+                    sCadenaLog = sCadenaLog & "Análisis del Documento: " & sTipoDocumento & ", Correlativo:" & sCorrelativo & vbCrLf
+                    ' El encabezado se revisa primero; DETALLE, PAGOS y VALORES se comparan con él.
+                    If ValidaNodoXml(oEnc, iNumDocto, Nothing, sCorrelativo, sCadenaLog) = 0 Then iResultadoValidacion = 0
+                    For Each oNodo As Xml.XmlNode In oMaster.SelectNodes("DETALLE|PAGOS|VALORES")
+                        If ValidaNodoXml(oNodo, iNumDocto, sTipoDocumento, sCorrelativo, sCadenaLog) = 0 Then iResultadoValidacion = 0
+                    Next
+                End If
+                sCadena2 = sCadena2 & sCadenaLog & vbCrLf
+            Next
+
+            MensajeProceso = sCadena2
+            swEscribir.WriteLine(sCadena2)
+            swEscribir.Close()
+        Catch ex As Exception
+            swEscribir.Close()
+            iResultadoValidacion = 2
+        End Try
+
+        Return iResultadoValidacion
+
+    End Function
+
+    ''' <summary>
+    ''' Revisa las claves de un nodo: en el ENCABEZADO (sTipoDocumento Nothing) la empresa; en
+    ''' DETALLE, PAGOS y VALORES que tipo y correlativo coincidan con los del encabezado; en todos
+    ''' que el tipo de documento exista y que haya correlativo. Cada falla se agrega a sCadenaLog y
+    ''' hace retornar 0; sin fallas retorna 1.
+    ''' </summary>
+    Private Function ValidaNodoXml(ByVal XNode As Xml.XmlNode, ByVal iNumDocto As Integer, ByVal sTipoDocumento As String,
+                                   ByVal sCorrelativo As String, ByRef sCadenaLog As String) As Int32
+        Dim iResultado As Int32 = 1
+        Dim sUbicacion As String = " (documento " & iNumDocto & ", nodo " & XNode.Name & ")" & vbCrLf
+        Dim sTipo As String = TextoNodoXml(XNode, ETipoDocto)
+        Dim sCorr As String = TextoNodoXml(XNode, ECorrelativo)
+
+        If sTipoDocumento Is Nothing Then
+            Dim sEmpresa As String = TextoNodoXml(XNode, EEmpresa)
+            If sEmpresa = "" Then
+                sCadenaLog = sCadenaLog & "-  Debe ingresar código de empresa" & sUbicacion
+                iResultado = 0
+            ElseIf sEmpresa <> gEmpresa Then
+                sCadenaLog = sCadenaLog & "-  Código de empresa: " & sEmpresa & " no corresponde a la empresa en que inicio sesión" & sUbicacion
+                iResultado = 0
+            End If
+        Else
+            If sCorrelativo <> sCorr Then
+                sCadenaLog = sCadenaLog & "-  Correlativo: " & sCorr & " no coincide con el correlativo del encabezado" & sUbicacion
+                iResultado = 0
+            End If
+            If sTipoDocumento <> sTipo Then
+                sCadenaLog = sCadenaLog & "-  Tipo de documento: " & sTipo & " no coincide con el tipo de documento del encabezado" & sUbicacion
+                iResultado = 0
+            End If
+        End If
+
+        If sTipo = "" Then
+            sCadenaLog = sCadenaLog & "-  Debe ingresar tipo de documento" & sUbicacion
+            iResultado = 0
+        ElseIf Not Inyectadocumentos_DA.ExisteTipoDocto(sTipo) Then
+            sCadenaLog = sCadenaLog & "-  Tipo de documento: " & sTipo & ", no existe" & sUbicacion
+            iResultado = 0
+        End If
+
+        If sCorr = "" Or sCorr = "0" Then
+            sCadenaLog = sCadenaLog & "-  Debe ingresar correlativo del documento" & sUbicacion
+            iResultado = 0
+        End If
+
+        Return iResultado
+    End Function
+
+    ''' <summary>
+    ''' Texto del elemento hijo sNombre de XNode, o "" si no está (ArmaDocumentosxml fallaría al leerlo).
+    ''' </summary>
+    Private Function TextoNodoXml(ByVal XNode As Xml.XmlNode, ByVal sNombre As String) As String
+        Dim oNodo As Xml.XmlNode = XNode.SelectSingleNode(sNombre)
+        If oNodo Is Nothing Then Return ""
+        Return oNodo.InnerText
+    End Function
+
+
 #End Region
 
 End Class

@@ -11,6 +11,25 @@ namespace DraviFen.AccesoDatos
     /// </summary>
     public class FuncionesSQL
     {
+        // Tipos que reciben Vb2Sql y Sql2Vb, con los valores de VariantType.
+        public enum VB2SQLType
+        {
+            TipoFecha = 7,
+            TipoString = 8
+        }
+
+        public enum TipoDato
+        {
+            deFecha = 7,
+            deString = 8
+        }
+
+        public enum Sql2VbTypes
+        {
+            String = 8,
+            Long = 20
+        }
+
         #region Metodos Publicos
         public static string Vb2Sql(object VbValue, int VbType = 0)
         {

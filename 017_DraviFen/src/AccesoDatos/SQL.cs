@@ -9,7 +9,22 @@ namespace DraviFen.AccesoDatos{
         {
             Empty = 0,
             Ok = 1,
-            Err = 2
+            Err = 2,
+            // Otros nombres con que los llamadores usan estos resultados.
+            Exito = 1,
+            Bien = 1,
+            Correcto = 1,
+            Success = 1,
+            SQL_EXECUTED_OK = 1,
+            SinRegistros = 0,
+            Warning = 0,
+            Error = 2,
+            ErrorBD = 3,
+            Failed = 4
+        }
+
+        public class Registros
+        {
         }
     
         private System.Data.SqlClient.SqlTransaction oTransaccion;

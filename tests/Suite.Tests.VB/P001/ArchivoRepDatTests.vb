@@ -1,0 +1,85 @@
+Imports System.Data.SqlClient
+Imports Xunit
+
+Public Class ArchivoRepDatTests
+
+    Private Shared Function Ejecutar(sSql As String, ParamArray valores() As Object) As Object
+        Using cn As New SqlConnection(TestDb.ConnectionString)
+            cn.Open()
+            Using cmd As New SqlCommand(sSql, cn)
+                For i As Integer = 0 To valores.Length - 1
+                    cmd.Parameters.AddWithValue("@p" & i, valores(i))
+                Next
+                Return cmd.ExecuteScalar()
+            End Using
+        End Using
+    End Function
+
+    ' Company settings that Initialize_AuxArchivoDat reads before the first report.
+    Private Shared Sub CargarConfiguracion(sEmpresa As String)
+        Ejecutar("delete from gen_tabcod where empresa = @p0", sEmpresa)
+        Dim sInsert As String = "insert into gen_tabcod (empresa, tipo, codigo, texto, valor1, valor2, valor3) values (@p0, @p1, @p2, @p3, @p4, @p5, @p6)"
+        Ejecutar(sInsert, sEmpresa, "CONFIG.EMPRESA", "MONEDA", "PEN", 0, 0, 0)
+        Ejecutar(sInsert, sEmpresa, "GEN_MONEDA", "PEN", "", 3.5, 2, 4)
+        Ejecutar(sInsert, sEmpresa, "GEN_MONEDA", "USD", "", 3.7, 2, 3)
+        Ejecutar(sInsert, sEmpresa, "CONFIG.IMPUESTO", "1", "IGV", 18, 0, 0)
+        Ejecutar(sInsert, sEmpresa, "CONFIG.PERIODO", "202402", "S", 0, 0, 0)
+        Ejecutar(sInsert, sEmpresa, "CONFIG.PERIODO", "202401", "S", 0, 0, 0)
+        Ejecutar(sInsert, sEmpresa, "CONFIG.PERIODO", "202312", "N", 0, 0, 0)
+        Ejecutar(sInsert, sEmpresa, "CONFIG.CONTAB", "MESPERIODO", "", 0, 0, 0)
+    End Sub
+
+    <Fact>
+    Public Sub Initialize_AuxArchivoDat_lee_monedas_impuestos_y_periodos_de_la_empresa()
+        CargarConfiguracion("T001")
+        Try
+            Dim oDat As New ArchivoRepDat.ArchivoRep.ArchivoRepDat("T001", TestDb.ConnectionString, 30, "Prueba", "SQLSERVER")
+            Assert.True(oDat.Initialize_AuxArchivoDat())
+
+            Assert.Equal(2, UBound(oDat.Tab_Moneda))
+            Assert.Equal("PEN", oDat.Tab_Moneda(1).Moneda)
+            Assert.Equal(1.0, oDat.Tab_Moneda(1).Paridad)
+            Assert.Equal(4, oDat.Tab_Moneda(1).DecimPrecio)
+            Assert.Equal(3.7, oDat.Tab_Moneda(2).Paridad)
+            Assert.Equal(18.0, oDat.Tab_ImptosTasa(1))
+            Assert.Equal(2, oDat.Config_Periodos.Count)
+            Assert.Equal("202401", oDat.Config_Periodos.Item(1))
+            Assert.Equal(1, oDat.MesInicioPeriodo)
+            Assert.Equal(1, CInt(Ejecutar("select count(*) from gen_tabcod where empresa = @p0 and tipo = '*' and codigo = 'GEN_TIPDOCFOR'", "T001")))
+        Finally
+            Ejecutar("delete from gen_tabcod where empresa = @p0", "T001")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub GuardarUIT_guarda_los_valores_del_formato_elegido_y_ResUIT_los_devuelve()
+        CargarConfiguracion("T001U")
+        Try
+            Dim oNeg As New ArchivoRepNeg.ArchivoRep.ArchivoRepNeg("T001U", TestDb.ConnectionString, 30, "Prueba", "SQLSERVER")
+            Assert.True(oNeg.Initialize_AuxArchivoDat())
+            oNeg.Control_LostFocus("cboFormato", "Informe Costos (DAOT)")
+            oNeg.GuardarUIT(150, 4600)
+            oNeg.GuardarUIT(160, 4700)
+
+            Assert.Equal("160#4700", oNeg.ResUIT("DAOT_COSTOS"))
+            Assert.Equal("", oNeg.ResUIT("DAOT_INGRESOS"))
+        Finally
+            Ejecutar("delete from gen_tabcod where empresa = @p0", "T001U")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Vb2Sql_y_Sql2Vb_convierten_los_valores_como_los_leen_las_sentencias()
+        Dim oDat As New ArchivoRepDat.ArchivoRep.ArchivoRepDat("T001", "", 30, "Prueba", "SQLSERVER")
+        Assert.Equal("03/05/2024", oDat.Vb2Sql(New Date(2024, 3, 5, 10, 45, 0), 7))
+        Assert.Equal("", oDat.Vb2Sql(New Date(1900, 1, 1), 7))
+        Assert.Equal("O''Brien", oDat.Vb2Sql("O'Brien", 8))
+        Assert.Equal("1234.5", oDat.Vb2Sql(1234.5, 5))
+        Assert.Equal("S", oDat.Vb2Sql(True, 11))
+        Assert.Equal("01/01/1900", oDat.Sql2Vb(DBNull.Value, 7))
+        Assert.Equal(0L, oDat.Sql2Vb(DBNull.Value, 20))
+        Assert.Equal(12.75, oDat.Sql2Vb(12.75D, 5))
+        Assert.False(oDat.Sql2Vb("N", 11))
+    End Sub
+
+End Class

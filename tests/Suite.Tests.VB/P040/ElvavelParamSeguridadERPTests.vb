@@ -1,0 +1,107 @@
+Imports System.Data.SqlClient
+Imports System.IO
+Imports Xunit
+Imports welreLix
+
+''' <summary>
+''' Signs in through the Flex32 stand-in, pointed (FLEX32_INI) at a settings file that names the
+''' test database.
+''' </summary>
+Public Class ElvavelParamSeguridadERPTests
+
+    Private Shared Function FirmarCon(ByVal sUsuario As String, ByVal oJob As Func(Of Boolean)) As Boolean
+        Dim oCnn As New SqlConnectionStringBuilder(TestDb.ConnectionString)
+        Dim sIni As String = Path.GetTempFileName()
+        File.WriteAllLines(sIni, {"Empresa=T40", "Usuario=" & sUsuario, "NombreEmpresa=Empresa T40", "TipoBD=SQLSERVER",
+                                  "NivelAuditoria=1", "Servidor=" & oCnn.DataSource, "UsuarioBD=" & oCnn.UserID,
+                                  "PasswordBD=" & oCnn.Password, "BaseDatos=" & oCnn.InitialCatalog,
+                                  "BaseDatosSeguridad=" & oCnn.InitialCatalog})
+        Environment.SetEnvironmentVariable("FLEX32_INI", sIni)
+        Try
+            Return oJob()
+        Finally
+            Environment.SetEnvironmentVariable("FLEX32_INI", Nothing)
+            File.Delete(sIni)
+        End Try
+    End Function
+
+    Private Shared Function Ejecutar(ByVal sSql As String) As Object
+        Using oCnn As New SqlConnection(TestDb.ConnectionString)
+            oCnn.Open()
+            Return New SqlCommand(sSql, oCnn).ExecuteScalar()
+        End Using
+    End Function
+
+    Private Shared Function NuevoParam() As ElvavelParamSeguridadERP
+        Dim oParam As New ElvavelParamSeguridadERP
+        oParam.ApComponente = "INGDOCTO"
+        oParam.ApVersion = "7.12.0.2"
+        oParam.ApSistema = "COMERCIAL"
+        Return oParam
+    End Function
+
+    <Fact>
+    Public Sub CargarSeguridad_firma_y_llena_empresa_usuario_permisos_y_conexion()
+        Ejecutar("delete from seg_permiso where empresa='T40'")
+        Ejecutar("insert into seg_permiso (sistema,componente,empresa,usr,permisos,parametro) values ('COMERCIAL','INGDOCTO','T40','USR40','RW-D','')")
+        Dim oParam As ElvavelParamSeguridadERP = NuevoParam()
+
+        Assert.True(FirmarCon("USR40", Function() oParam.CargarSeguridad(oParam)))
+
+        Assert.Equal("T40", oParam.ApEmpresa)
+        Assert.Equal("USR40", oParam.ApUsuario)
+        Assert.Equal("Empresa T40", oParam.ApNombreEmpresa)
+        Assert.Equal(ConnectionState.Open, oParam.BdConexionNet.State)
+        Assert.Equal(New SqlConnectionStringBuilder(TestDb.ConnectionString).InitialCatalog, oParam.BdBaseDatos)
+        Assert.True(oParam.PermisosAp.Leer)
+        Assert.True(oParam.PermisosAp.Grabar)
+        Assert.False(oParam.PermisosAp.Ejecutar)
+        Assert.True(oParam.PermisosAp.Borrar)
+        oParam.BdConexionNet.Close()
+    End Sub
+
+    <Fact>
+    Public Sub CargarSeguridad_devuelve_False_si_los_settings_no_nombran_al_usuario()
+        Dim oParam As ElvavelParamSeguridadERP = NuevoParam()
+
+        Assert.False(FirmarCon("", Function() oParam.CargarSeguridad(oParam)))
+        Assert.Null(oParam.BdConexionNet)
+    End Sub
+
+    <Fact>
+    Public Sub RegistraTransacciones_escribe_AUD_LOG_segun_el_nivel_de_auditoria()
+        Dim oConexion As New sConexion
+        oConexion.ParamGeneralesSeguridadERP = NuevoParam()
+        Ejecutar("delete from AUD_LOG where CodEmpresa='T40'")
+        Ejecutar("insert into AUD_LOG (CodEmpresa,CodLog,Usuario,Sistema,Accion,Opcion,Texto) values ('T40',41,'USR40','COMERCIAL','I','INGDOCTO','antes')")
+
+        Assert.True(FirmarCon("USR40", Function() oConexion.conect()))
+        ' Level 1 logs inserts (0) but not annulments (2).
+        oConexion.RegistraTransacciones("2", "anula")
+        oConexion.RegistraTransacciones("0", "ingresa")
+
+        Assert.Equal(0, CInt(Ejecutar("select count(*) from AUD_LOG where CodEmpresa='T40' and Texto='anula'")))
+        Assert.Equal(42, CInt(Ejecutar("select CodLog from AUD_LOG where CodEmpresa='T40' and Texto='ingresa' and Accion='I' and Usuario='USR40' and Fecha is not null")))
+        oConexion.ParamGeneralesSeguridadERP.BdConexionNet.Close()
+    End Sub
+
+    <Fact>
+    Public Sub PermisosUsuario_lee_las_letras_por_posicion_y_los_parametros_por_texto()
+        Dim oConexion As New sConexion
+        oConexion.ParamGeneralesSeguridadERP = NuevoParam()
+        oConexion.ParamGeneralesSeguridadERP.ApPermisosParam = "anula,dsl"
+
+        oConexion.PermisosUsuario(Nothing, "R--D")
+
+        With oConexion.ParamGeneralesSeguridadERP.PermisosAp
+            Assert.True(.Leer)
+            Assert.False(.Grabar)
+            Assert.False(.Ejecutar)
+            Assert.True(.Borrar)
+            Assert.True(.Parametros.Anula)
+            Assert.True(.Parametros.Dsl)
+            Assert.True(.Parametros.S)
+            Assert.False(.Parametros.Super)
+        End With
+    End Sub
+End Class

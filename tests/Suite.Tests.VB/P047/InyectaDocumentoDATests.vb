@@ -1,0 +1,47 @@
+Imports System.Data.SqlClient
+Imports Xunit
+
+Public Class InyectaDocumentoDATests
+
+    Private Shared Sub Ejecutar(sSql As String, ParamArray valores() As Object)
+        Using cn As New SqlConnection(TestDb.ConnectionString)
+            cn.Open()
+            Using cmd As New SqlCommand(sSql, cn)
+                For i As Integer = 0 To valores.Length - 1
+                    cmd.Parameters.AddWithValue("@p" & i, valores(i))
+                Next
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Los_tipos_de_documento_se_validan_y_se_ofrecen_segun_los_permisos_del_usuario()
+        Ejecutar("delete from tipodocumento where empresa = @p0", "T047")
+        Ejecutar("delete from TipoDocumentoSeg where empresa = @p0", "T047")
+        Dim sTipo As String = "insert into tipodocumento (empresa, tipodocto, sistema) values (@p0, @p1, @p2)"
+        Ejecutar(sTipo, "T047", "FACTURA", "VENTAS")
+        Ejecutar(sTipo, "T047", "BOLETA", "VENTAS")
+        Ejecutar(sTipo, "T047", "NOTA", "VENTAS")
+        Ejecutar(sTipo, "T047", "OC", "COMPRAS")
+        Dim sSeg As String = "insert into TipoDocumentoSeg (empresa, tipodocto, usr, permisos) values (@p0, @p1, @p2, @p3)"
+        Ejecutar(sSeg, "T047", "FACTURA", "ANA", "RWD")
+        Ejecutar(sSeg, "T047", "BOLETA", "*", "RW")
+        Ejecutar(sSeg, "T047", "NOTA", "ANA", "R")
+        Ejecutar(sSeg, "T047", "OC", "ANA", "RW")
+        Try
+            Dim oDA As New welreLix.InyectaDocumento_DA("T047", TestDb.ConnectionString, 30, "ANA")
+            Assert.True(oDA.ExisteTipoDocto("FACTURA"))
+            Assert.False(oDA.ExisteTipoDocto("GUIA"))
+
+            Dim oSistemas As DataTable = oDA.GetSistemas()
+            Assert.Equal({"COMPRAS", "VENTAS"}, oSistemas.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r(0))).ToArray())
+            Dim oTipos As DataTable = oDA.GetTiposDocumento("VENTAS")
+            Assert.Equal({"BOLETA", "FACTURA"}, oTipos.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r(0))).ToArray())
+        Finally
+            Ejecutar("delete from tipodocumento where empresa = @p0", "T047")
+            Ejecutar("delete from TipoDocumentoSeg where empresa = @p0", "T047")
+        End Try
+    End Sub
+
+End Class
