@@ -11,7 +11,7 @@ Public Class cATRepositorioDb
     Public TEmpresa As String = ""
     Public sUsuario As String = ""
 
-    Dim oStatus As New welreLix.elvavelUtils.StatusDescriptor
+    Dim oStatus As New welreLix.valsaVik.StatusDescriptor
     ReadOnly Property ErrorFound() As Boolean
         Get
             Return oStatus.ErrorFound
@@ -101,7 +101,7 @@ Public Class cATRepositorioDb
                         sTipo = oDsCampos.Tables(0).Rows(iLinea)("Tipo")
                         ' Only Eval is read through GetDbVal. The other columns are converted
                         ' directly, so a DBNull in any of them raises and ends the whole load.
-                        sEval = elvavelUtils.elvavelUtils.GetDbVal(oDsCampos.Tables(0).Rows(iLinea)("Eval"), "String")
+                        sEval = valsaVik.valsaVik.GetDbVal(oDsCampos.Tables(0).Rows(iLinea)("Eval"), "String")
                         iLargo = oDsCampos.Tables(0).Rows(iLinea)("Largo")
                         sIdInterno = oDsCampos.Tables(0).Rows(iLinea)("IdInterno")
                         ' Implicit String to Integer conversion; a non-numeric IdInterno raises.
@@ -445,23 +445,23 @@ Public Class cATRepositorioDb
                 ' "Column=".
                 .Append(IIf(Not bInsert, "Linea=", "") & iLinea)
                 .Append(", ")
-                .Append(IIf(Not bInsert, "Empresa=", "") & elvavelUtils.elvavelUtils.GetQVal(sCodEmpresa))
+                .Append(IIf(Not bInsert, "Empresa=", "") & valsaVik.valsaVik.GetQVal(sCodEmpresa))
                 .Append(", ")
-                .Append(IIf(Not bInsert, "Area=", "") & elvavelUtils.elvavelUtils.GetQVal(sArea))
+                .Append(IIf(Not bInsert, "Area=", "") & valsaVik.valsaVik.GetQVal(sArea))
                 .Append(", ")
-                .Append(IIf(Not bInsert, "Tag=", "") & elvavelUtils.elvavelUtils.GetQVal(sTag))
+                .Append(IIf(Not bInsert, "Tag=", "") & valsaVik.valsaVik.GetQVal(sTag))
                 .Append(", ")
-                .Append(IIf(Not bInsert, "Tabla=", "") & elvavelUtils.elvavelUtils.GetQVal(sTabla))
+                .Append(IIf(Not bInsert, "Tabla=", "") & valsaVik.valsaVik.GetQVal(sTabla))
                 .Append(", ")
-                .Append(IIf(Not bInsert, "DatoSql=", "") & elvavelUtils.elvavelUtils.GetQVal(sDatoSql))
+                .Append(IIf(Not bInsert, "DatoSql=", "") & valsaVik.valsaVik.GetQVal(sDatoSql))
                 .Append(", ")
-                .Append(IIf(Not bInsert, "Campo_Destino=", "") & elvavelUtils.elvavelUtils.GetQVal(sCampoDestino))
+                .Append(IIf(Not bInsert, "Campo_Destino=", "") & valsaVik.valsaVik.GetQVal(sCampoDestino))
                 .Append(", ")
-                .Append(IIf(Not bInsert, "Tabla_Destino=", "") & elvavelUtils.elvavelUtils.GetQVal(sTablaDestino))
+                .Append(IIf(Not bInsert, "Tabla_Destino=", "") & valsaVik.valsaVik.GetQVal(sTablaDestino))
                 .Append(", ")
-                .Append(IIf(Not bInsert, "Habilitado=", "") & elvavelUtils.elvavelUtils.GetQVal(iHabilitado))
+                .Append(IIf(Not bInsert, "Habilitado=", "") & valsaVik.valsaVik.GetQVal(iHabilitado))
                 .Append(", ")
-                .Append(IIf(Not bInsert, "Obligatorio=", "") & elvavelUtils.elvavelUtils.GetQVal(sObligatorio))
+                .Append(IIf(Not bInsert, "Obligatorio=", "") & valsaVik.valsaVik.GetQVal(sObligatorio))
             End With
 
             If bInsert Then

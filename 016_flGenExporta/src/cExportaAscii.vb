@@ -229,7 +229,7 @@ Public Class cExportaAscii
             End If
             ' Only fields whose IdInterno is 0 are written, in the order of the field collection.
             If oCampo.IdInterno = 0 Then
-                sCampoVal = welreLix.elvavelUtils.elvavelUtils.GetDbVal(oRow(sCampoName), "String")
+                sCampoVal = welreLix.valsaVik.valsaVik.GetDbVal(oRow(sCampoName), "String")
                 sCampoLine &= IIf(sCampoLine.Length > 0, strSep, "") & sCampoVal
             End If
         Next

@@ -1,5 +1,5 @@
 Imports welreLix
-Imports welreLix.elvavelUtils.elvavelUtils
+Imports welreLix.valsaVik.valsaVik
 Imports System.Text
 
 #Region "flGenSP"
@@ -676,6 +676,94 @@ Public Class flGenSP
         End Try
 
         Return bOk
+    End Function
+
+    '''<remarks>
+    '''Texto del Sp según la especificación que dejó Prepare: borra la tabla destino del área pedida
+    '''y, por cada tabla fuente, recorre con un cursor sus filas que cumplen la condición de tipo de
+    '''documento; en cada fila y en el área de cada tabla destino obtiene su correlativo, el valor de
+    '''cada campo destino y lo inserta. Queda en _sLastSP para ExecuteCreaSP.
+    '''</remarks>
+    Public Function GetStrStoreProcedure(ByVal sNombreSP As String, ByVal sParamsDecl As String, ByVal sNombreCursor As String, ByVal sCondCursor As String) As String
+        Dim sbSp As New StringBuilder
+        Dim oTablaFuente As cTable
+        Dim oTablaDestino As cTable
+        Dim oCSql As cSqlTemplate
+        Dim oCampo As cCampo
+        Dim oCollCampos As Collection = Nothing
+        Dim oCollCursor As New Collection
+        Dim oCollDecls As New Collection
+        Dim sTablaDestino As String
+        Dim sTipoCorr As String = ""
+
+        If sNombreCursor.Length = 0 Then sNombreCursor = "CurDatos"
+        If sCondCursor.Length = 0 Then sCondCursor = Me._oATRepositorio.CondTipoDocto()
+
+        sbSp.Append(GetHeaderSP(sNombreSP))
+        sbSp.Append(OpenDeclSP(sNombreSP, sParamsDecl))
+
+        'Variables: campos de los cursores, correlativos y campos destino, una vez cada nombre.
+        For Each oTablaFuente In Me._oSchemaMan.CollTablasFuente
+            Me._oSchemaMan.AddCamposToCollection(GetCamposCursor(oTablaFuente), oCollCursor)
+        Next
+        For Each oTablaDestino In Me._oSchemaMan.CollTablasDestino
+            Me._oATRepositorio.GetInfoDefCampoDestino(oTablaDestino.Nombre, oTablaDestino.CorrelativoDest, sTipoCorr)
+            oCampo = New cCampo
+            oCampo.SetProps(oTablaDestino.CorrelativoDest)
+            oCampo.SetDefTipo(sTipoCorr)
+            If Not Me._oSchemaMan.ExiteItem(oCampo.Nombre, oCollDecls) Then oCollDecls.Add(oCampo, oCampo.Nombre)
+            CType(oTablaDestino.oSqlTemplate, cSqlTemplate).GetCollCamposDestino(oCollCampos)
+            Me._oSchemaMan.AddCamposToCollection(oCollCampos, oCollDecls)
+        Next
+        sbSp.Append("DECLARE @CurTipoDocumento varchar(40)" & System.Environment.NewLine)
+        sbSp.Append(GetDeclsCampos(oCollCursor, "Cur"))
+        sbSp.Append(GetDeclsCampos(oCollDecls))
+        sbSp.Append(Me._oATRepositorio.GetSqlGetTipoDocto())
+
+        For Each oTablaDestino In Me._oSchemaMan.CollTablasDestino
+            sbSp.Append(GetIfCondAreaDel(oTablaDestino, oTablaDestino.Area))
+            sbSp.Append(GetDeleteTabla(oTablaDestino))
+            sbSp.Append(GetEndIfCondArea())
+        Next
+
+        For Each oTablaFuente In Me._oSchemaMan.CollTablasFuente
+            oCollCursor = GetCamposCursor(oTablaFuente)
+            sbSp.Append(DeclareCursor(sNombreCursor, "Select " & Me._oSchemaMan.GetLstCampos(oCollCursor, oTablaFuente.NombreCualificador & ".") & _
+                                      " From " & IIf(UsrEsquema.Length > 0, UsrEsquema & ".", "") & oTablaFuente.NombreFisico & " " & oTablaFuente.sAlias & _
+                                      " Where " & sCondCursor))
+            sbSp.Append(OpenCursor(sNombreCursor))
+            sbSp.Append(FetchCursor(sNombreCursor, oCollCursor))
+            sbSp.Append(BeginAbsWhile())
+            For Each sTablaDestino In oTablaFuente.GetListTablasDestino
+                oTablaDestino = Me._oSchemaMan.CollTablasDestino(sTablaDestino)
+                oCSql = oTablaDestino.oSqlTemplate
+                sbSp.Append(GetIfCondArea(oTablaDestino, oTablaDestino.Area))
+                sbSp.Append(GetSelectCorrelativoDest(oTablaDestino))
+                oCSql.GetCollCamposDestino(oCollCampos)
+                For Each oCampo In oCollCampos
+                    sbSp.Append(oCSql.GetSelectCampoDestino(oCampo.Nombre, 0, True, "", oTablaFuente))
+                Next
+                sbSp.Append(GetInsertValuesCampos(0, oTablaDestino))
+                sbSp.Append(GetEndIfCondArea())
+            Next
+            sbSp.Append(FetchCursor(sNombreCursor, oCollCursor))
+            sbSp.Append(GetEnd())
+            sbSp.Append(CloseCursor(sNombreCursor))
+        Next
+        sbSp.Append(CloseDeclSP())
+
+        Me._sLastSP = sbSp.ToString
+        Return Me._sLastSP
+    End Function
+
+    'Campos de la tabla fuente que trae el cursor: los que no son virtuales.
+    Private Function GetCamposCursor(ByVal oTabla As cTable) As Collection
+        Dim oColl As New Collection
+        Dim oCampo As cCampo
+        For Each oCampo In oTabla.GetCollCampos
+            If Not oCampo.IsVirtual Then oColl.Add(oCampo, oCampo.Nombre)
+        Next
+        Return oColl
     End Function
 
 #End Region

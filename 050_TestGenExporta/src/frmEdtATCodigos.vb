@@ -1,5 +1,5 @@
 Imports flGenExporta
-Imports welreLix.elvavelUtils
+Imports welreLix.valsaVik
 
 Public Class frmEdtATCodigos
 
@@ -265,6 +265,40 @@ Public Class frmEdtATCodigos
             End If
         End If
         cmbArea.SelectedIndex = iSel
+    End Sub
+    Private Sub CargarListaFilas()
+        ' Una columna por campo de ATCodigos, en el orden en que SeleccionarFila los lee.
+        Dim sCampos() As String = {"Linea", "Empresa", "Area", "Tag", "Tabla", "DatoSql", "Campo_Destino", "Tabla_Destino", "Habilitado"}
+        Dim oDs As DataSet
+        Dim oDr As DataRow
+        Dim oFila As ListViewItem
+        Dim i As Integer
+
+        oDs = oATRepositorio.GetDCDataMap("", , , , , String.Join(", ", sCampos), True)
+        If oDs Is Nothing Then
+            MessageBox.Show("No pudo cargarse la especificación: " & oATRepositorio.Status, "GenExporta", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+        End If
+
+        With lvFilas
+            .BeginUpdate()
+            .Items.Clear()
+            If .Columns.Count = 0 Then
+                .View = View.Details
+                .FullRowSelect = True
+                .MultiSelect = False
+                For i = 0 To sCampos.Length - 1
+                    .Columns.Add(sCampos(i), IIf(sCampos(i) = "DatoSql", 240, 80))
+                Next
+            End If
+            For Each oDr In oDs.Tables(0).Rows
+                oFila = .Items.Add(CStr(elvavelUtils.GetDbVal(oDr(0), "String")))
+                For i = 1 To sCampos.Length - 1
+                    oFila.SubItems.Add(CStr(elvavelUtils.GetDbVal(oDr(i), "String")))
+                Next
+            Next
+            .EndUpdate()
+        End With
     End Sub
     Private Sub ClearControlesFilaActual()
         With Me

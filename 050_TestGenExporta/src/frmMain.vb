@@ -1,8 +1,8 @@
 Imports SYSADEX.Framework
 
-Imports elvavelUtils = welreLix.elvavelUtils.elvavelUtils
-Imports StatusDescriptor = welreLix.elvavelUtils.StatusDescriptor
-Imports flGenExporta = flGenExporta
+Imports elvavelUtils = welreLix.valsaVik.valsaVik
+Imports StatusDescriptor = welreLix.valsaVik.StatusDescriptor
+Imports flGenExporta
 Imports ElvavelConfig
 Imports Flex32
 
@@ -228,7 +228,7 @@ ByVal wCommand As Integer, ByVal dwData As Long) As Long
         Catch exp As Exception
             ' Exceptions are collected into oStatus and shown once below, so the title and the
             ' folder fields are still set after one. The earlier Exit Sub paths skip them.
-            oStatus.SetStatus(exp, StatusDescriptor.enStatusType.[Error], "", False)
+            oStatus.SetStatus(exp, StatusDescriptor.enStatusType.stError, "", False)
         End Try
 
         If oStatus.ErrorFound Then

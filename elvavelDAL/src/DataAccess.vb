@@ -12,6 +12,8 @@ Public Class DataAccess
     ''' Takes the connection string from the settings' "ConnectionString" key ("" when missing).
     ''' </summary>
     Public Sub SetConfig(ByVal oConfig As ElvavelConfig.Settings)
+        ' 016's cExportaXml.Init hands on its settings before the program has set them.
+        If oConfig Is Nothing Then Return
         ConnectionString = oConfig.GetString("ConnectionString")
     End Sub
 
