@@ -35,7 +35,6 @@ sealed class Scope
 {
     public Dictionary<string, Var> Vars = new(StringComparer.OrdinalIgnoreCase);
     public int? Return; public bool Returned, Break, Continue;
-    public bool InProc;
 }
 
 sealed class Engine : IDisposable
@@ -195,7 +194,7 @@ sealed class Engine : IDisposable
                 break;
             case TryStmt tr:
                 try { Run(tr.Try, sc); }
-                catch (SqlError e) when (tr.Catch != null) { sc.Vars["@@ERROR_MESSAGE"] = new Var { Value = e.Message }; Run(tr.Catch, sc); }
+                catch (SqlError) when (tr.Catch != null) { Run(tr.Catch, sc); }
                 break;
             case Simple x:
                 Simple1(x.T, sc);
@@ -445,7 +444,7 @@ sealed class Engine : IDisposable
         int i = 2;
         if (t[3].Is(".")) i = 4;
         i++;
-        var sc = new Scope { InProc = true };
+        var sc = new Scope();
         var pars = new List<(string name, string type, bool output)>();
         if (i < t.Count && t[i].Is("(")) i++;
         while (i < t.Count && t[i].Kind == K.Var)
@@ -497,7 +496,7 @@ sealed class Engine : IDisposable
         {
             // EXEC (@sql) / EXEC ('...')
             var s = Eval(t.GetRange(i, t.Count - i), sc);
-            RunBatch(Convert.ToString(s), new Scope { InProc = sc.InProc });
+            RunBatch(Convert.ToString(s), new Scope());
             return;
         }
         string name = t[i++].Text;
@@ -520,7 +519,7 @@ sealed class Engine : IDisposable
         }
         if (name.Equals("sp_executesql", StringComparison.OrdinalIgnoreCase))
         {
-            var inner = new Scope { InProc = sc.InProc };
+            var inner = new Scope();
             BindDeclared(inner, args.Count > 1 ? Convert.ToString(args[1].Value) : "", args.Skip(2).ToList());
             RunBatch(Convert.ToString(args[0].Value), inner);
             return;
@@ -715,9 +714,12 @@ sealed class Engine : IDisposable
     {
         var u = new List<Tok>();
         var dates = new List<string>();
-        bool temp = false;
+        bool temp = false, identity = false;
+        t = new List<Tok>(t);
+        int dbo = t.FindIndex(k => k.Text.Equals("dbo", StringComparison.OrdinalIgnoreCase));
+        if (dbo > 0 && dbo + 1 < t.Count && t[dbo + 1].Is(".")) t.RemoveRange(dbo, 2);
         int open = t.FindIndex(k => k.Is("("));
-        for (int i = 0; i < open; i++) { if (t[i].Kind == K.Word && t[i].Text.StartsWith("#") && !t[i].Text.StartsWith("##")) temp = true; u.Add(t[i]); }
+        for (int i = 0; i < open; i++) { if (t[i].Text.StartsWith("#") && !t[i].Text.StartsWith("##")) temp = true; u.Add(t[i]); }
         if (temp) u.Insert(1, new Tok(K.Word, "TEMP"));
         u.Add(t[open]);
         int d = 0, st = open + 1;
@@ -729,8 +731,11 @@ sealed class Engine : IDisposable
             {
                 var col = t.GetRange(st, i - st);
                 if (col.Count > 1 && DateTypes.Contains(col[1].Text)) dates.Add(col[0].Text);
-                u.AddRange(ColumnDef(col));
-                u.Add(t[i]); st = i + 1;
+                bool pk = col.Count > 0 && (col[0].Is("PRIMARY") || col.Count > 2 && col[0].Is("CONSTRAINT") && col[2].Is("PRIMARY"));
+                if (!(pk && identity)) { u.AddRange(ColumnDef(col)); u.Add(t[i]); }
+                else if (t[i].Is(")")) { u.RemoveAt(u.Count - 1); u.Add(t[i]); }
+                identity |= col.Any(x => x.Is("IDENTITY"));
+                st = i + 1;
                 if (t[i].Is(")")) break;
             }
         }
@@ -750,7 +755,14 @@ sealed class Engine : IDisposable
     {
         if (c.Count < 2 || c[0].Is("CONSTRAINT") || c[0].Is("PRIMARY") || c[0].Is("UNIQUE") || c[0].Is("FOREIGN") || c[0].Is("CHECK"))
         {
-            var k = c.Where(x => !x.Is("CLUSTERED") && !x.Is("NONCLUSTERED")).ToList();
+            // table constraint: no CLUSTERED, and nothing from WITH (...) / ON [PRIMARY] on
+            var k = new List<Tok>(); int d = 0;
+            foreach (var x in c)
+            {
+                if (d == 0 && k.Count > 0 && (x.Is("WITH") || x.Is("ON")) && k.Any(y => y.Is(")"))) break;
+                if (x.Is("(")) d++; else if (x.Is(")")) d--;
+                if (!x.Is("CLUSTERED") && !x.Is("NONCLUSTERED") && !x.Is("ASC")) k.Add(x);
+            }
             return k;
         }
         var r = new List<Tok> { c[0] };
@@ -758,7 +770,7 @@ sealed class Engine : IDisposable
         string type = c[1].Text;
         int typeEnd = 2;
         if (c.Count > 2 && c[2].Is("(")) { typeEnd = c.FindIndex(2, x => x.Is(")")) + 1; }
-        string full = TSql.Join(c.GetRange(1, typeEnd - 1)).Replace(" ", "");
+        string full = string.Concat(c.GetRange(1, typeEnd - 1).Select(x => x.Text));
         i = typeEnd;
         bool identity = c.Skip(i).Any(x => x.Is("IDENTITY"));
         if (identity) { r.AddRange(new[] { new Tok(K.Word, "INTEGER"), new(K.Word, "PRIMARY"), new(K.Word, "KEY"), new(K.Word, "AUTOINCREMENT") }); }
