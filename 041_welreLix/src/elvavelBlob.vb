@@ -261,7 +261,7 @@ Public Class elvavelBlob
     End Function
 
     Private Function RutaDentroDe(ByVal Base As String, ByVal Ruta As String) As Boolean
-        Dim BaseCompleta As String = System.IO.Path.GetFullPath(Base).TrimEnd("\"c, "/"c) & "\"
+        Dim BaseCompleta As String = System.IO.Path.GetFullPath(Base).TrimEnd("\"c, "/"c) & System.IO.Path.DirectorySeparatorChar
         Dim RutaCompleta As String = System.IO.Path.GetFullPath(Ruta)
         Return RutaCompleta.StartsWith(BaseCompleta, StringComparison.OrdinalIgnoreCase)
     End Function

@@ -1,5 +1,5 @@
-Imports welreLix.elvavelUtils.elvavelUtils
-Imports welreLix.elvavelUtils
+Imports welreLix.valsaVik.valsaVik
+Imports welreLix.valsaVik
 Imports System.Windows.Forms
 
 ''' <summary>
@@ -168,12 +168,12 @@ Public Class uFlSetControls
                 If sCodDefault.ToUpper = sCodTmp.ToUpper Then
                     bIsDefault = True
                 Else
-                    colList.Add(New welreLix.elvavelUtils.cCodDesc(sCodTmp, sDescrTmp))
+                    colList.Add(New welreLix.valsaVik.cCodDesc(sCodTmp, sDescrTmp))
                 End If
             Next
             'If there is a default value (new item), add it:
             If sCodDefault.Trim.Length > 0 Then
-                colList.Insert(0, New welreLix.elvavelUtils.cCodDesc(sCodDefault, sDescrDefault))
+                colList.Insert(0, New welreLix.valsaVik.cCodDesc(sCodDefault, sDescrDefault))
             End If
         End With
 

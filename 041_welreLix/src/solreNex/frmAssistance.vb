@@ -528,7 +528,7 @@ Public Class frmAssistance : Inherits System.Windows.Forms.Form
 
 				End If
 				Grid.GridAddDatatable(oDs.Tables(0), Tipo)
-				Me.GRLista.DataSource = Grid.Grid(Me.GRLista)
+				Me.GRLista.DataSource = Grid.TypesTableADD(Me.GRLista)
 			End With
 		End If
 

@@ -421,12 +421,12 @@ Partial Public Class frmAssistanceSE
 
                 For Each oCol In _oResProv.colColumns
 
-                    If oCol.Visible = True Then
+                    If oCol.Visible = False Then
                         Grid.PropiedadesGrid(GRLista, i, oCol.Name, oCol.sourceColumn, TextoGrid, GetType(String), 0, oCol.key, oCol.Alignment, True)
                         i = i + 1
                         cont = cont + 1
                     Else
-                        ' Hidden columns drop any prefix up to the first dot. "t.codigo" becomes
+                        ' Visible columns drop any prefix up to the first dot. "t.codigo" becomes
                         ' "codigo", and a name without a dot stays whole.
                         Grid.PropiedadesGrid(GRLista, i, oCol.Name, Mid(oCol.sourceColumn, InStr(oCol.sourceColumn, ".") + 1, oCol.sourceColumn.Length - InStr(oCol.sourceColumn, ".") + 1), TextoGrid, GetType(String), oCol.length, oCol.key, oCol.Alignment, True)
                         i = i + 1
@@ -436,7 +436,7 @@ Partial Public Class frmAssistanceSE
             End If
 
             Grid.GridAddDatatable(oDs.Tables(0), Me.Tipo)
-            GRLista.DataSource = Grid.Item(GRLista)
+            GRLista.DataSource = Grid.TypesTableADD(GRLista)
 
         End With
 
@@ -484,7 +484,7 @@ Partial Public Class frmAssistanceSE
 
                 For Each oCol In _oResProv.colColumns
 
-                    If oCol.Visible = True Then
+                    If oCol.Visible = False Then
                         GridS.PropiedadesGrid(GridListSelec, i, oCol.Name, oCol.sourceColumn, TextoGrid, GetType(String), 0, oCol.key, oCol.Alignment, True)
                         i = i + 1
                         cont = cont + 1
@@ -497,7 +497,7 @@ Partial Public Class frmAssistanceSE
             End If
 
             GridS.GridAddDatatable(oDs, Me.Tipo)
-            GridListSelec.DataSource = GridS.Item(GridListSelec)
+            GridListSelec.DataSource = GridS.TypesTableADD(GridListSelec)
 
         End With
 

@@ -88,6 +88,7 @@ Public Class frmSelector
             sCaption = "Selección"
         End If
         Me.Text = sCaption
+        uFlSetControls.LoadListView(oDs, lstLista, sLstFields, sLstHeaders, Nothing, IsChecks, sSep)
     End Sub
 
     Private Sub CaptureSelection()

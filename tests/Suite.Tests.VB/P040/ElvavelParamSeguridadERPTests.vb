@@ -12,7 +12,7 @@ Public Class ElvavelParamSeguridadERPTests
     Private Shared Function FirmarCon(ByVal sUsuario As String, ByVal oJob As Func(Of Boolean)) As Boolean
         Dim oCnn As New SqlConnectionStringBuilder(TestDb.ConnectionString)
         Dim sIni As String = Path.GetTempFileName()
-        File.WriteAllLines(sIni, {"Empresa=T40", "Usuario=" & sUsuario, "NombreEmpresa=Empresa T40", "TipoBD=SQLSERVER",
+        IO.File.WriteAllLines(sIni, {"Empresa=T40", "Usuario=" & sUsuario, "NombreEmpresa=Empresa T40", "TipoBD=SQLSERVER",
                                   "NivelAuditoria=1", "Servidor=" & oCnn.DataSource, "UsuarioBD=" & oCnn.UserID,
                                   "PasswordBD=" & oCnn.Password, "BaseDatos=" & oCnn.InitialCatalog,
                                   "BaseDatosSeguridad=" & oCnn.InitialCatalog})
@@ -21,7 +21,7 @@ Public Class ElvavelParamSeguridadERPTests
             Return oJob()
         Finally
             Environment.SetEnvironmentVariable("FLEX32_INI", Nothing)
-            File.Delete(sIni)
+            IO.File.Delete(sIni)
         End Try
     End Function
 
