@@ -55,12 +55,12 @@ INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion) VALUES ('01', 'FLEX_
 INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion) VALUES ('01', 'FLEX_COMPRADORES', 'CP01', 'Comprador de prueba')
 INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion) VALUES ('01', 'FLEX_LOCALES', 'L01', 'Local central')
 INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion) VALUES ('01', 'FLEX_ZONAS', 'Z01', 'Zona centro')
-INSERT INTO tipodocumento (Empresa, TipoDocto, Descripcion, Sistema, Clase, FolioClase, Cliente, Proveedor, TipoCtaCte, CorrelativoActual, FactorMonto, FactorInventario)
-VALUES ('01', 'FACTURA COMPRA', 'Factura de compra', 'COMPRAS', 'Factura (c)', 'FOLIO COMPRAS', 'N', 'S', 'PROVEEDOR', 1, -1, 1)
+INSERT INTO tipodocumento (Empresa, TipoDocto, Descripcion, Sistema, Clase, FolioClase, Cliente, Proveedor, TipoCtaCte, CorrelativoActual, FactorMonto, FactorInventario,
+    CentroCosto, ProdCentroCosto, Vendedor, Comprador, Local, Zona, DoctoPropio)
+VALUES ('01', 'FACTURA COMPRA', 'Factura de compra', 'COMPRAS', 'Factura (c)', 'FOLIO COMPRAS', 'N', 'S', 'PROVEEDOR', 1, -1, 1, 'N', 'N', 'N', 'S', 'S', 'N', 'N')
+-- Busca_Atrib_docto reads these flags as text: a type that leaves them NULL uses none of them.
 UPDATE tipodocumento SET CentroCosto = COALESCE(CentroCosto, 'N'), ProdCentroCosto = COALESCE(ProdCentroCosto, 'N'), Vendedor = COALESCE(Vendedor, 'N'),
     Comprador = COALESCE(Comprador, 'N'), Local = COALESCE(Local, 'N'), Zona = COALESCE(Zona, 'N'), DoctoPropio = COALESCE(DoctoPropio, 'N') WHERE Empresa = '01'
-UPDATE tipodocumento SET Vendedor = 'S', Zona = 'S' WHERE Empresa = '01' AND TipoDocto = 'FACTURA'
-UPDATE tipodocumento SET Comprador = 'S', Local = 'S' WHERE Empresa = '01' AND TipoDocto IN ('OC', 'FACTURA COMPRA')
 INSERT INTO TipoDocumentoSeg (Empresa, TipoDocto, Usr, Permisos) VALUES ('01', 'FACTURA', '*', 'rw')
 INSERT INTO TipoDocumentoSeg (Empresa, TipoDocto, Usr, Permisos) VALUES ('01', 'OC', '*', 'rw')
 INSERT INTO TipoDocumentoSeg (Empresa, TipoDocto, Usr, Permisos) VALUES ('01', 'FACTURA COMPRA', '*', 'rw')
@@ -68,6 +68,7 @@ INSERT INTO TipoDocumentoProd (Empresa, TipoDocto, TipoProducto) VALUES ('01', '
 INSERT INTO documento (Empresa, TipoDocto, Numero, Correlativo, Fecha, IdCtaCte, TipoCtaCte, Local, PeriodoLibro, Neto, SubTotal, Total, Vigencia, NroMensaje)
 VALUES ('01', 'FACTURA COMPRA', '1001', 1, '2026-03-10', 2, 'PROVEEDOR', 'L01', '202603', 1000, 1000, 1190, 'S', 0)
 INSERT INTO documentod (Empresa, TipoDocto, Correlativo, Secuencia, Linea, Producto, Cantidad) VALUES ('01', 'FACTURA COMPRA', 1, 1, 1, 'P001', 10)
+UPDATE producto SET Familia = 'GENERAL' WHERE Empresa = '01' AND Producto = 'P001' AND Familia IS NULL
 GO
 -- ===== Parts 016, 050 (transaction-annex exporter): company 01 as the annex identifies it =====
 INSERT INTO raltaren.Gen_TabCod (Empresa, Tipo, Codigo, Texto) VALUES ('01', 'CONFIG.EMPRESA', 'RAZON', 'Empresa de Prueba S.A.')
@@ -77,4 +78,68 @@ INSERT INTO raltaren.Gen_TabCod (Empresa, Tipo, Codigo, Texto) VALUES ('01', 'CO
 INSERT INTO raltaren.Gen_TabCod (Empresa, Tipo, Codigo, Texto) VALUES ('01', 'CONFIG.EMPRESA', 'EMAIL', 'contacto@empresa.example')
 INSERT INTO raltaren.Gen_TabCod (Empresa, Tipo, Codigo, Texto) VALUES ('01', 'CONFIG.EMPRESA', 'REPLEGAL', '12345678-5')
 INSERT INTO raltaren.Gen_TabCod (Empresa, Tipo, Codigo, Texto) VALUES ('01', 'CONFIG.EMPRESA', 'CODLEGALREP', '12345678-5')
+GO
+-- ===== Part 043 (GenArchivoRep): open period, settings, Peru analyses, DAOT document types and formulas,
+-- an opening stock, two purchases and a sale of the costed product P001 =====
+UPDATE gen_tabcod SET Texto = 'S' WHERE Empresa = '01' AND Tipo = 'CONFIG.PERIODO'
+INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion, Valor1) VALUES ('01', 'CONFIG.CONTAB', 'MESPERIODO', 'Mes de inicio del periodo', 1)
+INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion, Texto) VALUES ('01', 'CONFIG.COMERCIAL', 'COSTEOBODEGA', 'Costeo por bodega', 'N')
+INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion, Texto, Valor1) VALUES ('01', 'CONFIG.IMPUESTO', '1', 'IGV', 'IGV', 18)
+INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion, Texto) VALUES ('01', 'CONFIG.TABDOC', 'AnalisisCtaCte1', 'Tipo de documento de identidad', 'GEN_TIPOIDENTIDAD')
+INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion, Texto) VALUES ('01', 'CONFIG.TABDOC', 'AnalisisCtaCte3', 'Tipo de persona', 'GEN_TIPOPERSONA')
+INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion) VALUES ('01', 'GEN_TIPOIDENTIDAD', '6', 'RUC')
+INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion) VALUES ('01', 'GEN_TIPOPERSONA', '02', 'Persona juridica')
+INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion, Texto2) VALUES ('01', 'GEN_TIPDOCFOR', '01', 'FACTURA COMPRA', 'DAOT_COSTOS')
+INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion, Texto2) VALUES ('01', 'GEN_TIPDOCFOR', '02', 'FACTURA', 'DAOT_INGRESOS')
+INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Nemotecnico) VALUES ('01', 'DAOT_COSTOS', 'TOTAL', 'TOTAL')
+INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Nemotecnico) VALUES ('01', 'DAOT_INGRESOS', 'TOTAL', 'TOTAL')
+INSERT INTO TipoDocumentoFormula (Empresa, TipoDocto, Nombre, Orden, Factor) VALUES ('01', 'FACTURA COMPRA', 'NETO', 1, 1)
+INSERT INTO TipoDocumentoFormula (Empresa, TipoDocto, Nombre, Orden, Factor) VALUES ('01', 'FACTURA COMPRA', 'TOTAL', 2, 1)
+INSERT INTO TipoDocumentoFormula (Empresa, TipoDocto, Nombre, Orden, Factor) VALUES ('01', 'FACTURA', 'TOTAL', 1, 1)
+UPDATE ctacte SET AnalisisCtaCte1 = '6', AnalisisCtaCte2 = '02', AnalisisCtaCte3 = '02', Codlegal = '20100070970' WHERE Empresa = '01' AND CtaCte = 'P001'
+UPDATE ctacte SET AnalisisCtaCte1 = '6', AnalisisCtaCte2 = '02', AnalisisCtaCte3 = '02', Codlegal = '20500000001' WHERE Empresa = '01' AND CtaCte = 'C001'
+UPDATE producto SET Costeable = 'S' WHERE Empresa = '01' AND Producto = 'P001'
+INSERT INTO tipodocumento (Empresa, TipoDocto, Descripcion, Sistema, Clase, CorrelativoActual, FactorMonto, FactorInventario)
+VALUES ('01', 'APERTURA', 'Apertura de inventario', 'INVENTARIO', 'Apertura (i)', 1, 0, 1)
+INSERT INTO documento (Empresa, TipoDocto, Numero, Correlativo, Fecha, IdCtaCte, Bodega, Aprobacion, Vigencia)
+VALUES ('01', 'APERTURA', '1', 4300, '2026-01-01', '', 'B01', 'S', 'S')
+INSERT INTO documento (Empresa, TipoDocto, Numero, Correlativo, Fecha, IdCtaCte, Bodega, Aprobacion, Vigencia)
+VALUES ('01', 'FACTURA COMPRA', '4301', 4301, '2026-02-10', 'P001', 'B01', 'S', 'S')
+INSERT INTO documento (Empresa, TipoDocto, Numero, Correlativo, Fecha, IdCtaCte, Bodega, Aprobacion, Vigencia)
+VALUES ('01', 'FACTURA COMPRA', '4302', 4302, '2026-03-15', 'P001', 'B01', 'S', 'S')
+INSERT INTO documento (Empresa, TipoDocto, Numero, Correlativo, Fecha, IdCtaCte, Bodega, Aprobacion, Vigencia)
+VALUES ('01', 'FACTURA', '4303', 4303, '2026-04-05', 'C001', 'B01', 'S', 'S')
+INSERT INTO documentod (Empresa, TipoDocto, Correlativo, Secuencia, Linea, Producto, Cantidad, Precio, Costo, Cup, Bodega, FactorInventario, Fecha, Vigente)
+VALUES ('01', 'APERTURA', 4300, 1, 1, 'P001', 10, 140, 140, '140', 'B01', 1, '2026-01-01', 'S')
+INSERT INTO documentod (Empresa, TipoDocto, Correlativo, Secuencia, Linea, Producto, Cantidad, Precio, Costo, Cup, Bodega, FactorInventario, Fecha, Vigente)
+VALUES ('01', 'FACTURA COMPRA', 4301, 1, 1, 'P001', 30, 150, 150, '147.5', 'B01', 1, '2026-02-10', 'S')
+INSERT INTO documentod (Empresa, TipoDocto, Correlativo, Secuencia, Linea, Producto, Cantidad, Precio, Costo, Cup, Bodega, FactorInventario, Fecha, Vigente)
+VALUES ('01', 'FACTURA COMPRA', 4302, 1, 1, 'P001', 10, 160, 160, '150', 'B01', 1, '2026-03-15', 'S')
+INSERT INTO documentod (Empresa, TipoDocto, Correlativo, Secuencia, Linea, Producto, Cantidad, Precio, Costo, Cup, Bodega, FactorInventario, Fecha, Vigente)
+VALUES ('01', 'FACTURA', 4303, 1, 1, 'P001', 20, 400, 150, '150', 'B01', -1, '2026-04-05', 'S')
+INSERT INTO documentov (Empresa, TipoDocto, Correlativo, Nombre, Monto) VALUES ('01', 'FACTURA COMPRA', 4301, 'TOTAL', 4500)
+INSERT INTO documentov (Empresa, TipoDocto, Correlativo, Nombre, Monto) VALUES ('01', 'FACTURA COMPRA', 4302, 'TOTAL', 1600)
+INSERT INTO documentov (Empresa, TipoDocto, Correlativo, Nombre, Monto) VALUES ('01', 'FACTURA', 4303, 'TOTAL', 8000)
+GO
+-- ===== Part 044 (ImportacionCompras): the import settings of company 01 (differences, the invoice and service
+-- definitions: Descripcion = DTE, Texto = order type, Texto2 = type generated, Texto3 = payment, Texto4 = purchase
+-- type, Texto5 = classification), the products of the generated lines, the payment term, a supplier with an
+-- approved purchase order, the numbering of purchases for the open period =====
+INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion, Texto) VALUES ('01', 'IMP.COM.PARAMETROS', 'DIFERENCIA.PARIDAD', 'Diferencia por paridad', '10')
+INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion, Texto) VALUES ('01', 'IMP.COM.PARAMETROS', 'DIFERENCIA.AJUSTE', 'Diferencia por ajuste', '5')
+INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion, Texto, Texto1, Texto2, Texto3, Texto4, Texto5, Valor1) VALUES ('01', 'IMP.COM.FACTURA', '1', '33', 'OC', '', 'FACTURA COMPRA', 'CONTADO', 'DEL GIRO', '1', 0)
+INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion, Texto, Texto1, Texto2, Texto3, Texto4, Texto5, Valor1) VALUES ('01', 'IMP.COM.SERVICIOS', '1', '34', '', '', 'FACTURA COMPRA', 'CONTADO', 'DEL GIRO', '1', 0)
+INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion, Texto) VALUES ('01', 'IMP.COM.RUT_EXCEP', '(AFECTO)', 'Producto afecto', 'P001')
+INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion, Texto) VALUES ('01', 'IMP.COM.RUT_EXCEP', '(EXENTO)', 'Producto exento', 'P001')
+INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion, Valor1, Valor4) VALUES ('01', 'GEN_PAGOCOMPRAS', 'CONTADO', 'Contado', 30, 0)
+UPDATE tipodocumento SET vigente = 'S' WHERE Empresa = '01' AND vigente IS NULL
+INSERT INTO ctacte (Empresa, TipoCtaCte, CtaCte, IdCtaCte, RazonSocial, Rut, Codlegal, Vigencia) VALUES ('01', 'PROVEEDOR', 'P002', 3, 'Proveedor Dos Ltda.', '76.123.456-7', '76.123.456-7', 'S')
+INSERT INTO documento (Empresa, TipoDocto, CtaCte, Numero, Correlativo, Fecha, IdCtaCte, Proveedor, TipoCtaCte, Moneda, Paridad, Neto, SubTotal, Total, Vigencia, Aprobacion, Emitido, PeriodoLibro, FactorMonto)
+VALUES ('01', 'OC', 'P002', '1', 1, '2026-12-01', 3, 'P002', 'PROVEEDOR', 'PESO', 1, 100000, 100000, 119000, 'S', 'S', 'S', '202612', 1)
+INSERT INTO documentod (Empresa, TipoDocto, Correlativo, Secuencia, Linea, Producto, Cantidad, Precio, SubTotal, Impuesto, Neto, Total, CantidadAsignada, MontoAsignado, Vigente, Fecha)
+VALUES ('01', 'OC', 1, 1, 1, 'P001', 10, 10000, 100000, 19000, 100000, 119000, 0, 0, 'S', '2026-12-01')
+INSERT INTO documentop (Empresa, TipoDocto, Correlativo, Linea, CodigoPago, TipoPago, FechaVcto, Monto, MontoIngreso) VALUES ('01', 'OC', 1, 1, 'CONTADO', 'S', '2026-12-01', 119000, 119000)
+UPDATE tipodocumento SET CorrelativoActual = 1 WHERE Empresa = '01' AND TipoDocto = 'OC'
+INSERT INTO TipoCorrelativo (Empresa, Concepto, Tipo_Foliacion, Periodo, Correlativo) VALUES ('01', 'COMPRAS', 'C', '202612', 0)
+INSERT INTO TipoDocumentoSeg (Empresa, TipoDocto, Usr, Permisos) VALUES ('01', 'FACTURA COMPRA', 'ADMIN', 'RW')
 GO

@@ -1495,3 +1495,84 @@ CREATE TABLE con_enccom (
     Fecha datetime
 )
 GO
+-- ===== Part 007 (DocumentoDetalle): the columns that its report queries read besides those above =====
+ALTER TABLE tipodocumento ADD EsPrevio char(1)
+ALTER TABLE tipodocumento ADD LargoDocumento int
+ALTER TABLE producto ADD Tipo varchar(20)
+ALTER TABLE producto ADD SubTipo varchar(20)
+ALTER TABLE producto ADD Procedencia varchar(20)
+ALTER TABLE producto ADD LoteCompra char(1)
+ALTER TABLE producto ADD LoteProduccion char(1)
+ALTER TABLE documentod ADD Proceso varchar(20)
+GO
+-- ===== Part 043 (GenArchivoRep, DAOT files): the Peru identity and person-type analyses of an account =====
+ALTER TABLE ctacte ADD AnalisisCtaCte1 varchar(20)
+ALTER TABLE ctacte ADD AnalisisCtaCte2 varchar(20)
+ALTER TABLE ctacte ADD AnalisisCtaCte3 varchar(20)
+GO
+-- ===== Part 044 (ImportacionCompras): the numbering per system, class and period; the integrator's answer per
+-- document; the acceptance date and origin that the import writes on a document; the product columns that
+-- DocumentoDC.SelectProductoServicio reads =====
+CREATE TABLE TipoCorrelativo (
+    Empresa varchar(10) NOT NULL,
+    Concepto varchar(30) NOT NULL,
+    Tipo_Foliacion varchar(10) NOT NULL,
+    Periodo varchar(10) NOT NULL,
+    Correlativo int NULL
+)
+GO
+CREATE TABLE IntegracionDoctosBAT (
+    Empresa varchar(10) NOT NULL,
+    TipoDocto varchar(30) NOT NULL,
+    Correlativo int NULL,
+    Numero varchar(30) NULL,
+    Estado varchar(20) NULL,
+    Error char(1) NULL,
+    Mensaje varchar(1000) NULL,
+    Fecha datetime NULL
+)
+GO
+ALTER TABLE documento ADD FechaAceptacion datetime
+ALTER TABLE documento ADD Origen varchar(50)
+ALTER TABLE documento ADD Origen_Glosa varchar(200)
+ALTER TABLE producto ADD Aux_Valor1 varchar(50)
+ALTER TABLE producto ADD Aux_Valor2 varchar(50)
+ALTER TABLE producto ADD Aux_Valor3 varchar(50)
+ALTER TABLE producto ADD Aux_Valor4 varchar(50)
+ALTER TABLE producto ADD Aux_Valor5 varchar(50)
+ALTER TABLE producto ADD Aux_Valor6 varchar(50)
+ALTER TABLE producto ADD Aux_Valor7 varchar(50)
+ALTER TABLE producto ADD Aux_Valor8 varchar(50)
+ALTER TABLE producto ADD Aux_Valor9 varchar(50)
+ALTER TABLE producto ADD Aux_Valor10 varchar(50)
+ALTER TABLE producto ADD Aux_Valor11 varchar(50)
+ALTER TABLE producto ADD Aux_Valor12 varchar(50)
+ALTER TABLE producto ADD Aux_Valor13 varchar(50)
+ALTER TABLE producto ADD Aux_Valor14 varchar(50)
+ALTER TABLE producto ADD Aux_Valor15 varchar(50)
+ALTER TABLE producto ADD Aux_Valor16 varchar(50)
+ALTER TABLE producto ADD Aux_Valor17 varchar(50)
+ALTER TABLE producto ADD Aux_Valor18 varchar(50)
+ALTER TABLE producto ADD Aux_Valor19 varchar(50)
+ALTER TABLE producto ADD Aux_Valor20 varchar(50)
+ALTER TABLE producto ADD Valor1 float
+ALTER TABLE producto ADD Valor2 float
+ALTER TABLE producto ADD Valor3 float
+ALTER TABLE producto ADD Valor4 float
+ALTER TABLE producto ADD Valor5 float
+ALTER TABLE producto ADD Valor6 float
+ALTER TABLE producto ADD Valor7 float
+ALTER TABLE producto ADD Valor8 float
+ALTER TABLE producto ADD Valor9 float
+ALTER TABLE producto ADD Valor10 float
+ALTER TABLE producto ADD Valor11 float
+ALTER TABLE producto ADD Valor12 float
+ALTER TABLE producto ADD Valor13 float
+ALTER TABLE producto ADD Valor14 float
+ALTER TABLE producto ADD Valor15 float
+ALTER TABLE producto ADD Valor16 float
+ALTER TABLE producto ADD Valor17 float
+ALTER TABLE producto ADD Valor18 float
+ALTER TABLE producto ADD Valor19 float
+ALTER TABLE producto ADD Valor20 float
+GO

@@ -47,6 +47,11 @@ Partial Public Class brimeMex
         Property FechaVcto As Date
 
         ''' <summary>
+        '''     Fecha de apertura: ObtenerLotes cuenta el stock desde ella
+        ''' </summary>
+        Property FechaApertura As Date
+
+        ''' <summary>
         '''     Cuenta Corriente del Cliente
         ''' </summary>
         Property ctacte As String

@@ -58,7 +58,7 @@ Public Class elvavelMonedas
 
 
     '------------- Segmento de Gets de las Propiedades  -------------------------
-    Public Property Paridad() As Double
+    Public Property Paridad() As Double Implements IParamMonedas.Paridad
 
         Get
             Paridad = pParidad
@@ -220,7 +220,7 @@ Public Class elvavelPeriodos
 
 
     '------------- Segmento de Gets de las Propiedades  -------------------------
-    Public Property Periodo() As String
+    Public Property Periodo() As String Implements IPeriodos.Periodo
 
         Get
             Periodo = pPeriodo

@@ -20,7 +20,7 @@ Public Class elvavelPOSDA_Ctacte
     ''' </summary>
     Public ReturnDS As DataSet
     Dim Trans As System.Data.SqlClient.SqlTransaction
-    Dim FuncDA As New welreLix.ElvavelGeneral
+    Dim FuncDA As New welreLix.BeldaRio
     ''' <summary>
     ''' Status codes returned by the Char functions: "0" no data, "1" found, "2" no reader.
     ''' </summary>

@@ -10,7 +10,7 @@ Partial Public Class elvavelPOSDA_Documentos
     ''' Runs both updates inside Trans. Returns False as soon as either statement fails, so the
     ''' caller can roll back. VecKey(1) is the document type and VecKey(2) the correlativo.
     ''' </summary>
-    Public Function SavePreviosEncabezado(ByRef MsgErr As String, ByVal VecKey) As Boolean
+    Public Function SavePreviosEncabezado(ByRef MsgErr As String, ByVal VecKey As Object) As Boolean
 
         Dim VSQL1 As New VSQL
         Dim Reader1 As SqlDataReader

@@ -22,7 +22,7 @@ Partial Public Class elvavelPOSDA_Documentos
         Dim objsql As New System.Text.StringBuilder
         ds = New DataSet
 
-        Vsql.Open(ConexionGL, Trans)
+        Vsql.Open(Documento.ConexionGL, Trans)
         Vsql.ClearParameter()
 
         objsql.Remove(0, objsql.Length)
@@ -34,7 +34,7 @@ Partial Public Class elvavelPOSDA_Documentos
 
         ' Empresa is the instance's company, not a parameter, so the same document type and number
         ' read another company's rows if Empresa changes between calls.
-        tSql = Replace(tSql, "$Empresa$", Vb2Sql(Empresa, VariantType.String))
+        tSql = Replace(tSql, "$Empresa$", Vb2Sql(Documento.Empresa, VariantType.String))
         tSql = Replace(tSql, "$TipoDocto$", Vb2Sql(tipodoctoB, VariantType.String))
         tSql = Replace(tSql, "$Correlativo$", Vb2Sql(CorrelativoB, VariantType.Long))
         objsql.Append(tSql)
@@ -64,7 +64,7 @@ Partial Public Class elvavelPOSDA_Documentos
 
                     Case "Analisis1"
 
-                        Analisis1 = Sql2Vb(dr.Item("fname"), VariantType.String)
+                        Documento.Analisis1 = Sql2Vb(dr.Item("fname"), VariantType.String)
                         If EsErp Then
                             ArrAdjunto(0) = True
                             ' Display width is the file name length plus one, with a floor of 20.
@@ -75,277 +75,277 @@ Partial Public Class elvavelPOSDA_Documentos
                             ' reload Analisis1 from AnalisisE1. So save_AdjuntoCla1 keeps the
                             ' fname value. The same order holds for every slot, and moving these
                             ' copies below End Select would change what they store.
-                            save_AdjuntoCla1 = Analisis1
+                            Documento.save_AdjuntoCla1 = Documento.Analisis1
                         End If
 
                     Case "Analisis2"
 
-                        Analisis2 = Sql2Vb(dr.Item("fname"), VariantType.String)
+                        Documento.Analisis2 = Sql2Vb(dr.Item("fname"), VariantType.String)
                         If EsErp Then
                             ' Slot N lives at array index N - 1. This pairing repeats through
                             ' Analisis30 at index 29.
                             ArrAdjunto(1) = True
                             ArrlargoC(1) = IIf(Len(Sql2Vb(dr.Item("fname"), VariantType.String)) < 20, 20, Len(Sql2Vb(dr.Item("fname"), VariantType.String)) + 1)
-                            save_AdjuntoCla2 = Analisis2
+                            Documento.save_AdjuntoCla2 = Documento.Analisis2
                         End If
 
                     Case "Analisis3"
 
-                        Analisis3 = Sql2Vb(dr.Item("fname"), VariantType.String)
+                        Documento.Analisis3 = Sql2Vb(dr.Item("fname"), VariantType.String)
                         If EsErp Then
                             ArrAdjunto(2) = True
                             ArrlargoC(2) = IIf(Len(Sql2Vb(dr.Item("fname"), VariantType.String)) < 20, 20, Len(Sql2Vb(dr.Item("fname"), VariantType.String)) + 1)
-                            save_AdjuntoCla3 = Analisis3
+                            Documento.save_AdjuntoCla3 = Documento.Analisis3
                         End If
 
                     Case "Analisis4"
 
-                        Analisis4 = Sql2Vb(dr.Item("fname"), VariantType.String)
+                        Documento.Analisis4 = Sql2Vb(dr.Item("fname"), VariantType.String)
                         If EsErp Then
                             ArrAdjunto(3) = True
                             ArrlargoC(3) = IIf(Len(Sql2Vb(dr.Item("fname"), VariantType.String)) < 20, 20, Len(Sql2Vb(dr.Item("fname"), VariantType.String)) + 1)
-                            save_AdjuntoCla4 = Analisis4
+                            Documento.save_AdjuntoCla4 = Documento.Analisis4
                         End If
 
                     Case "Analisis5"
 
-                        Analisis5 = Sql2Vb(dr.Item("fname"), VariantType.String)
+                        Documento.Analisis5 = Sql2Vb(dr.Item("fname"), VariantType.String)
                         If EsErp Then
                             ArrAdjunto(4) = True
                             ArrlargoC(4) = IIf(Len(Sql2Vb(dr.Item("fname"), VariantType.String)) < 20, 20, Len(Sql2Vb(dr.Item("fname"), VariantType.String)) + 1)
-                            save_AdjuntoCla5 = Analisis5
+                            Documento.save_AdjuntoCla5 = Documento.Analisis5
                         End If
 
                     Case "Analisis6"
 
-                        Analisis6 = Sql2Vb(dr.Item("fname"), VariantType.String)
+                        Documento.Analisis6 = Sql2Vb(dr.Item("fname"), VariantType.String)
                         If EsErp Then
                             ArrAdjunto(5) = True
                             ArrlargoC(5) = IIf(Len(Sql2Vb(dr.Item("fname"), VariantType.String)) < 20, 20, Len(Sql2Vb(dr.Item("fname"), VariantType.String)) + 1)
-                            save_AdjuntoCla6 = Analisis6
+                            Documento.save_AdjuntoCla6 = Documento.Analisis6
                         End If
 
 
                     Case "Analisis7"
 
-                        Analisis7 = Sql2Vb(dr.Item("fname"), VariantType.String)
+                        Documento.Analisis7 = Sql2Vb(dr.Item("fname"), VariantType.String)
                         If EsErp Then
                             ArrAdjunto(6) = True
                             ArrlargoC(6) = IIf(Len(Sql2Vb(dr.Item("fname"), VariantType.String)) < 20, 20, Len(Sql2Vb(dr.Item("fname"), VariantType.String)) + 1)
-                            save_AdjuntoCla7 = Analisis7
+                            Documento.save_AdjuntoCla7 = Documento.Analisis7
                         End If
 
                     Case "Analisis8"
 
-                        Analisis8 = Sql2Vb(dr.Item("fname"), VariantType.String)
+                        Documento.Analisis8 = Sql2Vb(dr.Item("fname"), VariantType.String)
                         If EsErp Then
                             ArrAdjunto(7) = True
                             ArrlargoC(7) = IIf(Len(Sql2Vb(dr.Item("fname"), VariantType.String)) < 20, 20, Len(Sql2Vb(dr.Item("fname"), VariantType.String)) + 1)
-                            save_AdjuntoCla8 = Analisis8
+                            Documento.save_AdjuntoCla8 = Documento.Analisis8
                         End If
 
                     Case "Analisis9"
 
-                        Analisis9 = Sql2Vb(dr.Item("fname"), VariantType.String)
+                        Documento.Analisis9 = Sql2Vb(dr.Item("fname"), VariantType.String)
                         If EsErp Then
                             ArrAdjunto(8) = True
                             ArrlargoC(8) = IIf(Len(Sql2Vb(dr.Item("fname"), VariantType.String)) < 20, 20, Len(Sql2Vb(dr.Item("fname"), VariantType.String)) + 1)
-                            save_AdjuntoCla9 = Analisis9
+                            Documento.save_AdjuntoCla9 = Documento.Analisis9
                         End If
 
                     Case "Analisis10"
 
-                        Analisis10 = Sql2Vb(dr.Item("fname"), VariantType.String)
+                        Documento.Analisis10 = Sql2Vb(dr.Item("fname"), VariantType.String)
                         If EsErp Then
                             ArrAdjunto(9) = True
                             ArrlargoC(9) = IIf(Len(Sql2Vb(dr.Item("fname"), VariantType.String)) < 20, 20, Len(Sql2Vb(dr.Item("fname"), VariantType.String)) + 1)
-                            save_AdjuntoCla10 = Analisis10
+                            Documento.save_AdjuntoCla10 = Documento.Analisis10
                         End If
 
 
                     Case "Analisis11"
 
-                        Analisis11 = Sql2Vb(dr.Item("fname"), VariantType.String)
+                        Documento.Analisis11 = Sql2Vb(dr.Item("fname"), VariantType.String)
                         If EsErp Then
                             ArrAdjunto(10) = True
                             ArrlargoC(10) = IIf(Len(Sql2Vb(dr.Item("fname"), VariantType.String)) < 20, 20, Len(Sql2Vb(dr.Item("fname"), VariantType.String)) + 1)
-                            save_AdjuntoCla11 = Analisis11
+                            Documento.save_AdjuntoCla11 = Documento.Analisis11
                         End If
 
                     Case "Analisis12"
 
-                        Analisis12 = Sql2Vb(dr.Item("fname"), VariantType.String)
+                        Documento.Analisis12 = Sql2Vb(dr.Item("fname"), VariantType.String)
                         If EsErp Then
                             ArrAdjunto(11) = True
                             ArrlargoC(11) = IIf(Len(Sql2Vb(dr.Item("fname"), VariantType.String)) < 20, 20, Len(Sql2Vb(dr.Item("fname"), VariantType.String)) + 1)
-                            save_AdjuntoCla12 = Analisis12
+                            Documento.save_AdjuntoCla12 = Documento.Analisis12
                         End If
 
                     Case "Analisis13"
 
-                        Analisis13 = Sql2Vb(dr.Item("fname"), VariantType.String)
+                        Documento.Analisis13 = Sql2Vb(dr.Item("fname"), VariantType.String)
                         If EsErp Then
                             ArrAdjunto(12) = True
                             ArrlargoC(12) = IIf(Len(Sql2Vb(dr.Item("fname"), VariantType.String)) < 20, 20, Len(Sql2Vb(dr.Item("fname"), VariantType.String)) + 1)
-                            save_AdjuntoCla13 = Analisis13
+                            Documento.save_AdjuntoCla13 = Documento.Analisis13
                         End If
 
 
                     Case "Analisis14"
 
-                        Analisis14 = Sql2Vb(dr.Item("fname"), VariantType.String)
+                        Documento.Analisis14 = Sql2Vb(dr.Item("fname"), VariantType.String)
                         If EsErp Then
                             ArrAdjunto(13) = True
                             ArrlargoC(13) = IIf(Len(Sql2Vb(dr.Item("fname"), VariantType.String)) < 20, 20, Len(Sql2Vb(dr.Item("fname"), VariantType.String)) + 1)
-                            save_AdjuntoCla14 = Analisis14
+                            Documento.save_AdjuntoCla14 = Documento.Analisis14
                         End If
 
                     Case "Analisis15"
 
-                        Analisis15 = Sql2Vb(dr.Item("fname"), VariantType.String)
+                        Documento.Analisis15 = Sql2Vb(dr.Item("fname"), VariantType.String)
                         If EsErp Then
                             ArrAdjunto(14) = True
                             ArrlargoC(14) = IIf(Len(Sql2Vb(dr.Item("fname"), VariantType.String)) < 20, 20, Len(Sql2Vb(dr.Item("fname"), VariantType.String)) + 1)
-                            save_AdjuntoCla15 = Analisis15
+                            Documento.save_AdjuntoCla15 = Documento.Analisis15
                         End If
 
                     Case "Analisis16"
 
-                        Analisis16 = Sql2Vb(dr.Item("fname"), VariantType.String)
+                        Documento.Analisis16 = Sql2Vb(dr.Item("fname"), VariantType.String)
                         If EsErp Then
                             ArrAdjunto(15) = True
                             ArrlargoC(15) = IIf(Len(Sql2Vb(dr.Item("fname"), VariantType.String)) < 20, 20, Len(Sql2Vb(dr.Item("fname"), VariantType.String)) + 1)
-                            save_AdjuntoCla16 = Analisis16
+                            Documento.save_AdjuntoCla16 = Documento.Analisis16
                         End If
 
 
                     Case "Analisis17"
 
-                        Analisis17 = Sql2Vb(dr.Item("fname"), VariantType.String)
+                        Documento.Analisis17 = Sql2Vb(dr.Item("fname"), VariantType.String)
                         If EsErp Then
                             ArrAdjunto(16) = True
                             ArrlargoC(16) = IIf(Len(Sql2Vb(dr.Item("fname"), VariantType.String)) < 20, 20, Len(Sql2Vb(dr.Item("fname"), VariantType.String)) + 1)
-                            save_AdjuntoCla17 = Analisis17
+                            Documento.save_AdjuntoCla17 = Documento.Analisis17
                         End If
 
                     Case "Analisis18"
 
-                        Analisis18 = Sql2Vb(dr.Item("fname"), VariantType.String)
+                        Documento.Analisis18 = Sql2Vb(dr.Item("fname"), VariantType.String)
                         If EsErp Then
                             ArrAdjunto(17) = True
                             ArrlargoC(17) = IIf(Len(Sql2Vb(dr.Item("fname"), VariantType.String)) < 20, 20, Len(Sql2Vb(dr.Item("fname"), VariantType.String)) + 1)
-                            save_AdjuntoCla18 = Analisis18
+                            Documento.save_AdjuntoCla18 = Documento.Analisis18
                         End If
 
                     Case "Analisis19"
 
-                        Analisis19 = Sql2Vb(dr.Item("fname"), VariantType.String)
+                        Documento.Analisis19 = Sql2Vb(dr.Item("fname"), VariantType.String)
                         If EsErp Then
                             ArrAdjunto(18) = True
                             ArrlargoC(18) = IIf(Len(Sql2Vb(dr.Item("fname"), VariantType.String)) < 20, 20, Len(Sql2Vb(dr.Item("fname"), VariantType.String)) + 1)
-                            save_AdjuntoCla19 = Analisis19
+                            Documento.save_AdjuntoCla19 = Documento.Analisis19
                         End If
 
 
                     Case "Analisis20"
 
-                        Analisis20 = Sql2Vb(dr.Item("fname"), VariantType.String)
+                        Documento.Analisis20 = Sql2Vb(dr.Item("fname"), VariantType.String)
                         If EsErp Then
                             ArrAdjunto(19) = True
                             ArrlargoC(19) = IIf(Len(Sql2Vb(dr.Item("fname"), VariantType.String)) < 20, 20, Len(Sql2Vb(dr.Item("fname"), VariantType.String)) + 1)
-                            save_AdjuntoCla20 = Analisis20
+                            Documento.save_AdjuntoCla20 = Documento.Analisis20
                         End If
 
                     Case "Analisis21"
 
-                        Analisis21 = Sql2Vb(dr.Item("fname"), VariantType.String)
+                        Documento.Analisis21 = Sql2Vb(dr.Item("fname"), VariantType.String)
                         If EsErp Then
                             ArrAdjunto(20) = True
                             ArrlargoC(20) = IIf(Len(Sql2Vb(dr.Item("fname"), VariantType.String)) < 20, 20, Len(Sql2Vb(dr.Item("fname"), VariantType.String)) + 1)
-                            save_AdjuntoCla21 = Analisis21
+                            Documento.save_AdjuntoCla21 = Documento.Analisis21
                         End If
 
                     Case "Analisis22"
 
-                        Analisis22 = Sql2Vb(dr.Item("fname"), VariantType.String)
+                        Documento.Analisis22 = Sql2Vb(dr.Item("fname"), VariantType.String)
                         If EsErp Then
                             ArrAdjunto(21) = True
                             ArrlargoC(21) = IIf(Len(Sql2Vb(dr.Item("fname"), VariantType.String)) < 20, 20, Len(Sql2Vb(dr.Item("fname"), VariantType.String)) + 1)
-                            save_AdjuntoCla22 = Analisis22
+                            Documento.save_AdjuntoCla22 = Documento.Analisis22
                         End If
 
                     Case "Analisis23"
 
-                        Analisis23 = Sql2Vb(dr.Item("fname"), VariantType.String)
+                        Documento.Analisis23 = Sql2Vb(dr.Item("fname"), VariantType.String)
                         If EsErp Then
                             ArrAdjunto(22) = True
                             ArrlargoC(22) = IIf(Len(Sql2Vb(dr.Item("fname"), VariantType.String)) < 20, 20, Len(Sql2Vb(dr.Item("fname"), VariantType.String)) + 1)
-                            save_AdjuntoCla23 = Analisis23
+                            Documento.save_AdjuntoCla23 = Documento.Analisis23
                         End If
 
                     Case "Analisis24"
 
-                        Analisis24 = Sql2Vb(dr.Item("fname"), VariantType.String)
+                        Documento.Analisis24 = Sql2Vb(dr.Item("fname"), VariantType.String)
                         If EsErp Then
                             ArrAdjunto(23) = True
                             ArrlargoC(23) = IIf(Len(Sql2Vb(dr.Item("fname"), VariantType.String)) < 20, 20, Len(Sql2Vb(dr.Item("fname"), VariantType.String)) + 1)
-                            save_AdjuntoCla24 = Analisis24
+                            Documento.save_AdjuntoCla24 = Documento.Analisis24
                         End If
 
                     Case "Analisis25"
 
-                        Analisis25 = Sql2Vb(dr.Item("fname"), VariantType.String)
+                        Documento.Analisis25 = Sql2Vb(dr.Item("fname"), VariantType.String)
                         If EsErp Then
                             ArrAdjunto(24) = True
                             ArrlargoC(24) = IIf(Len(Sql2Vb(dr.Item("fname"), VariantType.String)) < 20, 20, Len(Sql2Vb(dr.Item("fname"), VariantType.String)) + 1)
-                            save_AdjuntoCla25 = Analisis25
+                            Documento.save_AdjuntoCla25 = Documento.Analisis25
                         End If
 
 
                     Case "Analisis26"
 
-                        Analisis26 = Sql2Vb(dr.Item("fname"), VariantType.String)
+                        Documento.Analisis26 = Sql2Vb(dr.Item("fname"), VariantType.String)
                         If EsErp Then
                             ArrAdjunto(25) = True
                             ArrlargoC(25) = IIf(Len(Sql2Vb(dr.Item("fname"), VariantType.String)) < 20, 20, Len(Sql2Vb(dr.Item("fname"), VariantType.String)) + 1)
-                            save_AdjuntoCla26 = Analisis26
+                            Documento.save_AdjuntoCla26 = Documento.Analisis26
                         End If
 
                     Case "Analisis27"
 
-                        Analisis27 = Sql2Vb(dr.Item("fname"), VariantType.String)
+                        Documento.Analisis27 = Sql2Vb(dr.Item("fname"), VariantType.String)
                         If EsErp Then
                             ArrAdjunto(26) = True
                             ArrlargoC(26) = IIf(Len(Sql2Vb(dr.Item("fname"), VariantType.String)) < 20, 20, Len(Sql2Vb(dr.Item("fname"), VariantType.String)) + 1)
-                            save_AdjuntoCla27 = Analisis27
+                            Documento.save_AdjuntoCla27 = Documento.Analisis27
                         End If
 
                     Case "Analisis28"
 
-                        Analisis28 = Sql2Vb(dr.Item("fname"), VariantType.String)
+                        Documento.Analisis28 = Sql2Vb(dr.Item("fname"), VariantType.String)
                         If EsErp Then
                             ArrAdjunto(27) = True
                             ArrlargoC(27) = IIf(Len(Sql2Vb(dr.Item("fname"), VariantType.String)) < 20, 20, Len(Sql2Vb(dr.Item("fname"), VariantType.String)) + 1)
-                            save_AdjuntoCla28 = Analisis28
+                            Documento.save_AdjuntoCla28 = Documento.Analisis28
                         End If
 
 
                     Case "Analisis29"
 
-                        Analisis29 = Sql2Vb(dr.Item("fname"), VariantType.String)
+                        Documento.Analisis29 = Sql2Vb(dr.Item("fname"), VariantType.String)
                         If EsErp Then
                             ArrAdjunto(28) = True
                             ArrlargoC(28) = IIf(Len(Sql2Vb(dr.Item("fname"), VariantType.String)) < 20, 20, Len(Sql2Vb(dr.Item("fname"), VariantType.String)) + 1)
-                            save_AdjuntoCla29 = Analisis29
+                            Documento.save_AdjuntoCla29 = Documento.Analisis29
                         End If
 
                     Case "Analisis30"
 
-                        Analisis30 = Sql2Vb(dr.Item("fname"), VariantType.String)
+                        Documento.Analisis30 = Sql2Vb(dr.Item("fname"), VariantType.String)
                         If EsErp Then
                             ArrAdjunto(29) = True
                             ArrlargoC(29) = IIf(Len(Sql2Vb(dr.Item("fname"), VariantType.String)) < 20, 20, Len(Sql2Vb(dr.Item("fname"), VariantType.String)) + 1)
-                            save_AdjuntoCla30 = Analisis30
+                            Documento.save_AdjuntoCla30 = Documento.Analisis30
                         End If
 
                 End Select
@@ -353,39 +353,39 @@ Partial Public Class elvavelPOSDA_Documentos
                 ' These assignments run for every row, whatever its Analisis value. With several
                 ' rows, all thirty fields end up holding the last row's AnalisisE1 to AnalisisE30
                 ' columns.
-                Analisis = Sql2Vb(dr.Item("Analisis"), VariantType.String)
+                Documento.Analisis = Sql2Vb(dr.Item("Analisis"), VariantType.String)
                 ' Every AnalisisE column read here must exist in the result set, or the row access
                 ' throws.
-                Analisis1 = Sql2Vb(dr.Item("AnalisisE1"), VariantType.String)
-                Analisis2 = Sql2Vb(dr.Item("AnalisisE2"), VariantType.String)
-                Analisis3 = Sql2Vb(dr.Item("AnalisisE3"), VariantType.String)
-                Analisis4 = Sql2Vb(dr.Item("AnalisisE4"), VariantType.String)
-                Analisis5 = Sql2Vb(dr.Item("AnalisisE5"), VariantType.String)
-                Analisis6 = Sql2Vb(dr.Item("AnalisisE6"), VariantType.String)
-                Analisis7 = Sql2Vb(dr.Item("AnalisisE7"), VariantType.String)
-                Analisis8 = Sql2Vb(dr.Item("AnalisisE8"), VariantType.String)
-                Analisis9 = Sql2Vb(dr.Item("AnalisisE9"), VariantType.String)
-                Analisis10 = Sql2Vb(dr.Item("AnalisisE10"), VariantType.String)
-                Analisis11 = Sql2Vb(dr.Item("AnalisisE11"), VariantType.String)
-                Analisis12 = Sql2Vb(dr.Item("AnalisisE12"), VariantType.String)
-                Analisis13 = Sql2Vb(dr.Item("AnalisisE13"), VariantType.String)
-                Analisis14 = Sql2Vb(dr.Item("AnalisisE14"), VariantType.String)
-                Analisis15 = Sql2Vb(dr.Item("AnalisisE15"), VariantType.String)
-                Analisis16 = Sql2Vb(dr.Item("AnalisisE16"), VariantType.String)
-                Analisis17 = Sql2Vb(dr.Item("AnalisisE17"), VariantType.String)
-                Analisis18 = Sql2Vb(dr.Item("AnalisisE18"), VariantType.String)
-                Analisis19 = Sql2Vb(dr.Item("AnalisisE19"), VariantType.String)
-                Analisis20 = Sql2Vb(dr.Item("AnalisisE20"), VariantType.String)
-                Analisis21 = Sql2Vb(dr.Item("AnalisisE21"), VariantType.String)
-                Analisis22 = Sql2Vb(dr.Item("AnalisisE22"), VariantType.String)
-                Analisis23 = Sql2Vb(dr.Item("AnalisisE23"), VariantType.String)
-                Analisis24 = Sql2Vb(dr.Item("AnalisisE24"), VariantType.String)
-                Analisis25 = Sql2Vb(dr.Item("AnalisisE25"), VariantType.String)
-                Analisis26 = Sql2Vb(dr.Item("AnalisisE26"), VariantType.String)
-                Analisis27 = Sql2Vb(dr.Item("AnalisisE27"), VariantType.String)
-                Analisis28 = Sql2Vb(dr.Item("AnalisisE28"), VariantType.String)
-                Analisis29 = Sql2Vb(dr.Item("AnalisisE29"), VariantType.String)
-                Analisis30 = Sql2Vb(dr.Item("AnalisisE30"), VariantType.String)
+                Documento.Analisis1 = Sql2Vb(dr.Item("AnalisisE1"), VariantType.String)
+                Documento.Analisis2 = Sql2Vb(dr.Item("AnalisisE2"), VariantType.String)
+                Documento.Analisis3 = Sql2Vb(dr.Item("AnalisisE3"), VariantType.String)
+                Documento.Analisis4 = Sql2Vb(dr.Item("AnalisisE4"), VariantType.String)
+                Documento.Analisis5 = Sql2Vb(dr.Item("AnalisisE5"), VariantType.String)
+                Documento.Analisis6 = Sql2Vb(dr.Item("AnalisisE6"), VariantType.String)
+                Documento.Analisis7 = Sql2Vb(dr.Item("AnalisisE7"), VariantType.String)
+                Documento.Analisis8 = Sql2Vb(dr.Item("AnalisisE8"), VariantType.String)
+                Documento.Analisis9 = Sql2Vb(dr.Item("AnalisisE9"), VariantType.String)
+                Documento.Analisis10 = Sql2Vb(dr.Item("AnalisisE10"), VariantType.String)
+                Documento.Analisis11 = Sql2Vb(dr.Item("AnalisisE11"), VariantType.String)
+                Documento.Analisis12 = Sql2Vb(dr.Item("AnalisisE12"), VariantType.String)
+                Documento.Analisis13 = Sql2Vb(dr.Item("AnalisisE13"), VariantType.String)
+                Documento.Analisis14 = Sql2Vb(dr.Item("AnalisisE14"), VariantType.String)
+                Documento.Analisis15 = Sql2Vb(dr.Item("AnalisisE15"), VariantType.String)
+                Documento.Analisis16 = Sql2Vb(dr.Item("AnalisisE16"), VariantType.String)
+                Documento.Analisis17 = Sql2Vb(dr.Item("AnalisisE17"), VariantType.String)
+                Documento.Analisis18 = Sql2Vb(dr.Item("AnalisisE18"), VariantType.String)
+                Documento.Analisis19 = Sql2Vb(dr.Item("AnalisisE19"), VariantType.String)
+                Documento.Analisis20 = Sql2Vb(dr.Item("AnalisisE20"), VariantType.String)
+                Documento.Analisis21 = Sql2Vb(dr.Item("AnalisisE21"), VariantType.String)
+                Documento.Analisis22 = Sql2Vb(dr.Item("AnalisisE22"), VariantType.String)
+                Documento.Analisis23 = Sql2Vb(dr.Item("AnalisisE23"), VariantType.String)
+                Documento.Analisis24 = Sql2Vb(dr.Item("AnalisisE24"), VariantType.String)
+                Documento.Analisis25 = Sql2Vb(dr.Item("AnalisisE25"), VariantType.String)
+                Documento.Analisis26 = Sql2Vb(dr.Item("AnalisisE26"), VariantType.String)
+                Documento.Analisis27 = Sql2Vb(dr.Item("AnalisisE27"), VariantType.String)
+                Documento.Analisis28 = Sql2Vb(dr.Item("AnalisisE28"), VariantType.String)
+                Documento.Analisis29 = Sql2Vb(dr.Item("AnalisisE29"), VariantType.String)
+                Documento.Analisis30 = Sql2Vb(dr.Item("AnalisisE30"), VariantType.String)
 
 
             Next

@@ -19,7 +19,17 @@ Partial Public Class elvavelPOSDA_Documentos
     Private ReturnVac As Char = "0"
     Private ReturnOk As Char = "1"
     Private ReturnErr As Char = "2"
-    Public FuncGeneral As New welreLix.ElvavelGeneral
+    Public FuncGeneral As New welreLix.BeldaRio
+    ' The conversions that the partial files call without FuncGeneral.
+    Private Function Sql2Vb(ByVal SqlValue As Object, ByVal VbType As Integer) As Object
+        Return FuncGeneral.Sql2Vb(SqlValue, VbType)
+    End Function
+    Private Function Vb2Sql(ByVal VbValue As Object, Optional ByVal VbType As Integer = 0) As String
+        Return FuncGeneral.Vb2Sql(VbValue, VbType)
+    End Function
+    Private Function RoundB(ByVal pValue As Double, Optional ByVal Dec As Integer = 2) As Double
+        Return FuncGeneral.RoundB(pValue, Dec)
+    End Function
     Public Sub BeginTransaccion(ByVal conexion As SqlConnection)
         ' The connection must already be open, and SqlConnection allows no parallel transaction,
         ' so commit or roll back before beginning again.

@@ -1,0 +1,153 @@
+Imports System.Data.SqlClient
+Imports Xunit
+Imports zennoTec
+Imports Doc = brimeMex.brimeMex
+
+''' <summary>
+''' The document save of the POS layer (header, lines, formulas and payments in one transaction,
+''' as the document business object runs it) and the load that reads it back.
+''' </summary>
+Public Class DocumentosTests
+    Private Const Emp As String = "T37"
+
+    Private Shared Sub Ejecutar(cn As SqlConnection, sql As String)
+        Using cmd As New SqlCommand(sql, cn)
+            cmd.Parameters.AddWithValue("@e", Emp)
+            cmd.ExecuteNonQuery()
+        End Using
+    End Sub
+
+    Private Shared Function Contar(cn As SqlConnection, tabla As String) As Integer
+        Using cmd As New SqlCommand("SELECT COUNT(*) FROM " & tabla & " WHERE Empresa = @e", cn)
+            cmd.Parameters.AddWithValue("@e", Emp)
+            Return CInt(cmd.ExecuteScalar())
+        End Using
+    End Function
+
+    Private Shared Function Abrir() As SqlConnection
+        Dim cn As New SqlConnection(TestDb.ConnectionString)
+        cn.Open()
+        For Each t In {"DocumentoV", "DocumentoP", "DocumentoD", "Documento", "TipoDocumento", "Producto"}
+            Ejecutar(cn, "DELETE FROM " & t & " WHERE Empresa = @e")
+        Next
+        Ejecutar(cn, "INSERT INTO TipoDocumento (Empresa, TipoDocto, Emision) VALUES (@e, 'FV', 'N')")
+        Ejecutar(cn, "INSERT INTO TipoDocumentoFormula (Empresa, TipoDocto, Nombre, DistDescGlobal) SELECT @e, 'FV', 'IVA', 0 WHERE NOT EXISTS (SELECT 1 FROM TipoDocumentoFormula WHERE Empresa = @e)")
+        Ejecutar(cn, "INSERT INTO Producto (Empresa, Producto, Glosa, Unidad, Decimales) VALUES (@e, 'P1', 'Tornillo', 'UN', 0)")
+        Return cn
+    End Function
+
+    Private Shared Function Linea(secuencia As Integer, cantidad As Double, precio As Double) As Doc.IDocumentoD
+        Dim p = Ficticio.Nuevo(Of Doc.IDocumentoD)()
+        p.DefProd = Ficticio.Nuevo(Of Doc.IProductosLD)()
+        p.bnuevo = True
+        p.Secuencia = secuencia : p.Linea = secuencia : p.producto = "P1" : p.UnidadIngreso = "UN"
+        p.Cantidad = cantidad : p.CantidadIngreso = cantidad : p.precio = precio : p.PrecioIngreso = precio
+        p.Subtotal = cantidad * precio : p.Neto = cantidad * precio : p.Total = cantidad * precio
+        p.Fecha = #3/5/2024# : p.FechaVcto = #3/5/2024# : p.FechaEntrega = #3/5/2024# : p.Vigente = "S"
+        Return p
+    End Function
+
+    Private Shared Function Documento(cn As SqlConnection) As Doc.Idocumento
+        Dim d = Ficticio.Nuevo(Of Doc.Idocumento)()
+        d.ConexionGL = cn : d.BNuevo = True
+        d.Empresa = Emp : d.TipoDocto = "FV" : d.Correlativo = 7 : d.Numero = "1007" : d.ctacte = "C1" : d.IdCtacte = "C1"
+        d.Fecha = #3/5/2024# : d.FechaVcto = #4/4/2024# : d.FechaComprobante = #3/5/2024# : d.FechaEstado = #3/5/2024# : d.FechaAprueb = #3/5/2024#
+        d.Moneda = "CLP" : d.Paridad = 1 : d.Neto = 1000 : d.Subtotal = 1000 : d.total = 1190 : d.Vigencia = "S" : d.Aprobacion = "S"
+        d.Productos.Add(Linea(1, 2, 500))
+        Dim f = Ficticio.Nuevo(Of Doc.ITipoDocumentoFormula)()
+        f.BNuevo = True : f.Nombre = "IVA" : f.Orden = 1 : f.Monto = 190 : f.MontoIngreso = 190 : f.Porcentaje = 19
+        d.Formulas.Add(f)
+        Dim pago = Ficticio.Nuevo(Of Doc.IDocumentoP)()
+        pago.BNuevo = True : pago.CodigoPago = "EF" : pago.Tipopago = "EFECTIVO" : pago.Monto = 1190 : pago.MontoIngreso = 1190
+        pago.FechaVcto = #3/5/2024# : pago.FechaVctoDocto = #3/5/2024# : pago.Linea = 1 : pago.LineaTipo = 1
+        d.Pagos.Add(pago)
+        Return d
+    End Function
+
+    Private Shared Function Acceso(d As Doc.Idocumento) As elvavelPOSDA_Documentos
+        Dim da As New elvavelPOSDA_Documentos
+        da.Documento = d
+        da.Curtipodocto = Ficticio.Nuevo(Of Doc.ITipoDocumento)()
+        da.ParamGeneral = Ficticio.Nuevo(Of Doc.IParamGenerales)()
+        da.ParamGeneral.FechaSql = "GetDate()"
+        Return da
+    End Function
+
+    ' Runs the steps in the order and with the rollback of the document business object's save.
+    Private Shared Function Grabar(da As elvavelPOSDA_Documentos, cn As SqlConnection) As Boolean
+        Dim msg As String = ""
+        da.BeginTransaccion(cn)
+        If da.SaveDocumentos(msg, False) = "1" AndAlso da.SaveProductos(msg) = "1" AndAlso da.SaveFormulas(msg) = "1" AndAlso da.SavePagos(msg) = "1" Then
+            da.CommitTransaccion()
+            Return True
+        End If
+        da.RollbackTransaccion()
+        Return False
+    End Function
+
+    <Fact>
+    Public Sub Un_documento_grabado_se_lee_igual_con_lineas_formulas_y_pagos()
+        Using cn = Abrir()
+            Assert.True(Grabar(Acceso(Documento(cn)), cn))
+
+            Dim l = Ficticio.Nuevo(Of Doc.Idocumento)()
+            l.ConexionGL = cn : l.Empresa = Emp : l.TipoDocto = "FV" : l.ctacte = "C1" : l.Numero = "1007"
+            Dim da = Acceso(l)
+            Assert.Equal("1"c, da.LoadDocumento2())
+            Assert.Equal({7L, #3/5/2024#, #4/4/2024#, CObj("C1"), CObj("CLP"), 1190.0}, New Object() {l.Correlativo, l.Fecha, l.FechaVcto, l.IdCtacte, l.Moneda, l.total})
+
+            l.Productos.Add(Linea(0, 0, 0))
+            Assert.Equal("1"c, da.LoadProductos(False, "", "", ""))
+            da.CargarColeccionProductos(da.ReturnDS)
+            Dim p As Doc.IDocumentoD = l.Productos(1)
+            Assert.Equal({CObj("P1"), 1L, 2.0, 500.0, 1000.0, "Tornillo"}, New Object() {p.producto, p.Secuencia, p.Cantidad, p.precio, p.Subtotal, p.Descripcion})
+
+            Dim f = Ficticio.Nuevo(Of Doc.ITipoDocumentoFormula)()
+            f.Nombre = "IVA" : f.BNuevo = True
+            l.Formulas.Add(f)
+            Assert.Equal("1"c, da.LoadFormulas())
+            da.CargarColeccionFormulas(da.ReturnDS, l.Formulas)
+            Assert.Equal({190.0, 19.0, CObj(False)}, New Object() {f.Monto, f.Porcentaje, f.BNuevo})
+
+            l.Pagos.Add(Ficticio.Nuevo(Of Doc.IDocumentoP)())
+            Assert.Equal("1"c, da.LoadPagos("EF"))
+            da.CargarColeccionPagos(da.ReturnDS, l.Pagos, New Collection)
+            Dim pago As Doc.IDocumentoP = l.Pagos(1)
+            Assert.Equal({CObj("EFECTIVO"), 1190.0, 1L}, New Object() {pago.Tipopago, pago.Monto, pago.Linea})
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Si_falla_una_linea_no_queda_nada_del_documento()
+        Using cn = Abrir()
+            Dim d = Documento(cn)
+            d.Productos.Add(Linea(1, 3, 10))
+            Assert.False(Grabar(Acceso(d), cn))
+            Assert.Equal({0, 0}, {Contar(cn, "Documento"), Contar(cn, "DocumentoD")})
+        End Using
+    End Sub
+    ' As the business object's Program_Write_Previo runs it after the lines are saved: the origin
+    ' line takes the quantity, and an origin with nothing left pending is closed.
+    <Fact>
+    Public Sub Tomar_todo_el_saldo_cierra_el_documento_de_origen()
+        Using cn = Abrir()
+            Ejecutar(cn, "INSERT INTO Documento (Empresa, TipoDocto, Correlativo, Numero, Vigencia, Aprobacion) VALUES (@e, 'NV', 1, '101', 'S', 'S')")
+            Ejecutar(cn, "INSERT INTO DocumentoD (Empresa, TipoDocto, Correlativo, Secuencia, Producto, Cantidad, CantidadAsignada) VALUES (@e, 'NV', 1, 1, 'P1', 5, 2)")
+            Dim da = Acceso(Documento(cn))
+            Dim p = Linea(1, 3, 10)
+            p.TipodoctoOrigen = "NV" : p.CorrelativoOrigen = 1 : p.SecuenciaOrigen = 1
+            Dim previos As New Collection, msg As String = ""
+            da.BeginTransaccion(cn)
+            Assert.True(da.SavePrevios(p, previos, False, 1, msg, False, False))
+            Assert.True(da.SavePreviosEncabezado(msg, previos(1)))
+            da.CommitTransaccion()
+            Using cmd As New SqlCommand("SELECT h.Vigencia, d.CantidadAsignada FROM Documento h, DocumentoD d WHERE d.Empresa = h.Empresa and d.TipoDocto = h.TipoDocto and d.Correlativo = h.Correlativo and h.Empresa = @e", cn)
+                cmd.Parameters.AddWithValue("@e", Emp)
+                Using r = cmd.ExecuteReader()
+                    r.Read()
+                    Assert.Equal({CObj("N"), 5.0}, New Object() {r(0), CDbl(r(1))})
+                End Using
+            End Using
+        End Using
+    End Sub
+End Class
