@@ -123,7 +123,7 @@ INSERT INTO documentov (Empresa, TipoDocto, Correlativo, Nombre, Monto) VALUES (
 GO
 -- ===== Part 044 (ImportacionCompras): the import settings of company 01 (differences, the invoice and service
 -- definitions: Descripcion = DTE, Texto = order type, Texto2 = type generated, Texto3 = payment, Texto4 = purchase
--- type, Texto5 = classification), the products of the generated lines, the payment term, a supplier with an
+-- type, Texto5 = classification; a supplier's account is its RUT), the products of the generated lines, the payment term, a supplier with an
 -- approved purchase order, the numbering of purchases for the open period =====
 INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion, Texto) VALUES ('01', 'IMP.COM.PARAMETROS', 'DIFERENCIA.PARIDAD', 'Diferencia por paridad', '10')
 INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion, Texto) VALUES ('01', 'IMP.COM.PARAMETROS', 'DIFERENCIA.AJUSTE', 'Diferencia por ajuste', '5')
@@ -133,13 +133,26 @@ INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion, Texto) VALUES ('01',
 INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion, Texto) VALUES ('01', 'IMP.COM.RUT_EXCEP', '(EXENTO)', 'Producto exento', 'P001')
 INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion, Valor1, Valor4) VALUES ('01', 'GEN_PAGOCOMPRAS', 'CONTADO', 'Contado', 30, 0)
 UPDATE tipodocumento SET vigente = 'S' WHERE Empresa = '01' AND vigente IS NULL
-INSERT INTO ctacte (Empresa, TipoCtaCte, CtaCte, IdCtaCte, RazonSocial, Rut, Codlegal, Vigencia) VALUES ('01', 'PROVEEDOR', 'P002', 3, 'Proveedor Dos Ltda.', '76.123.456-7', '76.123.456-7', 'S')
+UPDATE tipodocumento SET LargoSerie = COALESCE(LargoSerie, 0), LargoNumero = COALESCE(LargoNumero, 0), FactorMontoProyectado = COALESCE(FactorMontoProyectado, 0) WHERE Empresa = '01'
+INSERT INTO ctacte (Empresa, TipoCtaCte, CtaCte, IdCtaCte, RazonSocial, Rut, Codlegal, Vigencia) VALUES ('01', 'PROVEEDOR', '76123456-7', 3, 'Proveedor Dos Ltda.', '76.123.456-7', '76.123.456-7', 'S')
 INSERT INTO documento (Empresa, TipoDocto, CtaCte, Numero, Correlativo, Fecha, IdCtaCte, Proveedor, TipoCtaCte, Moneda, Paridad, Neto, SubTotal, Total, Vigencia, Aprobacion, Emitido, PeriodoLibro, FactorMonto)
-VALUES ('01', 'OC', 'P002', '1', 1, '2026-12-01', 3, 'P002', 'PROVEEDOR', 'PESO', 1, 100000, 100000, 119000, 'S', 'S', 'S', '202612', 1)
+VALUES ('01', 'OC', '76123456-7', '1', 1, '2026-12-01', 3, '76123456-7', 'PROVEEDOR', 'PESO', 1, 100000, 100000, 119000, 'S', 'S', 'S', '202612', 1)
 INSERT INTO documentod (Empresa, TipoDocto, Correlativo, Secuencia, Linea, Producto, Cantidad, Precio, SubTotal, Impuesto, Neto, Total, CantidadAsignada, MontoAsignado, Vigente, Fecha)
 VALUES ('01', 'OC', 1, 1, 1, 'P001', 10, 10000, 100000, 19000, 100000, 119000, 0, 0, 'S', '2026-12-01')
 INSERT INTO documentop (Empresa, TipoDocto, Correlativo, Linea, CodigoPago, TipoPago, FechaVcto, Monto, MontoIngreso) VALUES ('01', 'OC', 1, 1, 'CONTADO', 'S', '2026-12-01', 119000, 119000)
-UPDATE tipodocumento SET CorrelativoActual = 1 WHERE Empresa = '01' AND TipoDocto = 'OC'
+INSERT INTO documento (Empresa, TipoDocto, CtaCte, Numero, Correlativo, Fecha, IdCtaCte, Proveedor, TipoCtaCte, Moneda, Paridad, Neto, SubTotal, Total, Vigencia, Aprobacion, Emitido, PeriodoLibro, FactorMonto)
+VALUES ('01', 'OC', '76123456-7', '2', 2, '2026-12-02', 3, '76123456-7', 'PROVEEDOR', 'PESO', 1, 50000, 50000, 59500, 'S', 'S', 'S', '202612', 1)
+INSERT INTO documentod (Empresa, TipoDocto, Correlativo, Secuencia, Linea, Producto, Cantidad, Precio, SubTotal, Impuesto, Neto, Total, CantidadAsignada, MontoAsignado, Vigente, Fecha)
+VALUES ('01', 'OC', 2, 1, 1, 'P001', 3, 10000, 30000, 5700, 30000, 30000, 0, 0, 'S', '2026-12-02')
+INSERT INTO documentod (Empresa, TipoDocto, Correlativo, Secuencia, Linea, Producto, Cantidad, Precio, SubTotal, Impuesto, Neto, Total, CantidadAsignada, MontoAsignado, Vigente, Fecha)
+VALUES ('01', 'OC', 2, 2, 2, 'P001', 2, 10000, 20000, 3800, 20000, 20000, 0, 0, 'S', '2026-12-02')
+INSERT INTO documentop (Empresa, TipoDocto, Correlativo, Linea, CodigoPago, TipoPago, FechaVcto, Monto, MontoIngreso) VALUES ('01', 'OC', 2, 1, 'CONTADO', 'S', '2026-12-02', 59500, 59500)
+INSERT INTO documento (Empresa, TipoDocto, CtaCte, Numero, Correlativo, Fecha, IdCtaCte, Proveedor, TipoCtaCte, Moneda, Paridad, Neto, SubTotal, Total, Vigencia, Aprobacion, Emitido, PeriodoLibro, FactorMonto)
+VALUES ('01', 'OC', '76123456-7', '3', 3, '2026-12-03', 3, '76123456-7', 'PROVEEDOR', 'PESO', 1, 40000, 40000, 47600, 'S', 'S', 'S', '202612', 1)
+INSERT INTO documentod (Empresa, TipoDocto, Correlativo, Secuencia, Linea, Producto, Cantidad, Precio, SubTotal, Impuesto, Neto, Total, CantidadAsignada, MontoAsignado, Vigente, Fecha)
+VALUES ('01', 'OC', 3, 1, 1, 'P001', 4, 10000, 40000, 7600, 40000, 40000, 0, 0, 'S', '2026-12-03')
+INSERT INTO documentop (Empresa, TipoDocto, Correlativo, Linea, CodigoPago, TipoPago, FechaVcto, Monto, MontoIngreso) VALUES ('01', 'OC', 3, 1, 'CONTADO', 'S', '2026-12-03', 47600, 47600)
+UPDATE tipodocumento SET CorrelativoActual = 3 WHERE Empresa = '01' AND TipoDocto = 'OC'
 INSERT INTO TipoCorrelativo (Empresa, Concepto, Tipo_Foliacion, Periodo, Correlativo) VALUES ('01', 'COMPRAS', 'C', '202612', 0)
 INSERT INTO TipoDocumentoSeg (Empresa, TipoDocto, Usr, Permisos) VALUES ('01', 'FACTURA COMPRA', 'ADMIN', 'RW')
 GO

@@ -52,8 +52,8 @@ CREATE TABLE tipodocumento (
     Centraliza char(1),
     Valoriza char(1),
     Aprobacion char(1),
-    FactorMonto decimal(18,4),
-    FactorMontoProyectado decimal(18,4),
+    FactorMonto int,
+    FactorMontoProyectado int,
     FactorInventario decimal(18,4),
     FactorInvProyectado decimal(18,4),
     Analisis varchar(50),
@@ -296,8 +296,8 @@ CREATE TABLE documento (
     NroComprobante varchar(50),
     FechaComprobante datetime,
     PeriodoLibro varchar(50),
-    FactorMonto decimal(18,4),
-    FactorMontoProyectado decimal(18,4),
+    FactorMonto int,
+    FactorMontoProyectado int,
     TipoCtaCte varchar(50),
     Glosa varchar(255),
     Comentario1 varchar(255),
@@ -1575,4 +1575,47 @@ ALTER TABLE producto ADD Valor17 float
 ALTER TABLE producto ADD Valor18 float
 ALTER TABLE producto ADD Valor19 float
 ALTER TABLE producto ADD Valor20 float
+ALTER TABLE documento ADD ComisionCantidad float
+ALTER TABLE documento ADD ComisionLPrecio float
+ALTER TABLE documento ADD ComisionMonto float
+ALTER TABLE documento ADD Multipagina char(1)
+ALTER TABLE documento ADD IdDocto int
+ALTER TABLE documento ADD NroImprimir int
+ALTER TABLE documento ADD Telefono varchar(30)
+ALTER TABLE documento ADD Fax varchar(30)
+ALTER TABLE documento ADD Emailc varchar(100)
+ALTER TABLE documento ADD BoletaIni varchar(20)
+ALTER TABLE documento ADD BoletaFin varchar(20)
+ALTER TABLE documento ADD CantAnulados int
+ALTER TABLE documento ADD AjusteRedondeo float
+ALTER TABLE documento ADD AjusteCondPagoEfectivo float
+ALTER TABLE documento ADD FolioReserva varchar(20)
+ALTER TABLE documentod ADD FechaModif datetime
+ALTER TABLE documentod ADD RFGrupo1 varchar(20)
+ALTER TABLE documentod ADD RFGrupo2 varchar(20)
+ALTER TABLE documentod ADD RFGrupo3 varchar(20)
+ALTER TABLE documentod ADD Estado_Prod varchar(20)
+ALTER TABLE documentod ADD Placa varchar(20)
+ALTER TABLE documentod ADD Transportista varchar(20)
+ALTER TABLE documentod ADD TipoPallet varchar(20)
+ALTER TABLE documentod ADD TipoCaja varchar(20)
+ALTER TABLE documentod ADD LoteDestino varchar(30)
+ALTER TABLE documentod ADD SerieDestino varchar(30)
+ALTER TABLE documentod ADD CostoBimoneda float
+ALTER TABLE documentod ADD CupBimoneda float
+ALTER TABLE documentod ADD CuotaContrato int
+ALTER TABLE documentod ADD MontoAsignadoIngreso float
+ALTER TABLE documentod ADD TotalRecar float
+ALTER TABLE documentod ADD DescProrra float
+ALTER TABLE documentod ADD IdTipoDocumento int
+ALTER TABLE documentod ADD IdProducto int
+ALTER TABLE documentop ADD IdDoctoPag int
+ALTER TABLE documentop ADD IdDocto int
+ALTER TABLE gen_documentod ADD Receta varchar(30)
+GO
+-- ===== Part 048 (InyectaDocumentos, Plantilla): the document columns that InyectaDocumento_DA.getDetalleDocumento
+-- and getValoresDocumento read besides those above =====
+ALTER TABLE documentod ADD IdDocto int
+ALTER TABLE documentod ADD IdDoctoDet int
+ALTER TABLE documentov ADD AjusteBimoneda float
 GO

@@ -311,7 +311,7 @@ Err_Text2Vb:
 
             'Envia los datos de RS a DT
             Try
-                da.Fill(dt, rs)
+                dt.Merge(rs)
 
                 If dt.Rows.Count = 0 Then
                     MsgBox("No existen datos para la consulta seleccionada.", MsgBoxStyle.Information, "Raltaren ERP - Comercial")

@@ -254,67 +254,67 @@ Partial Public Class FrmMain
     Private Sub TxtClaseDocto_LostFocus(sender As System.Object, e As System.EventArgs) Handles TxtClaseDocto.LostFocus
         ' Each LostFocus hands its box to Control2Table with the matching DBTable column. The F8
         ' handlers call these directly because setting Text from code does not raise LostFocus.
-        Control2Table(DBTable.fhc_Columns.TipoM, TxtClaseDocto)
+        Control2Table(DBTable.fhc_Columns.fhc_ClaseDocto, TxtClaseDocto)
     End Sub
     Private Sub TxtTipoDocto_LostFocus(sender As System.Object, e As System.EventArgs) Handles TxtTipoDocto.LostFocus
-        Control2Table(DBTable.fhc_Columns.TipoC, TxtTipoDocto)
+        Control2Table(DBTable.fhc_Columns.fhc_TipoDocto, TxtTipoDocto)
     End Sub
     Private Sub TxtPeriodo_LostFocus(sender As System.Object, e As System.EventArgs) Handles TxtPeriodo.LostFocus
-        Control2Table(DBTable.fhc_Columns.Periodoi, TxtPeriodo)
+        Control2Table(DBTable.fhc_Columns.fhc_Periodo, TxtPeriodo)
     End Sub
     Private Sub TxtPeriodoF_LostFocus(sender As System.Object, e As System.EventArgs) Handles TxtPeriodoF.LostFocus
-        Control2Table(DBTable.fhc_Columns.Periodoh, TxtPeriodoF)
+        Control2Table(DBTable.fhc_Columns.fhc_Periodof, TxtPeriodoF)
     End Sub
     Private Sub TxtCtacteIni_LostFocus(sender As System.Object, e As System.EventArgs) Handles TxtCtacteIni.LostFocus
-        Control2Table(DBTable.fhc_Columns.PctacteI, TxtCtacteIni)
+        Control2Table(DBTable.fhc_Columns.fhc_CliIni, TxtCtacteIni)
     End Sub
     Private Sub TxtCtacteFin_LostFocus(sender As System.Object, e As System.EventArgs) Handles TxtCtacteFin.LostFocus
-        Control2Table(DBTable.fhc_Columns.PctacteF, TxtCtacteFin)
+        Control2Table(DBTable.fhc_Columns.fhc_CliFin, TxtCtacteFin)
     End Sub
     Private Sub TxtClaseFol_LostFocus(sender As System.Object, e As System.EventArgs) Handles TxtClaseFol.LostFocus
-        Control2Table(DBTable.fhc_Columns.ClaseFoliador, TxtClaseFol)
+        Control2Table(DBTable.fhc_Columns.fhc_ClaseFol, TxtClaseFol)
     End Sub
     Private Sub TxtProvIni_LostFocus(sender As System.Object, e As System.EventArgs) Handles TxtProvIni.LostFocus
-        Control2Table(DBTable.fhc_Columns.ProveedorI, TxtProvIni)
+        Control2Table(DBTable.fhc_Columns.fhc_ProvIni, TxtProvIni)
     End Sub
     Private Sub TxtProvFin_LostFocus(sender As System.Object, e As System.EventArgs) Handles TxtProvFin.LostFocus
-        Control2Table(DBTable.fhc_Columns.ProveedorF, TxtProvFin)
+        Control2Table(DBTable.fhc_Columns.fhc_ProvFin, TxtProvFin)
     End Sub
     Private Sub txtProdIni_LostFocus(sender As System.Object, e As System.EventArgs) Handles txtProdIni.LostFocus
-        Control2Table(DBTable.fhc_Columns.ProductoI, txtProdIni)
+        Control2Table(DBTable.fhc_Columns.fhc_ProdIni, txtProdIni)
     End Sub
     Private Sub txtProdFin_LostFocus(sender As System.Object, e As System.EventArgs) Handles txtProdFin.LostFocus
-        Control2Table(DBTable.fhc_Columns.ProductoF, txtProdFin)
+        Control2Table(DBTable.fhc_Columns.fhc_ProdFin, txtProdFin)
     End Sub
     Private Sub TxtCentroCini_LostFocus(sender As System.Object, e As System.EventArgs) Handles TxtCentroCini.LostFocus
-        Control2Table(DBTable.fhc_Columns.CCostoI, TxtCentroCini)
+        Control2Table(DBTable.fhc_Columns.fhc_CcostoIni, TxtCentroCini)
     End Sub
     Private Sub TxtCentroCFin_LostFocus(sender As System.Object, e As System.EventArgs) Handles TxtCentroCFin.LostFocus
-        Control2Table(DBTable.fhc_Columns.CCostoF, TxtCentroCFin)
+        Control2Table(DBTable.fhc_Columns.fhc_CcostoFin, TxtCentroCFin)
     End Sub
     Private Sub TxtVendIni_LostFocus(sender As System.Object, e As System.EventArgs) Handles TxtVendIni.LostFocus
-        Control2Table(DBTable.fhc_Columns.VendedorI, TxtVendIni)
+        Control2Table(DBTable.fhc_Columns.fhc_VendIni, TxtVendIni)
     End Sub
     Private Sub TxtVendFin_LostFocus(sender As System.Object, e As System.EventArgs) Handles TxtVendFin.LostFocus
-        Control2Table(DBTable.fhc_Columns.VendedorF, TxtVendFin)
+        Control2Table(DBTable.fhc_Columns.fhc_VendFin, TxtVendFin)
     End Sub
     Private Sub TxtCompraIni_LostFocus(sender As System.Object, e As System.EventArgs) Handles TxtCompraIni.LostFocus
-        Control2Table(DBTable.fhc_Columns.CompradorI, TxtCompraIni)
+        Control2Table(DBTable.fhc_Columns.fhc_CompraIni, TxtCompraIni)
     End Sub
     Private Sub TxtCompraFin_LostFocus(sender As System.Object, e As System.EventArgs) Handles TxtCompraFin.LostFocus
-        Control2Table(DBTable.fhc_Columns.CompradorF, TxtCompraFin)
+        Control2Table(DBTable.fhc_Columns.fhc_CompraFin, TxtCompraFin)
     End Sub
     Private Sub TxtLocalIni_LostFocus(sender As System.Object, e As System.EventArgs) Handles TxtLocalIni.LostFocus
-        Control2Table(DBTable.fhc_Columns.CClienteI, TxtLocalIni)
+        Control2Table(DBTable.fhc_Columns.fhc_LocalIni, TxtLocalIni)
     End Sub
     Private Sub TxtLocalFin_LostFocus(sender As System.Object, e As System.EventArgs) Handles TxtLocalFin.LostFocus
-        Control2Table(DBTable.fhc_Columns.CClienteF, TxtLocalFin)
+        Control2Table(DBTable.fhc_Columns.fhc_LocalFin, TxtLocalFin)
     End Sub
     Private Sub TxtZonaIni_LostFocus(sender As System.Object, e As System.EventArgs) Handles TxtZonaIni.LostFocus
-        Control2Table(DBTable.fhc_Columns.ZonaI, TxtZonaIni)
+        Control2Table(DBTable.fhc_Columns.fhc_ZonaIni, TxtZonaIni)
     End Sub
     Private Sub TxtZonaFin_LostFocus(sender As System.Object, e As System.EventArgs) Handles TxtZonaFin.LostFocus
-        Control2Table(DBTable.fhc_Columns.ZonaF, TxtZonaFin)
+        Control2Table(DBTable.fhc_Columns.fhc_ZonaFin, TxtZonaFin)
     End Sub
 
     Private Sub F8CtacteIni_Click(sender As System.Object, e As System.EventArgs) Handles F8CtacteIni.Click

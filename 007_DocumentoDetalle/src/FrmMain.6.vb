@@ -331,7 +331,7 @@ Partial Public Class FrmMain
     '  Length=1
     '----------------------------------------------------------------------------------------------------------
     Private Sub ChkTipoDocto_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ChkTipoDocto.CheckedChanged
-        Control2Table(DBTable.fhc_Columns.fhc_ConsTipo, ChkTipoDocto)
+        Control2Table(DBTable.fhc_Columns.fhc_CFGColocaTipodocto, ChkTipoDocto)
     End Sub
     '----------------------------------------------------------------------------------------------------------
     '  TxtNroDoctoFin_LostFocus
@@ -371,7 +371,7 @@ Partial Public Class FrmMain
         ' value comes from the auxiliary combo at the same index, not from the visible text. An
         ' index past the end of CboClasiaux throws.
         CboClasiaux.SelectedIndex = CboClasi.SelectedIndex
-        Control2Table(DBTable.fhc_Columns.fhc_clasi, CboClasiaux)
+        Control2Table(DBTable.fhc_Columns.fhc_AnalIni, CboClasiaux)
         ' Only these two exact texts set TipoCtaCte; any other selection, including none, clears
         ' it.
         If CboClasi.Text = "Cliente" Or CboClasi.Text = "Proveedor" Then
@@ -388,7 +388,7 @@ Partial Public Class FrmMain
     '  Length=3
     '----------------------------------------------------------------------------------------------------------
     Private Sub TxtTipoProd_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TxtTipoProd.LostFocus
-        Control2Table(DBTable.fhc_Columns.fhc_tipo, TxtTipoProd)
+        Control2Table(DBTable.fhc_Columns.fhc_TipoProd, TxtTipoProd)
     End Sub
 #End Region
 
@@ -502,7 +502,7 @@ Partial Public Class FrmMain
         ' location "C:\Prog\Rep.exe" (15 characters) and StrAplicacionExe "Rep", 15 - (3 + 5) = 7
         ' leaves "C:\Prog". The 5 covers the backslash and ".exe", so the cut lands right only
         ' when StrAplicacionExe matches the file name without its extension.
-        AppName = Left(System.Reflection.Assembly.GetExecutingAssembly.Location, Len(System.Reflection.Assembly.GetExecutingAssembly.Location) - (Len(StrAplicacionExe) + 5))
+        AppName = Strings.Left(System.Reflection.Assembly.GetExecutingAssembly.Location, Len(System.Reflection.Assembly.GetExecutingAssembly.Location) - (Len(StrAplicacionExe) + 5))
         ArchivoHelp = AppName & "\" & HelpFile
         ' The three help items build the same path and differ only in the command number and
         ' context ID passed to HTMLHelp_BaseCall. Val gives 0 for a non-numeric HelpContextID.
@@ -516,7 +516,7 @@ Partial Public Class FrmMain
         Dim ArchivoHelp As String
         Dim AppName As String
 
-        AppName = Left(System.Reflection.Assembly.GetExecutingAssembly.Location, Len(System.Reflection.Assembly.GetExecutingAssembly.Location) - (Len(StrAplicacionExe) + 5))
+        AppName = Strings.Left(System.Reflection.Assembly.GetExecutingAssembly.Location, Len(System.Reflection.Assembly.GetExecutingAssembly.Location) - (Len(StrAplicacionExe) + 5))
         ArchivoHelp = AppName & "\" & HelpFile
         Res = HTMLHelp_BaseCall(0, ArchivoHelp, 2, Val(0))
     End Sub
@@ -528,7 +528,7 @@ Partial Public Class FrmMain
         Dim ArchivoHelp As String
         Dim AppName As String
 
-        AppName = Left(System.Reflection.Assembly.GetExecutingAssembly.Location, Len(System.Reflection.Assembly.GetExecutingAssembly.Location) - (Len(StrAplicacionExe) + 5))
+        AppName = Strings.Left(System.Reflection.Assembly.GetExecutingAssembly.Location, Len(System.Reflection.Assembly.GetExecutingAssembly.Location) - (Len(StrAplicacionExe) + 5))
         ArchivoHelp = AppName & "\" & HelpFile
         Res = HTMLHelp_BaseCall(0, ArchivoHelp, 0, Val(0))
     End Sub

@@ -30,8 +30,8 @@ Partial Public Class FrmMain
             .Conexion = conODBC
             .Titulo = "Consulta de Periodos"
             .SelectSQL = SQl
-            .Columna(1, FAUTOCAPTURA, "Periodos", 30, "codigo", "LIKE")
-            .Columna(2, FOCULTO, "", 0, "codigo1")
+            .Columna(1) = "Periodos#30#codigo#LIKE"
+            .Columna(2) = "#0#codigo1#"
             .Muestra()
             ' An empty pick leaves both the text box and DBTable.Periodo unchanged.
             If .ValorColumna(1) <> "" Then
@@ -53,8 +53,8 @@ Partial Public Class FrmMain
             .Conexion = conODBC
             .Titulo = "Consulta de Periodos"
             .SelectSQL = SQl
-            .Columna(1, FAUTOCAPTURA, "Periodos", 30, "codigo", "LIKE")
-            .Columna(2, FOCULTO, "", 0, "codigo1")
+            .Columna(1) = "Periodos#30#codigo#LIKE"
+            .Columna(2) = "#0#codigo1#"
             .Muestra()
             ' An empty pick leaves the end period unchanged.
             If .ValorColumna(1) <> "" Then
@@ -99,8 +99,8 @@ Partial Public Class FrmMain
     End Sub
 
     Private Sub CboEstado_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CboEstado.SelectedIndexChanged
-        ' Copies the chosen state into the Estado2 column.
-        Control2Table(DBTable.fhc_Columns.Estado2, CboEstado)
+        ' Copies the chosen state into the Vigencia column.
+        Control2Table(DBTable.fhc_Columns.fhc_Vigencia, CboEstado)
     End Sub
 
     Private Sub GroupBox4_Enter(sender As Object, e As EventArgs) Handles GroupBox4.Enter
@@ -166,11 +166,12 @@ Partial Public Class FrmMain
             ' DoctoPropio is False only for an exact "N"; any other value, blank included, counts
             ' as an own document and disables the customer/supplier filter.
             DBTable.DoctoPropio = IIf(Reader.Item("DoctoPropio") = "N", False, True)
+            DBTable.Cliente = Reader.Item("Cliente")
+            DBTable.Proveedor = Reader.Item("Proveedor")
             ' Must run after the Eti flags above are set, because it reads them to enable each
             ' range.
             PrendeFiltros_tdocto()
             ' Customer plus supplier, or neither, shows "CtaCte"; only one of them shows that one.
-            ' This reads DBTable.Cliente and DBTable.Proveedor, not the flags just loaded.
             If DBTable.Cliente = "S" Then
                 If DBTable.Proveedor = "S" Then
                     LblCliProv.Text = "CtaCte"

@@ -347,6 +347,7 @@ Partial Public Class FrmMain
             'llama a F8
             bOk = Call_ConsF8(IIf(qrySeek("Cliente") = "S" And qrySeek("Proveedor") = "S", "CliProv", IIf(qrySeek("Proveedor") = "S", "Proveedor", "Cliente")), "Comercial.qry", MyAudit.empresa, sCampoRet)
         End If
+        qrySeek.Close()
 
         ' In VB an unset slot compares equal to "", so no row, or no pick, leaves the current
         ' value.

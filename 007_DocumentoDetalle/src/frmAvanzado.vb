@@ -67,9 +67,9 @@ Public Class frmAvanzado
             Exit Sub
         End If
 
-        ' Hide keeps the instance alive. The fields were written to dbtable as each control lost
-        ' focus.
-        Me.Hide()
+        ' Closing a dialog shown with ShowDialog keeps the instance alive. The fields were written
+        ' to dbtable as each control lost focus.
+        Me.Close()
     End Sub
     Public Sub AvanzadoStart()
         StatusBar1.Panels.Add("ficha1")
@@ -177,20 +177,20 @@ Public Class frmAvanzado
         Select Case NmeCtrl
             Case "ComboBox"
                 mycombo = Ctrl
-                dbtable.Item(Column) = mycombo.Text
-                mycaption = dbtable.Item(Column)
+                dbtable(Column) = mycombo.Text
+                mycaption = dbtable(Column)
                 If StrComp(mycombo.Text, mycaption) <> 0 Then
                     ListBox_Set(mycombo, mycaption, True)
                 End If
             Case "CheckBox"
                 mychk = Ctrl
                 ' Check boxes are stored as "S" or "N".
-                dbtable.Item(Column) = IIf(mychk.Checked, "S", "N")
-                mychk.Checked = IIf(dbtable.Item(Column) = "S", True, False)
+                dbtable(Column) = IIf(mychk.Checked, "S", "N")
+                mychk.Checked = IIf(dbtable(Column) = "S", True, False)
             Case Else
                 mytxt = Ctrl
-                dbtable.Item(Column) = mytxt.Text
-                mycaption = dbtable.Item(Column)
+                dbtable(Column) = mytxt.Text
+                mycaption = dbtable(Column)
                 If StrComp(mytxt.Text, mycaption) <> 0 Then
                     mytxt.Text = mycaption
                 End If

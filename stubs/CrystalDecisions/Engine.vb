@@ -68,6 +68,20 @@ Namespace CrystalDecisions.CrystalReports.Engine
             Return ruta
         End Function
 
+        ''' <summary>
+        ''' Writes the report as a report file of the stand-in: its comments, formulas and fields.
+        ''' </summary>
+        Public Sub SaveAs(ByVal filename As String)
+            Dim l As New List(Of String) From {"Comentario=" & SummaryInfo.ReportComments}
+            For Each f As FormulaFieldDefinition In DataDefinition.FormulaFields
+                l.Add("Formula=" & f.Name)
+            Next
+            For Each f As FieldObject In ReportDefinition.ReportObjects.OfType(Of FieldObject)()
+                l.Add("Campo=" & f.Name & If(f.DataSource.ValueType = FieldValueType.StringField, "", "#" & f.FieldFormat.NumericFormat.DecimalPlaces))
+            Next
+            File.WriteAllLines(RutaLocal(filename), l)
+        End Sub
+
         Public Sub SetDataSource(ByVal dataTable As DataTable)
             Datos = dataTable.Copy()
         End Sub

@@ -1,0 +1,85 @@
+Imports System.Data
+Imports System.Threading.Tasks
+Imports System.Windows.Forms
+Imports CrystalDecisions.Windows.Forms
+Imports DocumentoDetalle
+Imports Xunit
+
+Public Class DocumentoDetalleTests
+
+    ''' <summary>
+    ''' Points the report folder that DBTable builds from StartupPath at the reports copied beside the
+    ''' tests (StartupPath names the test host's folder).
+    ''' </summary>
+    Private Shared Sub UsarReportes()
+        Dim desde As New Uri(Application.StartupPath & "/reportes/")
+        Dim hasta As New Uri(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "reportes", "DocumentoDetalleNET"))
+        StrAplicacionExe = Uri.UnescapeDataString(desde.MakeRelativeUri(hasta).ToString())
+    End Sub
+
+    ''' <summary>
+    ''' Signs in as System_Initialize does (the Flex32 stand-in beside the program) and opens the
+    ''' connection that DBTable reads through.
+    ''' </summary>
+    Private Shared Function Iniciar() As DBTable
+        Assert.Equal(0, MyAudit.Logon(conODBC, "COMERCIAL", "DOCUMENTODETALLENET", "7.12.0.2"))
+        UsarReportes()
+        If oConexion.State <> ConnectionState.Open Then
+            oConexion.ConnectionString = ConstruyeConexNet(conODBC.Connect)
+            oConexion.Open()
+        End If
+        Dim t As New DBTable
+        t.Producto = "Todos"
+        t.IncFiltros = True
+        Return t
+    End Function
+
+    <Fact>
+    Public Sub El_informe_de_foliacion_trae_los_documentos_de_compra_de_la_clase_y_las_fechas()
+        Dim t As DBTable = Iniciar()
+        t.reportName = "Documentos por ClaseFoliacion"
+        t.Leer_Rpt(t.reportName)
+        Assert.True(t.EtiTipoDocto)
+        Assert.False(t.EtiPeriodo)
+        t.FechaIni = New Date(2026, 1, 1)
+        t.FechaFin = New Date(2026, 12, 31)
+        t.ClaseFol = "FOLIO COMPRAS"
+        t.Vigencia = ""
+
+        ' Without rows the program answers with a message box, which would wait for a click.
+        Dim proceso As Task(Of Long) = Task.Run(Function() t.CR_ProcessReport())
+        Assert.True(proceso.Wait(TimeSpan.FromMinutes(2)), "CR_ProcessReport no terminó: espera en un mensaje")
+        Assert.Equal(0L, proceso.Result)
+
+        Dim visor As New CrystalReportViewer With {.ReportSource = t.Report}
+        Dim filas As DataTable = CType(visor.Controls.OfType(Of DataGridView)().First().DataSource, DataTable)
+        Assert.Equal(1, filas.Rows.Count)
+        Assert.Equal("FOLIO COMPRAS", filas.Rows(0)("folioclase").ToString())
+        Assert.Equal("202603", filas.Rows(0)("periodolibro").ToString())
+    End Sub
+
+    <Fact>
+    Public Sub Las_etiquetas_del_comentario_se_leen_por_clave_tras_punto_y_coma()
+        Dim t As New DBTable
+        Assert.Equal("cli", t.GetTextElementIi("etiproducto=prod;eticliente=cli", "eticliente"))
+        Assert.Equal("prod", t.GetTextElementIi("etiproducto=prod;eticliente=cli", "etiproducto"))
+        ' An empty value still marks the label as present; a key that only starts another is absent.
+        Assert.Equal("+", t.GetTextElementIi("etitipodocto=;etiperiodo=", "etitipodocto"))
+        Assert.Equal("+", t.GetTextElementIi("etitipodocto=;etiperiodo=", "etiperiodo"))
+        Assert.Equal("", t.GetTextElementIi("etilocalx=1", "etilocal"))
+        Assert.Equal("", t.GetTextElementIi("etiproducto=a; eticliente=b", "eticliente"))
+    End Sub
+
+    <Fact>
+    Public Sub Leer_Rpt_prende_solo_los_filtros_que_nombra_el_comentario()
+        UsarReportes()
+        Dim t As New DBTable
+        t.Leer_Rpt("Listado Tipo Documento")
+        Assert.True(t.EtiTipoDocto And t.EtiPeriodo And t.EtiProducto And t.EtiCliente And t.EtiOrden)
+        Assert.False(t.EtiZona Or t.EtiLocal Or t.EtiClases)
+        t.Leer_Rpt("Documentos por ClaseFoliacion")
+        Assert.False(t.EtiPeriodo Or t.EtiProducto Or t.EtiCliente Or t.EtiOrden)
+        Assert.True(t.EtiClases)
+    End Sub
+
+End Class
