@@ -53,9 +53,10 @@ Public Class DocumentoDetalleTests
 
         Dim visor As New CrystalReportViewer With {.ReportSource = t.Report}
         Dim filas As DataTable = CType(visor.Controls.OfType(Of DataGridView)().First().DataSource, DataTable)
-        Assert.Equal(1, filas.Rows.Count)
-        Assert.Equal("FOLIO COMPRAS", filas.Rows(0)("folioclase").ToString())
-        Assert.Equal("202603", filas.Rows(0)("periodolibro").ToString())
+        ' db/data.sql holds purchase documents of other parts too: all are of the class, one is 007's.
+        Assert.NotEmpty(filas.Rows)
+        Assert.All(filas.Rows.Cast(Of DataRow)(), Sub(r) Assert.Equal("FOLIO COMPRAS", r("folioclase").ToString()))
+        Assert.Contains(filas.Rows.Cast(Of DataRow)(), Function(r) r("periodolibro").ToString() = "202603")
     End Sub
 
     <Fact>
