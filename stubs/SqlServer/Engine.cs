@@ -13,7 +13,7 @@ sealed class SqlError : Exception
     public SqlError(string msg, int number = 50000, byte cls = 16) : base(msg) { Number = number; Class = cls; }
 }
 
-sealed class Column { public string Name; public string Type; public (TK k, int len, int p, int s) Resolved; }
+sealed class Column { public string Name; public string Type, Table; public (TK k, int len, int p, int s) Resolved; }
 sealed class Var { public string Type; public object Value; }
 
 // What the engine hands to the protocol side.
@@ -614,7 +614,7 @@ sealed class Engine : IDisposable
                 // an expression without an alias has no name, as in SQL Server
                 string name = raw.sqlite3_column_name(st, i).utf8_to_string() ?? "";
                 if (name.Length > 0 && (name.Contains('(') || name.Contains(' ') || char.IsDigit(name[0]) || name[0] == '\'' || name[0] == '-')) name = "";
-                cols.Add(new Column { Name = name, Type = raw.sqlite3_column_decltype(st, i).utf8_to_string() });
+                cols.Add(new Column { Name = name, Type = raw.sqlite3_column_decltype(st, i).utf8_to_string(), Table = raw.sqlite3_column_table_name(st, i).utf8_to_string() });
             }
             var rows = new List<object[]>();
             while ((rc = raw.sqlite3_step(st)) == raw.SQLITE_ROW)
@@ -692,7 +692,9 @@ sealed class Engine : IDisposable
             if (!NoCount) Out?.Done(0xC1, n);
             return;
         }
-        var (cols, rs) = Query(t, sc);
+        int fx = ForXml.Find(t);
+        var (cols, rs) = Query(fx < 0 ? t : t.GetRange(0, fx), sc);
+        if (fx >= 0) (cols, rs) = ForXml.Auto(t, cols, rs);
         rowCount = rs?.Count ?? 0;
         if (cols != null) { Types.Resolve(cols, rs); Out?.Result(cols, rs); }
         Out?.Done(0xC1, NoCount ? null : rowCount);

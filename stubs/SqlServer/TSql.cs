@@ -117,8 +117,50 @@ static class TSql
         if (t.Any(x => x.Is("*=") || x.Is("=*"))) LegacyJoins(t);
         Functions(t);
         Top(t);
+        OrderByAliases(t);
+        AliasAssign(t);
         Plus(t, 0, t.Count);
         return Join(t);
+    }
+
+    // SELECT alias = expr, ... -> SELECT expr AS alias, ... (T-SQL's alias assignment in a select list).
+    static void AliasAssign(List<Tok> t)
+    {
+        string[] stops = { "FROM", "INTO", "WHERE", "GROUP", "HAVING", "ORDER", "UNION", "EXCEPT", "INTERSECT", "LIMIT" };
+        for (int i = 0; i < t.Count; i++)
+        {
+            if (!t[i].Is("SELECT")) continue;
+            for (int j = i + 1, item = i + 1, depth = 0; j <= t.Count; j++)
+            {
+                bool end = j == t.Count || (depth == 0 && (t[j].Is(")") || stops.Any(w => t[j].Is(w))));
+                if (!end && t[j].Is("(")) depth++;
+                else if (!end && t[j].Is(")")) depth--;
+                if (!end && !(depth == 0 && t[j].Is(","))) continue;
+                if (j - item > 2 && t[item].Kind == K.Word && t[item + 1].Is("="))
+                {
+                    var alias = t[item];
+                    t.InsertRange(j, new[] { new Tok(K.Word, "AS"), alias });
+                    t.RemoveRange(item, 2);
+                }
+                if (end) break;
+                item = j + 1;
+            }
+        }
+    }
+
+    // ORDER BY 'alias' names the result column of that alias, as in T-SQL.
+    static void OrderByAliases(List<Tok> t)
+    {
+        for (int i = 1; i < t.Count; i++)
+            if (t[i].Is("BY") && t[i - 1].Is("ORDER"))
+                for (int j = i + 1, depth = 0; j < t.Count && depth >= 0; j++)
+                {
+                    if (t[j].Is("(")) depth++;
+                    else if (t[j].Is(")")) depth--;
+                    else if (depth == 0 && t[j].Kind == K.Str && (t[j - 1].Is("BY") || t[j - 1].Is(","))
+                             && (j + 1 == t.Count || t[j + 1].Is(",") || t[j + 1].Is("ASC") || t[j + 1].Is("DESC")))
+                        t[j] = new Tok(K.QIdent, t[j].Text);
+                }
     }
 
     static bool IsName(Tok x) => x.Kind == K.Word || x.Kind == K.QIdent;

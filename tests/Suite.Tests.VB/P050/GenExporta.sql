@@ -1,0 +1,57 @@
+-- A small export specification of company 01 (areas COMPRAS and VENTAS) and the documents it exports;
+-- two imports of the annex, the first with two AIR retentions.
+DELETE FROM raltaren.ATCodigos
+DELETE FROM raltaren.ATMapTDoctos
+DELETE FROM raltaren.ATTiposDestino
+DELETE FROM raltaren.Documento
+DELETE FROM raltaren.CtaCte
+DELETE FROM raltaren.TipoDocumento
+DELETE FROM raltaren.ATImportacion
+DELETE FROM ATImportacionAir
+INSERT INTO raltaren.ATMapTDoctos VALUES ('01', 'COMPRAS', 'FACTURA COMPRA')
+INSERT INTO raltaren.ATMapTDoctos VALUES ('01', 'VENTAS', 'FACTURA')
+INSERT INTO raltaren.ATCodigos VALUES (1, '01', '*', '', '@@CondTipoDocto', 'd.Empresa=@pEmpresa And d.TipoDocto=@CurTipoDocumento And d.Fecha Between @FechaDesde And @FechaHasta', '', '', 1, 'S')
+INSERT INTO raltaren.ATCodigos VALUES (2, '01', '*', '', '', '@@Correlativo', 'idCompras', 'ATCompras', 1, 'S')
+INSERT INTO raltaren.ATCodigos VALUES (3, '01', '*', '', '', '@@Correlativo', 'idVentas', 'ATVentas', 1, 'S')
+INSERT INTO raltaren.ATCodigos VALUES (4, '01', 'COMPRAS', '', '@@CondArea', '@Area=''COMPRAS''', '', '', 1, 'S')
+INSERT INTO raltaren.ATCodigos VALUES (5, '01', 'COMPRAS', 'RUC', 'Documento', 'cc.Rut', 'idProv', 'ATCompras', 1, 'S')
+INSERT INTO raltaren.ATCodigos VALUES (6, '01', 'COMPRAS', 'TIPO', 'Documento', 't.Clase', 'tipoComprobante', 'ATCompras', 1, 'S')
+INSERT INTO raltaren.ATCodigos VALUES (7, '01', 'COMPRAS', 'FECHA', 'Documento', 'CONVERT(varchar(10), d.Fecha, 103)', 'fechaRegistro', 'ATCompras', 1, 'S')
+INSERT INTO raltaren.ATCodigos VALUES (8, '01', 'COMPRAS', 'NUMERO', 'Documento', 'd.Numero', 'secuencial', 'ATCompras', 1, 'S')
+INSERT INTO raltaren.ATCodigos VALUES (9, '01', 'COMPRAS', 'BASE', 'Documento', 'd.Neto', 'baseImponible', 'ATCompras', 1, 'S')
+INSERT INTO raltaren.ATCodigos VALUES (10, '01', 'COMPRAS', 'IVA', 'Documento', 'd.Iva', 'montoIva', 'ATCompras', 1, 'S')
+INSERT INTO raltaren.ATCodigos VALUES (11, '01', 'COMPRAS', '', 'Documento', '0', 'MontoTituloGratuito', 'ATCompras', 1, 'S')
+INSERT INTO raltaren.ATCodigos VALUES (12, '01', 'COMPRAS', '', 'Documento', '0', 'valorRetServicios', 'ATCompras', 1, 'S')
+INSERT INTO raltaren.ATCodigos VALUES (13, '01', 'VENTAS', '', '@@CondArea', '@Area=''VENTAS''', '', '', 1, 'S')
+INSERT INTO raltaren.ATCodigos VALUES (14, '01', 'VENTAS', 'RUC', 'Documento', 'cc.Rut', 'idCliente', 'ATVentas', 1, 'S')
+INSERT INTO raltaren.ATCodigos VALUES (15, '01', 'VENTAS', 'TIPO', 'Documento', 't.Clase', 'tipoComprobante', 'ATVentas', 1, 'S')
+INSERT INTO raltaren.ATCodigos VALUES (16, '01', 'VENTAS', '', 'Documento', '1', 'numeroComprobantes', 'ATVentas', 1, 'S')
+INSERT INTO raltaren.ATCodigos VALUES (17, '01', 'VENTAS', 'BASE', 'Documento', 'd.Neto', 'baseImponible', 'ATVentas', 1, 'S')
+INSERT INTO raltaren.ATCodigos VALUES (18, '01', 'VENTAS', 'IVA', 'Documento', 'd.Iva', 'montoIva', 'ATVentas', 1, 'S')
+INSERT INTO raltaren.ATTiposDestino VALUES ('ATCompras', 'idCompras', 'Integer', 'int', 0, '', 1, -1, 0, 'N')
+INSERT INTO raltaren.ATTiposDestino VALUES ('ATCompras', 'idProv', 'String', 'varchar(20)', 20, '', 0, 1, 0, 'N')
+INSERT INTO raltaren.ATTiposDestino VALUES ('ATCompras', 'tipoComprobante', 'String', 'varchar(40)', 40, '', 0, 2, 0, 'N')
+INSERT INTO raltaren.ATTiposDestino VALUES ('ATCompras', 'fechaRegistro', 'String', 'varchar(10)', 10, '', 0, 3, 0, 'N')
+INSERT INTO raltaren.ATTiposDestino VALUES ('ATCompras', 'secuencial', 'String', 'varchar(20)', 20, '', 0, 4, 0, 'N')
+INSERT INTO raltaren.ATTiposDestino VALUES ('ATCompras', 'baseImponible', 'Decimal', 'decimal(18,2)', 18, '', 0, 5, 0, 'N')
+INSERT INTO raltaren.ATTiposDestino VALUES ('ATCompras', 'montoIva', 'Decimal', 'decimal(18,2)', 18, '', 0, 6, 0, 'N')
+INSERT INTO raltaren.ATTiposDestino VALUES ('ATCompras', 'valorRetServicios', 'Decimal', 'decimal(18,2)', 18, '', 0, 7, 0, 'N')
+INSERT INTO raltaren.ATTiposDestino VALUES ('ATCompras', 'MontoTituloGratuito', 'Decimal', 'decimal(18,2)', 18, '', 0, 8, 0, 'N')
+INSERT INTO raltaren.ATTiposDestino VALUES ('ATVentas', 'idVentas', 'Integer', 'int', 0, '', 1, -1, 0, 'N')
+INSERT INTO raltaren.ATTiposDestino VALUES ('ATVentas', 'idCliente', 'String', 'varchar(20)', 20, '', 0, 1, 1, 'N')
+INSERT INTO raltaren.ATTiposDestino VALUES ('ATVentas', 'tipoComprobante', 'String', 'varchar(40)', 40, '', 0, 2, 2, 'N')
+INSERT INTO raltaren.ATTiposDestino VALUES ('ATVentas', 'numeroComprobantes', 'Integer', 'int', 0, '', 0, 3, 0, 'COUNT(*)')
+INSERT INTO raltaren.ATTiposDestino VALUES ('ATVentas', 'baseImponible', 'Decimal', 'decimal(18,2)', 18, '', 0, 4, 0, 'SUM')
+INSERT INTO raltaren.ATTiposDestino VALUES ('ATVentas', 'montoIva', 'Decimal', 'decimal(18,2)', 18, '', 0, 5, 0, 'SUM')
+INSERT INTO raltaren.TipoDocumento VALUES ('01', 'FACTURA COMPRA', '01', 'COMPRAS', -1, 1, 'S')
+INSERT INTO raltaren.TipoDocumento VALUES ('01', 'FACTURA', '18', 'VENTAS', 1, -1, 'S')
+INSERT INTO raltaren.CtaCte VALUES ('01', 'P001', '22222222-2', 'Proveedor de Prueba')
+INSERT INTO raltaren.CtaCte VALUES ('01', 'C001', '11111111-1', 'Cliente de Prueba')
+INSERT INTO raltaren.Documento VALUES ('01', 'FACTURA COMPRA', 1, 'P001', NULL, 'S', '1001', '2026-03-10', 1000, 190, 1190)
+INSERT INTO raltaren.Documento VALUES ('01', 'FACTURA', 1, 'C001', NULL, 'S', '2001', '2026-03-12', 500, 95, 595)
+INSERT INTO raltaren.Documento VALUES ('01', 'FACTURA', 2, 'C001', NULL, 'S', '2002', '2026-03-20', 300, 57, 357)
+INSERT INTO raltaren.Documento VALUES ('01', 'FACTURA', 3, 'C001', NULL, 'S', '2003', '2026-04-02', 900, 171, 1071)
+INSERT INTO raltaren.ATImportacion VALUES (1, '01', '33333333-3', 2500.5, 12)
+INSERT INTO raltaren.ATImportacion VALUES (2, '01', '33333333-3', 700, 0)
+INSERT INTO ATImportacionAir VALUES (1, '303', 25)
+INSERT INTO ATImportacionAir VALUES (1, '304', 5.5)
