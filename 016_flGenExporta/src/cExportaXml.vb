@@ -333,7 +333,7 @@ Public Class cExportaXml
         oRepAT.GetCollCamposTablaDestino(oCamposAtVentas, "ATVentas", oGroupByFields)
 
 
-        Dim xsql As String = "select " & oCamposAtVentas & " from " & IIf(UsrEsquema.Length > 0, UsrEsquema & ".", "") & "AtVentas detalleVentas "
+        Dim xsql As String = "select " & oCamposAtVentas & " from " & IIf(UsrEsquema.Length > 0, UsrEsquema & ".", "") & "AtVentas "
 
         xsql = xsql & " Where Empresa='$EMPRESA$'"
 
