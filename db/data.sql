@@ -128,12 +128,12 @@ GO
 INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion, Texto) VALUES ('01', 'IMP.COM.PARAMETROS', 'DIFERENCIA.PARIDAD', 'Diferencia por paridad', '10')
 INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion, Texto) VALUES ('01', 'IMP.COM.PARAMETROS', 'DIFERENCIA.AJUSTE', 'Diferencia por ajuste', '5')
 INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion, Texto, Texto1, Texto2, Texto3, Texto4, Texto5, Valor1) VALUES ('01', 'IMP.COM.FACTURA', '1', '33', 'OC', '', 'FACTURA COMPRA', 'CONTADO', 'DEL GIRO', '1', 0)
-INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion, Texto, Texto1, Texto2, Texto3, Texto4, Texto5, Valor1) VALUES ('01', 'IMP.COM.SERVICIOS', '1', '34', '', '', 'FACTURA COMPRA', 'CONTADO', 'DEL GIRO', '1', 0)
+INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion, Texto, Texto1, Texto2, Texto3, Texto4, Texto5, Valor1) VALUES ('01', 'IMP.COM.SERVICIOS', '1', '33', '', '', 'FACTURA COMPRA', 'CONTADO', 'DEL GIRO', '1', 0)
 INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion, Texto) VALUES ('01', 'IMP.COM.RUT_EXCEP', '(AFECTO)', 'Producto afecto', 'P001')
 INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion, Texto) VALUES ('01', 'IMP.COM.RUT_EXCEP', '(EXENTO)', 'Producto exento', 'P001')
 INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion, Valor1, Valor4) VALUES ('01', 'GEN_PAGOCOMPRAS', 'CONTADO', 'Contado', 30, 0)
 UPDATE tipodocumento SET vigente = 'S' WHERE Empresa = '01' AND vigente IS NULL
-UPDATE tipodocumento SET LargoSerie = COALESCE(LargoSerie, 0), LargoNumero = COALESCE(LargoNumero, 0), FactorMontoProyectado = COALESCE(FactorMontoProyectado, 0) WHERE Empresa = '01'
+UPDATE tipodocumento SET LargoSerie = COALESCE(LargoSerie, 0), LargoNumero = COALESCE(LargoNumero, 0), FactorMontoProyectado = COALESCE(FactorMontoProyectado, 0), FactorInvProyectado = COALESCE(FactorInvProyectado, 0) WHERE Empresa = '01'
 INSERT INTO ctacte (Empresa, TipoCtaCte, CtaCte, IdCtaCte, RazonSocial, Rut, Codlegal, Vigencia) VALUES ('01', 'PROVEEDOR', '76123456-7', 3, 'Proveedor Dos Ltda.', '76.123.456-7', '76.123.456-7', 'S')
 INSERT INTO documento (Empresa, TipoDocto, CtaCte, Numero, Correlativo, Fecha, IdCtaCte, Proveedor, TipoCtaCte, Moneda, Paridad, Neto, SubTotal, Total, Vigencia, Aprobacion, Emitido, PeriodoLibro, FactorMonto)
 VALUES ('01', 'OC', '76123456-7', '1', 1, '2026-12-01', 3, '76123456-7', 'PROVEEDOR', 'PESO', 1, 100000, 100000, 119000, 'S', 'S', 'S', '202612', 1)

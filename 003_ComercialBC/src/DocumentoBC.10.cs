@@ -92,7 +92,7 @@ namespace ComercialBC
                     // A CSV row can match several configured document types. Each match is
                     // appended to TIPODOCTO as a comma-separated list, which the LIKE filters
                     // further down search by substring.
-                    List<TipoDocumentosFactura> oTipoDocFact = oListTipoDoctoFact.Where(c => c.TipoDocto == oDr["TIPODOCTO"].ToString() && c.TipoCompra == oDr["TIPOCOMPRA"].ToString() ).ToList();
+                    List<TipoDocumentosFactura> oTipoDocFact = oListTipoDoctoFact.Where(c => c.TipoDte == oDr["TIPODOC"].ToString() && c.TipoCompra == oDr["TIPOCOMPRA"].ToString().ToUpper() ).ToList();
 
                     if (oTipoDocFact.Count > 0)
                     {
@@ -264,7 +264,7 @@ namespace ComercialBC
                                 // oTipoDocFact[0] requires a configured entry for the invoice's
                                 // TIPODOC and TIPOCOMPRA. Without one, the exception ends the
                                 // search.
-                                List<TipoDocumentosFactura> oTipoDocFact = oListTipoDoctoFact.Where(c => c.TipoDocto == oDrFactura["TIPODOC"].ToString() && c.TipoCompra == oDrFactura["TIPOCOMPRA"].ToString()).ToList();
+                                List<TipoDocumentosFactura> oTipoDocFact = oListTipoDoctoFact.Where(c => c.TipoDte == oDrFactura["TIPODOC"].ToString() && c.TipoCompra == oDrFactura["TIPOCOMPRA"].ToString().ToUpper()).ToList();
                                 if (string.IsNullOrEmpty(oDoceRaltaRen.RazonSocial))
                                     oDoceRaltaRen.RazonSocial = oDrFactura["RAZONSOCIAL"].ToString();
                                 oDoctoProces.TipoDte = oDrFactura["TIPODOC"].ToString();
@@ -367,7 +367,7 @@ namespace ComercialBC
 
                                     DoctoxProcesObj oDoctoProces = new DoctoxProcesObj();
 
-                                    List<TipoDocumentosFactura> oTipoDocFact = oListTipoDoctoFact.Where(c => c.TipoDocto == oDrFactura["TIPODOC"].ToString() && c.TipoCompra == oDrFactura["TIPOCOMPRA"].ToString()).ToList();
+                                    List<TipoDocumentosFactura> oTipoDocFact = oListTipoDoctoFact.Where(c => c.TipoDte == oDrFactura["TIPODOC"].ToString() && c.TipoCompra == oDrFactura["TIPOCOMPRA"].ToString().ToUpper()).ToList();
                                     if (string.IsNullOrEmpty(oDoceRaltaRen.RazonSocial))
                                         oDoceRaltaRen.RazonSocial = oDrFactura["RAZONSOCIAL"].ToString();
                                     oDoctoProces.TipoDte = oDrFactura["TIPODOC"].ToString();

@@ -40,6 +40,7 @@ namespace ComercialBC
 
                 foreach (DataRow oDr in oDtCSV.Rows)
                 {
+                    TipoDoctoAct = ""; TipoDoctoServi = "";
                     // The first match counts as the active generation type. A row matches here
                     // only when its service flag equals whether the supplier's RUT appears in
                     // RutExentos, so exempt suppliers resolve to service definitions.

@@ -127,7 +127,7 @@ namespace ComercialBC
 
                         // Each invoice row produces one entry per configured document type for its
                         // pair, so one invoice can appear several times in the list.
-                        List<TipoDocumentosFactura> lstTipoDocFact = lstTiposFactura.Where(x => x.TipoDocto == TipoDoctoAct && x.TipoCompra == TipoCompraAct).ToList();
+                        List<TipoDocumentosFactura> lstTipoDocFact = lstTiposFactura.Where(x => x.TipoDte == TipoDoctoAct && x.TipoCompra == TipoCompraAct).ToList();
                         // When no configuration exists for the pair, a note is added to sbMsg and
                         // the invoice gets no entry at this point.
                         if (lstTipoDocFact.Count <= 0)
@@ -348,7 +348,7 @@ namespace ComercialBC
                         {
                             // Exempt invoices use only the first matching configuration, while
                             // invoices with orders use every matching configuration.
-                            List<TipoDocumentosFactura> lstTipoDocExc = lstTiposFactura.Where(x => x.TipoDocto == TipoDoctoAct && x.TipoCompra == TipoCompraAct).ToList();
+                            List<TipoDocumentosFactura> lstTipoDocExc = lstTiposFactura.Where(x => x.TipoDte == TipoDoctoAct && x.TipoCompra == TipoCompraAct).ToList();
                             if (lstTipoDocExc.Count <= 0)
                             {
                                 sbMsg.AppendLine(" - No se ha podido procesar los documentos TipoDTE: " + TipoDoctoAct + " TipoCompra: " + TipoCompraAct + ", revisar la tabla genérica correspondiente");

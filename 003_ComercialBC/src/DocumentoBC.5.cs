@@ -197,9 +197,9 @@ namespace ComercialBC
                             }
 
                             List<Documento_D> ListD = oDocumento.ListDetalle;
-                            // The order line is matched by SECUENCIA from the grid row, not by
-                            // LINEA. If no line matches, the row is skipped without any message.
-                            lstDocDetalle = ListD.Where(x => x.Secuencia == Convert.ToInt16(oDrDet["SECUENCIA"])).ToList();
+                            // The order line is matched by the LINEA typed in the grid row. If no
+                            // line matches, the row is skipped without any message.
+                            lstDocDetalle = ListD.Where(x => x.Linea == Convert.ToInt16(oDrDet["LINEA"])).ToList();
 
                             if (lstDocDetalle.Count() > 0)
                             {

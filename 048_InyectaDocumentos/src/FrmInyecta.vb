@@ -856,7 +856,7 @@ Public Class FrmInyecta
         sCallF8.sConexionGL = sql
         sCallF8.iIcono = Me.Icon
         ' A DataRow comes back only when a record was chosen in the lookup.
-        Dim rTablaTmp As DataRow = sCallF8.CtrlF8("COMERCIAL", "DOCUMENTO")
+        Dim rTablaTmp As DataRow = sCallF8.Mostrar("COMERCIAL", "DOCUMENTO")
         If Not IsNothing(rTablaTmp) Then
             txtNumeroDocto.Text = rTablaTmp("numero")
             ' Text shows the number, while Tag keeps the correlativo that the export uses.

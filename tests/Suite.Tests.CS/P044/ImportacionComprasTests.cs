@@ -1,0 +1,121 @@
+using System;
+using System.ComponentModel;
+using System.Data;
+using System.Globalization;
+using System.Linq;
+using System.Threading;
+using ComercialBC;
+using ComunesBC;
+using Xunit;
+
+namespace Suite.Tests.CS.P044
+{
+    // The jobs of FrmMain ("Cargar Archivo", "Generar Documentos") as it joins Gen_TabCodBC and DocumentoBC,
+    // with the integrator stand-in that the program starts.
+    public class ImportacionComprasTests : IDisposable
+    {
+        public ImportacionComprasTests()
+        {
+            Thread.CurrentThread.CurrentCulture = new CultureInfo("es-CL");
+            Compras.Preparar();
+            Compras.ConfigurarIntegrador();
+        }
+
+        public void Dispose()
+        {
+            Compras.Borrar();
+        }
+
+        static DataSet Cargar(DocumentoBC oBC, DataTable oDtCsv, out DataSet oDsSnProcesar, out DataSet oDsOrden)
+        {
+            var oGen = new Gen_TabCodBC(TestDb.ConnectionString, Compras.Empresa);
+            string sMsg, sValidaciones;
+            DataSet oDsConfig = oGen.TipoDoctoFactura(out sMsg);
+            Assert.Equal("", sMsg);
+            DataTable oDtExentos = oGen.Rutexentos(out sMsg);
+            DataSet oDsDirecta, oDsConRef, oDsDif;
+            BackgroundWorker bg = null;
+            Assert.True(oBC.ProcesaDocumentoCSV(oDtCsv, oDsConfig, oDtExentos, out sValidaciones, out oDsDirecta, out oDsConRef, out oDsSnProcesar,
+                out oDsOrden, out oDsDif, out sMsg, ref bg, false, oDsConfig.Tables["IMP.COM.ANALISISE.OC"]), sValidaciones + sMsg);
+            return oDsDirecta;
+        }
+
+        [Fact]
+        public void Cargar_y_generar_los_documentos_conciliados_integra_la_factura_y_la_deja_procesada()
+        {
+            var oBC = new DocumentoBC(TestDb.ConnectionString, Compras.Empresa, "ADMIN") { PeriodoLibro = "202612" };
+            DataSet oDsSn, oDsOrden;
+            DataSet oDsDirecta = Cargar(oBC, Compras.Csv("33;76123456-7;501;100000;119000"), out oDsSn, out oDsOrden);
+
+            DataRow oFila = Assert.Single(oDsDirecta.Tables["Encabezado"].Rows.Cast<DataRow>());
+            Assert.Equal("OC", oFila["TipoDoctoRaltaren"]);
+            Assert.Equal("1", oFila["CorrelativoDoctoFlex"]);
+            oFila[0] = true;
+            string sMsgIntegrador, sMsg;
+            oBC.GeneraFacturaDirecta(oDsDirecta.Tables["Encabezado"].Select("check = 'True'"), Compras.Integrador, out sMsgIntegrador, out sMsg);
+
+            Assert.Equal("", sMsg);
+            Assert.Contains("INTEGRADO: TIPODOCTO: FACTURA COMPRA Numero: 501", sMsgIntegrador);
+            DataRow oDoc = Assert.Single(Compras.Leer("SELECT * FROM documento WHERE Empresa = @e AND TipoDocto = 'FACTURA COMPRA'").Rows.Cast<DataRow>());
+            Assert.Equal("IMPORTACION COMPRAS", oDoc["Origen"]);
+            Assert.Equal("DTE: 33, Folio: 501, RUT: 76123456-7", oDoc["Origen_Glosa"]);
+            Assert.Equal(1, Convert.ToInt32(oDoc["NroMensaje"]));
+            Assert.Equal("OC", Compras.Leer("SELECT TipoDoctoOrigen FROM documentod WHERE Empresa = @e AND TipoDocto = 'FACTURA COMPRA'").Rows[0][0]);
+            Assert.Equal(0, Compras.Leer("SELECT * FROM gen_documento WHERE Empresa = @e").Rows.Count);
+            Assert.Equal(1, Convert.ToInt32(Compras.Leer("SELECT Correlativo FROM TipoCorrelativo WHERE Empresa = @e").Rows[0][0]));
+
+            // Loaded again, the invoice is no longer offered: it is listed as processed.
+            oDsDirecta = Cargar(oBC, Compras.Csv("33;76123456-7;501;100000;119000"), out oDsSn, out oDsOrden);
+            Assert.Empty(oDsDirecta.Tables["Encabezado"].Rows);
+            Assert.Equal("Documento ya procesado por Importación de Compras", oDsSn.Tables["Encabezado"].Rows[0]["Comentario"]);
+        }
+
+        [Fact]
+        public void Si_el_integrador_rechaza_el_documento_se_borra_lo_preparado_y_no_se_folia()
+        {
+            // The correlative that the import takes next is already used by another invoice.
+            Compras.Ejecutar("INSERT INTO documento (Empresa, TipoDocto, CtaCte, Numero, Correlativo, Fecha, Vigencia) VALUES (@e, 'FACTURA COMPRA', 'X', '9', 1, '2026-12-01', 'S')");
+            var oBC = new DocumentoBC(TestDb.ConnectionString, Compras.Empresa, "ADMIN") { PeriodoLibro = "202612" };
+            DataSet oDsSn, oDsOrden;
+            DataSet oDsDirecta = Cargar(oBC, Compras.Csv("33;76123456-7;501;100000;119000"), out oDsSn, out oDsOrden);
+            oDsDirecta.Tables["Encabezado"].Rows[0][0] = true;
+
+            string sMsgIntegrador, sMsg;
+            oBC.GeneraFacturaDirecta(oDsDirecta.Tables["Encabezado"].Select("check = 'True'"), Compras.Integrador, out sMsgIntegrador, out sMsg);
+
+            Assert.Contains("ya existe, no se puede integrar", sMsgIntegrador);
+            Assert.Equal("S", Compras.Leer("SELECT Error FROM IntegracionDoctosBAT WHERE Empresa = @e").Rows[0][0]);
+            foreach (string sTabla in new[] { "gen_documento", "gen_documentod", "gen_documentop" })
+                Assert.Equal(0, Compras.Leer("SELECT * FROM " + sTabla + " WHERE Empresa = @e").Rows.Count);
+            Assert.Equal(0, Compras.Leer("SELECT * FROM documento WHERE Empresa = @e AND Origen = 'IMPORTACION COMPRAS'").Rows.Count);
+            Assert.Equal(0, Convert.ToInt32(Compras.Leer("SELECT Correlativo FROM TipoCorrelativo WHERE Empresa = @e").Rows[0][0]));
+        }
+
+        [Fact]
+        public void Generar_por_orden_salda_la_linea_indicada_y_exige_una_linea()
+        {
+            var oBC = new DocumentoBC(TestDb.ConnectionString, Compras.Empresa, "ADMIN") { PeriodoLibro = "202612" };
+            DataSet oDsSn, oDsOrden;
+            Cargar(oBC, Compras.Csv("33;76123456-7;505;30000;35700"), out oDsSn, out oDsOrden);
+            DataRow oEnc = Assert.Single(oDsOrden.Tables["Encabezado"].Rows.Cast<DataRow>());
+            Assert.Equal("2", oEnc["Correlativo"]);
+            DataRow oDet = Assert.Single(oDsOrden.Tables["Detalle"].Rows.Cast<DataRow>());
+            Assert.Equal("1,2", oDet["CantLineas"]);
+            oEnc[0] = true;
+            oDet[0] = true;
+
+            string sMsgProceso, sMsg;
+            oBC.GeneraFacturaxOrden(oDsOrden, Compras.Integrador, out sMsgProceso, out sMsg);
+            Assert.Contains("No ha indicado una linea a la cual saldar", sMsgProceso);
+            Assert.Equal(0, Compras.Leer("SELECT * FROM documento WHERE Empresa = @e AND TipoDocto = 'FACTURA COMPRA'").Rows.Count);
+
+            oDet["Linea"] = "1";
+            oBC.GeneraFacturaxOrden(oDsOrden, Compras.Integrador, out sMsgProceso, out sMsg);
+            Assert.Equal("", sMsg);
+            Assert.Contains("INTEGRADO: TIPODOCTO: FACTURA COMPRA Numero: 505", sMsgProceso);
+            DataRow oLinea = Assert.Single(Compras.Leer("SELECT * FROM documentod WHERE Empresa = @e AND TipoDocto = 'FACTURA COMPRA'").Rows.Cast<DataRow>());
+            Assert.Equal(2, Convert.ToInt32(oLinea["CorrelativoOrigen"]));
+            Assert.Equal(1, Convert.ToInt32(oLinea["SecuenciaOrigen"]));
+        }
+    }
+}
