@@ -1619,3 +1619,28 @@ ALTER TABLE documentod ADD IdDocto int
 ALTER TABLE documentod ADD IdDoctoDet int
 ALTER TABLE documentov ADD AjusteBimoneda float
 GO
+-- Part 033: the account columns that the POS account read (LoadCtaCte) takes
+ALTER TABLE ctacte ADD CodPostal varchar(20)
+GO
+ALTER TABLE ctacte ADD Comentario1 varchar(255)
+GO
+ALTER TABLE ctacte ADD Comentario2 varchar(255)
+GO
+ALTER TABLE ctacte ADD Comentario3 varchar(255)
+GO
+ALTER TABLE ctacte ADD Comentario4 varchar(255)
+GO
+ALTER TABLE ctacte ADD ComentarioBloqueo varchar(255)
+GO
+ALTER TABLE ctacte ADD Ejecutivo varchar(20)
+GO
+ALTER TABLE ctacte ADD Grupo varchar(20)
+GO
+ALTER TABLE ctacte ADD ModoEnvio varchar(20)
+GO
+ALTER TABLE ctacte ADD Moneda varchar(10)
+GO
+ALTER TABLE ctacte ADD RetrasoCredito int
+GO
+ALTER TABLE ctacte ADD Tipo varchar(20)
+GO

@@ -247,7 +247,6 @@ Public Class DBCAlc
                 End If
             Next
             DBTipoDocto = Nothing
-            Calculate = True
         End If
     End Function
 

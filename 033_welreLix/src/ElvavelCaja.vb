@@ -6,17 +6,13 @@ Imports Microsoft.VisualBasic
 Imports welreLix.talvoTra
 
 Public Class ElvavelCaja
-    Inherits brimeMex.brimeMex.IAperturaCaja
+    Implements brimeMex.brimeMex.IAperturaCaja
     Public DocumentosCaja As Collection
     Public VendedoresCaja As Collection
     Public CondPagoCaja As Collection
     Public ListaPrecioCaja As Collection
     Public ListaPrecioCajaVigente As Collection
-    ''' <summary>
-    ''' Shadows hides the inherited member, so code that holds this object typed as IAperturaCaja
-    ''' reads the base property, not this one. The same applies to every Shadows property below.
-    ''' </summary>
-    Shadows Property BDCajaPos() As Collection
+    Shadows Property BDCajaPos() As Collection Implements brimeMex.brimeMex.IAperturaCaja.BDCajaPos
         Get
             Return pBDCajaPos
         End Get
@@ -24,7 +20,7 @@ Public Class ElvavelCaja
             pBDCajaPos = Value
         End Set
     End Property
-    Shadows Property ConexionGL() As SqlConnection
+    Shadows Property ConexionGL() As SqlConnection Implements brimeMex.brimeMex.IAperturaCaja.ConexionGL
         Get
             Return pConexionGL
         End Get
@@ -32,7 +28,7 @@ Public Class ElvavelCaja
             pConexionGL = Value
         End Set
     End Property
-    Shadows Property Empresa() As String
+    Shadows Property Empresa() As String Implements brimeMex.brimeMex.IAperturaCaja.Empresa
         Get
             Return pEmpresa
         End Get
@@ -40,7 +36,7 @@ Public Class ElvavelCaja
             pEmpresa = Value
         End Set
     End Property
-    Shadows Property StrConexion() As String
+    Shadows Property StrConexion() As String Implements brimeMex.brimeMex.IAperturaCaja.StrConexion
         Get
             Return pStrConexion
         End Get
@@ -48,7 +44,7 @@ Public Class ElvavelCaja
             pStrConexion = Value
         End Set
     End Property
-    Shadows Property CodImpFiscalRI() As String
+    Shadows Property CodImpFiscalRI() As String Implements brimeMex.brimeMex.IAperturaCaja.CodImpFiscalRI
         Get
             Return pCodImpFiscalRI
         End Get
@@ -56,7 +52,7 @@ Public Class ElvavelCaja
             pCodImpFiscalRI = Value
         End Set
     End Property
-    Shadows Property SerieIFiscalRI() As String
+    Shadows Property SerieIFiscalRI() As String Implements brimeMex.brimeMex.IAperturaCaja.SerieIFiscalRI
         Get
             Return pSerieIFiscalRI
         End Get
@@ -64,7 +60,7 @@ Public Class ElvavelCaja
             pSerieIFiscalRI = Value
         End Set
     End Property
-    Shadows Property Usuario() As String
+    Shadows Property Usuario() As String Implements brimeMex.brimeMex.IAperturaCaja.Usuario
         Get
             Return pUsuario
         End Get
@@ -334,9 +330,9 @@ End Class
 ''' One open session of a register. LeerCajasAbiertas adds one instance per row to BDCajaPos.
 ''' </summary>
 Public Class ElvavelCajaAbierta
-    Inherits brimeMex.brimeMex.ICajasAbiertas
+    Implements brimeMex.brimeMex.ICajasAbiertas
 
-    Shadows Property Caja() As String
+    Shadows Property Caja() As String Implements brimeMex.brimeMex.ICajasAbiertas.Caja
         Get
             Return pcaja
         End Get
@@ -344,7 +340,7 @@ Public Class ElvavelCajaAbierta
             pcaja = Value
         End Set
     End Property
-    Shadows Property FechaApertura() As Date
+    Shadows Property FechaApertura() As Date Implements brimeMex.brimeMex.ICajasAbiertas.FechaApertura
         Get
             Return pFechaApertura
         End Get
@@ -352,7 +348,7 @@ Public Class ElvavelCajaAbierta
             pFechaApertura = Value
         End Set
     End Property
-    Shadows Property HoraApertura() As String
+    Shadows Property HoraApertura() As String Implements brimeMex.brimeMex.ICajasAbiertas.HoraApertura
         Get
             Return pHoraApertura
         End Get
@@ -360,7 +356,7 @@ Public Class ElvavelCajaAbierta
             pHoraApertura = Value
         End Set
     End Property
-    Shadows Property SubContratoGalnodorLocal() As String
+    Shadows Property SubContratoGalnodorLocal() As String Implements brimeMex.brimeMex.ICajasAbiertas.SubContratoGalnodorLocal
         Get
             Return pSubcontratoGalnodorLocal
         End Get
@@ -368,7 +364,7 @@ Public Class ElvavelCajaAbierta
             pSubcontratoGalnodorLocal = Value
         End Set
     End Property
-    Shadows Property IDApertura() As Int64
+    Shadows Property IDApertura() As Int64 Implements brimeMex.brimeMex.ICajasAbiertas.IDApertura
         Get
             Return pIdApertura
         End Get
@@ -381,7 +377,7 @@ Public Class ElvavelCajaAbierta
     ''' TrabajaConImpresoraFiscal treats the register as using a fiscal printer when this and
     ''' SerialImpFiscal are both non-empty in any session.
     ''' </summary>
-    Shadows Property ImpresoraFiscal() As String
+    Shadows Property ImpresoraFiscal() As String Implements brimeMex.brimeMex.ICajasAbiertas.ImpresoraFiscal
         Get
             Return pImpresoraFiscal
         End Get
@@ -389,7 +385,7 @@ Public Class ElvavelCajaAbierta
             pImpresoraFiscal = Value
         End Set
     End Property
-    Shadows Property SerialImpFiscal() As String
+    Shadows Property SerialImpFiscal() As String Implements brimeMex.brimeMex.ICajasAbiertas.SerialImpFiscal
         Get
             Return pSerialImpFiscal
         End Get
@@ -409,13 +405,13 @@ Public Class ElvavelCajaAbierta
 End Class
 
 ''' <summary>
-''' One customer credit document with its balance and due date. Its properties shadow those of
+''' One customer credit document with its balance and due date. Its properties implement those of
 ''' ICreditos.
 ''' </summary>
 Public Class ElvavelCredito
-    Inherits brimeMex.brimeMex.ICreditos
+    Implements brimeMex.brimeMex.ICreditos
 
-    Shadows Property Codlegal() As String
+    Shadows Property Codlegal() As String Implements brimeMex.brimeMex.ICreditos.Codlegal
         Get
             Return pCodlegal
         End Get
@@ -423,7 +419,7 @@ Public Class ElvavelCredito
             pCodlegal = Value
         End Set
     End Property
-    Shadows Property Cuenta() As String
+    Shadows Property Cuenta() As String Implements brimeMex.brimeMex.ICreditos.Cuenta
         Get
             Return pCuenta
         End Get
@@ -431,7 +427,7 @@ Public Class ElvavelCredito
             pCuenta = Value
         End Set
     End Property
-    Shadows Property Empresa() As String
+    Shadows Property Empresa() As String Implements brimeMex.brimeMex.ICreditos.Empresa
         Get
             Return pEmpresa
         End Get
@@ -439,7 +435,7 @@ Public Class ElvavelCredito
             pEmpresa = Value
         End Set
     End Property
-    Shadows Property Fecha() As Date
+    Shadows Property Fecha() As Date Implements brimeMex.brimeMex.ICreditos.Fecha
         Get
             Return pFecha
         End Get
@@ -447,7 +443,7 @@ Public Class ElvavelCredito
             pFecha = Value
         End Set
     End Property
-    Shadows Property fechaVcto() As Date
+    Shadows Property fechaVcto() As Date Implements brimeMex.brimeMex.ICreditos.fechaVcto
         Get
             Return pfechaVcto
         End Get
@@ -455,7 +451,7 @@ Public Class ElvavelCredito
             pfechaVcto = Value
         End Set
     End Property
-    Shadows Property Numero() As String
+    Shadows Property Numero() As String Implements brimeMex.brimeMex.ICreditos.Numero
         Get
             Return pNumero
         End Get
@@ -463,7 +459,7 @@ Public Class ElvavelCredito
             pNumero = Value
         End Set
     End Property
-    Shadows Property Origen() As Integer
+    Shadows Property Origen() As Integer Implements brimeMex.brimeMex.ICreditos.Origen
         Get
             Return pOrigen
         End Get
@@ -471,7 +467,7 @@ Public Class ElvavelCredito
             pOrigen = Value
         End Set
     End Property
-    Shadows Property Pasig() As Double
+    Shadows Property Pasig() As Double Implements brimeMex.brimeMex.ICreditos.Pasig
         Get
             Return pPasig
         End Get
@@ -479,7 +475,7 @@ Public Class ElvavelCredito
             pPasig = Value
         End Set
     End Property
-    Shadows Property Saldo() As Double
+    Shadows Property Saldo() As Double Implements brimeMex.brimeMex.ICreditos.Saldo
         Get
             Return pSaldo
         End Get
@@ -487,7 +483,7 @@ Public Class ElvavelCredito
             pSaldo = Value
         End Set
     End Property
-    Shadows Property TipoDocto() As String
+    Shadows Property TipoDocto() As String Implements brimeMex.brimeMex.ICreditos.TipoDocto
         Get
             Return pTipoDocto
         End Get

@@ -522,7 +522,7 @@ Public Class ElvavelCtaCte
     ''' converted to base currency and the account's four discount percentages are copied onto
     ''' Documento. An empty ID returns True without loading anything.
     ''' </summary>
-    Public Function LeerCtaCte(ByVal ID As String, ByVal pCheckVigencia As Boolean, ByVal ctacte As elvavelBLPOSCore.ElvavelCtaCte, ByVal modoctacte As String, ByVal Ttipocta As String) As Boolean Implements brimeMex.brimeMex.ICtaCte.LeerCtaCte
+    Public Function LeerCtaCte(ByVal ID As String, ByVal pCheckVigencia As Boolean, ByVal ctacte As elvavelBLPOSCore.ElvavelCtaCte, ByVal modoctacte As String, ByVal Ttipocta As String) As Boolean
         Dim pCta As New zennoTec.elvavelPOSDA_Ctacte
         Dim paridad As Double, vErr As Char
         If Len(ID) = 0 Then
@@ -570,14 +570,14 @@ Public Class ElvavelCtaCte
         Documento.PorcDr4 = ctacte.PorcDr4
         Return (True)
     End Function
-    Public Function LeerSiManejaProdCtacte(ByVal ID As String, ByVal ctacte As elvavelBLPOSCore.ElvavelCtaCte) As Boolean Implements brimeMex.brimeMex.ICtaCte.LeerSiManejaProdCtacte
+    Public Function LeerSiManejaProdCtacte(ByVal ID As String, ByVal ctacte As elvavelBLPOSCore.ElvavelCtaCte) As Boolean
         Dim pCta As New zennoTec.elvavelPOSDA_Ctacte, vOk As Boolean
         pCta.CtaCte = ctacte
         vOk = pCta.LoadProdCtaCte(ID)
         LeerSiManejaProdCtacte = vOk
     End Function
 
-    Public Function LeerDiasMora(ByVal ctacte As ElvavelCtaCte, ByRef diasm As Double) As Boolean Implements brimeMex.brimeMex.ICtaCte.LeerDiasMora
+    Public Function LeerDiasMora(ByVal ctacte As ElvavelCtaCte, ByRef diasm As Double) As Boolean
         Dim pCta As New zennoTec.elvavelPOSDA_Ctacte
         pCta.CtaCte = ctacte
         diasm = pCta.LoadDiasMora(ParamG.FechaContab, Documento.TipoDocto, Documento.Numero, ParamG.ModoCtaCte, ParamG.AuxCliente, Documento.Fecha)
@@ -588,7 +588,7 @@ Public Class ElvavelCtaCte
     ''' The expiry and zero-limit checks read Me, while the limit comparison and the overdue check
     ''' read ctacte. The two sets of checks agree only when ctacte is Me.
     ''' </summary>
-    Public Function Check_Credito(ByVal IsUpdate As Boolean, ByVal fecha As Date, ByVal ctacte As ElvavelCtaCte, ByVal Modoctacte As String, ByVal auxcliente As Long, ByVal tipodocto As String, ByVal numero As String, ByVal documento As elvavelDocumento, ByVal MonedaBase As String, ByVal FormatMonedaBase As String) As Boolean Implements brimeMex.brimeMex.ICtaCte.Check_Credito
+    Public Function Check_Credito(ByVal IsUpdate As Boolean, ByVal fecha As Date, ByVal ctacte As ElvavelCtaCte, ByVal Modoctacte As String, ByVal auxcliente As Long, ByVal tipodocto As String, ByVal numero As String, ByVal documento As elvavelDocumento, ByVal MonedaBase As String, ByVal FormatMonedaBase As String) As Boolean
         Dim sMsg As String = ""
         Dim pCta As New zennoTec.elvavelPOSDA_Ctacte
         Dim dbl As Double, CreditoAFavor As Double, vOk As Boolean, pago As elvavelDocumentoP, vOkf As Char
@@ -677,8 +677,8 @@ Public Class ElvavelCtaCte
     ''' row per item. It then adds a row for this document and a total row, and returns the grand
     ''' total in SumSD.
     ''' </summary>
-    Public Function Check_Saldos(ByVal consolida As Boolean, ByVal resumen As Boolean, ByRef SumSD As Double) As Boolean Implements brimeMex.brimeMex.ICtaCte.Check_Saldos
-        Dim Credres As elvavelBLPOSCore.ElvavelCredResumen
+    Public Function Check_Saldos(ByVal consolida As Boolean, ByVal resumen As Boolean, ByRef SumSD As Double) As Boolean
+        Dim Credres As ElvavelCredResumen
         Dim pCta As New zennoTec.elvavelPOSDA_Ctacte
         Dim PagoActual As elvavelDocumentoP, CreditoAFavor As Double, vOk As Boolean
         Dim sCta As Date, Cred As ElvavelCredito, vDetalle As ElvavelDetalle, i As Integer
@@ -909,7 +909,7 @@ Public Class ElvavelCtaCte
     ''' the row count, so the current row is r - 1.
     ''' </summary>
     Public Function Check_SaldosD(ByVal consolida As Boolean, ByVal resumen As Boolean, ByRef SumSD As Double) As Boolean
-        Dim Credres As elvavelBLPOSCore.ElvavelCredResumen
+        Dim Credres As ElvavelCredResumen
         Dim pCta As New zennoTec.elvavelPOSDA_Ctacte
         Dim PagoActual As elvavelDocumentoP, CreditoAFavor As Double, vOk As Boolean
         Dim sCta As Date, Cred As ElvavelCredito, vDetalle As ElvavelDetalle, i As Integer

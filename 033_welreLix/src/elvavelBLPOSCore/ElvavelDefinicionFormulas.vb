@@ -532,7 +532,7 @@ Public Class ElvavelDefinicionFormulas
     ''' Copying the current values into these Save_ properties makes SysFormulasModif report False,
     ''' unless DataChanged is set.
     ''' </summary>
-    Public Property Save_Porcentaje() As Double
+    Public Property Save_Porcentaje() As Double Implements brimeMex.brimeMex.ITipoDocumentoFormula.Save_Porcentaje
         Get
             Return pSave_Porcentaje
         End Get
@@ -540,7 +540,7 @@ Public Class ElvavelDefinicionFormulas
             pSave_Porcentaje = value
         End Set
     End Property
-    Public Property Save_Monto() As Double
+    Public Property Save_Monto() As Double Implements brimeMex.brimeMex.ITipoDocumentoFormula.Save_Monto
         Get
             Return pSave_Monto
         End Get
@@ -548,7 +548,7 @@ Public Class ElvavelDefinicionFormulas
             pSave_Monto = value
         End Set
     End Property
-    Public Property Save_MontoIngreso() As Double
+    Public Property Save_MontoIngreso() As Double Implements brimeMex.brimeMex.ITipoDocumentoFormula.Save_MontoIngreso
         Get
             Return pSave_MontoIngreso
         End Get
@@ -556,7 +556,7 @@ Public Class ElvavelDefinicionFormulas
             pSave_MontoIngreso = value
         End Set
     End Property
-    Public Property Save_MontoBimoneda() As Double
+    Public Property Save_MontoBimoneda() As Double Implements brimeMex.brimeMex.ITipoDocumentoFormula.Save_MontoBimoneda
         Get
             Return pSave_MontoBimoneda
         End Get
@@ -564,7 +564,7 @@ Public Class ElvavelDefinicionFormulas
             pSave_MontoBimoneda = value
         End Set
     End Property
-    Public Property Save_Ajuste() As Double
+    Public Property Save_Ajuste() As Double Implements brimeMex.brimeMex.ITipoDocumentoFormula.Save_Ajuste
         Get
             Return pSave_Ajuste
         End Get
@@ -572,7 +572,7 @@ Public Class ElvavelDefinicionFormulas
             pSave_Ajuste = value
         End Set
     End Property
-    Public Property Save_AjusteIngreso() As Double
+    Public Property Save_AjusteIngreso() As Double Implements brimeMex.brimeMex.ITipoDocumentoFormula.Save_AjusteIngreso
         Get
             Return pSave_AjusteIngreso
         End Get
@@ -580,7 +580,7 @@ Public Class ElvavelDefinicionFormulas
             pSave_AjusteIngreso = value
         End Set
     End Property
-    Public Property Save_Texto() As String
+    Public Property Save_Texto() As String Implements brimeMex.brimeMex.ITipoDocumentoFormula.Save_Texto
         Get
             Return pSave_Texto
         End Get

@@ -1,6 +1,6 @@
 Imports System.Data.SqlClient
 Imports zennoTec
-Imports welreLix.brimeMex.brimeMex
+Imports brimeMex.brimeMex
 Namespace elvavelBLPOSCore
 ''' <summary>
 ''' Holds the stock query parameters and their results. LeerStocks fills DS and DtGrStocks.

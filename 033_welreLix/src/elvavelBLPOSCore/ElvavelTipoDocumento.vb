@@ -43,6 +43,7 @@ Public Class ElvavelTipoDocumento
     Dim pReferencia As String
     Dim pCalculoCosto As String
     Dim pOrigenCosto As String
+    Public decimal2 As Boolean
     Dim pValorizado As Boolean
     Dim pImptoIncluido As Boolean
     Dim pEmision As Boolean
@@ -206,7 +207,7 @@ Public Class ElvavelTipoDocumento
     Dim pProdCentroCosto As Boolean
     Dim pProdFechaEntrega As Boolean
     Dim pProdUbicacion As Boolean
-    Public Property KVirtual As Boolean
+    Public Property KVirtual As Boolean Implements brimeMex.brimeMex.ITipoDocumento.KVirtual
         Get
             Return pKVirtual
         End Get
@@ -221,7 +222,7 @@ Public Class ElvavelTipoDocumento
     Dim pTipoPorcentajeDr5 As String
     Dim pUnicoPorcentaje As Boolean
     Dim pProrrateoConcepto As String
-    Public Property ProrrateoConcepto As String
+    Public Property ProrrateoConcepto As String Implements brimeMex.brimeMex.ITipoDocumento.ProrrateoConcepto
         Get
             Return (pProrrateoConcepto)
         End Get
@@ -229,7 +230,7 @@ Public Class ElvavelTipoDocumento
             pProrrateoConcepto = Value
         End Set
     End Property
-    Public Property ProdFechaEntrega As Boolean
+    Public Property ProdFechaEntrega As Boolean Implements brimeMex.brimeMex.ITipoDocumento.ProdFechaEntrega
         Get
             Return pProdFechaEntrega
         End Get
@@ -237,7 +238,7 @@ Public Class ElvavelTipoDocumento
             pProdFechaEntrega = value
         End Set
     End Property
-    Public Property ProdCentroCosto As Boolean
+    Public Property ProdCentroCosto As Boolean Implements brimeMex.brimeMex.ITipoDocumento.ProdCentroCosto
         Get
             Return pProdCentroCosto
         End Get
@@ -268,7 +269,7 @@ Public Class ElvavelTipoDocumento
             pStrConexion = value
         End Set
     End Property
-    Public Property ConexionGL() As SqlConnection
+    Public Property ConexionGL() As SqlConnection Implements brimeMex.brimeMex.ITipoDocumento.ConexionGL
         Get
             Return pConexionGL
         End Get
@@ -276,7 +277,7 @@ Public Class ElvavelTipoDocumento
             pConexionGL = value
         End Set
     End Property
-    Public Property DBTipoDoctos() As Collection
+    Public Property DBTipoDoctos() As Collection Implements brimeMex.brimeMex.ITipoDocumento.DBTipoDoctos
         Get
             Return pDBTipoDoctos
         End Get
@@ -284,7 +285,7 @@ Public Class ElvavelTipoDocumento
             pDBTipoDoctos = value
         End Set
     End Property
-    Public Property DBTipoDoctoActual() As Collection
+    Public Property DBTipoDoctoActual() As Collection Implements brimeMex.brimeMex.ITipoDocumento.DBTipoDoctoActual
         Get
             Return pDBTipoDoctoActual
         End Get
@@ -292,7 +293,7 @@ Public Class ElvavelTipoDocumento
             pDBTipoDoctoActual = value
         End Set
     End Property
-    Public Property DBTipoDoctoPosterior() As Collection
+    Public Property DBTipoDoctoPosterior() As Collection Implements brimeMex.brimeMex.ITipoDocumento.DBTipoDoctoPosterior
         Get
             Return pDBTipoDoctoPosterior
         End Get
@@ -300,7 +301,7 @@ Public Class ElvavelTipoDocumento
             pDBTipoDoctoPosterior = value
         End Set
     End Property
-    Public Property DBTipoDoctosPrev() As Collection
+    Public Property DBTipoDoctosPrev() As Collection Implements brimeMex.brimeMex.ITipoDocumento.DBTipoDoctosPrev
         Get
             Return pDBTipoDoctosPrev
         End Get
@@ -308,7 +309,7 @@ Public Class ElvavelTipoDocumento
             pDBTipoDoctosPrev = value
         End Set
     End Property
-    Public Property DBTipoDoctosPost() As Collection
+    Public Property DBTipoDoctosPost() As Collection Implements brimeMex.brimeMex.ITipoDocumento.DBTipoDoctosPost
         Get
             Return pDBTipoDoctosPost
         End Get
@@ -316,7 +317,7 @@ Public Class ElvavelTipoDocumento
             pDBTipoDoctosPost = value
         End Set
     End Property
-    Public Property TipoDocto() As String Implements brimeMex.brimeMex.ITipoDocumento.TipoDocumento
+    Public Property TipoDocto() As String Implements brimeMex.brimeMex.ITipoDocumento.TipoDocto
         Get
             Return pTipoDocto
         End Get
@@ -324,7 +325,7 @@ Public Class ElvavelTipoDocumento
             pTipoDocto = value
         End Set
     End Property
-    Public Property Calculate_List() As Object
+    Public Property Calculate_List() As Object Implements brimeMex.brimeMex.ITipoDocumento.Calculate_List
         Get
             Return pCalculate_List
         End Get
@@ -332,7 +333,7 @@ Public Class ElvavelTipoDocumento
             pCalculate_List = value
         End Set
     End Property
-    Public Property Formulas() As Collection
+    Public Property Formulas() As Collection Implements brimeMex.brimeMex.ITipoDocumento.Formulas
         Get
             Return pFormulas
         End Get
@@ -340,7 +341,7 @@ Public Class ElvavelTipoDocumento
             pFormulas = value
         End Set
     End Property
-    Public Property ImptosCalculate() As Boolean
+    Public Property ImptosCalculate() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.ImptosCalculate
         Get
             Return pImpuestosCalculate
         End Get
@@ -420,7 +421,7 @@ Public Class ElvavelTipoDocumento
             pEmision = value
         End Set
     End Property
-    Public Property Factor() As Object
+    Public Property Factor() As Object Implements brimeMex.brimeMex.ITipoDocumento.Factor
         Get
             Return pFactor
         End Get
@@ -436,7 +437,7 @@ Public Class ElvavelTipoDocumento
             pFactorInventario = value
         End Set
     End Property
-    Public Property FactorInvProyectado() As Long
+    Public Property FactorInvProyectado() As Long Implements brimeMex.brimeMex.ITipoDocumento.FactorInvProyectado
         Get
             Return pFactorInvProyectado
         End Get
@@ -444,7 +445,7 @@ Public Class ElvavelTipoDocumento
             pFactorInvProyectado = value
         End Set
     End Property
-    Public Property FactorMonto() As Long
+    Public Property FactorMonto() As Long Implements brimeMex.brimeMex.ITipoDocumento.FactorMonto
         Get
             Return pFactorMonto
         End Get
@@ -452,7 +453,7 @@ Public Class ElvavelTipoDocumento
             pFactorMonto = value
         End Set
     End Property
-    Public Property FactorMontoProyectado() As Long
+    Public Property FactorMontoProyectado() As Long Implements brimeMex.brimeMex.ITipoDocumento.FactorMontoProyectado
         Get
             Return pFactorMontoProyectado
         End Get
@@ -460,7 +461,7 @@ Public Class ElvavelTipoDocumento
             pFactorMontoProyectado = value
         End Set
     End Property
-    Public Property FechaVcto() As Boolean
+    Public Property FechaVcto() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.FechaVcto
         Get
             Return pFechaVcto
         End Get
@@ -488,7 +489,7 @@ Public Class ElvavelTipoDocumento
     ''' ObtenerNumero passes this and LargoSerie to Format_NumeroDocto as the number width and
     ''' series width. A 0 in either one switches Format_NumeroDocto to its single-part rules.
     ''' </summary>
-    Public Property LargoNumero() As Long
+    Public Property LargoNumero() As Long Implements brimeMex.brimeMex.ITipoDocumento.LargoNumero
         Get
             Return pLargoNumero
         End Get
@@ -496,7 +497,7 @@ Public Class ElvavelTipoDocumento
             pLargoNumero = value
         End Set
     End Property
-    Public Property LargoSerie() As Long
+    Public Property LargoSerie() As Long Implements brimeMex.brimeMex.ITipoDocumento.LargoSerie
         Get
             Return pLargoSerie
         End Get
@@ -552,7 +553,7 @@ Public Class ElvavelTipoDocumento
             pPreviosNuevo = value
         End Set
     End Property
-    Public Property PreviosOPList() As String
+    Public Property PreviosOPList() As String Implements brimeMex.brimeMex.ITipoDocumento.PreviosOPList
         Get
             Return pPreviosOPList
         End Get
@@ -560,7 +561,7 @@ Public Class ElvavelTipoDocumento
             pPreviosOPList = value
         End Set
     End Property
-    Public Property ProdBodega() As Boolean
+    Public Property ProdBodega() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.ProdBodega
         Get
             Return pProdBodega
         End Get
@@ -665,7 +666,7 @@ Public Class ElvavelTipoDocumento
     ''' LeerTipoDoctos reads this list. A first entry of "*" sets PreviosNuevo, and any other first
     ''' entry, or more than one entry, sets PreviosDoc.
     ''' </summary>
-    Public Property DBTipoDoctosPrevios() As Collection
+    Public Property DBTipoDoctosPrevios() As Collection Implements brimeMex.brimeMex.ITipoDocumento.DBTipoDoctosPrevios
         Get
             Return pDBTipoDoctosPrevios
         End Get
@@ -673,7 +674,7 @@ Public Class ElvavelTipoDocumento
             pDBTipoDoctosPrevios = value
         End Set
     End Property
-    Public Property TipoDoctoPrec() As String
+    Public Property TipoDoctoPrec() As String Implements brimeMex.brimeMex.ITipoDocumento.TipoDoctoPrec
         Get
             Return pTipoDoctoPrec
         End Get
@@ -682,7 +683,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis() As Boolean
+    Public Property Analisis() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis
         Get
             Return pAnalisis
         End Get
@@ -691,7 +692,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis1() As Boolean
+    Public Property Analisis1() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis1
         Get
             Return pAnalisis1
         End Get
@@ -700,7 +701,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis10() As Boolean
+    Public Property Analisis10() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis10
         Get
             Return pAnalisis10
         End Get
@@ -709,7 +710,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis11() As Boolean
+    Public Property Analisis11() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis11
         Get
             Return pAnalisis11
         End Get
@@ -718,7 +719,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis12() As Boolean
+    Public Property Analisis12() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis12
         Get
             Return pAnalisis12
         End Get
@@ -727,7 +728,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis13() As Boolean
+    Public Property Analisis13() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis13
         Get
             Return pAnalisis13
         End Get
@@ -736,7 +737,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis14() As Boolean
+    Public Property Analisis14() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis14
         Get
             Return pAnalisis14
         End Get
@@ -745,7 +746,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis15() As Boolean
+    Public Property Analisis15() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis15
         Get
             Return pAnalisis15
         End Get
@@ -754,7 +755,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis16() As Boolean
+    Public Property Analisis16() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis16
         Get
             Return pAnalisis16
         End Get
@@ -763,7 +764,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis17() As Boolean
+    Public Property Analisis17() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis17
         Get
             Return pAnalisis17
         End Get
@@ -772,7 +773,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis18() As Boolean
+    Public Property Analisis18() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis18
         Get
             Return pAnalisis18
         End Get
@@ -781,7 +782,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis19() As Boolean
+    Public Property Analisis19() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis19
         Get
             Return pAnalisis19
         End Get
@@ -790,7 +791,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis2() As Boolean
+    Public Property Analisis2() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis2
         Get
             Return pAnalisis2
         End Get
@@ -799,7 +800,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis20() As Boolean
+    Public Property Analisis20() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis20
         Get
             Return pAnalisis20
         End Get
@@ -808,7 +809,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis3() As Boolean
+    Public Property Analisis3() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis3
         Get
             Return pAnalisis3
         End Get
@@ -817,7 +818,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis4() As Boolean
+    Public Property Analisis4() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis4
         Get
             Return pAnalisis4
         End Get
@@ -826,7 +827,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis5() As Boolean
+    Public Property Analisis5() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis5
         Get
             Return pAnalisis5
         End Get
@@ -835,7 +836,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis6() As Boolean
+    Public Property Analisis6() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis6
         Get
             Return pAnalisis6
         End Get
@@ -844,7 +845,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis7() As Boolean
+    Public Property Analisis7() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis7
         Get
             Return pAnalisis7
         End Get
@@ -853,7 +854,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis8() As Boolean
+    Public Property Analisis8() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis8
         Get
             Return pAnalisis8
         End Get
@@ -862,7 +863,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis9() As Boolean
+    Public Property Analisis9() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis9
         Get
             Return pAnalisis9
         End Get
@@ -871,7 +872,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property TipoCta() As Boolean
+    Public Property TipoCta() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.TipoCta
         Get
             Return pTipoCta
         End Get
@@ -880,7 +881,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Zona() As Boolean
+    Public Property Zona() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Zona
         Get
             Return pZona
         End Get
@@ -889,7 +890,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property CentIngDocto() As Boolean
+    Public Property CentIngDocto() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.CentIngDocto
         Get
             Return pCentIngDocto
         End Get
@@ -898,7 +899,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property PorcLista() As Boolean
+    Public Property PorcLista() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.PorcLista
         Get
             Return pPorcLista
         End Get
@@ -907,7 +908,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property RescataFormulas() As Boolean
+    Public Property RescataFormulas() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.RescataFormulas
         Get
             Return pRescataFormulas
         End Get
@@ -916,7 +917,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property ValorCero() As Boolean
+    Public Property ValorCero() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.ValorCero
         Get
             Return pValorCero
         End Get
@@ -925,7 +926,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property ValStockN() As Boolean
+    Public Property ValStockN() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.ValStockN
         Get
             Return pValStockN
         End Get
@@ -934,7 +935,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property advstockminimo() As Boolean
+    Public Property advstockminimo() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.advstockminimo
         Get
             Return padvstockMinimo
         End Get
@@ -942,7 +943,7 @@ Public Class ElvavelTipoDocumento
             padvstockMinimo = value
         End Set
     End Property
-    Public Property UniMedDynamic() As Boolean
+    Public Property UniMedDynamic() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.UniMedDynamic
         Get
             Return pUniMedDynamic
         End Get
@@ -950,7 +951,7 @@ Public Class ElvavelTipoDocumento
             pUniMedDynamic = value
         End Set
     End Property
-    Public Property UniMedDynamicFac() As Boolean
+    Public Property UniMedDynamicFac() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.UniMedDynamicFac
         Get
             Return pUniMedDynamicFac
         End Get
@@ -958,7 +959,7 @@ Public Class ElvavelTipoDocumento
             pUniMedDynamicFac = value
         End Set
     End Property
-    Public Property Canje() As Boolean
+    Public Property Canje() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Canje
         Get
             Return pcanje
         End Get
@@ -967,7 +968,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property DoctoCanje() As String
+    Public Property DoctoCanje() As String Implements brimeMex.brimeMex.ITipoDocumento.DoctoCanje
         Get
             Return pDoctoCanje
         End Get
@@ -976,7 +977,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Doctoexento() As String
+    Public Property Doctoexento() As String Implements brimeMex.brimeMex.ITipoDocumento.Doctoexento
         Get
             Return pDoctoexento
         End Get
@@ -985,7 +986,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property FolClase() As String
+    Public Property FolClase() As String Implements brimeMex.brimeMex.ITipoDocumento.FolClase
         Get
             Return pFolClase
         End Get
@@ -994,7 +995,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property FormatoImpresion() As String
+    Public Property FormatoImpresion() As String Implements brimeMex.brimeMex.ITipoDocumento.FormatoImpresion
         Get
             Return pFormatoImpresion
         End Get
@@ -1003,7 +1004,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Multipagina() As Boolean
+    Public Property Multipagina() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Multipagina
         Get
             Return pMultipagina
         End Get
@@ -1012,7 +1013,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property NLINEAS() As Integer
+    Public Property NLINEAS() As Integer Implements brimeMex.brimeMex.ITipoDocumento.NLINEAS
         Get
             Return pNLINEAS
         End Get
@@ -1021,7 +1022,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property SegAllowDelete() As Boolean
+    Public Property SegAllowDelete() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.SegAllowDelete
         Get
             Return pSegAllowDelete
         End Get
@@ -1030,7 +1031,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property SegAllowExecute() As Boolean
+    Public Property SegAllowExecute() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.SegAllowExecute
         Get
             Return pSegAllowExecute
         End Get
@@ -1039,7 +1040,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property SegAllowRead() As Boolean
+    Public Property SegAllowRead() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.SegAllowRead
         Get
             Return pSegAllowRead
         End Get
@@ -1048,7 +1049,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property SegAllowWrite() As Boolean
+    Public Property SegAllowWrite() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.SegAllowWrite
         Get
             Return pSegAllowWrite
         End Get
@@ -1057,7 +1058,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property SegEnabled() As Boolean
+    Public Property SegEnabled() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.SegEnabled
         Get
             Return pSegEnabled
         End Get
@@ -1066,7 +1067,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property SegParametro() As String
+    Public Property SegParametro() As String Implements brimeMex.brimeMex.ITipoDocumento.SegParametro
         Get
             Return pSegParametro
         End Get
@@ -1075,7 +1076,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property DatosDocto() As Boolean
+    Public Property DatosDocto() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.DatosDocto
         Get
             Return pDatosDocto
         End Get
@@ -1084,7 +1085,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property CentroCosto() As Boolean
+    Public Property CentroCosto() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.CentroCosto
         Get
             Return pCentroCosto
         End Get
@@ -1093,7 +1094,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property DetalleSimple() As Boolean
+    Public Property DetalleSimple() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.DetalleSimple
         Get
             Return pDetalleSimple
         End Get
@@ -1101,7 +1102,7 @@ Public Class ElvavelTipoDocumento
             pDetalleSimple = value
         End Set
     End Property
-    Public Property AsientoTipo() As String
+    Public Property AsientoTipo() As String Implements brimeMex.brimeMex.ITipoDocumento.AsientoTipo
         Get
             Return pAsientoTipo
         End Get
@@ -1109,7 +1110,7 @@ Public Class ElvavelTipoDocumento
             pAsientoTipo = value
         End Set
     End Property
-    Public Property Prod() As Boolean
+    Public Property Prod() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Prod
         Get
             Return pProd
         End Get
@@ -1117,7 +1118,7 @@ Public Class ElvavelTipoDocumento
             pProd = value
         End Set
     End Property
-    Public Property TicketCambio() As Boolean
+    Public Property TicketCambio() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.TicketCambio
         Get
             Return pTicketCambio
         End Get
@@ -1126,7 +1127,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property LeeRapido() As Boolean
+    Public Property LeeRapido() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.LeeRapido
         Get
             Return pLeeRapido
         End Get
@@ -1134,7 +1135,7 @@ Public Class ElvavelTipoDocumento
             pLeeRapido = value
         End Set
     End Property
-    Public Property ProdFechaVcto() As Boolean
+    Public Property ProdFechaVcto() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.ProdFechaVcto
         Get
             Return pProdFechaVcto
         End Get
@@ -1143,7 +1144,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Ubicacion() As Boolean
+    Public Property Ubicacion() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Ubicacion
         Get
             Return pUbicacion
         End Get
@@ -1152,7 +1153,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property GlosaDocto() As String
+    Public Property GlosaDocto() As String Implements brimeMex.brimeMex.ITipoDocumento.GlosaDocto
         Get
             Return pGlosaDocto
         End Get
@@ -1161,7 +1162,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Vigente() As Boolean
+    Public Property Vigente() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Vigente
         Get
             Return pVigente
         End Get
@@ -1170,7 +1171,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis21() As Boolean
+    Public Property Analisis21() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis21
         Get
             Return pAnalisis21
         End Get
@@ -1179,7 +1180,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis22() As Boolean
+    Public Property Analisis22() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis22
         Get
             Return pAnalisis22
         End Get
@@ -1188,7 +1189,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis23() As Boolean
+    Public Property Analisis23() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis23
         Get
             Return pAnalisis23
         End Get
@@ -1197,7 +1198,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis24() As Boolean
+    Public Property Analisis24() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis24
         Get
             Return pAnalisis24
         End Get
@@ -1206,7 +1207,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis25() As Boolean
+    Public Property Analisis25() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis25
         Get
             Return pAnalisis25
         End Get
@@ -1215,7 +1216,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis26() As Boolean
+    Public Property Analisis26() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis26
         Get
             Return pAnalisis26
         End Get
@@ -1224,7 +1225,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis27() As Boolean
+    Public Property Analisis27() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis27
         Get
             Return pAnalisis27
         End Get
@@ -1233,7 +1234,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis28() As Boolean
+    Public Property Analisis28() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis28
         Get
             Return pAnalisis28
         End Get
@@ -1242,7 +1243,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis29() As Boolean
+    Public Property Analisis29() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis29
         Get
             Return pAnalisis29
         End Get
@@ -1251,7 +1252,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis30() As Boolean
+    Public Property Analisis30() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis30
         Get
             Return pAnalisis30
         End Get
@@ -1261,7 +1262,7 @@ Public Class ElvavelTipoDocumento
     End Property
 
     'mas codigos analisis
-    Public Property Analisis31() As Boolean
+    Public Property Analisis31() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis31
         Get
             Return pAnalisis31
         End Get
@@ -1270,7 +1271,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis32() As Boolean
+    Public Property Analisis32() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis32
         Get
             Return pAnalisis32
         End Get
@@ -1279,7 +1280,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis33() As Boolean
+    Public Property Analisis33() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis33
         Get
             Return pAnalisis33
         End Get
@@ -1288,7 +1289,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis34() As Boolean
+    Public Property Analisis34() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis34
         Get
             Return pAnalisis34
         End Get
@@ -1297,7 +1298,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis35() As Boolean
+    Public Property Analisis35() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis35
         Get
             Return pAnalisis35
         End Get
@@ -1306,7 +1307,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis36() As Boolean
+    Public Property Analisis36() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis36
         Get
             Return pAnalisis36
         End Get
@@ -1315,7 +1316,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis37() As Boolean
+    Public Property Analisis37() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis37
         Get
             Return pAnalisis37
         End Get
@@ -1324,7 +1325,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis38() As Boolean
+    Public Property Analisis38() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis38
         Get
             Return pAnalisis38
         End Get
@@ -1333,7 +1334,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis39() As Boolean
+    Public Property Analisis39() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis39
         Get
             Return pAnalisis39
         End Get
@@ -1342,7 +1343,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis40() As Boolean
+    Public Property Analisis40() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis40
         Get
             Return pAnalisis40
         End Get
@@ -1351,7 +1352,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis41() As Boolean
+    Public Property Analisis41() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis41
         Get
             Return pAnalisis41
         End Get
@@ -1360,7 +1361,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis42() As Boolean
+    Public Property Analisis42() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis42
         Get
             Return pAnalisis42
         End Get
@@ -1369,7 +1370,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis43() As Boolean
+    Public Property Analisis43() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis43
         Get
             Return pAnalisis43
         End Get
@@ -1378,7 +1379,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis44() As Boolean
+    Public Property Analisis44() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis44
         Get
             Return pAnalisis44
         End Get
@@ -1387,7 +1388,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis45() As Boolean
+    Public Property Analisis45() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis45
         Get
             Return pAnalisis45
         End Get
@@ -1396,7 +1397,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis46() As Boolean
+    Public Property Analisis46() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis46
         Get
             Return pAnalisis46
         End Get
@@ -1405,7 +1406,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis47() As Boolean
+    Public Property Analisis47() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis47
         Get
             Return pAnalisis47
         End Get
@@ -1414,7 +1415,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis48() As Boolean
+    Public Property Analisis48() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis48
         Get
             Return pAnalisis48
         End Get
@@ -1423,7 +1424,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis49() As Boolean
+    Public Property Analisis49() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis49
         Get
             Return pAnalisis49
         End Get
@@ -1432,7 +1433,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis50() As Boolean
+    Public Property Analisis50() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis50
         Get
             Return pAnalisis50
         End Get
@@ -1441,7 +1442,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis51() As Boolean
+    Public Property Analisis51() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis51
         Get
             Return pAnalisis51
         End Get
@@ -1450,7 +1451,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis52() As Boolean
+    Public Property Analisis52() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis52
         Get
             Return pAnalisis52
         End Get
@@ -1459,7 +1460,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis53() As Boolean
+    Public Property Analisis53() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis53
         Get
             Return pAnalisis53
         End Get
@@ -1468,7 +1469,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis54() As Boolean
+    Public Property Analisis54() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis54
         Get
             Return pAnalisis54
         End Get
@@ -1477,7 +1478,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis55() As Boolean
+    Public Property Analisis55() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis55
         Get
             Return pAnalisis55
         End Get
@@ -1486,7 +1487,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis56() As Boolean
+    Public Property Analisis56() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis56
         Get
             Return pAnalisis56
         End Get
@@ -1495,7 +1496,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis57() As Boolean
+    Public Property Analisis57() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis57
         Get
             Return pAnalisis57
         End Get
@@ -1504,7 +1505,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis58() As Boolean
+    Public Property Analisis58() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis58
         Get
             Return pAnalisis58
         End Get
@@ -1513,7 +1514,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis59() As Boolean
+    Public Property Analisis59() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis59
         Get
             Return pAnalisis59
         End Get
@@ -1522,7 +1523,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property Analisis60() As Boolean
+    Public Property Analisis60() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.Analisis60
         Get
             Return pAnalisis60
         End Get
@@ -1531,7 +1532,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property TipoPorcentajeDr1() As String
+    Public Property TipoPorcentajeDr1() As String Implements brimeMex.brimeMex.ITipoDocumento.TipoPorcentajeDr1
         Get
             Return pTipoPorcentajeDr1
         End Get
@@ -1540,7 +1541,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property TipoPorcentajeDr2() As String
+    Public Property TipoPorcentajeDr2() As String Implements brimeMex.brimeMex.ITipoDocumento.TipoPorcentajeDr2
         Get
             Return pTipoPorcentajeDr2
         End Get
@@ -1549,7 +1550,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property TipoPorcentajeDr3() As String
+    Public Property TipoPorcentajeDr3() As String Implements brimeMex.brimeMex.ITipoDocumento.TipoPorcentajeDr3
         Get
             Return pTipoPorcentajeDr3
         End Get
@@ -1558,7 +1559,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property TipoPorcentajeDr4() As String
+    Public Property TipoPorcentajeDr4() As String Implements brimeMex.brimeMex.ITipoDocumento.TipoPorcentajeDr4
         Get
             Return pTipoPorcentajeDr4
         End Get
@@ -1567,7 +1568,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property TipoPorcentajeDr5() As String
+    Public Property TipoPorcentajeDr5() As String Implements brimeMex.brimeMex.ITipoDocumento.TipoPorcentajeDr5
         Get
             Return pTipoPorcentajeDr5
         End Get
@@ -1576,7 +1577,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property UnicoPorcentaje() As Boolean
+    Public Property UnicoPorcentaje() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.UnicoPorcentaje
         Get
             Return pUnicoPorcentaje
         End Get
@@ -1585,7 +1586,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property ProdUbicacion() As Boolean
+    Public Property ProdUbicacion() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.ProdUbicacion
         Get
             Return pProdUbicacion
         End Get
@@ -1596,7 +1597,7 @@ Public Class ElvavelTipoDocumento
 
     'mas codigos producto
 
-    Public Property ProdAnalisis1() As Boolean
+    Public Property ProdAnalisis1() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.ProdAnalisis1
         Get
             Return pProdAnalisis1
         End Get
@@ -1605,7 +1606,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property ProdAnalisis10() As Boolean
+    Public Property ProdAnalisis10() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.ProdAnalisis10
         Get
             Return pProdAnalisis10
         End Get
@@ -1614,7 +1615,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property ProdAnalisis11() As Boolean
+    Public Property ProdAnalisis11() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.ProdAnalisis11
         Get
             Return pProdAnalisis11
         End Get
@@ -1623,7 +1624,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property ProdAnalisis12() As Boolean
+    Public Property ProdAnalisis12() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.ProdAnalisis12
         Get
             Return pProdAnalisis12
         End Get
@@ -1632,7 +1633,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property ProdAnalisis13() As Boolean
+    Public Property ProdAnalisis13() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.ProdAnalisis13
         Get
             Return pProdAnalisis13
         End Get
@@ -1641,7 +1642,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property ProdAnalisis14() As Boolean
+    Public Property ProdAnalisis14() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.ProdAnalisis14
         Get
             Return pProdAnalisis14
         End Get
@@ -1650,7 +1651,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property ProdAnalisis15() As Boolean
+    Public Property ProdAnalisis15() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.ProdAnalisis15
         Get
             Return pProdAnalisis15
         End Get
@@ -1659,7 +1660,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property ProdAnalisis16() As Boolean
+    Public Property ProdAnalisis16() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.ProdAnalisis16
         Get
             Return pProdAnalisis16
         End Get
@@ -1668,7 +1669,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property ProdAnalisis17() As Boolean
+    Public Property ProdAnalisis17() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.ProdAnalisis17
         Get
             Return pProdAnalisis17
         End Get
@@ -1677,7 +1678,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property ProdAnalisis18() As Boolean
+    Public Property ProdAnalisis18() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.ProdAnalisis18
         Get
             Return pProdAnalisis18
         End Get
@@ -1686,7 +1687,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property ProdAnalisis19() As Boolean
+    Public Property ProdAnalisis19() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.ProdAnalisis19
         Get
             Return pProdAnalisis19
         End Get
@@ -1695,7 +1696,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property ProdAnalisis2() As Boolean
+    Public Property ProdAnalisis2() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.ProdAnalisis2
         Get
             Return pProdAnalisis2
         End Get
@@ -1704,7 +1705,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property ProdAnalisis20() As Boolean
+    Public Property ProdAnalisis20() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.ProdAnalisis20
         Get
             Return pProdAnalisis20
         End Get
@@ -1713,7 +1714,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property ProdAnalisis21() As Boolean
+    Public Property ProdAnalisis21() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.ProdAnalisis21
         Get
             Return pProdAnalisis21
         End Get
@@ -1722,7 +1723,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property ProdAnalisis22() As Boolean
+    Public Property ProdAnalisis22() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.ProdAnalisis22
         Get
             Return pProdAnalisis22
         End Get
@@ -1731,7 +1732,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property ProdAnalisis23() As Boolean
+    Public Property ProdAnalisis23() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.ProdAnalisis23
         Get
             Return pProdAnalisis23
         End Get
@@ -1740,7 +1741,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property ProdAnalisis24() As Boolean
+    Public Property ProdAnalisis24() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.ProdAnalisis24
         Get
             Return pProdAnalisis24
         End Get
@@ -1749,7 +1750,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property ProdAnalisis25() As Boolean
+    Public Property ProdAnalisis25() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.ProdAnalisis25
         Get
             Return pProdAnalisis25
         End Get
@@ -1758,7 +1759,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property ProdAnalisis26() As Boolean
+    Public Property ProdAnalisis26() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.ProdAnalisis26
         Get
             Return pProdAnalisis26
         End Get
@@ -1767,7 +1768,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property ProdAnalisis27() As Boolean
+    Public Property ProdAnalisis27() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.ProdAnalisis27
         Get
             Return pProdAnalisis27
         End Get
@@ -1776,7 +1777,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property ProdAnalisis28() As Boolean
+    Public Property ProdAnalisis28() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.ProdAnalisis28
         Get
             Return pProdAnalisis28
         End Get
@@ -1785,7 +1786,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property ProdAnalisis29() As Boolean
+    Public Property ProdAnalisis29() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.ProdAnalisis29
         Get
             Return pProdAnalisis29
         End Get
@@ -1794,7 +1795,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property ProdAnalisis3() As Boolean
+    Public Property ProdAnalisis3() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.ProdAnalisis3
         Get
             Return pProdAnalisis3
         End Get
@@ -1803,7 +1804,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property ProdAnalisis30() As Boolean
+    Public Property ProdAnalisis30() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.ProdAnalisis30
         Get
             Return pProdAnalisis30
         End Get
@@ -1812,7 +1813,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property ProdAnalisis4() As Boolean
+    Public Property ProdAnalisis4() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.ProdAnalisis4
         Get
             Return pProdAnalisis4
         End Get
@@ -1821,7 +1822,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property ProdAnalisis5() As Boolean
+    Public Property ProdAnalisis5() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.ProdAnalisis5
         Get
             Return pProdAnalisis5
         End Get
@@ -1830,7 +1831,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property ProdAnalisis6() As Boolean
+    Public Property ProdAnalisis6() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.ProdAnalisis6
         Get
             Return pProdAnalisis6
         End Get
@@ -1839,7 +1840,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property ProdAnalisis7() As Boolean
+    Public Property ProdAnalisis7() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.ProdAnalisis7
         Get
             Return pProdAnalisis7
         End Get
@@ -1848,7 +1849,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property ProdAnalisis8() As Boolean
+    Public Property ProdAnalisis8() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.ProdAnalisis8
         Get
             Return pProdAnalisis8
         End Get
@@ -1857,7 +1858,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property ProdAnalisis9() As Boolean
+    Public Property ProdAnalisis9() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.ProdAnalisis9
         Get
             Return pProdAnalisis9
         End Get
@@ -1866,7 +1867,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property UbicacionesBodega() As Collection
+    Public Property UbicacionesBodega() As Collection Implements brimeMex.brimeMex.ITipoDocumento.UbicacionesBodega
         Get
             Return pUbicacionesBodega
         End Get
@@ -1875,7 +1876,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property ProdAux() As Object
+    Public Property ProdAux() As Object Implements brimeMex.brimeMex.ITipoDocumento.ProdAux
         Get
             Return pProdAux
         End Get
@@ -1884,7 +1885,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property ProdValor() As Object
+    Public Property ProdValor() As Object Implements brimeMex.brimeMex.ITipoDocumento.ProdValor
         Get
             Return pProdValor
         End Get
@@ -1893,7 +1894,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property IsAuxContab() As Boolean
+    Public Property IsAuxContab() As Boolean Implements brimeMex.brimeMex.ITipoDocumento.IsAuxContab
         Get
             Return pIsAuxContab
         End Get
@@ -1904,7 +1905,7 @@ Public Class ElvavelTipoDocumento
 
     Dim pDoctoPrevioAsociado As String
     Dim pDoctoPrevioAsociadoClase As String
-    Public Property DoctoPrevioAsociado() As String
+    Public Property DoctoPrevioAsociado() As String Implements brimeMex.brimeMex.ITipoDocumento.DoctoPrevioAsociado
         Get
             Return pDoctoPrevioAsociado
         End Get
@@ -1913,7 +1914,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
 
-    Public Property DoctoPrevioAsociadoClase() As String
+    Public Property DoctoPrevioAsociadoClase() As String Implements brimeMex.brimeMex.ITipoDocumento.DoctoPrevioAsociadoClase
         Get
             Return pDoctoPrevioAsociadoClase
         End Get
@@ -1922,7 +1923,7 @@ Public Class ElvavelTipoDocumento
         End Set
     End Property
     Dim pFormulaIntCompuesto As String
-    Public Property FormulaIntCompuesto() As String
+    Public Property FormulaIntCompuesto() As String Implements brimeMex.brimeMex.ITipoDocumento.FormulaIntCompuesto
         Get
             Return pFormulaIntCompuesto
         End Get
@@ -1932,7 +1933,7 @@ Public Class ElvavelTipoDocumento
     End Property
 
     Dim pClasificaDocto As String
-    Public Property ClasificaDocto() As String
+    Public Property ClasificaDocto() As String Implements brimeMex.brimeMex.ITipoDocumento.ClasificaDocto
         Get
             Return pClasificaDocto
         End Get
@@ -1956,7 +1957,7 @@ Public Class ElvavelTipoDocumento
     Public Sub LeerTipoDoctos(ByVal ParamTipoDocto As ElvavelTipoDocumento, ByVal usuario As String)
         ' Loads every document type returned for usuario into ParamTipoDocto.DBTipoDoctos. It then
         ' sets the previous-document flags and the default payment type on each one, and loads
-        ' warehouse locations when ParamXBodega is "S".
+        ' warehouse locations when ParamXBodega is set.
         Dim daTipoDocto As New elvavelPOSDA_TipoDocto
         Dim I As Integer
         Dim dsTipo As DataSet
@@ -2021,7 +2022,7 @@ Public Class ElvavelTipoDocumento
         Next i
 
         'Leer ubicaciones de la bodega en la clase documento
-        If ParamGeneral.ParamXBodega = "S" Then
+        If ParamGeneral.ParamXBodega Then
 
             ' ParamGeneral here belongs to this instance, not to ParamTipoDocto, and it is read on
             ' every call, so it must be set before LeerTipoDoctos runs. ReturnDS is read again
@@ -2030,7 +2031,7 @@ Public Class ElvavelTipoDocumento
             daTipoDocto.LoadUbicacionesBodega(ParamGeneral.ParamXBodega, ParamGeneral.TipoDoctoUbic)
 
             dsTipo = daTipoDocto.ReturnDS
-            ' Replaced only inside this branch. When ParamXBodega is not "S", UbicacionesBodega
+            ' Replaced only inside this branch. When ParamXBodega is not set, UbicacionesBodega
             ' keeps whatever it held before.
             ParamTipoDocto.UbicacionesBodega = New Collection
             K = dsTipo.Tables(0).Rows.Count

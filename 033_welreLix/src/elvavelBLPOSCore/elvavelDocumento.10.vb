@@ -5,7 +5,7 @@ Imports brimeMex.brimeMex
 Namespace elvavelBLPOSCore
 Partial Public Class elvavelDocumento : Implements Idocumento, IVigencia
 
-    Public Function Details2Recalc(ByVal CondPagoSel As elvavelCondpagoventas, Optional ByVal Linea As Integer = 1, Optional ByVal pMonto As Boolean = True, Optional ByVal pFechaVcto As Boolean = True) As Boolean Implements brimeMex.brimeMex.Idocumento.Details2Recalc
+    Public Function Details2Recalc(ByVal CondPagoSel As elvavelCondpagoventas, Optional ByVal Linea As Integer = 1, Optional ByVal pMonto As Boolean = True, Optional ByVal pFechaVcto As Boolean = True) As Boolean
         Dim swFinMes As Boolean 'este se activa si se da la opción de vencimientos a partir de fin de mes.
         Dim lFechaVctoTmp As Date
         Dim DiaCuota As Integer
@@ -194,7 +194,7 @@ Partial Public Class elvavelDocumento : Implements Idocumento, IVigencia
         End Select
         Return fdesde
     End Function
-    Public Function SetKeyByString(ByVal StrKeys As String) As Boolean Implements Idocumento.SetKeyByString
+    Public Function SetKeyByString(ByVal StrKeys As String) As Boolean
         TipoDocto = ObtenerValorString(StrKeys, "TipoDocto")
         ctacte = ObtenerValorString(StrKeys, "Cliente")
         ' IdCtaCte is used only when Cliente is missing and the document type is not DoctoPropio.
@@ -239,7 +239,7 @@ Partial Public Class elvavelDocumento : Implements Idocumento, IVigencia
             Next
         End If
     End Function
-    Public Function DetailsRemove(ByVal Index As Integer, Optional ByVal nRows As Integer = 1, Optional ByVal ForceOP1 As Boolean = False) As Boolean Implements brimeMex.brimeMex.Idocumento.DetailsRemove
+    Public Function DetailsRemove(ByVal Index As Integer, Optional ByVal nRows As Integer = 1, Optional ByVal ForceOP1 As Boolean = False) As Boolean
         Dim i As Integer
         ' When swMensajeElStockN is set, the permission check is skipped so the stock message does
         ' not appear a second time.
@@ -257,7 +257,7 @@ Partial Public Class elvavelDocumento : Implements Idocumento, IVigencia
     ''' Returns False for any lock above level 1, a closed validity, a saved line linked to other
     ''' documents, or a failed stock check on a saved document with FactorInventario 1.
     ''' </summary>
-    Public Function DetailsAllowRemove(ByVal Index As Long, Optional ByVal nRows As Integer = 1, Optional ByVal ShowMsg As Boolean = True, Optional ByRef IsNotNull As Boolean = False, Optional ByVal ForceOP1 As Boolean = False, Optional ByRef StockN As Boolean = False) As Boolean Implements brimeMex.brimeMex.Idocumento.DetailsAllowRemove
+    Public Function DetailsAllowRemove(ByVal Index As Long, Optional ByVal nRows As Integer = 1, Optional ByVal ShowMsg As Boolean = True, Optional ByRef IsNotNull As Boolean = False, Optional ByVal ForceOP1 As Boolean = False, Optional ByRef StockN As Boolean = False) As Boolean
         Dim Producto As elvavelDocumentoD
         Dim i As Integer
         Dim LinTN As String

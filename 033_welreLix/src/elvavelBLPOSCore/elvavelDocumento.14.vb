@@ -261,7 +261,7 @@ Partial Public Class elvavelDocumento
 
     End Function
 
-    Public Property TasaAcum As Double
+    Public Property TasaAcum As Double Implements brimeMex.brimeMex.Idocumento.TasaAcum
 
         Get
 
@@ -275,7 +275,7 @@ Partial Public Class elvavelDocumento
     ''' <summary>
     ''' Setters on these properties do nothing; only the getters decide.
     ''' </summary>
-    Public Property SysAllowRead(Optional ByVal AllowEnabled As Boolean = False) As Boolean Implements brimeMex.brimeMex.IVigencia.SysAllowRead
+    Public Property SysAllowRead(Optional ByVal AllowEnabled As Boolean = False) As Boolean
         Get
             ' Reading is open when the record is not enabled or AllowEnabled is passed, and it
             ' always needs the type's read permission.
@@ -286,7 +286,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property SysAllowWrite() As Boolean Implements brimeMex.brimeMex.IVigencia.SysAllowWrite
+    Public Property SysAllowWrite() As Boolean
         Get
             ' And does not short-circuit, so VerCaja runs on every read even when an earlier term
             ' is False.
@@ -296,7 +296,7 @@ Partial Public Class elvavelDocumento
 
         End Set
     End Property
-    Public Property SysAllowCentraliza() As Boolean Implements brimeMex.brimeMex.IVigencia.SysAllowCentraliza
+    Public Property SysAllowCentraliza() As Boolean
         Get
             ' Option Compare Text makes the "S" test case-insensitive. A document without Numero
             ' cannot be centralized.
@@ -307,7 +307,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property SysAllowDelete() As Boolean Implements brimeMex.brimeMex.IVigencia.SysAllowDelete
+    Public Property SysAllowDelete() As Boolean
         Get
             ' Delete is refused for new, centralized, posted (Count_Post > 0) or issued documents,
             ' and at lock level 3 or above.
@@ -317,7 +317,7 @@ Partial Public Class elvavelDocumento
 
         End Set
     End Property
-    Public Property SysAllowExecute() As Boolean Implements brimeMex.brimeMex.IVigencia.SysAllowExecute
+    Public Property SysAllowExecute() As Boolean
         Get
             Return CurTipoDocto.SegAllowExecute
         End Get
@@ -325,7 +325,7 @@ Partial Public Class elvavelDocumento
 
         End Set
     End Property
-    Public Property SysAllowAnula() As Boolean Implements brimeMex.brimeMex.IVigencia.SysAllowAnula
+    Public Property SysAllowAnula() As Boolean
         Get
             ' Voiding uses the delete permission but, unlike delete, does not check centralization
             ' or issue.
@@ -335,7 +335,7 @@ Partial Public Class elvavelDocumento
 
         End Set
     End Property
-    Public Property SysAllowAprueba(Optional ByVal NewAprobacion As String = "") As Boolean Implements brimeMex.brimeMex.IVigencia.SysAllowAprueba
+    Public Property SysAllowAprueba(Optional ByVal NewAprobacion As String = "") As Boolean
         Get
             ' Approval needs lock level 0 and a value different from the current one.
             Return SysRecordEnabled And CurTipoDocto.Aprobacion And SysAprobacion And Lock_Level = 0 And Aprobacion <> NewAprobacion
@@ -345,7 +345,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property SysAllowOpenClose() As Boolean Implements brimeMex.brimeMex.IVigencia.SysAllowOpenClose
+    Public Property SysAllowOpenClose() As Boolean
         Get
             Dim allow = SysRecordEnabled And VigenciaLevel < 3 And Lock_Level < 3
             Return allow
@@ -355,7 +355,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property SysAllowGetPrevio(Optional ByVal Prompt As Boolean = False) As Boolean Implements brimeMex.brimeMex.IVigencia.SysAllowGetPrevio
+    Public Property SysAllowGetPrevio(Optional ByVal Prompt As Boolean = False) As Boolean
         Get
             ' Fetching previous documents is blocked from lock level 2. If the type uses a current
             ' account, one must be chosen first.
@@ -370,7 +370,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property SysAllowEmite() As Boolean Implements brimeMex.brimeMex.IVigencia.SysAllowEmite
+    Public Property SysAllowEmite() As Boolean
         Get
             ' Issuing needs a print format, write permission and a lock level below 2, and is
             ' offered only while the document is not yet issued.

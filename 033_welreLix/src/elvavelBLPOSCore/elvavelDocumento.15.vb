@@ -24,7 +24,7 @@ Partial Public Class elvavelDocumento
     ''' True and returns False only when every check below passes, so any early exit means modified.
     ''' A disabled record, or one with Lock_Level 3 or more, reports unchanged.
     ''' </summary>
-    Public Property SysRecordModified(Optional ByVal WithValidate As Boolean = False, Optional ByVal IsErr As Boolean = False) As Boolean Implements brimeMex.brimeMex.IVigencia.SysRecordModified
+    Public Property SysRecordModified(Optional ByVal WithValidate As Boolean = False, Optional ByVal IsErr As Boolean = False) As Boolean
         Get
             SysRecordModified = False
             IsErr = False
@@ -251,7 +251,7 @@ RecError:
         If Len(CurTipoDocto.TipoDocto) <= 0 Then Exit Function
 
         ' On a failed permission check the record is cleared but its key is kept.
-        If Not Me(True) Then
+        If Not Me.SysAllowRead(True) Then
             MsgBox("Usuario no tiene permiso de lectura para documentos " & TipoDocto, MsgBoxStyle.Exclamation, NombreAPP)
             DBClear(True)
             Exit Function

@@ -20,7 +20,7 @@ Partial Public Class elvavelDocumento
 		
 	End Function
 	
-	Public Function Document_Unlock(Optional ByVal Prompt As Boolean = False) As Boolean Implements brimeMex.brimeMex.Idocumento.Document_Unlock
+	Public Function Document_Unlock(Optional ByVal Prompt As Boolean = False) As Boolean
 
 		If Emitido Then
 			MsgBox(("Documento ya emitido, no se puede desbloquear").ToString(), vbExclamation, Nothing)
@@ -42,7 +42,7 @@ Partial Public Class elvavelDocumento
 Salir: 
 	End Function
 	
-	Public Function Document_SetAprobacion(ByVal NewAprobacion As Object) As Boolean Implements brimeMex.brimeMex.Idocumento.Document_SetAprobacion
+	Public Function Document_SetAprobacion(ByVal NewAprobacion As Object) As Boolean
 		
 		If NewAprobacion = "" Or InStr("SNP", NewAprobacion) = 0 Then
 			MsgBox(("Código de aprobación inválido").ToString(), MsgBoxStyle.Exclamation, Nothing)
@@ -82,7 +82,7 @@ Salir:
 Salir: 
 	End Function
 	
-	Public Property UsuarioAutDescuento() As String
+	Public Property UsuarioAutDescuento() As String Implements brimeMex.brimeMex.Idocumento.UsuarioAutDescuento
 		Get
 			Return pUsuarioAutDescuento
 		End Get

@@ -45,7 +45,7 @@ Partial Public Class elvavelDocumento
     ''' built on every call, so nothing is cached between calls. The string returned is whatever
     ''' ObtenerNumeroRef gives back, unchanged.
     ''' </summary>
-    Public Function GetNumeroRef(ByVal documento As elvavelDocumento) As String Implements Idocumento.GetNumeroRef
+    Public Function GetNumeroRef(ByVal documento As elvavelDocumento) As String
         Dim elvavelSql As New elvavelPOSDA_Documentos
         Dim Funcion As String
         elvavelSql.Documento = documento
@@ -58,7 +58,7 @@ Partial Public Class elvavelDocumento
     ''' Boolean result is exactly that call's result. As in GetNumeroRef, the data object is built
     ''' fresh and bound to the argument, not to this instance.
     ''' </summary>
-    Public Function GetDoctoPost(ByVal documento As elvavelDocumento, ByRef COL As Collection) As Boolean Implements Idocumento.GetDoctoPost
+    Public Function GetDoctoPost(ByVal documento As elvavelDocumento, ByRef COL As Collection) As Boolean
 
         Dim elvavelSql As New elvavelPOSDA_Documentos
         elvavelSql.Documento = documento
@@ -75,7 +75,7 @@ Partial Public Class elvavelDocumento
     ''' ConexionGL is not used. FechaDocto is passed on as given, so the caller decides which date
     ''' the price list must be valid on.
     ''' </summary>
-    Public Function ValidaVigenciaLisPrecio(ByVal Documento As elvavelDocumento, ByVal LisPrecio As String, ByVal FechaDocto As Date) As Boolean Implements IVigencia.ValidaVigenciaLisPrecio
+    Public Function ValidaVigenciaLisPrecio(ByVal Documento As elvavelDocumento, ByVal LisPrecio As String, ByVal FechaDocto As Date) As Boolean
 
         Dim elvavelSql As New elvavelPOSDA_Documentos
         ' Besides providing the connection, the document is also bound to the data object, so the
@@ -94,7 +94,7 @@ Partial Public Class elvavelDocumento
     Public Function InicializaClasesExternas()
         ' Each call replaces ParamComercial with a new instance, so any state held by the previous
         ' instance is lost.
-        ParamComercial = New elvavelBLComercialCore.elvavelComercial
+        ParamComercial = New elvavelComercial
         ' ConexionGL, Empresa and EsSap are read at this moment. Assigning new values to them on
         ' this document later does not reach ParamComercial, so this method has to be called again
         ' after they change.

@@ -459,7 +459,7 @@ Partial Public Class elvavelDocumento
     ''' <summary>
     '''  Caja 
     ''' </summary>
-    Public Property caja() As String
+    Public Property caja() As String Implements brimeMex.brimeMex.Idocumento.caja
         Get
             caja = pcaja
         End Get
@@ -767,7 +767,7 @@ Partial Public Class elvavelDocumento
 
             ' en este llamado poseemos limpios los valores vigencia externos
             Dim uIdCta As Object
-            Text2Vb(value, 8, uIdCta, 20)
+            FuncGeneral.Text2Vb(value, 8, uIdCta, 20)
             Dim ListaPrecioIDN As Long, ListaPrecioNetoN As Boolean
             ' The upper-cased id is what LeerCtaCte and the comparisons receive. pIdCtacte keeps
             ' value as it was given.
@@ -1091,15 +1091,6 @@ Partial Public Class elvavelDocumento
                 pRefNumero = tvalue
             End If
         End Set
-    End Property
-    ''' <summary>
-    ''' Referencia Tipo de Documento
-    ''' ??Cajero??
-    ''' </summary>
-    Public ReadOnly Property RefTipoDocto() As String Implements Idocumento.RefTipoDocto
-        Get
-            RefTipoDocto = pRefTipoDocto
-        End Get
     End Property
 
 End Class

@@ -168,7 +168,7 @@ Partial Public Class elvavelDocumento
     ''' either interface is read back through the other. Save_Vigencia is a separate field and does
     ''' not follow this one.
     ''' </summary>
-    Public Property Vigencia() As String Implements brimeMex.brimeMex.Idocumento.Vigencia, IVigencia.Vigencia
+    Public Property Vigencia() As String Implements brimeMex.brimeMex.Idocumento.Vigencia
         Get
             Return pVigencia
         End Get
@@ -1040,15 +1040,6 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    ''' <summary>
-    ''' This property has no setter, so callers through Idocumento can only read it. It stays
-    ''' Nothing until code inside this class assigns pClasificacion.
-    ''' </summary>
-    Public ReadOnly Property Clasificacion() As String Implements Idocumento.Clasificacion
-        Get
-            Return pClasificacion
-        End Get
-    End Property
 
 
 #End Region

@@ -22,7 +22,9 @@ Partial Public Class elvavelDocumento
       End Set
    End Property
 
-   Public Property Comprador As String
+   Public Property FechaApertura As Date Implements Idocumento.FechaApertura
+
+   Public Property Comprador As String Implements brimeMex.brimeMex.Idocumento.Comprador
       Get
          Return pComprador
       End Get
@@ -557,6 +559,8 @@ Partial Public Class elvavelDocumento
    ''' Validates a reference document and formats rNumero in place. The result is False on every
    ''' early exit and on any exception.
    ''' </summary>
+   Private PTipoDoctoRef As String, PIdCuentaRef As String, PNumeroDoctoRef As String, PCorrelativoRef As Long, PIdCtacteRef As String
+
    Private Function Valida_Referencia(rTipoDocto As String, ByRef rNumero As String, Optional NotNull As Boolean = vbFalse, Optional IsPostRead As Boolean = vbFalse) As Boolean
       Dim SQL As String
       Dim Table As DataTable

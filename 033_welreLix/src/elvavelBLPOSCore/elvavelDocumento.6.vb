@@ -502,7 +502,7 @@ Implements brimeMex.brimeMex.IVigencia           '21/08/2019
                 Exit Function
         End Select
         ' The whole DataSet is kept in DS and its first table in pDtGrDocumentos.
-        Me.DS = DA_Documentos.ReturnDS()                      'Cargando los datos recuperados
+        Me.DS = DA_Documentos.ReturnDS                      'Cargando los datos recuperados
         '09/08/2023
         Me.pDtGrDocumentos = Me.DS.Tables(0)
         LeerDocumentos = ReturnOk

@@ -17,7 +17,7 @@ Partial Public Class elvavelDocumento
         For Each Prod In Productos
             With Prod
                 If .producto <> "" Then
-                    .Update_Precio(Me, IsParidad, IsLPrecio, IsImptosLP, ChkValueLP)
+                    .Update_Precio(IsParidad, IsLPrecio, IsImptosLP, ChkValueLP)
                     boperar = True
                 End If
             End With
@@ -114,7 +114,7 @@ Partial Public Class elvavelDocumento
     ''' Row must be the current line count, since Details(Row + 1) is taken as the line DetailsAdd
     ''' just created. Returns False and removes the last line when the product fails validation.
     ''' </summary>
-    Public Function AgregarNuevoProducto(ByVal Row As Long, ByVal Producto As String, ByVal DocumentoMG As elvavelDocumento, ByVal paramgeneralMg As ElvavelGeneral.Parametros.ElvavelParamGenerales, ByVal DbcalcMg As ElvavelComLib.elvavelCLCalculos.DBCAlc, ByVal lote As String, ByVal bodega As String, ByVal ubicacion As String, Optional ByVal CANTIDAD As Double = 0) As Boolean
+    Public Function AgregarNuevoProducto(ByVal Row As Long, ByVal Producto As String, ByVal DocumentoMG As elvavelDocumento, ByVal paramgeneralMg As ElvavelParamGenerales, ByVal DbcalcMg As DBCAlc, ByVal lote As String, ByVal bodega As String, ByVal ubicacion As String, Optional ByVal CANTIDAD As Double = 0) As Boolean
         With Me
             Dim Producto1 As New elvavelDocumentoD
             .DetailsAdd()
@@ -162,7 +162,7 @@ Partial Public Class elvavelDocumento
     ''' Unlike the other adders, this reads Details(Row), so Row must already be the new line's
     ''' position. No product is set.
     ''' </summary>
-    Public Sub AgregarNuevoXXX(ByVal Row As Long, ByVal DocumentoMG As elvavelDocumento, ByVal paramgeneralMg As ElvavelGeneral.Parametros.ElvavelParamGenerales, ByVal DbcalcMg As ElvavelComLib.elvavelCLCalculos.DBCAlc)
+    Public Sub AgregarNuevoXXX(ByVal Row As Long, ByVal DocumentoMG As elvavelDocumento, ByVal paramgeneralMg As ElvavelParamGenerales, ByVal DbcalcMg As DBCAlc)
         With Me
             Dim Producto1 As New elvavelDocumentoD
             .DetailsAdd()
@@ -177,7 +177,7 @@ Partial Public Class elvavelDocumento
         End With
     End Sub
 
-    Public Sub AgregarNuevaSerie(ByVal Row As Long, ByVal Prod As elvavelDocumentoD, ByVal DocumentoMG As elvavelDocumento, ByVal paramgeneralMg As ElvavelGeneral.Parametros.ElvavelParamGenerales, ByVal DbcalcMg As ElvavelComLib.elvavelCLCalculos.DBCAlc, ByVal serie As String, ByVal cantidad As Double)
+    Public Sub AgregarNuevaSerie(ByVal Row As Long, ByVal Prod As elvavelDocumentoD, ByVal DocumentoMG As elvavelDocumento, ByVal paramgeneralMg As ElvavelParamGenerales, ByVal DbcalcMg As DBCAlc, ByVal serie As String, ByVal cantidad As Double)
         With Me
             Dim Producto1 As New elvavelDocumentoD
             .DetailsAdd()
@@ -198,7 +198,7 @@ Partial Public Class elvavelDocumento
     ''' The first entry in Series rewrites the row at rowA + 1. Each further entry is appended at
     ''' the end, built from that first row. With no series, nothing changes.
     ''' </summary>
-    Public Sub AgregarSeries(ByVal rowA As String, ByVal DocumentoMG As elvavelDocumento, ByVal paramgeneralMg As ElvavelGeneral.Parametros.ElvavelParamGenerales, ByVal DbcalcMg As ElvavelComLib.elvavelCLCalculos.DBCAlc, ByRef FilaAdd As Long)
+    Public Sub AgregarSeries(ByVal rowA As String, ByVal DocumentoMG As elvavelDocumento, ByVal paramgeneralMg As ElvavelParamGenerales, ByVal DbcalcMg As DBCAlc, ByRef FilaAdd As Long)
         FilaAdd = Productos.Count
         Dim Prod As elvavelDocumentoD
         Dim Row As Long
@@ -240,7 +240,7 @@ Partial Public Class elvavelDocumento
     ''' 1, and the rest are inserted after it. FilaAdd receives the Productos count before any
     ''' insertion.
     ''' </summary>
-    Public Sub AgregarLotes(ByVal rowA As String, ByVal DocumentoMG As elvavelDocumento, ByVal paramgeneralMg As ElvavelGeneral.Parametros.ElvavelParamGenerales, ByVal DbcalcMg As ElvavelComLib.elvavelCLCalculos.DBCAlc, ByVal Col As Collection, ByRef FilaAdd As Long, ByVal cantidad As Double)
+    Public Sub AgregarLotes(ByVal rowA As String, ByVal DocumentoMG As elvavelDocumento, ByVal paramgeneralMg As ElvavelParamGenerales, ByVal DbcalcMg As DBCAlc, ByVal Col As Collection, ByRef FilaAdd As Long, ByVal cantidad As Double)
         Dim i As Integer, nrows As Integer
 
         Dim Prod1 As New elvavelDocumentoD
@@ -277,7 +277,7 @@ Partial Public Class elvavelDocumento
 
     End Sub
 
-    Public Sub AgregarNuevoLoteSerie(ByVal Row As Long, ByVal Prod As elvavelDocumentoD, ByVal DocumentoMG As elvavelDocumento, ByVal paramgeneralMg As ElvavelGeneral.Parametros.ElvavelParamGenerales, ByVal DbcalcMg As ElvavelComLib.elvavelCLCalculos.DBCAlc, ByVal Lote As String, ByVal serie As String, ByVal cantidad As Double, ByRef nRows As Integer, ByVal index As Integer, ByRef Totalcantidad As Double, ByVal BodegaSL As String, ByVal UbicacionSl As String, ByVal fechaVctoSl As Date)
+    Public Sub AgregarNuevoLoteSerie(ByVal Row As Long, ByVal Prod As elvavelDocumentoD, ByVal DocumentoMG As elvavelDocumento, ByVal paramgeneralMg As ElvavelParamGenerales, ByVal DbcalcMg As DBCAlc, ByVal Lote As String, ByVal serie As String, ByVal cantidad As Double, ByRef nRows As Integer, ByVal index As Integer, ByRef Totalcantidad As Double, ByVal BodegaSL As String, ByVal UbicacionSl As String, ByVal fechaVctoSl As Date)
         Dim Prod1 As New elvavelDocumentoD
         ' Inserted after position index + nRows - 1. The second entry (nRows = 2) lands just after
         ' index + 1, and each later one goes after the one before, keeping the order of Col.
@@ -301,7 +301,7 @@ Partial Public Class elvavelDocumento
         Prod1.Calc_Update(Prod1, DocumentoMG, DbcalcMg, True)
     End Sub
     ' agrega las nuevas filas en el caso que sea una serie
-    Public Sub AbrirLoteSerie(ByVal tipo As String, ByVal Row As Long, ByVal DocumentoMG As elvavelDocumento, ByVal paramgeneralMg As ElvavelGeneral.Parametros.ElvavelParamGenerales, ByVal DbcalcMg As ElvavelComLib.elvavelCLCalculos.DBCAlc, ByVal Lote As String, ByVal serie As String, ByVal cantidad As Double, ByRef nRows As Integer, ByVal index As Integer)
+    Public Sub AbrirLoteSerie(ByVal tipo As String, ByVal Row As Long, ByVal DocumentoMG As elvavelDocumento, ByVal paramgeneralMg As ElvavelParamGenerales, ByVal DbcalcMg As DBCAlc, ByVal Lote As String, ByVal serie As String, ByVal cantidad As Double, ByRef nRows As Integer, ByVal index As Integer)
         Dim Prod1 As elvavelDocumentoD
         Dim Prod As elvavelDocumentoD
         Dim FilasInsertar As Double

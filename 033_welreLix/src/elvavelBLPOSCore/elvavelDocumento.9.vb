@@ -9,8 +9,7 @@ Partial Public Class elvavelDocumento
 
 
 #Region "IVigencia"
-    Public Function CalculaFechaVCto(ByRef ColP As Collection, ByVal Tipo As String, ByVal Cuotas As Integer, ByVal CondPagoSel As elvavelCondpagoventas, Optional ByVal Linea As Integer = 1, Optional ByVal pMonto As Boolean = True, Optional ByVal pFechaVcto As Boolean = True) As Boolean _
- Implements brimeMex.brimeMex.IVigencia.CalculaFechaVCto
+    Public Function CalculaFechaVCto(ByRef ColP As Collection, ByVal Tipo As String, ByVal Cuotas As Integer, ByVal CondPagoSel As elvavelCondpagoventas, Optional ByVal Linea As Integer = 1, Optional ByVal pMonto As Boolean = True, Optional ByVal pFechaVcto As Boolean = True) As Boolean
         Dim dFechaVcto As Date
         Dim oDocP As elvavelDocumentoP
         Dim DiaCuota As Integer
@@ -111,8 +110,7 @@ Partial Public Class elvavelDocumento
         End If
     End Function
 
-    Public Function CalculaFechaVCtoP(ByRef ColP As Collection, ByVal Tipo As String, ByVal Cuotas As Integer, ByVal CondPagoSel As elvavelCondpagoventas, Optional ByVal Linea As Integer = 1, Optional ByVal pMonto As Boolean = True, Optional ByVal pFechaVcto As Boolean = True) As Boolean _
-         Implements brimeMex.brimeMex.IVigencia.CalculaFechaVCtoP
+    Public Function CalculaFechaVCtoP(ByRef ColP As Collection, ByVal Tipo As String, ByVal Cuotas As Integer, ByVal CondPagoSel As elvavelCondpagoventas, Optional ByVal Linea As Integer = 1, Optional ByVal pMonto As Boolean = True, Optional ByVal pFechaVcto As Boolean = True) As Boolean
         Dim dFechaVcto As Date
         Dim oDocP As elvavelDocumentoP
         Dim DiaCuota As Integer
@@ -197,8 +195,7 @@ Partial Public Class elvavelDocumento
 
     End Function
 
-    Public Function CalculaMontoPendienteMenos(ByRef ColP As Collection, ByVal Tipo As String, ByVal Cuotas As Integer, ByVal CondPagoSel As elvavelCondpagoventas, Optional ByVal Linea As Integer = 1, Optional ByVal pMonto As Boolean = True, Optional ByVal pFechaVcto As Boolean = True) As Boolean _
-        Implements brimeMex.brimeMex.IVigencia.CalculaMontoPendienteMenos
+    Public Function CalculaMontoPendienteMenos(ByRef ColP As Collection, ByVal Tipo As String, ByVal Cuotas As Integer, ByVal CondPagoSel As elvavelCondpagoventas, Optional ByVal Linea As Integer = 1, Optional ByVal pMonto As Boolean = True, Optional ByVal pFechaVcto As Boolean = True) As Boolean
 
 
         Dim MontoPend As Double, MontoCalc As Double, j As Integer, MontoAlPrimero As Double

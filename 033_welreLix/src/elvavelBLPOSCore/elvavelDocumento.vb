@@ -592,7 +592,7 @@ Partial Public Class elvavelDocumento
 
     Public pClasificacion As String
 
-    Public Property SysStamp() As String
+    Public Property SysStamp() As String Implements brimeMex.brimeMex.Idocumento.SysStamp
         Get
             Return pSysStamp
         End Get
@@ -768,7 +768,7 @@ Partial Public Class elvavelDocumento
 
     End Property
 
-    Public Property DtGrProductos() As DataTable
+    Public Property DtGrProductos() As DataTable Implements brimeMex.brimeMex.Idocumento.DtGrProductos
         Get
             Return pDtGrProductos
         End Get
@@ -879,7 +879,7 @@ Partial Public Class elvavelDocumento
     ''' The interface member is IVigencia.Vigencia, so callers using the interface reach this
     ''' collection under that name, not CollVigencia.
     ''' </summary>
-    Public Property CollVigencia() As Collection Implements IVigencia.Vigencia
+    Public Property CollVigencia() As Collection Implements Idocumento.CollVigencia
         Get
             Return pColVigencia
         End Get

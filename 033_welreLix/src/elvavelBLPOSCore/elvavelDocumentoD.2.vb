@@ -183,7 +183,7 @@ Namespace elvavelBLPOSCore
         ''' line only as IDocumentoD cannot read or write it. It has to work through elvavelDocumentoD
         ''' directly.
         ''' </summary>
-        Public Property Receta As String
+        Public Property Receta As String Implements brimeMex.brimeMex.IDocumentoD.Receta
             Get
                 Return pReceta
             End Get

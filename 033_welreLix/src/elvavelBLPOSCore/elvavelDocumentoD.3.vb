@@ -18,12 +18,9 @@ Partial Public Class elvavelDocumentoD
 
     Public Documento As elvavelDocumento
     Public Detalle As elvavelDocumentoD
-    Public FuncGeneral As ElvavelGeneral
 
 
     Dim TabImpto() As TabImpto_Type
-    Dim ReturnVac As Char 'Retornó vacio
-    Dim ReturnErr As Char 'Retornó error
     Public PrecioIngresoSist As Double
 
 

@@ -332,15 +332,15 @@ Namespace elvavelBLPOSCore
                         texto = producto
                     Case fdc_Columns.fdc_Descripcion
                         texto = Descripcion
-                    Case fdc_Columns.fdc_Unidad
+                    Case fdc_Columns.fdc_UnidadIngreso
                         texto = UnidadIngreso
-                    Case fdc_Columns.fdc_Cantidad
+                    Case fdc_Columns.fdc_CantidadIngreso
                         texto = CStr(CantidadIngreso)
-                    Case fdc_Columns.fdc_Precio
+                    Case fdc_Columns.fdc_precioingreso
                         texto = CStr(PrecioIngreso)
                     Case fdc_Columns.fdc_PorcentajeDR1
                         texto = CStr(PorcentajeDR1)
-                    Case fdc_Columns.fdc_SubTotal
+                    Case fdc_Columns.fdc_SubTotalIngreso
                         texto = CStr(SubTotalIngreso)
                 End Select
                 Return texto

@@ -150,7 +150,7 @@ Fallo:
     ''' True only when every listed field still holds its empty or zero default. The setter ignores
     ''' its value.
     ''' </summary>
-    Public Property SysProductosNull() As Boolean
+    Public Property SysProductosNull() As Boolean Implements brimeMex.brimeMex.IDocumentoD.SysProductosNull
         Get
             Dim i As Integer
             SysProductosNull = (Me.Secuencia = 0 And Len(Me.producto) = 0 And Me.PrecioAjustado = 0 And Len(Me.UnidadIngreso) = 0 And Me.CantidadIngreso = 0 _
@@ -183,7 +183,7 @@ Fallo:
     ''' Compares the current values with the Save_ snapshot taken at load. Fields not listed, such
     ''' as Comentario, CentroCosto and ImpuestoIngreso, do not count as changes.
     ''' </summary>
-    Public Property SysProductosModif() As Boolean
+    Public Property SysProductosModif() As Boolean Implements brimeMex.brimeMex.IDocumentoD.SysProductosModif
         Get
             Dim i As Integer
             SysProductosModif = (Me.producto <> Me.Save_Producto Or _

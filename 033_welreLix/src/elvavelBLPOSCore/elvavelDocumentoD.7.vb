@@ -34,7 +34,7 @@ Namespace elvavelBLPOSCore
         ''' type does not use, then fills quantity, price, discount and list price before
         ''' recalculating the totals.
         ''' </summary>
-        Public Sub PostInsertFrom(Optional IsRetainPrecio As Boolean = False, Optional Callreceta As Boolean = False) Implements brimeMex.brimeMex.IDocumentoD.PostInsertFrom
+        Public Sub PostInsertFrom(Optional IsRetainPrecio As Boolean = False, Optional Callreceta As Boolean = False)
 
             ' An alternate unit equal to the base unit is cleared. Otherwise the "UnidadIngreso =
             ' Prod_UnidadAlt" tests below would treat base-unit lines as alternate and divide or
@@ -274,7 +274,7 @@ Namespace elvavelBLPOSCore
         ''' Checks a line read back against the current price list and flags the price, discount or
         ''' interval values that no longer match it.
         ''' </summary>
-        Public Sub PostReadProductos() Implements brimeMex.brimeMex.IDocumentoD.PostReadProductos
+        Public Sub PostReadProductos()
             swValidaProd = True
             Dim Msg As String
             Dim PorcentajeDRTmp As Double
@@ -440,7 +440,7 @@ Namespace elvavelBLPOSCore
             Call Calc_Update(Me, Documento, calc, False)
         End Sub
 
-        Public Sub PostRemove() Implements brimeMex.brimeMex.IDocumentoD.PostRemove
+        Public Sub PostRemove()
             Calc_Remove()
         End Sub
 

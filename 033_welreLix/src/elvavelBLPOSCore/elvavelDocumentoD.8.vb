@@ -49,7 +49,7 @@ Namespace elvavelBLPOSCore
         Public Function Enabled(ByVal Column As String, _
                                 ByVal PermisoME As Boolean, _
                                 Optional ByVal IdxAux As Integer = 0, _
-                                Optional ByRef Msgerr As String = "") As Boolean Implements brimeMex.brimeMex.IDocumentoD.Enabled
+                                Optional ByRef Msgerr As String = "") As Boolean
             Dim Algunlp As Boolean
             Dim Ok As Boolean
             Dim idx As Integer

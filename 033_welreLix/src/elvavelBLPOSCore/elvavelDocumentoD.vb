@@ -416,13 +416,13 @@ Partial Public Class elvavelDocumentoD
                             ' divides by Paridad and TasaAcum. For example, 10 × 12 / 1 / 1 = 120.
                             ' Assigning through PrecioIngreso runs its own validation and
                             ' recalculation.
-                            PrecioIngreso = RoundB((IIf(DefProd.Prod_PrecioOferta > 0, DefProd.Prod_PrecioOferta, DefProd.Prod_PrecioVenta) * IIf(True, DefProd.Prod_FactorAlt, 1) / Documento.Paridad) / Documento.TasaAcum, ParamGeneral.DecimalesPrecioMoneda)
+                            PrecioIngreso = FuncGeneral.RoundB((IIf(DefProd.Prod_PrecioOferta > 0, DefProd.Prod_PrecioOferta, DefProd.Prod_PrecioVenta) * IIf(True, DefProd.Prod_FactorAlt, 1) / Documento.Paridad) / Documento.TasaAcum, ParamGeneral.DecimalesPrecioMoneda)
                         ElseIf UnidadIngreso = DefProd.Prod_Unidad Then
                             ' Switching back to the base unit divides the current price by the
                             ' factor, so 120 / 12 = 10. The price read here is the formatted
                             ' getter value. If the unit matches neither the base nor the alternate
                             ' unit, the price is left unchanged.
-                            PrecioIngreso = RoundB((PrecioIngreso / IIf(True, DefProd.Prod_FactorAlt, 1)), ParamGeneral.DecimalesPrecioMoneda)
+                            PrecioIngreso = FuncGeneral.RoundB((PrecioIngreso / IIf(True, DefProd.Prod_FactorAlt, 1)), ParamGeneral.DecimalesPrecioMoneda)
                         End If
                     End If
                     ' The quantity is rounded to the number of decimals of the new unit. For

@@ -718,7 +718,7 @@ Public Class elvavelDocumentoP
     ''' case, and Visual Basic ignores case, so inside this method every use refers to the parameter
     ''' and the field may be Nothing.
     ''' </summary>
-    Public Function ValidaPagosSave(ByVal pago As elvavelDocumentoP, ByVal documento As elvavelDocumento) As Boolean Implements brimeMex.brimeMex.IDocumentoP.ValidaPagosSave
+    Public Function ValidaPagosSave(ByVal pago As elvavelDocumentoP, ByVal documento As elvavelDocumento) As Boolean
 
         ' Math.Round rounds halves to even, unlike FuncGeneral.RoundB used for MontoPago. Example:
         ' MontoIngreso 12.5 at Paridad 800 gives Monto 10000.
@@ -811,7 +811,7 @@ Public Class elvavelDocumentoP
     ''' When set, the FechaVcto and both RUT setters store values without checks or message boxes.
     ''' The public field pSwNoValidaPago above holds the same flag.
     ''' </summary>
-    Public Property swNoValidaPago() As Boolean
+    Public Property swNoValidaPago() As Boolean Implements brimeMex.brimeMex.IDocumentoP.swNoValidaPago
         Get
             Return pSwNoValidaPago
         End Get

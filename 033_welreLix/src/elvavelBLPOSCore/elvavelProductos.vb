@@ -1,4 +1,4 @@
-Imports welreLix.brimeMex.brimeMex
+Imports brimeMex.brimeMex
 Namespace elvavelBLPOSCore
 ''' <summary>
 ''' Property bag for one product. Every setter stores the value as given, with no range or null
@@ -57,10 +57,7 @@ Public Class elvavelProductos
   Private pProd_LPValorVol As Double
   Private pProd_LpPorcAsignado As Double
   Private pProd_KVirtual As Boolean
-  ''' <summary>
-  ''' Typed as an object array, although Prod_Factor exposes it as Object.
-  ''' </summary>
-  Private pProd_Factor As Object()
+  Private pProd_Factor As Object
   Private pProd_Aux As Object
   Private pProd_Valor As Object
   Private pProd_TipoProducto As String
@@ -186,10 +183,6 @@ Public Class elvavelProductos
     End Set
   End Property
 
-  ''' <summary>
-  ''' The property is Object but the field is Object(). Any value that is neither an object array
-  ''' nor Nothing fails the implicit conversion in the setter and throws InvalidCastException.
-  ''' </summary>
   Public Property Prod_Factor() As Object Implements IProductosLD.Prod_Factor
     Get
       ' Returns the stored array itself, so a caller that writes into it changes this product's

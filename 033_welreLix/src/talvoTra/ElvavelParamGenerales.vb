@@ -3,7 +3,7 @@ Option Explicit On
 
 Imports System.Data.SqlClient
 
-Namespace talvoTra
+Namespace elvavelBLPOSCore
     ''' <summary>
     ''' Holds the company's commercial parameters. InicializacionParametrosComercial fills the
     ''' public fields from ParamComercial, and other parts of the point of sale then read them.

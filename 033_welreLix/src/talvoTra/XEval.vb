@@ -1,4 +1,4 @@
-Namespace talvoTra
+Namespace elvavelBLPOSCore
 
 Public Class XEval
     ''' <summary>

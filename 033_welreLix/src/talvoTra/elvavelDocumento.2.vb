@@ -4,11 +4,11 @@ Option Compare Text
 
 Imports welreLix.elvavelBLComercialCore
 Imports welreLix.ElvavelGeneral
-Imports welreLix.zennoTec
+Imports zennoTec
 
 #End Region
 
-Namespace talvoTra
+Namespace elvavelBLPOSCore
 
 
 	Partial Public Class elvavelDocumento
@@ -16,13 +16,7 @@ Namespace talvoTra
 		Implements brimeMex.brimeMex.IVigencia
 
 
-		Public NombreAPP As String
-		Public CurCajaPOS As ElvavelCaja
-		Public cajaA As ElvavelCaja
 
-		Private pNumero As String
-		Public FuncGeneral As ElvavelGeneral
-		Public TD_ProdFields, TD_AuxFields As String
 
 #Region "OCX"
 
@@ -346,4 +340,4 @@ Namespace talvoTra
 	End Class 'End elvavelDocumento
 
 	''***********************************************************************************************************************************
-End Namespace 'End welreLix.talvoTra
+End Namespace 'End welreLix.elvavelBLPOSCore

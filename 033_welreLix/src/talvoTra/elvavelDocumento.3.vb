@@ -13,28 +13,18 @@ Imports welreLix.zennoTec
 Imports welreLix.elvavelBLComercialCore
 
 
-Namespace talvoTra
+Namespace elvavelBLPOSCore
 
 
     Partial Public Class elvavelDocumento : Implements brimeMex.brimeMex.Idocumento, brimeMex.brimeMex.IVigencia
-        Public FCtacte As ElvavelCtaCte
-        Dim pVigencia As String
-        Public ValidaFin As Boolean
-        Public SwElimina As Boolean
-        Public SysModifCPago As Boolean
-        Public SysModifPrecio As Boolean
-        Public AnulaDocto As Boolean
-        Public condpago As String
-        Public EliminaDocto As Boolean
 
-        Public VigenciaLevel As elvavelDocumento.VigenciaLevel_Case
 
         ''' <summary>
         ''' Applies a requested state: "S" opens, "N" closes, "A" voids and "-A" reverses a void.
         ''' Returns True only when the recomputed state matches the request. A refused prompt or a
         ''' failed check leaves the state untouched and returns False.
         ''' </summary>
-        Public Function Document_SetVigencia(NewVigencia As String, Optional Prompt As Boolean = True) As Boolean Implements brimeMex.brimeMex.IVigencia.Document_SetVigencia
+        Public Function Document_SetVigencia(NewVigencia As String, Optional Prompt As Boolean = True) As Boolean
             ' Asking to open a voided document is treated as reversing the void, so callers can
             ' pass "S" in either case.
             If NewVigencia = "S" And Vigencia = "A" Then NewVigencia = "-A"
@@ -206,13 +196,9 @@ Namespace talvoTra
             End Select
         End Sub
 
-        Public Lock_Level As Integer
-        Public Lock_Info As String
 
 
-        Private swMensajeElStockN As Boolean
-        Private pswValidaDocto As Boolean
-        Public Property swValidaDocto As Boolean
+        Public Property swValidaDocto As Boolean Implements brimeMex.brimeMex.Idocumento.swValidaDocto
             Get
                 Return pswValidaDocto
             End Get
@@ -221,7 +207,6 @@ Namespace talvoTra
             End Set
         End Property
 
-        Public PermisoME As Boolean
         ''' <summary>
         ''' Returns whether Column may be edited; when it may not, Msgerr holds the reason. The
         ''' PermisoME parameter shadows the field of the same name.

@@ -1,4 +1,4 @@
-Namespace talvoTra
+Namespace elvavelBLPOSCore
 Partial Public Class elvavelDocumento
     Implements brimeMex.brimeMex.Idocumento, brimeMex.brimeMex.IVigencia
 
@@ -67,119 +67,24 @@ Partial Public Class elvavelDocumento
     ''' operator treats Nothing and "" as equal, but calling a member such as Trim or Length on an
     ''' unset value throws NullReferenceException.
     ''' </summary>
-    Private pBAnalisis1 As String
-    Private pBAnalisis2 As String
-    Private pBAnalisis3 As String
-    Private pBAnalisis4 As String
-    Private pBAnalisis5 As String
-    Private pBAnalisis6 As String
-    Private pBAnalisis7 As String
-    Private pBAnalisis8 As String
-    Private pBAnalisis9 As String
-    Private pBAnalisis10 As String
-    Private pBAnalisis11 As String
-    Private pBAnalisis12 As String
-    Private pBAnalisis13 As String
-    Private pBAnalisis14 As String
-    Private pBAnalisis15 As String
-    Private pBAnalisis16 As String
-    Private pBAnalisis17 As String
-    Private pBAnalisis18 As String
-    Private pBAnalisis19 As String
-    Private pBAnalisis20 As String
-    Private pBAnalisis21 As String
-    Private pBAnalisis22 As String
-    Private pBAnalisis23 As String
-    Private pBAnalisis24 As String
-    Private pBAnalisis25 As String
-    Private pBAnalisis26 As String
-    Private pBAnalisis27 As String
-    Private pBAnalisis28 As String
-    Private pBAnalisis29 As String
-    Private pBAnalisis30 As String
-    Private pBAnalisis31 As String
-    Private pBAnalisis32 As String
-    Private pBAnalisis33 As String
-    Private pBAnalisis34 As String
-    Private pBAnalisis35 As String
-    Private pBAnalisis36 As String
-    Private pBAnalisis37 As String
-    Private pBAnalisis38 As String
-    Private pBAnalisis39 As String
-    Private pBAnalisis40 As String
-    Private pBAnalisis41 As String
-    Private pBAnalisis42 As String
-    Private pBAnalisis43 As String
-    Private pBAnalisis44 As String
-    Private pBAnalisis45 As String
-    Private pBAnalisis46 As String
-    Private pBAnalisis47 As String
-    Private pBAnalisis48 As String
-    Private pBAnalisis49 As String
-    Private pBAnalisis50 As String
-    Private pBAnalisis51 As String
-    Private pBAnalisis52 As String
-    Private pBAnalisis53 As String
-    Private pBAnalisis54 As String
-    Private pBAnalisis55 As String
-    Private pBAnalisis56 As String
-    Private pBAnalisis57 As String
-    Private pBAnalisis58 As String
-    Private pBAnalisis59 As String
-    Private pBAnalisis60 As String
     
     ''' <summary>
     ''' Company code for the ERP link; stored exactly as given, with no trimming or format check,
     ''' and Nothing until assigned.
     ''' </summary>
-    Private pEmpresaSap As String
 
-    Private pDBDetailsKitPrec As Collection
-    Private pDBDetailsKit As Collection
     ''' <summary>
     ''' These two fields are separate from pBAnalisis59 and pBAnalisis60; no code here copies
     ''' between them, so setting BAnalisis59 leaves Save_Analisis59 unchanged and the other way
     ''' round.
     ''' </summary>
-    Private pSave_Analisis59 As String
-    Private pSave_Analisis60 As String
 
     ''' <summary>
     ''' Thirty attachment classification values under the same rules as the analysis fields: Nothing
     ''' until set and no validation on assignment.
     ''' </summary>
-    Private psave_AdjuntoCla1 As String
-    Private psave_AdjuntoCla2 As String
-    Private psave_AdjuntoCla3 As String
-    Private psave_AdjuntoCla4 As String
-    Private psave_AdjuntoCla5 As String
-    Private psave_AdjuntoCla6 As String
-    Private psave_AdjuntoCla7 As String
-    Private psave_AdjuntoCla8 As String
-    Private psave_AdjuntoCla9 As String
-    Private psave_AdjuntoCla10 As String
-    Private psave_AdjuntoCla11 As String
-    Private psave_AdjuntoCla12 As String
-    Private psave_AdjuntoCla13 As String
-    Private psave_AdjuntoCla14 As String
-    Private psave_AdjuntoCla15 As String
-    Private psave_AdjuntoCla16 As String
-    Private psave_AdjuntoCla17 As String
-    Private psave_AdjuntoCla18 As String
-    Private psave_AdjuntoCla19 As String
-    Private psave_AdjuntoCla20 As String
-    Private psave_AdjuntoCla21 As String
-    Private psave_AdjuntoCla22 As String
-    Private psave_AdjuntoCla23 As String
-    Private psave_AdjuntoCla24 As String
-    Private psave_AdjuntoCla25 As String
-    Private psave_AdjuntoCla26 As String
-    Private psave_AdjuntoCla27 As String
-    Private psave_AdjuntoCla28 As String
-    Private psave_AdjuntoCla29 As String
-    Private psave_AdjuntoCla30 As String
 
-    Public Property Save_Analisis59 As String
+    Public Property Save_Analisis59 As String Implements brimeMex.brimeMex.Idocumento.Save_Analisis59
         Get
             Return pSave_Analisis59
         End Get
@@ -188,7 +93,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property Save_Analisis60 As String
+    Public Property Save_Analisis60 As String Implements brimeMex.brimeMex.Idocumento.Save_Analisis60
         Get
             Return pSave_Analisis60
         End Get
@@ -197,7 +102,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property EmpresaSap As String
+    Public Property EmpresaSap As String Implements brimeMex.brimeMex.Idocumento.EmpresaSap
         Get
             Return pEmpresaSap
         End Get
@@ -211,7 +116,7 @@ Partial Public Class elvavelDocumento
     ''' numeric order, so find one by its number rather than its position. Each one only reads or
     ''' writes its own field.
     ''' </summary>
-    Public Property save_AdjuntoCla1 As String
+    Public Property save_AdjuntoCla1 As String Implements brimeMex.brimeMex.Idocumento.save_AdjuntoCla1
         Get
             Return psave_AdjuntoCla1
         End Get
@@ -220,7 +125,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property save_AdjuntoCla10 As String
+    Public Property save_AdjuntoCla10 As String Implements brimeMex.brimeMex.Idocumento.save_AdjuntoCla10
         Get
             Return psave_AdjuntoCla10
         End Get
@@ -229,7 +134,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property save_AdjuntoCla11 As String
+    Public Property save_AdjuntoCla11 As String Implements brimeMex.brimeMex.Idocumento.save_AdjuntoCla11
         Get
             Return psave_AdjuntoCla11
         End Get
@@ -238,7 +143,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property save_AdjuntoCla12 As String
+    Public Property save_AdjuntoCla12 As String Implements brimeMex.brimeMex.Idocumento.save_AdjuntoCla12
         Get
             Return psave_AdjuntoCla12
         End Get
@@ -247,7 +152,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property save_AdjuntoCla13 As String
+    Public Property save_AdjuntoCla13 As String Implements brimeMex.brimeMex.Idocumento.save_AdjuntoCla13
         Get
             Return psave_AdjuntoCla13
         End Get
@@ -256,7 +161,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property save_AdjuntoCla14 As String
+    Public Property save_AdjuntoCla14 As String Implements brimeMex.brimeMex.Idocumento.save_AdjuntoCla14
         Get
             Return psave_AdjuntoCla14
         End Get
@@ -265,7 +170,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property save_AdjuntoCla15 As String
+    Public Property save_AdjuntoCla15 As String Implements brimeMex.brimeMex.Idocumento.save_AdjuntoCla15
         Get
             Return psave_AdjuntoCla15
         End Get
@@ -274,7 +179,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property save_AdjuntoCla16 As String
+    Public Property save_AdjuntoCla16 As String Implements brimeMex.brimeMex.Idocumento.save_AdjuntoCla16
         Get
             Return psave_AdjuntoCla16
         End Get
@@ -283,7 +188,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property save_AdjuntoCla17 As String
+    Public Property save_AdjuntoCla17 As String Implements brimeMex.brimeMex.Idocumento.save_AdjuntoCla17
         Get
             Return psave_AdjuntoCla17
         End Get
@@ -292,7 +197,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property save_AdjuntoCla18 As String
+    Public Property save_AdjuntoCla18 As String Implements brimeMex.brimeMex.Idocumento.save_AdjuntoCla18
         Get
             Return psave_AdjuntoCla18
         End Get
@@ -301,7 +206,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property save_AdjuntoCla19 As String
+    Public Property save_AdjuntoCla19 As String Implements brimeMex.brimeMex.Idocumento.save_AdjuntoCla19
         Get
             Return psave_AdjuntoCla19
         End Get
@@ -310,7 +215,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property save_AdjuntoCla2 As String
+    Public Property save_AdjuntoCla2 As String Implements brimeMex.brimeMex.Idocumento.save_AdjuntoCla2
         Get
             Return psave_AdjuntoCla2
         End Get
@@ -319,7 +224,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property save_AdjuntoCla20 As String
+    Public Property save_AdjuntoCla20 As String Implements brimeMex.brimeMex.Idocumento.save_AdjuntoCla20
         Get
             Return psave_AdjuntoCla20
         End Get
@@ -328,7 +233,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property save_AdjuntoCla21 As String
+    Public Property save_AdjuntoCla21 As String Implements brimeMex.brimeMex.Idocumento.save_AdjuntoCla21
         Get
             Return psave_AdjuntoCla21
         End Get
@@ -337,7 +242,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property save_AdjuntoCla22 As String
+    Public Property save_AdjuntoCla22 As String Implements brimeMex.brimeMex.Idocumento.save_AdjuntoCla22
         Get
             Return psave_AdjuntoCla22
         End Get
@@ -346,7 +251,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property save_AdjuntoCla23 As String
+    Public Property save_AdjuntoCla23 As String Implements brimeMex.brimeMex.Idocumento.save_AdjuntoCla23
         Get
             Return psave_AdjuntoCla23
         End Get
@@ -355,7 +260,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property save_AdjuntoCla24 As String
+    Public Property save_AdjuntoCla24 As String Implements brimeMex.brimeMex.Idocumento.save_AdjuntoCla24
         Get
             Return psave_AdjuntoCla24
         End Get
@@ -364,7 +269,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property save_AdjuntoCla25 As String
+    Public Property save_AdjuntoCla25 As String Implements brimeMex.brimeMex.Idocumento.save_AdjuntoCla25
         Get
             Return psave_AdjuntoCla25
         End Get
@@ -373,7 +278,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property save_AdjuntoCla26 As String
+    Public Property save_AdjuntoCla26 As String Implements brimeMex.brimeMex.Idocumento.save_AdjuntoCla26
         Get
             Return psave_AdjuntoCla26
         End Get
@@ -382,7 +287,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property save_AdjuntoCla27 As String
+    Public Property save_AdjuntoCla27 As String Implements brimeMex.brimeMex.Idocumento.save_AdjuntoCla27
         Get
             Return psave_AdjuntoCla27
         End Get
@@ -391,7 +296,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property save_AdjuntoCla28 As String
+    Public Property save_AdjuntoCla28 As String Implements brimeMex.brimeMex.Idocumento.save_AdjuntoCla28
         Get
             Return psave_AdjuntoCla28
         End Get
@@ -400,7 +305,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property save_AdjuntoCla29 As String
+    Public Property save_AdjuntoCla29 As String Implements brimeMex.brimeMex.Idocumento.save_AdjuntoCla29
         Get
             Return psave_AdjuntoCla29
         End Get
@@ -409,7 +314,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property save_AdjuntoCla3 As String
+    Public Property save_AdjuntoCla3 As String Implements brimeMex.brimeMex.Idocumento.save_AdjuntoCla3
         Get
             Return psave_AdjuntoCla3
         End Get
@@ -418,7 +323,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property save_AdjuntoCla30 As String
+    Public Property save_AdjuntoCla30 As String Implements brimeMex.brimeMex.Idocumento.save_AdjuntoCla30
         Get
             Return psave_AdjuntoCla30
         End Get
@@ -427,7 +332,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property save_AdjuntoCla4 As String
+    Public Property save_AdjuntoCla4 As String Implements brimeMex.brimeMex.Idocumento.save_AdjuntoCla4
         Get
             Return psave_AdjuntoCla4
         End Get
@@ -436,7 +341,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property save_AdjuntoCla5 As String
+    Public Property save_AdjuntoCla5 As String Implements brimeMex.brimeMex.Idocumento.save_AdjuntoCla5
         Get
             Return psave_AdjuntoCla5
         End Get
@@ -445,7 +350,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property save_AdjuntoCla6 As String
+    Public Property save_AdjuntoCla6 As String Implements brimeMex.brimeMex.Idocumento.save_AdjuntoCla6
         Get
             Return psave_AdjuntoCla6
         End Get
@@ -454,7 +359,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property save_AdjuntoCla7 As String
+    Public Property save_AdjuntoCla7 As String Implements brimeMex.brimeMex.Idocumento.save_AdjuntoCla7
         Get
             Return psave_AdjuntoCla7
         End Get
@@ -463,7 +368,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property save_AdjuntoCla8 As String
+    Public Property save_AdjuntoCla8 As String Implements brimeMex.brimeMex.Idocumento.save_AdjuntoCla8
         Get
             Return psave_AdjuntoCla8
         End Get
@@ -472,7 +377,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property save_AdjuntoCla9 As String
+    Public Property save_AdjuntoCla9 As String Implements brimeMex.brimeMex.Idocumento.save_AdjuntoCla9
         Get
             Return psave_AdjuntoCla9
         End Get
@@ -486,7 +391,7 @@ Partial Public Class elvavelDocumento
     ''' BAnalisis31 to BAnalisis60 then run in numeric order. Declaration order has no effect on
     ''' behaviour.
     ''' </summary>
-    Public Property BAnalisis1 As String
+    Public Property BAnalisis1 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis1
         Get
             Return pBAnalisis1
         End Get
@@ -495,7 +400,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis10 As String
+    Public Property BAnalisis10 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis10
         Get
             Return pBAnalisis10
         End Get
@@ -504,7 +409,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis11 As String
+    Public Property BAnalisis11 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis11
         Get
             Return pBAnalisis11
         End Get
@@ -513,7 +418,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis12 As String
+    Public Property BAnalisis12 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis12
         Get
             Return pBAnalisis12
         End Get
@@ -522,7 +427,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis13 As String
+    Public Property BAnalisis13 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis13
         Get
             Return pBAnalisis13
         End Get
@@ -531,7 +436,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis14 As String
+    Public Property BAnalisis14 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis14
         Get
             Return pBAnalisis14
         End Get
@@ -540,7 +445,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis15 As String
+    Public Property BAnalisis15 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis15
         Get
             Return pBAnalisis15
         End Get
@@ -549,7 +454,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis16 As String
+    Public Property BAnalisis16 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis16
         Get
             Return pBAnalisis16
         End Get
@@ -558,7 +463,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis17 As String
+    Public Property BAnalisis17 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis17
         Get
             Return pBAnalisis17
         End Get
@@ -567,7 +472,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis18 As String
+    Public Property BAnalisis18 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis18
         Get
             Return pBAnalisis18
         End Get
@@ -576,7 +481,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis19 As String
+    Public Property BAnalisis19 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis19
         Get
             Return pBAnalisis19
         End Get
@@ -585,7 +490,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis2 As String
+    Public Property BAnalisis2 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis2
         Get
             Return pBAnalisis2
         End Get
@@ -594,7 +499,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis20 As String
+    Public Property BAnalisis20 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis20
         Get
             Return pBAnalisis20
         End Get
@@ -603,7 +508,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis21 As String
+    Public Property BAnalisis21 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis21
         Get
             Return pBAnalisis21
         End Get
@@ -612,7 +517,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis22 As String
+    Public Property BAnalisis22 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis22
         Get
             Return pBAnalisis22
         End Get
@@ -621,7 +526,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis23 As String
+    Public Property BAnalisis23 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis23
         Get
             Return pBAnalisis23
         End Get
@@ -630,7 +535,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis24 As String
+    Public Property BAnalisis24 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis24
         Get
             Return pBAnalisis24
         End Get
@@ -639,7 +544,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis25 As String
+    Public Property BAnalisis25 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis25
         Get
             Return pBAnalisis25
         End Get
@@ -648,7 +553,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis26 As String
+    Public Property BAnalisis26 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis26
         Get
             Return pBAnalisis26
         End Get
@@ -657,7 +562,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis27 As String
+    Public Property BAnalisis27 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis27
         Get
             Return pBAnalisis27
         End Get
@@ -666,7 +571,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis28 As String
+    Public Property BAnalisis28 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis28
         Get
             Return pBAnalisis28
         End Get
@@ -675,7 +580,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis29 As String
+    Public Property BAnalisis29 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis29
         Get
             Return pBAnalisis29
         End Get
@@ -684,7 +589,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis3 As String
+    Public Property BAnalisis3 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis3
         Get
             Return pBAnalisis3
         End Get
@@ -693,7 +598,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis30 As String
+    Public Property BAnalisis30 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis30
         Get
             Return pBAnalisis30
         End Get
@@ -702,7 +607,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis4 As String
+    Public Property BAnalisis4 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis4
         Get
             Return pBAnalisis4
         End Get
@@ -711,7 +616,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis5 As String
+    Public Property BAnalisis5 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis5
         Get
             Return pBAnalisis5
         End Get
@@ -720,7 +625,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis6 As String
+    Public Property BAnalisis6 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis6
         Get
             Return pBAnalisis6
         End Get
@@ -729,7 +634,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis7 As String
+    Public Property BAnalisis7 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis7
         Get
             Return pBAnalisis7
         End Get
@@ -738,7 +643,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis8 As String
+    Public Property BAnalisis8 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis8
         Get
             Return pBAnalisis8
         End Get
@@ -747,7 +652,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis9 As String
+    Public Property BAnalisis9 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis9
         Get
             Return pBAnalisis9
         End Get
@@ -756,7 +661,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis31 As String
+    Public Property BAnalisis31 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis31
         Get
             Return pBAnalisis31
         End Get
@@ -765,7 +670,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis32 As String
+    Public Property BAnalisis32 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis32
         Get
             Return pBAnalisis32
         End Get
@@ -774,7 +679,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis33 As String
+    Public Property BAnalisis33 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis33
         Get
             Return pBAnalisis33
         End Get
@@ -783,7 +688,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis34 As String
+    Public Property BAnalisis34 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis34
         Get
             Return pBAnalisis34
         End Get
@@ -792,7 +697,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis35 As String
+    Public Property BAnalisis35 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis35
         Get
             Return pBAnalisis35
         End Get
@@ -801,7 +706,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis36 As String
+    Public Property BAnalisis36 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis36
         Get
             Return pBAnalisis36
         End Get
@@ -810,7 +715,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis37 As String
+    Public Property BAnalisis37 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis37
         Get
             Return pBAnalisis37
         End Get
@@ -819,7 +724,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis38 As String
+    Public Property BAnalisis38 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis38
         Get
             Return pBAnalisis38
         End Get
@@ -828,7 +733,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis39 As String
+    Public Property BAnalisis39 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis39
         Get
             Return pBAnalisis39
         End Get
@@ -837,7 +742,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis40 As String
+    Public Property BAnalisis40 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis40
         Get
             Return pBAnalisis40
         End Get
@@ -846,7 +751,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis41 As String
+    Public Property BAnalisis41 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis41
         Get
             Return pBAnalisis41
         End Get
@@ -855,7 +760,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis42 As String
+    Public Property BAnalisis42 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis42
         Get
             Return pBAnalisis42
         End Get
@@ -864,7 +769,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis43 As String
+    Public Property BAnalisis43 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis43
         Get
             Return pBAnalisis43
         End Get
@@ -873,7 +778,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis44 As String
+    Public Property BAnalisis44 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis44
         Get
             Return pBAnalisis44
         End Get
@@ -882,7 +787,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis45 As String
+    Public Property BAnalisis45 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis45
         Get
             Return pBAnalisis45
         End Get
@@ -891,7 +796,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis46 As String
+    Public Property BAnalisis46 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis46
         Get
             Return pBAnalisis46
         End Get
@@ -900,7 +805,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis47 As String
+    Public Property BAnalisis47 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis47
         Get
             Return pBAnalisis47
         End Get
@@ -909,7 +814,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis48 As String
+    Public Property BAnalisis48 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis48
         Get
             Return pBAnalisis48
         End Get
@@ -918,7 +823,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis49 As String
+    Public Property BAnalisis49 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis49
         Get
             Return pBAnalisis49
         End Get
@@ -927,7 +832,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis50 As String
+    Public Property BAnalisis50 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis50
         Get
             Return pBAnalisis50
         End Get
@@ -936,7 +841,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis51 As String
+    Public Property BAnalisis51 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis51
         Get
             Return pBAnalisis51
         End Get
@@ -945,7 +850,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis52 As String
+    Public Property BAnalisis52 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis52
         Get
             Return pBAnalisis52
         End Get
@@ -954,7 +859,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis53 As String
+    Public Property BAnalisis53 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis53
         Get
             Return pBAnalisis53
         End Get
@@ -963,7 +868,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis54 As String
+    Public Property BAnalisis54 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis54
         Get
             Return pBAnalisis54
         End Get
@@ -972,7 +877,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis55 As String
+    Public Property BAnalisis55 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis55
         Get
             Return pBAnalisis55
         End Get
@@ -981,7 +886,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis56 As String
+    Public Property BAnalisis56 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis56
         Get
             Return pBAnalisis56
         End Get
@@ -990,7 +895,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis57 As String
+    Public Property BAnalisis57 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis57
         Get
             Return pBAnalisis57
         End Get
@@ -999,7 +904,7 @@ Partial Public Class elvavelDocumento
         End Set
     End Property
 
-    Public Property BAnalisis58 As String
+    Public Property BAnalisis58 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis58
         Get
             Return pBAnalisis58
         End Get
@@ -1011,7 +916,7 @@ Partial Public Class elvavelDocumento
     ''' <summary>
     ''' Reads and writes pBAnalisis59 only; the saved value in Save_Analisis59 is kept apart.
     ''' </summary>
-    Public Property BAnalisis59 As String
+    Public Property BAnalisis59 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis59
         Get
             Return pBAnalisis59
         End Get
@@ -1023,7 +928,7 @@ Partial Public Class elvavelDocumento
     ''' <summary>
     ''' Reads and writes pBAnalisis60 only; Save_Analisis60 is not touched.
     ''' </summary>
-    Public Property BAnalisis60 As String
+    Public Property BAnalisis60 As String Implements brimeMex.brimeMex.Idocumento.BAnalisis60
         Get
             Return pBAnalisis60
         End Get
@@ -1040,7 +945,7 @@ Partial Public Class elvavelDocumento
     ''' to case, and throws on Add with a key that is already present, while items added without a
     ''' key may repeat.
     ''' </summary>
-    Public Property DBDetailsKitPrec As Collection
+    Public Property DBDetailsKitPrec As Collection Implements brimeMex.brimeMex.Idocumento.DBDetailsKitPrec
         Get
             Return pDBDetailsKitPrec
         End Get
@@ -1054,7 +959,7 @@ Partial Public Class elvavelDocumento
     ''' code that fills both has to keep them in step itself. The same sharing, Nothing-until-set
     ''' and 1-based indexing rules apply.
     ''' </summary>
-    Public Property DBDetailsKit As Collection
+    Public Property DBDetailsKit As Collection Implements brimeMex.brimeMex.Idocumento.DBDetailsKit
         Get
             Return pDBDetailsKit
         End Get

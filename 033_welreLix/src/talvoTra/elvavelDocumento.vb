@@ -3,31 +3,15 @@ Option Compare Text
 Imports brimeMex.brimeMex
 Imports zennoTec
 
-Namespace talvoTra
+Namespace elvavelBLPOSCore
 Partial Public Class elvavelDocumento
     Implements Idocumento, IVigencia
 
-    Public CurTipoDocto As ElvavelTipoDocumento
-    Public DbTipoDocto As ElvavelTipoDocumento
-    Public ParamG As ElvavelParamGenerales
 
-    Public calc As DBCAlc
-    Public ParamComercial As elvavelComercial
 
-    Private ReturnVac As Char
-    Private ReturnOk As Char
-    Private ReturnErr As Char
 
-    Public Def_Comprador As String
 
-    Public Count_Post As Long
-    Public Count_Pre As Long
-    Public Tipopago As String
-    Public MsgErrorInt As String
-    Public FechaDS As Boolean
-    Public FechaSel As Date
 
-    Private d As String
 
 
     ''' <summary>

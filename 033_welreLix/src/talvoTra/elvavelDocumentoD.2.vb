@@ -11,7 +11,7 @@ Imports talvoTra.elvavelBLPOSSoft
 
 #End Region
 
-Namespace talvoTra
+Namespace elvavelBLPOSCore
 
 
 
@@ -19,7 +19,7 @@ Namespace talvoTra
 #Region "elvavelDocumentoD"
     ' Clase que maneja los detalles de venta
     Partial Public Class elvavelDocumentoD
-        Implements brimeMex.IDocumentoD
+        Implements brimeMex.brimeMex.IDocumentoD
 
 
 #Region "Variables"
@@ -55,17 +55,8 @@ Namespace talvoTra
 #Region "Property Columnas"
 
 
-        Public Property DRGlobal5Ingreso() As Double
-            ' Descuentos-Recargos Global Porcentual 5)
-            Get
-                Return pDRGlobal5Ingreso
-            End Get
-            Set(ByVal vDRGlobal5Ingreso As Double)
-                pDRGlobal5Ingreso = vDRGlobal5Ingreso
-            End Set
-        End Property
 
-        Public Property DRGlobalBimoneda() As Double
+        Public Property DRGlobalBimoneda() As Double Implements brimeMex.brimeMex.IDocumentoD.DRGlobalBimoneda
             ' Descuentos-Recargos Monetario Global Bimoneda ($/US$)
             Get
                 Return pDRGlobalBimoneda
@@ -75,7 +66,7 @@ Namespace talvoTra
             End Set
         End Property
 
-        Public Property DRGlobalIngreso() As Double
+        Public Property DRGlobalIngreso() As Double Implements brimeMex.brimeMex.IDocumentoD.DRGlobalIngreso
             ' Descuentos-Recargos Global de Items por efecto de los Dsctos/SubTotales y Dsctos/Rcgos
             Get
                 Return pDRGlobalIngreso
@@ -84,7 +75,7 @@ Namespace talvoTra
                 pDRGlobalIngreso = vDRGlobalIngreso
             End Set
         End Property
-        Public Property FactorInventario() As Long
+        Public Property FactorInventario() As Long Implements brimeMex.brimeMex.IDocumentoD.FactorInventario
             Get
                 Return pFactorInventario
             End Get
@@ -92,7 +83,7 @@ Namespace talvoTra
                 pFactorInventario = value
             End Set
         End Property
-        Public Property FactorInvProyectado() As Long
+        Public Property FactorInvProyectado() As Long Implements brimeMex.brimeMex.IDocumentoD.FactorInvProyectado
             Get
                 Return pFactorInvProyectado
             End Get
@@ -120,7 +111,7 @@ Namespace talvoTra
                 pFecha = Fecha
             End Set
         End Property
-        Public Property FechaEntrega() As Date
+        Public Property FechaEntrega() As Date Implements brimeMex.brimeMex.IDocumentoD.FechaEntrega
             ' Fecha Entrega
             Get
                 Return pFechaEntrega
@@ -184,7 +175,7 @@ Namespace talvoTra
                 pFechaVctoOrigen = FechaVctoOrigen
             End Set
         End Property
-        Public Property Impuesto() As Double
+        Public Property Impuesto() As Double Implements brimeMex.brimeMex.IDocumentoD.Impuesto
             ' Valor del Impuesto para cada item
             Get
                 Return pImpuesto
@@ -194,7 +185,7 @@ Namespace talvoTra
             End Set
         End Property
 
-        Public Property ImpuestoBimoneda() As Double
+        Public Property ImpuestoBimoneda() As Double Implements brimeMex.brimeMex.IDocumentoD.ImpuestoBimoneda
             ' Valor del Impuesto Bimoneda para cada item
             Get
                 Return pImpuestoBimoneda
@@ -214,7 +205,7 @@ Namespace talvoTra
             End Set
         End Property
 
-        Public Property Lote() As String
+        Public Property Lote() As String Implements brimeMex.brimeMex.IDocumentoD.Lote
             ' Alfanumérico que complementa el código de un item de inventario para implementar el control por Lote
             Get
                 Return pLote
@@ -240,7 +231,7 @@ Namespace talvoTra
         ''' <summary>
         ''' Setting Neto stores the value only; it does not recalculate the line.
         ''' </summary>
-        Public Property Neto() As Double
+        Public Property Neto() As Double Implements brimeMex.brimeMex.IDocumentoD.Neto
             ' Valor Neto (Unitario*Cantidad) de Items, con Descuentos y sin Impuestos
             Get
                 Return pNeto
@@ -250,7 +241,7 @@ Namespace talvoTra
             End Set
         End Property
 
-        Public Property NetoBimoneda() As Double
+        Public Property NetoBimoneda() As Double Implements brimeMex.brimeMex.IDocumentoD.NetoBimoneda
             'Valor Neto Bimoneda (Unitario*Cantidad) de Items con Descto y con impuestos
             Get
                 Return pNetoBimoneda
@@ -274,7 +265,7 @@ Namespace talvoTra
         ''' Unlike PorcentajeDR1 to PorcentajeDR3, this setter stores the value without validation
         ''' or recalculation.
         ''' </summary>
-        Public Property PorcentajeDR() As Double
+        Public Property PorcentajeDR() As Double Implements brimeMex.brimeMex.IDocumentoD.PorcentajeDR
             ' Porcentaje de Descuentos-Recargos Item
             Get
                 Return pPorcentajeDR
@@ -284,7 +275,7 @@ Namespace talvoTra
             End Set
         End Property
 
-        Public Property PorcentajeDR1() As Double
+        Public Property PorcentajeDR1() As Double Implements brimeMex.brimeMex.IDocumentoD.PorcentajeDR1
             ' Porcentaje de Descuentos-Recargos Item 1
             Get
                 Return pPorcentajeDR1
@@ -412,7 +403,7 @@ Namespace talvoTra
             End Set
         End Property
 
-        Public Property PorcentajeDR2() As Double
+        Public Property PorcentajeDR2() As Double Implements brimeMex.brimeMex.IDocumentoD.PorcentajeDR2
             ' Porcentaje de Descuentos-Recargos Item 2
             Get
                 Return pPorcentajeDR2
@@ -503,7 +494,7 @@ Namespace talvoTra
             End Set
         End Property
 
-        Public Property PorcentajeDR3() As Double
+        Public Property PorcentajeDR3() As Double Implements brimeMex.brimeMex.IDocumentoD.PorcentajeDR3
             ' Porcentaje de Descuentos-Recargos Item 3
             Get
                 Return pPorcentajeDR3
@@ -597,15 +588,6 @@ Namespace talvoTra
             End Set
         End Property
 
-        ''' <summary>
-        ''' There is no setter, and this part of the class never assigns pPorcentajeDR4.
-        ''' </summary>
-        Public ReadOnly Property PorcentajeDR4() As Double
-            ' Porcentaje de Descuentos-Recargos Item 4 (No se usa)
-            Get
-                Return pPorcentajeDR4
-            End Get
-        End Property
 
 #End Region
 

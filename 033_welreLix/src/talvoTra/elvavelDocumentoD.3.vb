@@ -7,7 +7,7 @@ Imports elvavelFunctionsParameters.elvavelFunctionsParameters
 Imports elvavelFunctionsMatemat.elvavelFunctionsMatemat
 Imports brimeMex.brimeMex
 
-Namespace talvoTra
+Namespace elvavelBLPOSCore
     Partial Public Class elvavelDocumentoD : Implements brimeMex.brimeMex.IDocumentoD
         ''' <summary>
         ''' Checks one column value of the current line. The error text goes to the member

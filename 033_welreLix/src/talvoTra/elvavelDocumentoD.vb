@@ -3,7 +3,7 @@ Option Strict Off
 Option Explicit On
 Imports welreLix.ElvavelGeneral
 
-Namespace talvoTra
+Namespace elvavelBLPOSCore
 Partial Public Class elvavelDocumentoD
     Implements brimeMex.brimeMex.IDocumentoD
 
@@ -11,33 +11,20 @@ Partial Public Class elvavelDocumentoD
     ''' Holds one line of a sales document in three parallel sets of amounts: as entered (the
     ''' Ingreso fields), in local currency, and in a second currency (the Bimoneda fields).
     ''' </summary>
-    Public Const NameAPP As String = "Ingreso de ventas"
 
-    Public calc As DBCAlc
-    Public ParamGeneral As ElvavelParamGenerales
-    Public Documento As elvavelDocumento
-    Public Detalle As elvavelDocumentoD
 
     Public FuncGeneral As New ElvavelGeneral
 
     Public pDefProd As New elvavelProductos
-    Private pswValidaProd As Boolean
-    Private pSaldoMontoAsignado As Double
-    Private pExento As Boolean
 
-    Private pSysProductosModif As Boolean
 
-    Private SWVAL As Boolean
-    Private PosicionPorcentaje As Boolean
 
     Public TabRecetas As Object
     Public pproductosKit As Collection
     Private Const MAXCANTIDAD As Double = 9999999999.0#
     Private ValVencto As String
 
-    Public CambiaPorc As Boolean
 
-    Private TabImpto() As TabImpto_Type
 
     Private pIndicadorImpuesto As String
     Private pVimpuesto
@@ -58,8 +45,6 @@ Partial Public Class elvavelDocumentoD
     Private pComentario As String
 
     '// Sistema de moneda local
-    Private pCantidad As Double
-    Private pPrecio As Double
     Private pSubtotal As Double
     Private pImpuesto As Double
     Private pNeto As Double
@@ -155,7 +140,6 @@ Partial Public Class elvavelDocumentoD
     Private pFecha As Date
     Private pAux_Valor
     Private pValor
-    Private pVigente As String
 
     Private pHavePost As Boolean
     Private pFactorOrigen As Integer
@@ -170,7 +154,6 @@ Partial Public Class elvavelDocumentoD
     Private pSeriePrint As String
     Private pAgrupaSerie As Boolean
 
-    Private pReceta As String
 
     'propiedades analisis
     ' arreglo -> aAnalisis
@@ -195,124 +178,25 @@ Partial Public Class elvavelDocumentoD
     Private pAnalisis18 As String
     Private pAnalisis19 As String
     Private pAnalisis20 As String
-    Private pAnalisis21 As String
-    Private pAnalisis22 As String
-    Private pAnalisis23 As String
-    Private pAnalisis24 As String
-    Private pAnalisis25 As String
-    Private pAnalisis26 As String
-    Private pAnalisis27 As String
-    Private pAnalisis28 As String
-    Private pAnalisis29 As String
-    Private pAnalisis30 As String
 
-    Private pBAnalisis1 As String
-    Private pBAnalisis2 As String
-    Private pBAnalisis3 As String
-    Private pBAnalisis4 As String
-    Private pBAnalisis5 As String
-    Private pBAnalisis6 As String
-    Private pBAnalisis7 As String
-    Private pBAnalisis8 As String
-    Private pBAnalisis9 As String
-    Private pBAnalisis10 As String
-    Private pBAnalisis11 As String
-    Private pBAnalisis12 As String
-    Private pBAnalisis13 As String
-    Private pBAnalisis14 As String
-    Private pBAnalisis15 As String
-    Private pBAnalisis16 As String
-    Private pBAnalisis17 As String
-    Private pBAnalisis18 As String
-    Private pBAnalisis19 As String
-    Private pBAnalisis20 As String
-    Private pBAnalisis21 As String
-    Private pBAnalisis22 As String
-    Private pBAnalisis23 As String
-    Private pBAnalisis24 As String
-    Private pBAnalisis25 As String
-    Private pBAnalisis26 As String
-    Private pBAnalisis27 As String
-    Private pBAnalisis28 As String
-    Private pBAnalisis29 As String
-    Private pBAnalisis30 As String
 
     'Protiedades para anallof
-    Private pSave_Analisis1 As String
-    Private pSave_Analisis2 As String
-    Private pSave_Analisis3 As String
-    Private pSave_Analisis4 As String
-    Private pSave_Analisis5 As String
-    Private pSave_Analisis6 As String
-    Private pSave_Analisis7 As String
-    Private pSave_Analisis8 As String
-    Private pSave_Analisis9 As String
-    Private pSave_Analisis10 As String
-    Private pSave_Analisis11 As String
-    Private pSave_Analisis12 As String
-    Private pSave_Analisis13 As String
-    Private pSave_Analisis14 As String
-    Private pSave_Analisis15 As String
-    Private pSave_Analisis16 As String
-    Private pSave_Analisis17 As String
-    Private pSave_Analisis18 As String
-    Private pSave_Analisis19 As String
-    Private pSave_Analisis20 As String
-    Private pSave_Analisis21 As String
-    Private pSave_Analisis22 As String
-    Private pSave_Analisis23 As String
-    Private pSave_Analisis24 As String
-    Private pSave_Analisis25 As String
-    Private pSave_Analisis26 As String
-    Private pSave_Analisis27 As String
-    Private pSave_Analisis28 As String
-    Private pSave_Analisis29 As String
-    Private pSave_Analisis30 As String
 
     Private pSave_Aux_Valor, pSave_Valor
     Private pstockminimo As Double
-    Private pfactor
-    Private pMontoAsignado As Double
 
-    Private pSave_Secuencia As Long
-    Private pSave_Linea As Long
 
     ''' <summary>
     ''' A second set of line values kept apart from the live fields. None of the live setters shown
     ''' write to these.
     ''' </summary>
-    Private pSave_Producto As String
-    Private pSave_UnidadIngreso As String
-    Private pSave_Cantidad As Double
-    Private pSave_CantidadIngreso As Double
-    Private pSave_PrecioIngreso As Double
-    Private pSave_PorcentajeDR As Double
-    Private pSave_PorcentajeDR1 As Double
-    Private pSave_PorcentajeDR2 As Double
-    Private pSave_PorcentajeDR3 As Double
-    Private pSave_PorcentajeDR4 As Double
-    Private pSave_PorcentajeDR5 As Double
-    Private pSave_SubTotalIngreso As Double
-    Private pSave_ImpuestoIngreso As Double
-    Private pSave_NetoIngreso As Double
-    Private pSave_TotalIngreso As Double
-    Private pSave_Serie As String
-    Private pSave_Lote As String
-    Private pSave_Impuesto As Double
-    Private pSave_TipoDoctoOrigen As String
-    Private pSave_CorrelativoOrigen As Double
-    Private pSave_SecuenciaOrigen As Double
-    Private pSave_Bodega As String
     Private pSave_Ubicacion As String
     Private pSave_FechaVcto As Date
-    Private pSave_Comentario As String
-    Private pSave_vigente As String
     Private pSave_fechaentrega As Date
 
     Private pTipoCod As String
     Private pSecuenciaKit As String
 
-    Private pTicketCambio As Boolean
 
     ''' <summary>
     ''' Consecutive zero-based indexes, 0 to 6, one per field. Inserting a field in the middle
@@ -332,12 +216,10 @@ Partial Public Class elvavelDocumentoD
 
     Public ElvavelProducto2 As elvavelProductos
     Private pBnuevo As Boolean
-    Private pIsPrecioNeto As Boolean
     Public deleted As Boolean
-    Public PrecioIngresoSist As Double
     Public MsgErrorInt As String
 
-    Public Property Save_FechaVcto() As Date
+    Public Property Save_FechaVcto() As Date Implements brimeMex.brimeMex.IDocumentoD.Save_FechaVcto
         Get
             Return pSave_FechaVcto
         End Get
@@ -346,7 +228,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property Save_Ubicacion() As String
+    Public Property Save_Ubicacion() As String Implements brimeMex.brimeMex.IDocumentoD.Save_Ubicacion
         Get
             Return pSave_Ubicacion
         End Get
@@ -355,7 +237,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property Save_fechaentrega() As Date
+    Public Property Save_fechaentrega() As Date Implements brimeMex.brimeMex.IDocumentoD.Save_fechaentrega
         Get
             Return pSave_fechaentrega
         End Get
@@ -364,7 +246,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property ProductosKit() As Collection
+    Public Property ProductosKit() As Collection Implements brimeMex.brimeMex.IDocumentoD.ProductosKit
         Get
             Return pproductosKit
         End Get
@@ -373,7 +255,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property SecuenciaKit() As Long
+    Public Property SecuenciaKit() As Long Implements brimeMex.brimeMex.IDocumentoD.SecuenciaKit
         Get
             ' The text is converted back to Long here; a non-numeric value in the field raises an
             ' error.
@@ -466,7 +348,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property VImpuesto() As Object
+    Public Property VImpuesto() As Object Implements brimeMex.brimeMex.IDocumentoD.VImpuesto
         Get
             Return pVimpuesto
         End Get
@@ -477,7 +359,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property AgrupaSerie() As Boolean
+    Public Property AgrupaSerie() As Boolean Implements brimeMex.brimeMex.IDocumentoD.AgrupaSerie
         Get
             Return pAgrupaSerie
         End Get
@@ -486,7 +368,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property Analisis1() As String
+    Public Property Analisis1() As String Implements brimeMex.brimeMex.IDocumentoD.Analisis1
         Get
             Return pAnalisis1
         End Get
@@ -495,7 +377,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property Analisis10() As String
+    Public Property Analisis10() As String Implements brimeMex.brimeMex.IDocumentoD.Analisis10
         Get
             Return pAnalisis10
         End Get
@@ -504,7 +386,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property Analisis11() As String
+    Public Property Analisis11() As String Implements brimeMex.brimeMex.IDocumentoD.Analisis11
         Get
             Return pAnalisis11
         End Get
@@ -513,7 +395,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property Analisis12() As String
+    Public Property Analisis12() As String Implements brimeMex.brimeMex.IDocumentoD.Analisis12
         Get
             Return pAnalisis12
         End Get
@@ -522,7 +404,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property Analisis13() As String
+    Public Property Analisis13() As String Implements brimeMex.brimeMex.IDocumentoD.Analisis13
         Get
             Return pAnalisis13
         End Get
@@ -531,7 +413,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property Analisis14() As String
+    Public Property Analisis14() As String Implements brimeMex.brimeMex.IDocumentoD.Analisis14
         Get
             Return pAnalisis14
         End Get
@@ -540,7 +422,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property Analisis15() As String
+    Public Property Analisis15() As String Implements brimeMex.brimeMex.IDocumentoD.Analisis15
         Get
             Return pAnalisis15
         End Get
@@ -549,7 +431,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property Analisis16() As String
+    Public Property Analisis16() As String Implements brimeMex.brimeMex.IDocumentoD.Analisis16
         Get
             Return pAnalisis16
         End Get
@@ -558,7 +440,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property Analisis17() As String
+    Public Property Analisis17() As String Implements brimeMex.brimeMex.IDocumentoD.Analisis17
         Get
             Return pAnalisis17
         End Get
@@ -567,7 +449,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property Analisis18() As String
+    Public Property Analisis18() As String Implements brimeMex.brimeMex.IDocumentoD.Analisis18
         Get
             Return pAnalisis18
         End Get
@@ -576,7 +458,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property Analisis19() As String
+    Public Property Analisis19() As String Implements brimeMex.brimeMex.IDocumentoD.Analisis19
         Get
             Return pAnalisis19
         End Get
@@ -585,7 +467,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property Analisis2() As String
+    Public Property Analisis2() As String Implements brimeMex.brimeMex.IDocumentoD.Analisis2
         Get
             Return pAnalisis2
         End Get
@@ -594,7 +476,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property Analisis20() As String
+    Public Property Analisis20() As String Implements brimeMex.brimeMex.IDocumentoD.Analisis20
         Get
             Return pAnalisis20
         End Get
@@ -603,7 +485,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property Analisis3() As String
+    Public Property Analisis3() As String Implements brimeMex.brimeMex.IDocumentoD.Analisis3
         Get
             Return pAnalisis3
         End Get
@@ -612,7 +494,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property Analisis4() As String
+    Public Property Analisis4() As String Implements brimeMex.brimeMex.IDocumentoD.Analisis4
         Get
             Return pAnalisis4
         End Get
@@ -621,7 +503,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property Analisis5() As String
+    Public Property Analisis5() As String Implements brimeMex.brimeMex.IDocumentoD.Analisis5
         Get
             Return pAnalisis5
         End Get
@@ -630,7 +512,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property Analisis6() As String
+    Public Property Analisis6() As String Implements brimeMex.brimeMex.IDocumentoD.Analisis6
         Get
             Return pAnalisis6
         End Get
@@ -639,7 +521,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property Analisis7() As String
+    Public Property Analisis7() As String Implements brimeMex.brimeMex.IDocumentoD.Analisis7
         Get
             Return pAnalisis7
         End Get
@@ -648,7 +530,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property Analisis8() As String
+    Public Property Analisis8() As String Implements brimeMex.brimeMex.IDocumentoD.Analisis8
         Get
             Return pAnalisis8
         End Get
@@ -657,7 +539,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property Analisis9() As String
+    Public Property Analisis9() As String Implements brimeMex.brimeMex.IDocumentoD.Analisis9
         Get
             Return pAnalisis9
         End Get
@@ -666,7 +548,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property Aux_Valor() As Object
+    Public Property Aux_Valor() As Object Implements brimeMex.brimeMex.IDocumentoD.Aux_Valor
         Get
 
             Return pAux_Valor
@@ -679,7 +561,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property save_Aux_Valor() As Object
+    Public Property save_Aux_Valor() As Object Implements brimeMex.brimeMex.IDocumentoD.save_Aux_Valor
         Get
             Return pSave_Aux_Valor
         End Get
@@ -721,7 +603,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property CantidadAsignada() As Double
+    Public Property CantidadAsignada() As Double Implements brimeMex.brimeMex.IDocumentoD.CantidadAsignada
         Get
             Return pCantidadAsignada
         End Get
@@ -840,7 +722,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property ConservaValores() As Boolean
+    Public Property ConservaValores() As Boolean Implements brimeMex.brimeMex.IDocumentoD.ConservaValores
         Get
             Return pConservaValores
         End Get
@@ -849,7 +731,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property CorrelativoOrigen() As Double
+    Public Property CorrelativoOrigen() As Double Implements brimeMex.brimeMex.IDocumentoD.CorrelativoOrigen
         Get
             Return pCorrelativoOrigen
         End Get
@@ -868,7 +750,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property OrigenCodigo() As String
+    Public Property OrigenCodigo() As String Implements brimeMex.brimeMex.IDocumentoD.OrigenCodigo
         'SortOrder="16417" DataType="Char" Mask="!AAAAAAAAAA;0;_" Decimals="0" Size="15"
         Get
             Return pOrigenCodigo
@@ -878,7 +760,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property OrigenIngreso() As String
+    Public Property OrigenIngreso() As String Implements brimeMex.brimeMex.IDocumentoD.OrigenIngreso
         'SortOrder="16416" DataType="Char" Mask="&lt;" Decimals="0" Size="1"
         Get
             Return pOrigenIngreso
@@ -898,7 +780,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property DetalleSimple() As Boolean
+    Public Property DetalleSimple() As Boolean Implements brimeMex.brimeMex.IDocumentoD.DetalleSimple
         Get
             Return pDetalleSimple
         End Get
@@ -907,7 +789,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property DRGlobal() As Double
+    Public Property DRGlobal() As Double Implements brimeMex.brimeMex.IDocumentoD.DRGlobal
         'DataType="Numeric" Mask="-100.00" Decimals="2" Size="0"
         Get
             Return pDRGlobal
@@ -917,7 +799,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property DRGlobal1() As Double
+    Public Property DRGlobal1() As Double Implements brimeMex.brimeMex.IDocumentoD.DRGlobal1
         'DataType="Numeric" Mask="-100.00" Decimals="2" Size="0"
         Get
             Return pDRGlobal1
@@ -927,7 +809,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property DRGlobal1Bimoneda() As Double
+    Public Property DRGlobal1Bimoneda() As Double Implements brimeMex.brimeMex.IDocumentoD.DRGlobal1Bimoneda
         'SortOrder="16440" DataType="Numeric" Mask="-100.00" Decimals="2" Size="0"
         Get
             Return pDRGlobal1Bimoneda
@@ -937,7 +819,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property DRGlobal1Ingreso() As Double
+    Public Property DRGlobal1Ingreso() As Double Implements brimeMex.brimeMex.IDocumentoD.DRGlobal1Ingreso
         'SortOrder="16425" DataType="Numeric" Mask="-100.00" Decimals="2" Size="0"
         Get
             Return pDRGlobal1Ingreso
@@ -947,7 +829,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property DRGlobal2() As Double
+    Public Property DRGlobal2() As Double Implements brimeMex.brimeMex.IDocumentoD.DRGlobal2
         'SortOrder="16419" DataType="Numeric" Mask="-100.00" Decimals="2" Size="0"
         Get
             Return pDRGlobal2
@@ -957,7 +839,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property DRGlobal2Bimoneda() As Double
+    Public Property DRGlobal2Bimoneda() As Double Implements brimeMex.brimeMex.IDocumentoD.DRGlobal2Bimoneda
         'SortOrder="16441" DataType="Numeric" Mask="-100.00" Decimals="2" Size="0"
         Get
             Return pDRGlobal2Bimoneda
@@ -967,7 +849,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property DRGlobal2Ingreso() As Double
+    Public Property DRGlobal2Ingreso() As Double Implements brimeMex.brimeMex.IDocumentoD.DRGlobal2Ingreso
         'SortOrder="16426" DataType="Numeric" Mask="-100.00" Decimals="2" Size="0"
         Get
             Return pDRGlobal2Ingreso
@@ -977,7 +859,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property DRGlobal3() As Double
+    Public Property DRGlobal3() As Double Implements brimeMex.brimeMex.IDocumentoD.DRGlobal3
         'SortOrder="16420" DataType="Numeric" Mask="-100.00" Decimals="2" Size="0"
         Get
             Return pDRGlobal3
@@ -987,7 +869,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property DRGlobal3Bimoneda() As Double
+    Public Property DRGlobal3Bimoneda() As Double Implements brimeMex.brimeMex.IDocumentoD.DRGlobal3Bimoneda
         'SortOrder="16442" DataType="Numeric" Mask="-100.00" Decimals="2" Size="0"
         Get
             Return pDRGlobal3Bimoneda
@@ -997,7 +879,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property DRGlobal3Ingreso() As Double
+    Public Property DRGlobal3Ingreso() As Double Implements brimeMex.brimeMex.IDocumentoD.DRGlobal3Ingreso
         'SortOrder="16427" DataType="Numeric" Mask="-100.00" Decimals="2" Size="0"
         Get
             Return pDRGlobal3Ingreso
@@ -1007,7 +889,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property DRGlobal4() As Double
+    Public Property DRGlobal4() As Double Implements brimeMex.brimeMex.IDocumentoD.DRGlobal4
         'SortOrder="16421" DataType="Numeric" Mask="-100.00" Decimals="2" Size="0"
         Get
             Return pDRGlobal4
@@ -1017,7 +899,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property DRGlobal4Bimoneda() As Double
+    Public Property DRGlobal4Bimoneda() As Double Implements brimeMex.brimeMex.IDocumentoD.DRGlobal4Bimoneda
         'SortOrder="16443" DataType="Numeric" Mask="-100.00" Decimals="2" Size="0"
         Get
             Return pDRGlobal4Bimoneda
@@ -1027,7 +909,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property DRGlobal4Ingreso() As Double
+    Public Property DRGlobal4Ingreso() As Double Implements brimeMex.brimeMex.IDocumentoD.DRGlobal4Ingreso
         'SortOrder="16428" DataType="Numeric" Mask="-100.00" Decimals="2" Size="0"
         Get
             Return pDRGlobal4Ingreso
@@ -1037,7 +919,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property DRGlobal5() As Double
+    Public Property DRGlobal5() As Double Implements brimeMex.brimeMex.IDocumentoD.DRGlobal5
         'DataType="Numeric" Mask="-100.00" Decimals="2" Size="0"
         Get
             Return pDRGlobal5
@@ -1047,7 +929,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property DRGlobal5Bimoneda() As Double
+    Public Property DRGlobal5Bimoneda() As Double Implements brimeMex.brimeMex.IDocumentoD.DRGlobal5Bimoneda
         'SortOrder="16444" DataType="Numeric" Mask="-100.00" Decimals="2" Size="0"
         Get
             Return pDRGlobal5Bimoneda
@@ -1057,7 +939,7 @@ Partial Public Class elvavelDocumentoD
         End Set
     End Property
 
-    Public Property DRGlobal5Ingreso() As Double
+    Public Property DRGlobal5Ingreso() As Double Implements brimeMex.brimeMex.IDocumentoD.DRGlobal5Ingreso
         'SortOrder="16429" DataType="Numeric" Mask="-100.00" Decimals="2" Size="0"
         Get
             Return pDRGlobal5Ingreso
