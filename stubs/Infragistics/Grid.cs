@@ -158,13 +158,16 @@ namespace Infragistics.Win.UltraWinGrid
         // keeping the settings of the columns that stay.
         private void SyncBand(UltraGridBand band)
         {
-            var props = band.Source.GetItemProperties(null);
+            var props = ItemProperties(band);
             var columns = new System.Collections.Generic.List<UltraGridColumn>();
             foreach (PropertyDescriptor p in props)
             {
                 if (typeof(IList).IsAssignableFrom(p.PropertyType))
                 {
-                    var child = band.ChildBands.Find(b => b.Key == p.Name) ?? AddChildBand(band, p);
+                    var child = band.ChildBands.Find(b => b.Key == p.Name);
+                    // Under Mono a BindingSource can't bind a relation of a band with no rows yet.
+                    if (child == null && band.Source.GetItemProperties(null)[p.Name] == null) continue;
+                    child = child ?? AddChildBand(band, p);
                     child.Relation = p;
                     SyncBand(child);
                     continue;
@@ -178,10 +181,24 @@ namespace Infragistics.Win.UltraWinGrid
             ApplyBand(band);
         }
 
+        // The properties of the band's items, from the schema of the top list and the relations
+        // down to the band: the rows under the parent's current row (none when the parent has
+        // no rows) don't tell them.
+        private static PropertyDescriptorCollection ItemProperties(UltraGridBand band)
+        {
+            var accessors = new System.Collections.Generic.List<PropertyDescriptor>();
+            var top = band;
+            for (; top.ParentBand != null; top = top.ParentBand) accessors.Insert(0, top.Relation);
+            return top.Source.GetItemProperties(accessors.Count == 0 ? null : accessors.ToArray());
+        }
+
         private UltraGridBand AddChildBand(UltraGridBand parent, PropertyDescriptor relation)
         {
             var band = new UltraGridBand(this) { Key = relation.Name, ParentBand = parent, Relation = relation };
             band.Source = new BindingSource(parent.Source, relation.Name);
+            // Mono's BindingSource keeps the rows under the parent's first row: follow the current one.
+            parent.Source.CurrentChanged += (s, e) =>
+                band.Source.DataSource = parent.Source.Current == null ? null : relation.GetValue(parent.Source.Current);
             band.View = NewView(band);
             band.View.Dock = DockStyle.Bottom;
             band.View.Height = Height / 3;

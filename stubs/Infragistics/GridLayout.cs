@@ -133,6 +133,18 @@ namespace Infragistics.Win.UltraWinGrid
         public ColumnsCollection Columns { get; private set; }
         public UltraGridOverride Override { get; private set; }
 
+        // The DataTable of the band's rows: the bound table, or the child table of the relation.
+        internal DataTable Table
+        {
+            get
+            {
+                if (ParentBand == null) { var view = Source == null ? null : Source.List as DataView; return view == null ? null : view.Table; }
+                var parent = ParentBand.Table;
+                var relation = parent == null ? null : parent.ChildRelations[Relation.Name];
+                return relation == null ? null : relation.ChildTable;
+            }
+        }
+
         internal T Setting<T>(Func<UltraGridOverride, T> get)
         {
             var own = get(Override);
@@ -163,8 +175,8 @@ namespace Infragistics.Win.UltraWinGrid
             get
             {
                 if (caption != null) return caption;
-                var view = column.Band.Source == null ? null : column.Band.Source.List as DataView;
-                var dc = view == null ? null : view.Table.Columns[column.Key];
+                var table = column.Band.Table;
+                var dc = table == null ? null : table.Columns[column.Key];
                 return dc != null ? dc.Caption : column.Key;
             }
             set { caption = value; column.Changed(); }
