@@ -174,3 +174,31 @@ INSERT INTO ProdBodegas (Empresa, Bodega, Producto, Stockminimo) VALUES ('01', '
 INSERT INTO documentod (Empresa, TipoDocto, Correlativo, Secuencia, Linea, Producto, Cantidad, Precio, Costo, Cup, Bodega, Ubicacion, Lote, Serie, FactorInventario, Fecha, Vigente)
 VALUES ('01', 'APERTURA', 4300, 2, 2, 'P002', 5, 100, 100, '100', 'B02', 'U1', 'L1', 'S-0001', 1, '2026-01-01', 'S')
 GO
+-- ===== Parts 053, 030 (WIntegracion, follow-up document generator): a sales order
+-- type and its follow-up dispatch note (TipoDocumentoRel, the product types both take), a second customer, three
+-- pending sales orders =====
+INSERT INTO tipodocumento (Empresa, TipoDocto, Descripcion, Sistema, Clase, Cliente, Proveedor, TipoCtaCte, CorrelativoActual, AsignaNumero, DoctoPropio,
+    FactorMonto, FactorMontoProyectado, FactorInventario, FactorInvProyectado, LargoNumero, LargoSerie, Aprobacion, vigente, DetalleSimple)
+VALUES ('01', 'NOTA VENTA', 'Nota de venta', 'Ventas', 'Nota de venta', 'S', 'N', 'CLIENTE', 3, 'S', 'N', 0, 0, 0, 0, 0, 0, 'S', 'S', 'N')
+INSERT INTO tipodocumento (Empresa, TipoDocto, Descripcion, Sistema, Clase, Cliente, Proveedor, TipoCtaCte, CorrelativoActual, AsignaNumero, DoctoPropio,
+    FactorMonto, FactorMontoProyectado, FactorInventario, FactorInvProyectado, LargoNumero, LargoSerie, Aprobacion, vigente, DetalleSimple)
+VALUES ('01', 'GUIA DESPACHO', 'Guia de despacho', 'Ventas', 'Guia', 'S', 'N', 'CLIENTE', 0, 'S', 'N', 0, 0, 0, 0, 0, 0, 'S', 'S', 'N')
+INSERT INTO TipoDocumentoRel (Empresa, TipoDoctoOrigen, TipoDoctoDestino) VALUES ('01', 'NOTA VENTA', 'GUIA DESPACHO')
+INSERT INTO TipoDocumentoSeg (Empresa, TipoDocto, Usr, Permisos) VALUES ('01', 'NOTA VENTA', '*', 'rw')
+INSERT INTO TipoDocumentoSeg (Empresa, TipoDocto, Usr, Permisos) VALUES ('01', 'GUIA DESPACHO', '*', 'rw')
+INSERT INTO TipoDocumentoProd (Empresa, TipoDocto, TipoProducto) VALUES ('01', 'NOTA VENTA', 'PRODUCTO')
+INSERT INTO TipoDocumentoProd (Empresa, TipoDocto, TipoProducto) VALUES ('01', 'GUIA DESPACHO', 'PRODUCTO')
+INSERT INTO ctacte (Empresa, TipoCtaCte, CtaCte, IdCtaCte, RazonSocial, Rut, Codlegal, Vigencia) VALUES ('01', 'CLIENTE', 'C002', 4, 'Cliente Dos Ltda.', '33333333-3', '33333333-3', 'S')
+INSERT INTO documento (Empresa, TipoDocto, CtaCte, Numero, Correlativo, Fecha, IdCtaCte, Cliente, TipoCtaCte, Moneda, Paridad, Neto, SubTotal, Total, Vigencia, Aprobacion, PeriodoLibro, FactorMonto)
+VALUES ('01', 'NOTA VENTA', 'C001', '1', 1, '2026-12-01', 'C001', 'C001', 'CLIENTE', 'PESO', 1, 10000, 10000, 10000, 'S', 'S', '202612', 0)
+INSERT INTO documento (Empresa, TipoDocto, CtaCte, Numero, Correlativo, Fecha, IdCtaCte, Cliente, TipoCtaCte, Moneda, Paridad, Neto, SubTotal, Total, Vigencia, Aprobacion, PeriodoLibro, FactorMonto)
+VALUES ('01', 'NOTA VENTA', 'C001', '2', 2, '2026-12-05', 'C001', 'C001', 'CLIENTE', 'PESO', 1, 6000, 6000, 6000, 'S', 'S', '202612', 0)
+INSERT INTO documento (Empresa, TipoDocto, CtaCte, Numero, Correlativo, Fecha, IdCtaCte, Cliente, TipoCtaCte, Moneda, Paridad, Neto, SubTotal, Total, Vigencia, Aprobacion, PeriodoLibro, FactorMonto)
+VALUES ('01', 'NOTA VENTA', 'C002', '3', 3, '2026-12-10', 'C002', 'C002', 'CLIENTE', 'PESO', 1, 4000, 4000, 4000, 'S', 'S', '202612', 0)
+INSERT INTO documentod (Empresa, TipoDocto, Correlativo, Secuencia, Linea, Producto, UnidadIngreso, Cantidad, CantidadIngreso, Precio, SubTotal, Neto, Total, CantidadAsignada, MontoAsignado, Vigente, Fecha)
+VALUES ('01', 'NOTA VENTA', 1, 1, 1, 'P001', 'UN', 10, 10, 1000, 10000, 10000, 10000, 0, 0, 'S', '2026-12-01')
+INSERT INTO documentod (Empresa, TipoDocto, Correlativo, Secuencia, Linea, Producto, UnidadIngreso, Cantidad, CantidadIngreso, Precio, SubTotal, Neto, Total, CantidadAsignada, MontoAsignado, Vigente, Fecha)
+VALUES ('01', 'NOTA VENTA', 2, 1, 1, 'P001', 'UN', 6, 6, 1000, 6000, 6000, 6000, 0, 0, 'S', '2026-12-05')
+INSERT INTO documentod (Empresa, TipoDocto, Correlativo, Secuencia, Linea, Producto, UnidadIngreso, Cantidad, CantidadIngreso, Precio, SubTotal, Neto, Total, CantidadAsignada, MontoAsignado, Vigente, Fecha)
+VALUES ('01', 'NOTA VENTA', 3, 1, 1, 'P001', 'UN', 4, 4, 1000, 4000, 4000, 4000, 0, 0, 'S', '2026-12-10')
+GO

@@ -1644,3 +1644,6 @@ ALTER TABLE ctacte ADD RetrasoCredito int
 GO
 ALTER TABLE ctacte ADD Tipo varchar(20)
 GO
+-- ===== Parts 053, 030 (WIntegracion): the account type of a customer's own product codes, that 037 filters by =====
+ALTER TABLE RelCtaCteProd ADD TipoCtaCte varchar(20)
+GO

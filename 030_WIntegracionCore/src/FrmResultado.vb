@@ -94,7 +94,7 @@ Public Class FrmResultado
             ' Ejecuta Ingreso de Documento
             Dim ArchivoExe As String = Microsoft.VisualBasic.Left(Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase, Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase.Length - 21)
 
-            ArchivoExe = Mid(ArchivoExe, 9)
+            ArchivoExe = New Uri(ArchivoExe).LocalPath
             ' The child process inherits this environment variable, so it gets the same parameters
             ' that are also passed as arguments.
             Environment.SetEnvironmentVariable("INGDOCTODDE", aApp)

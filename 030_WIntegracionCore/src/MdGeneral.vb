@@ -1,7 +1,7 @@
 Option Compare Text
 Imports welreLix
 Imports welreLix.elvavelBLPOSCore
-Module MdGeneral
+Public Module MdGeneral
     Public ParamSeguridadERP As New ElvavelParamSeguridadERP
     Public ParamComercialMG As New elvavelComercial
     Public DocumentoMG As elvavelDocumento

@@ -46,8 +46,8 @@ Partial Public Class elvavelPOSDA_Documentos
                 ' swValidaProd is True only while this row's fields are being loaded. If a column
                 ' is missing and the indexer throws, it stays True.
                 Producto.swValidaProd = True
-                ' The array spans indexes 0 to 20. The loop fills 1 to 20, so index 0 stays Nothing.
-                Dim AuxFactor(20) As Object
+                ' The array spans indexes 0 to 20. The loop fills 1 to 20, so index 0 stays 0.
+                Dim AuxFactor(20) As Integer
                 Dim aux As Integer
                 For aux = 1 To 20
                     AuxFactor(aux) = Sql2Vb(dr("Factor" & aux), VBTypeEnum.eLong)

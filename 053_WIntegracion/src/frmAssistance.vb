@@ -401,7 +401,7 @@ Public Class frmAssistance
 
             Grid.GridAddDatatable(oDs.Tables(0), Tipo)
 
-            GRLista.DataSource = Grid.GLista.Item(GRLista)
+            GRLista.DataSource = Grid.TypesTableADD(GRLista)
 
         End If
     End Sub

@@ -1,0 +1,119 @@
+Imports System.Data.SqlClient
+Imports System.Globalization
+Imports System.IO
+Imports System.Threading
+Imports Xunit
+Imports welreLix
+
+''' <summary>
+''' Generar as frmWIntegracion runs it: the pending sales orders read through 027, the selected
+''' rows handed to WIntegracionCore.GenerarDocumentos, signed in through the Flex32 stand-in
+''' (FLEX32_INI) as company 01 of db/data.sql.
+''' </summary>
+Public Class GenerarDocumentosTests
+    Private Const Origen As String = "NOTA VENTA"
+    Private Const Destino As String = "GUIA DESPACHO"
+
+    Private Shared Function Ejecutar(ByVal cn As SqlConnection, ByVal sSql As String, ByVal ParamArray vCorr() As Integer) As Object
+        Using cmd As New SqlCommand(sSql, cn)
+            For i As Integer = 0 To vCorr.Length - 1
+                cmd.Parameters.AddWithValue("@c" & i, vCorr(i))
+            Next
+            Return cmd.ExecuteScalar()
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Two pending orders of customer C002, each with one line, ready for the grid.
+    ''' </summary>
+    Private Shared Sub Preparar(ByVal cn As SqlConnection, ByVal c1 As Integer, ByVal c2 As Integer)
+        Ejecutar(cn, "DELETE FROM documento WHERE Empresa = '01' AND TipoDocto = 'GUIA DESPACHO' AND Correlativo IN (SELECT Correlativo FROM documentod WHERE Empresa = '01' AND TipoDocto = 'GUIA DESPACHO' AND CorrelativoOrigen IN (@c0, @c1))", c1, c2)
+        Ejecutar(cn, "DELETE FROM documentod WHERE Empresa = '01' AND ((TipoDocto = 'GUIA DESPACHO' AND CorrelativoOrigen IN (@c0, @c1)) OR (TipoDocto = 'NOTA VENTA' AND Correlativo IN (@c0, @c1)))", c1, c2)
+        Ejecutar(cn, "DELETE FROM documento WHERE Empresa = '01' AND TipoDocto = 'NOTA VENTA' AND Correlativo IN (@c0, @c1)", c1, c2)
+        For Each c As Integer In {c1, c2}
+            Ejecutar(cn, "INSERT INTO documento (Empresa, TipoDocto, CtaCte, Numero, Correlativo, Fecha, IdCtaCte, Cliente, TipoCtaCte, Moneda, Paridad, Neto, SubTotal, Total, Vigencia, Aprobacion, PeriodoLibro, FactorMonto) " &
+                         "VALUES ('01', 'NOTA VENTA', 'C002', CAST(@c0 AS varchar(10)), @c0, '2026-12-02', 'C002', 'C002', 'CLIENTE', 'PESO', 1, 3000, 3000, 3000, 'S', 'S', '202612', 0)", c)
+            Ejecutar(cn, "INSERT INTO documentod (Empresa, TipoDocto, Correlativo, Secuencia, Linea, Producto, UnidadIngreso, Cantidad, CantidadIngreso, Precio, SubTotal, Neto, Total, CantidadAsignada, MontoAsignado, Vigente, Fecha) " &
+                         "VALUES ('01', 'NOTA VENTA', @c0, 1, 1, 'P001', 'UN', 3, 3, 1000, 3000, 3000, 3000, 0, 0, 'S', '2026-12-02')", c)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The pending orders between the two numbers, as Leer fills the documents grid.
+    ''' </summary>
+    Private Shared Function Pendientes(ByVal cn As SqlConnection, ByVal c1 As Integer, ByVal c2 As Integer) As DataTable
+        Dim oDoctos As New elvavelComercial
+        oDoctos.ConexionGL = cn
+        oDoctos.Empresa = "01"
+        oDoctos.DSimple = False
+        oDoctos.DtGrDoctos = New DataTable
+        oDoctos.LeerDocumentosPendientes("ADMIN", oDoctos, Origen, #12/1/2026#, #12/31/2026#, "", CStr(c1), CStr(c2))
+        Return oDoctos.DtGrDoctos
+    End Function
+
+    ''' <summary>
+    ''' The 13 columns that btnGenerar_Click builds from the selected grid rows.
+    ''' </summary>
+    Private Shared Function Seleccion(ByVal dtGrid As DataTable) As DataTable
+        Dim Tabla As New DataTable
+        For Each sCol As String In {"TipoDocto", "Correlativo", "Numero", "IDCtaCte", "Agrupar", "DoctoCreado", "TipoDoctoDestino", "NumeroDestino", "FechaDestino", "CorrelativoDestino", "RefTipoDocto", "RefCorrelativo", "RefNumero"}
+            Tabla.Columns.Add(sCol)
+        Next
+        For Each dr As DataRow In dtGrid.Rows
+            Tabla.Rows.Add(dr("Tipo").ToString, dr("Correlativo").ToString, dr("Numero").ToString, dr("IdCuentaCte").ToString, dr("AgruparDoctoSig").ToString, "", "", "", "", "", dr("RefTipoDocto").ToString, dr("RefCorrelativo").ToString, dr("RefNumero").ToString)
+        Next
+        Return Tabla
+    End Function
+
+    Private Shared Function Generar(ByVal cn As SqlConnection, ByVal Tabla As DataTable, ByVal sAgrupacion As String) As DataTable
+        Dim oCnn As New SqlConnectionStringBuilder(TestDb.ConnectionString)
+        Dim sIni As String = Path.GetTempFileName()
+        IO.File.WriteAllLines(sIni, {"Empresa=01", "Usuario=ADMIN", "NombreEmpresa=Empresa de Prueba S.A.", "TipoBD=SQLSERVER", "NivelAuditoria=1",
+                                  "Servidor=" & oCnn.DataSource, "UsuarioBD=" & oCnn.UserID, "PasswordBD=" & oCnn.Password,
+                                  "BaseDatos=" & oCnn.InitialCatalog, "BaseDatosSeguridad=" & oCnn.InitialCatalog})
+        Environment.SetEnvironmentVariable("FLEX32_INI", sIni)
+        Try
+            Dim oCore As New WIntegracionCore.WIntegracionCore
+            oCore.EmpresaGL = "01"
+            oCore.Usuario = "ADMIN"
+            oCore.ConexionGL = cn
+            oCore.ParamAgrupacion = sAgrupacion
+            oCore.ParamNoVentRespuesta = True
+            ' By date: the generation is dated in the open period 202612 of db/data.sql.
+            oCore.GenerarDocumentos(Tabla, Origen, Destino, "(TODOS)", #12/15/2026#, False)
+            Return oCore.DTRespuesta
+        Finally
+            Environment.SetEnvironmentVariable("FLEX32_INI", Nothing)
+            IO.File.Delete(sIni)
+        End Try
+    End Function
+
+    <Fact>
+    Public Sub Agrupar_genera_un_documento_siguiente_con_las_lineas_de_ambos_origenes()
+        Dim oCultura As CultureInfo = Thread.CurrentThread.CurrentCulture
+        ' The users' locale: the dates that 027 writes into its SQL are read day first.
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("es-CL")
+        Try
+            Using cn As New SqlConnection(TestDb.ConnectionString)
+                cn.Open()
+                Preparar(cn, 9531, 9532)
+                Dim dtGrid As DataTable = Pendientes(cn, 9531, 9532)
+                Assert.Equal(2, dtGrid.Rows.Count)
+
+                Dim dtResp As DataTable = Generar(cn, Seleccion(dtGrid), "Agrupar")
+
+                Assert.Equal(2, dtResp.Rows.Count)
+                For Each dr As DataRow In dtResp.Rows
+                    Assert.Equal("Creado Correctamente", dr("DoctoCreado"))
+                    Assert.Equal(Destino, dr("TipoDoctoDestino"))
+                Next
+                Assert.Equal(2, CInt(Ejecutar(cn, "SELECT COUNT(*) FROM documentod WHERE Empresa = '01' AND TipoDocto = 'GUIA DESPACHO' AND TipoDoctoOrigen = 'NOTA VENTA' AND CorrelativoOrigen IN (@c0, @c1)", 9531, 9532)))
+                Assert.Equal(1, CInt(Ejecutar(cn, "SELECT COUNT(DISTINCT d.Correlativo) FROM documento d INNER JOIN documentod l ON l.Empresa = d.Empresa AND l.TipoDocto = d.TipoDocto AND l.Correlativo = d.Correlativo " &
+                                                  "WHERE d.Empresa = '01' AND d.TipoDocto = 'GUIA DESPACHO' AND d.IdCtaCte = 'C002' AND l.CorrelativoOrigen IN (@c0, @c1)", 9531, 9532)))
+                Assert.Equal(0, Pendientes(cn, 9531, 9532).Rows.Count)
+            End Using
+        Finally
+            Thread.CurrentThread.CurrentCulture = oCultura
+        End Try
+    End Sub
+End Class
