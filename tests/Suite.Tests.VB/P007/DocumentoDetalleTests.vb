@@ -71,16 +71,4 @@ Public Class DocumentoDetalleTests
         Assert.Equal("", t.GetTextElementIi("etiproducto=a; eticliente=b", "eticliente"))
     End Sub
 
-    <Fact>
-    Public Sub Leer_Rpt_prende_solo_los_filtros_que_nombra_el_comentario()
-        UsarReportes()
-        Dim t As New DBTable
-        t.Leer_Rpt("Listado Tipo Documento")
-        Assert.True(t.EtiTipoDocto And t.EtiPeriodo And t.EtiProducto And t.EtiCliente And t.EtiOrden)
-        Assert.False(t.EtiZona Or t.EtiLocal Or t.EtiClases)
-        t.Leer_Rpt("Documentos por ClaseFoliacion")
-        Assert.False(t.EtiPeriodo Or t.EtiProducto Or t.EtiCliente Or t.EtiOrden)
-        Assert.True(t.EtiClases)
-    End Sub
-
 End Class

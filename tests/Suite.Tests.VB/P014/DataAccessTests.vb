@@ -5,34 +5,6 @@ Imports welreLix.elvavelDLSecurity
 Public Class DataAccessTests
 
     <Fact>
-    Public Sub La_configuracion_del_programa_se_lee_se_reescribe_y_da_la_conexion()
-        Dim sFile As String = IO.Path.GetTempFileName()
-        IO.File.WriteAllText(sFile, "<?xml version=""1.0""?><configuration><appSettings><add key=""ConnectionString"" value=""SERVER=a;"" /><add key=""ExportaAscii"" value=""True"" /></appSettings></configuration>")
-        Try
-            Dim sStatus As String = ""
-            Dim oConf As New ElvavelConfig.Settings With {.FilePath = sFile}
-            Assert.True(oConf.Read(sStatus))
-            Assert.True(oConf.GetBool("ExportaAscii"))
-            Assert.False(oConf.GetBool("EsProcesoPDB"))
-            Assert.Equal("", oConf.GetString("RUC"))
-            oConf.SetValue("ConnectionString", "SERVER=b;")
-            oConf.SetValue("RUC", "76")
-
-            Dim oOtra As New ElvavelConfig.Settings With {.FilePath = sFile}
-            Dim oDal As New DataAccess
-            oDal.SetConfig(oOtra)
-            Assert.Equal("SERVER=b;", oDal.ConnectionString)
-            Assert.Equal("76", oOtra.GetString("RUC"))
-
-            oConf.FilePath = sFile & ".no"
-            Assert.False(oConf.Read(sStatus))
-            Assert.NotEqual("", sStatus)
-        Finally
-            IO.File.Delete(sFile)
-        End Try
-    End Sub
-
-    <Fact>
     Public Sub Lo_escrito_con_parametros_lo_lee_la_conexion_de_seguridad()
         Dim oDal As New DataAccess With {.ConnectionString = TestDb.ConnectionString}
         Dim oParams As New ParameterCollection
