@@ -241,6 +241,7 @@ Public Class FrmMain
 
     Private Sub DD_Format_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DD_Format.SelectedIndexChanged
         DBTable.Leer_Rpt(DD_Format.Text)
+        DBTable.reportName = DD_Format.Text
         ' PrendeFiltros reads the Eti* flags of DBTable, so Leer_Rpt must run first for the flags
         ' to match the chosen report.
         PrendeFiltros(sender, e)

@@ -50,8 +50,8 @@ Partial Public Class frmAvanzado
     End Sub
 
     ''' <summary>
-    ''' Hides rather than closes, so the form and its dbtable stay readable by the caller. The check
-    ''' is repeated in FormClosing so closing from the title bar is blocked the same way.
+    ''' Closing a dialog shown with ShowDialog keeps the form and its dbtable readable by the caller.
+    ''' The check is repeated in FormClosing so closing from the title bar is blocked the same way.
     ''' </summary>
     Private Sub cmdCerrar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCerrar.Click
         If cboConceptoA.Text <> "(Ninguno)" And cboCondicionA.Text = "" Then
@@ -66,7 +66,7 @@ Partial Public Class frmAvanzado
             Return
         End If
 
-        Me.Hide()
+        Me.Close()
     End Sub
     ''' <summary>
     ''' Call after dbtable is assigned and before showing. Each call adds two more status panels.
