@@ -6,8 +6,8 @@ Public Class FrmResultado
 
 #Region " Inicializacion de Formularios "
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        ' Hide keeps the instance and its data alive; the form is not disposed here.
-        Hide()
+        ' Close ends ShowDialog without disposing the form; Hide leaves the owner disabled under Mono.
+        Close()
     End Sub
 
     Private Sub FrmResultado_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load

@@ -267,6 +267,11 @@ Partial Public Class elvavelDocumento
                End If
             End If
             FueraDeCaja = True
+         ElseIf Me.BNuevo And Me.CurTipoDocto.AsignaNumero And Me.Numero = "" Then
+            Me.Correlativo = Me.CurTipoDocto.ObtenerCorrelativo(Me.CurTipoDocto)
+            If Me.Correlativo = vbFalse Then Exit Function
+            NumeroTemp = Me.IncrementaSeries & Format(Correlativo, "0")
+            If Not Me.CurTipoDocto.Format_NumeroDocto(Me.CurTipoDocto, NumeroTemp, Me.Numero, DbTipoDocto.DBTipoDoctos(Me.TipoDocto).LargoSerie, DbTipoDocto.DBTipoDoctos(Me.TipoDocto).LargoNumero, "") Then Exit Function
          End If
          'En esta parte se asigna un valor a la clases de acceso a datos para hacer la inserción en la bd
          daDocs.Curtipodocto = Me.CurTipoDocto

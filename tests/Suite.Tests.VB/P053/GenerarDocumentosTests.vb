@@ -99,6 +99,7 @@ Public Class GenerarDocumentosTests
                 Preparar(cn, 9531, 9532)
                 Dim dtGrid As DataTable = Pendientes(cn, 9531, 9532)
                 Assert.Equal(2, dtGrid.Rows.Count)
+                Dim nActual As Integer = CInt(Ejecutar(cn, "SELECT CorrelativoActual FROM tipodocumento WHERE Empresa = '01' AND TipoDocto = 'GUIA DESPACHO'"))
 
                 Dim dtResp As DataTable = Generar(cn, Seleccion(dtGrid), "Agrupar")
 
@@ -110,6 +111,13 @@ Public Class GenerarDocumentosTests
                 Assert.Equal(2, CInt(Ejecutar(cn, "SELECT COUNT(*) FROM documentod WHERE Empresa = '01' AND TipoDocto = 'GUIA DESPACHO' AND TipoDoctoOrigen = 'NOTA VENTA' AND CorrelativoOrigen IN (@c0, @c1)", 9531, 9532)))
                 Assert.Equal(1, CInt(Ejecutar(cn, "SELECT COUNT(DISTINCT d.Correlativo) FROM documento d INNER JOIN documentod l ON l.Empresa = d.Empresa AND l.TipoDocto = d.TipoDocto AND l.Correlativo = d.Correlativo " &
                                                   "WHERE d.Empresa = '01' AND d.TipoDocto = 'GUIA DESPACHO' AND d.IdCtaCte = 'C002' AND l.CorrelativoOrigen IN (@c0, @c1)", 9531, 9532)))
+                ' The follow-up document takes the next correlativo of its type, and that number.
+                Dim sDestino As String = "FROM documento d INNER JOIN documentod l ON l.Empresa = d.Empresa AND l.TipoDocto = d.TipoDocto AND l.Correlativo = d.Correlativo " &
+                                         "WHERE d.Empresa = '01' AND d.TipoDocto = 'GUIA DESPACHO' AND l.CorrelativoOrigen IN (@c0, @c1)"
+                Dim nCorrelativo As Integer = CInt(Ejecutar(cn, "SELECT MAX(d.Correlativo) " & sDestino, 9531, 9532))
+                Assert.True(nCorrelativo > nActual)
+                Assert.Equal(nCorrelativo, CInt(Ejecutar(cn, "SELECT CorrelativoActual FROM tipodocumento WHERE Empresa = '01' AND TipoDocto = 'GUIA DESPACHO'")))
+                Assert.Equal(CStr(nCorrelativo), CStr(Ejecutar(cn, "SELECT MAX(d.Numero) " & sDestino, 9531, 9532)))
                 Assert.Equal(0, Pendientes(cn, 9531, 9532).Rows.Count)
             End Using
         Finally
