@@ -6,9 +6,11 @@
 ' as "IdConsulta@<folder>\<file>.qry#p1#p2...". A query file is plain text, one section a query:
 '   [IdConsulta]
 '   Titulo=<title of the dialog>
-'   SQL=<text of the query; several SQL= lines are joined with a space; $1$, $2$... take p1, p2...>
+'   SQL=<text of the query; several SQL= lines are joined with a space>
 '   Columna=<Caption#width#field#LIKE>   (one line a column, in order)
-' The parameters go into the text as they are given: the callers quote them where the SQL needs it.
+' In SQL=, $n$ (unquoted) stands where a value goes: the query runs with the SqlParameter @pn holding
+' pn (a pn that the caller wrapped in single quotes is taken without them, with '' read as ').
+' {n} stands where the caller hands a column name or a piece of SQL: pn goes into the text as it is.
 Imports System.Collections.Generic
 Imports System.Data
 Imports System.Data.SqlClient
@@ -23,6 +25,7 @@ Public Class FlexQuery
     Private connect As String = ""
     Private ReadOnly columnas As New SortedDictionary(Of Short, String)
     Private ReadOnly valores As New Dictionary(Of Short, String)
+    Private ReadOnly parametros As New List(Of SqlParameter)
 
     Public Property Titulo As String = ""
     Public Property SelectSQL As String = ""
@@ -73,16 +76,18 @@ Public Class FlexQuery
     ''' without a pick.
     ''' </summary>
     Public Function Muestra() As String
+        parametros.Clear()
         If ArchivoQuery <> "" Then LeerArchivoQuery()
         Dim tabla As New DataTable
         Using cn As New SqlConnection(ConexionNet(connect)), da As New SqlDataAdapter(SelectSQL, cn)
+            da.SelectCommand.Parameters.AddRange(parametros.ToArray())
             da.Fill(tabla)
         End Using
         Return Elegir(tabla)
     End Function
 
     ''' <summary>
-    ''' Loads Titulo, SelectSQL and the columns from the query that ArchivoQuery names.
+    ''' Loads Titulo, SelectSQL, its parameters and the columns from the query that ArchivoQuery names.
     ''' </summary>
     Private Sub LeerArchivoQuery()
         Dim partes() As String = Split(Mid(ArchivoQuery, InStr(ArchivoQuery, "@") + 1), "#")
@@ -107,7 +112,13 @@ Public Class FlexQuery
         If sql.Count = 0 Then Throw New ArgumentException("La consulta " & id & " no está en " & partes(0))
         SelectSQL = String.Join(" ", sql)
         For i As Integer = 1 To partes.Length - 1
-            SelectSQL = Replace(SelectSQL, "$" & i & "$", partes(i))
+            If InStr(SelectSQL, "$" & i & "$") > 0 Then
+                Dim valor As String = partes(i)
+                If Len(valor) >= 2 AndAlso valor.StartsWith("'") AndAlso valor.EndsWith("'") Then valor = Mid(valor, 2, Len(valor) - 2).Replace("''", "'")
+                SelectSQL = Replace(SelectSQL, "$" & i & "$", "@p" & i)
+                parametros.Add(New SqlParameter("@p" & i, valor))
+            End If
+            SelectSQL = Replace(SelectSQL, "{" & i & "}", partes(i))
         Next
     End Sub
 
