@@ -1432,7 +1432,7 @@ CREATE TABLE gen_documentop (
     Entidad varchar(255),
     NumAutoriza varchar(255),
     CuentaPago varchar(255),
-    FechaVctoTarjeta datetime,
+    FechaVctoTarjeta varchar(100),
     PropietarioTarjeta varchar(255),
     FechaVctoDocto datetime,
     RutComprador varchar(255),

@@ -60,6 +60,8 @@ Partial Public Class DBTable
 
         ' Keeps only documents whose type has emision = 'S'.
         PsqlWhere = "and  t.emision = 'S'"
+        ' Grouping by Cliente or Proveedor names p.ctacte, as the other listings join it.
+        PsqlFrom = " left join ctacte p on  D.Empresa = P.Empresa And D.TipoCtaCte = P.TipoCtaCte And D.IdCtaCte = P.CtaCte"
 
     End Function
 End Class

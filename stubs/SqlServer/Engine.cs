@@ -34,7 +34,7 @@ sealed class TryStmt : Stmt { public Block Try, Catch; }
 sealed class Scope
 {
     public Dictionary<string, Var> Vars = new(StringComparer.OrdinalIgnoreCase);
-    public int? Return; public bool Returned, Break, Continue;
+    public object Return; public bool Returned, Break, Continue;
 }
 
 sealed class Engine : IDisposable
@@ -57,6 +57,13 @@ sealed class Engine : IDisposable
         Conn.Open();
         Functions.Register(Conn);
         Exec("PRAGMA busy_timeout = 15000");
+        Exec("CREATE TABLE IF NOT EXISTS __procs (name TEXT PRIMARY KEY COLLATE NOCASE, body TEXT)");
+        using (var c = Conn.CreateCommand())
+        {
+            c.CommandText = "SELECT name FROM __procs WHERE body LIKE 'CREATE FUNCTION%' OR body LIKE 'ALTER FUNCTION%'";
+            using var r = c.ExecuteReader();
+            while (r.Read()) RegisterFunction(r.GetString(0));
+        }
         foreach (var f in Directory.GetFiles(DataDir, "*.db"))
         {
             string name = Path.GetFileNameWithoutExtension(f);
@@ -246,7 +253,7 @@ sealed class Engine : IDisposable
             case "BREAK": sc.Break = true; return;
             case "CONTINUE": sc.Continue = true; return;
             case "RETURN":
-                if (t.Count > 1) sc.Return = Convert.ToInt32(Eval(t.GetRange(1, t.Count - 1), sc) ?? 0);
+                if (t.Count > 1) sc.Return = Eval(t.GetRange(1, t.Count - 1), sc);
                 sc.Returned = true; return;
             case "RAISERROR":
                 {
@@ -260,6 +267,7 @@ sealed class Engine : IDisposable
             case "CLOSE": return;
             case "DEALLOCATE": cursors.Remove(t[1].Text); return;
             case "CREATE" when w2 is "PROC" or "PROCEDURE": case "ALTER" when w2 is "PROC" or "PROCEDURE": StoreProc(t); return;
+            case "CREATE" when w2 == "FUNCTION": case "ALTER" when w2 == "FUNCTION": RegisterFunction(StoreProc(t)); return;
             case "DROP" when w2 is "PROC" or "PROCEDURE":
                 Dml(new List<Tok> { new(K.Word, "DELETE"), new(K.Word, "FROM"), new(K.Word, "__procs"), new(K.Word, "WHERE"), new(K.Word, "name"), new(K.Op, "="), new(K.Str, t[^1].Text) }, sc, true);
                 return;
@@ -413,7 +421,7 @@ sealed class Engine : IDisposable
     }
 
     // ---------- procedures ----------
-    void StoreProc(List<Tok> t)
+    string StoreProc(List<Tok> t)
     {
         string name = t[2].Text;
         if (t.Count > 4 && t[3].Is(".")) name = t[4].Text;
@@ -423,6 +431,15 @@ sealed class Engine : IDisposable
         c.Parameters.AddWithValue("@n", name);
         c.Parameters.AddWithValue("@b", TSql.Join(t));
         c.ExecuteNonQuery();
+        return name;
+    }
+
+    // A scalar user function (CREATE FUNCTION ... RETURNS type AS BEGIN ... RETURN expr END) is a
+    // SQLite function of this connection that runs the stored body here; TSql drops its schema prefix.
+    void RegisterFunction(string name)
+    {
+        TSql.UserFunctions[name] = true;
+        Conn.CreateFunction<object>(name, a => Invoke(name, a.Select(v => new Arg { Value = v is DBNull ? null : v }).ToList()).Return, false);
     }
 
     string ProcText(string name)
@@ -437,7 +454,10 @@ sealed class Engine : IDisposable
     public sealed class Arg { public string Name; public object Value; public bool Output; public bool Default; }
 
     // Runs a stored procedure; output arguments get their values back; returns the return status.
-    public int CallProc(string name, List<Arg> args)
+    public int CallProc(string name, List<Arg> args) => Convert.ToInt32(Invoke(name, args).Return ?? 0);
+
+    // Runs a procedure's or function's body with the arguments bound; the scope holds what it returned.
+    Scope Invoke(string name, List<Arg> args)
     {
         if (name.Contains('.')) name = name[(name.LastIndexOf('.') + 1)..];
         var t = TSql.Tokenize(ProcText(name.Trim('[', ']')));
@@ -467,6 +487,8 @@ sealed class Engine : IDisposable
             if (t[i].Is(",")) i++;
         }
         if (t[i].Is(")")) i++;
+        string returns = null;
+        if (t[i].Is("RETURNS")) { i++; returns = TypeText(t, ref i); }
         while (!t[i].Is("AS")) i++;
         i++;
         for (int k = 0; k < args.Count; k++)
@@ -484,7 +506,8 @@ sealed class Engine : IDisposable
                 string pn = a.Name ?? pars[args.IndexOf(a)].name;
                 a.Value = sc.Vars[pn].Value;
             }
-        return sc.Return ?? 0;
+        if (returns != null) sc.Return = Coerce(returns, sc.Return);
+        return sc;
     }
 
     void ExecStmt(List<Tok> t, Scope sc)
@@ -779,7 +802,7 @@ sealed class Engine : IDisposable
         else if (DateTypes.Contains(type)) { r.Add(new Tok(K.Word, full + " text")); r.Add(new Tok(K.Word, "COLLATE")); r.Add(new Tok(K.Word, "TSQLDATE")); }
         else
         {
-            r.Add(new Tok(K.Word, full));
+            r.Add(new Tok(full.EndsWith("(max)", StringComparison.OrdinalIgnoreCase) ? K.QIdent : K.Word, full));   // SQLite takes (max) only quoted
             if (TextTypes.Contains(type)) { r.Add(new Tok(K.Word, "COLLATE")); r.Add(new Tok(K.Word, "TSQL")); }
         }
         for (; i < c.Count; i++)

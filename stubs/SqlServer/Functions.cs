@@ -32,6 +32,8 @@ static class Functions
             if (d.Year == 1) d = new DateTime(1900, 1, 1) + d.TimeOfDay;
             return true;
         }
+        // a one-digit year is a two-digit one: '1/1/1' is 2001-01-01
+        if (System.Text.RegularExpressions.Regex.IsMatch(s, @"^\d{1,2}[/.-]\d{1,2}[/.-]\d(\s|$)")) s = s.Insert(s.LastIndexOfAny(new[] { '/', '.', '-' }) + 1, "0");
         bool mdy = style is 101 or 110 || (style == 0 && DateOrder == "mdy");
         string f = mdy ? "M/d/yyyy" : "d/M/yyyy";
         var fmts = new List<string>();
@@ -194,7 +196,8 @@ static class Functions
     {
         c.CreateCollation("TSQL", CompareText);
         c.CreateCollation("TSQLDATE", (a, b) => TryDate(a, out var x) && TryDate(b, out var y) ? x.CompareTo(y) : CompareText(a, b));
-        c.CreateFunction<object, object>("tsql_datenorm", v => v is string && TryDate(v, out var d) ? FormatDate(d) : v, true);
+        c.CreateFunction<object, object>("tsql_datenorm", v => v is not string s ? v : s.Trim().Length == 0 ? FormatDate(new DateTime(1900, 1, 1))
+            : TryDate(v, out var d) ? FormatDate(d) : throw new InvalidOperationException("Conversion failed when converting date and/or time from character string."), true);
         c.CreateFunction<object, object, object>("tsql_add", Add, true);
         // TEXTPTR(col): the stand-in's text pointer is the row's rowid (TSql writes textptr(rowid))
         c.CreateFunction<long, byte[]>("tsql_textptr", id => BitConverter.GetBytes(id).Concat(new byte[8]).ToArray(), true);

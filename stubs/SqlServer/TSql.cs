@@ -1,5 +1,6 @@
 // Database stand-in (not the real server): T-SQL tokens, and the rewriting of one statement's
 // tokens into the SQLite form that runs the same query. Only the forms that the suite sends.
+using System.Collections.Concurrent;
 using System.Text;
 
 namespace SqlServer;
@@ -93,6 +94,9 @@ static class TSql
         return list;
     }
 
+    // Names of the scalar user functions (CREATE FUNCTION), called as schema.name(...).
+    public static readonly ConcurrentDictionary<string, bool> UserFunctions = new(StringComparer.OrdinalIgnoreCase);
+
     public static string Join(IEnumerable<Tok> toks) => string.Join(" ", toks.Select(t => t.ToString()));
 
     // Names that stand for functions SQLite lacks or spells otherwise (registered in Functions.cs).
@@ -113,13 +117,19 @@ static class TSql
     public static string ToSqlite(List<Tok> src)
     {
         var t = new List<Tok>(src);
+        // ODBC escapes: { fn YEAR(x) } -> YEAR(x)
+        for (int i = t.Count - 1; i >= 0; i--)
+            if (t[i].Is("}") || t[i].Is("{")) t.RemoveAt(i);
+            else if (t[i].Is("fn") && i > 0 && t[i - 1].Is("{")) t.RemoveRange(--i, 2);
         Names(t);
+        OuterAggregates(t);
         if (t.Any(x => x.Is("*=") || x.Is("=*"))) LegacyJoins(t);
         Functions(t);
         Top(t);
         OrderByAliases(t);
         AliasAssign(t);
         Plus(t, 0, t.Count);
+        Collate(t);
         return Join(t);
     }
 
@@ -145,6 +155,42 @@ static class TSql
                 if (end) break;
                 item = j + 1;
             }
+        }
+    }
+
+    // An aggregate in a subquery's WHERE or ON (T-SQL: it counts over the outer query's group) is
+    // SQLite's outer aggregate only as a subquery's result: max(x) -> (SELECT max(x)).
+    static void OuterAggregates(List<Tok> t)
+    {
+        var clause = new Stack<string>(); string cur = "";
+        for (int i = 0; i < t.Count; i++)
+        {
+            if (t[i].Is("(")) { clause.Push(cur); continue; }
+            if (t[i].Is(")")) { if (clause.Count > 0) cur = clause.Pop(); continue; }
+            if (t[i].Is("SELECT") || t[i].Is("FROM") || t[i].Is("WHERE") || t[i].Is("ON") || t[i].Is("GROUP") || t[i].Is("HAVING") || t[i].Is("ORDER")) cur = t[i].Text.ToUpperInvariant();
+            else if (cur is "WHERE" or "ON" && t[i].Kind == K.Word && i + 1 < t.Count && t[i + 1].Is("(") && !t[i - 1].Is(".") &&
+                     (t[i].Is("MAX") || t[i].Is("MIN") || t[i].Is("SUM") || t[i].Is("COUNT") || t[i].Is("AVG")))
+            {
+                int c = Close(t, i + 1);
+                t.Insert(c + 1, new Tok(K.Op, ")"));
+                t.InsertRange(i, new[] { new Tok(K.Op, "("), new(K.Word, "SELECT") });
+                i--;
+            }
+        }
+    }
+
+    // A comparison of two expressions (no column on either side, whose collation would serve) compares
+    // as SQL Server's default collation does: left(x, 2) = 'RW' -> ... = 'RW' COLLATE TSQL.
+    static void Collate(List<Tok> t)
+    {
+        bool Column(int i, int next) => IsName(t[i]) && !NotOperand.Contains(t[i].Text) && !t[i].Is("NULL") && !(next < t.Count && t[next].Is("("));
+        for (int i = 1; i + 1 < t.Count; i++)
+        {
+            if (!(t[i].Is("=") || t[i].Is("<>") || t[i].Is("!=") || t[i].Is("<") || t[i].Is(">") || t[i].Is("<=") || t[i].Is(">="))) continue;
+            if (Column(i - 1, i) || Column(i + 1, i + 2)) continue;
+            int e = Term(t, i + 1, t.Count);
+            if (e < 0 || e < t.Count && t[e].Is("COLLATE")) continue;
+            t.InsertRange(e, new[] { new Tok(K.Word, "COLLATE"), new(K.Word, "TSQL") });
         }
     }
 
@@ -180,6 +226,8 @@ static class TSql
             if (x.Text.Equals("dbo", StringComparison.OrdinalIgnoreCase) && IsName(x) && i + 1 < t.Count && t[i + 1].Is(".") && (i == 0 || !t[i - 1].Is(".")))
             { t.RemoveRange(i, 2); i--; continue; }
             if (x.Kind == K.Word && x.Text.StartsWith("#")) { t[i] = new Tok(K.QIdent, x.Text); continue; }
+            if (IsName(x) && !NotOperand.Contains(x.Text) && i + 3 < t.Count && t[i + 1].Is(".") && t[i + 3].Is("(") && UserFunctions.ContainsKey(t[i + 2].Text))
+            { t.RemoveRange(i, 2); i--; continue; }
             if (x.Is("@@IDENTITY")) { t[i] = new Tok(K.Word, "last_insert_rowid"); t.Insert(i + 1, new Tok(K.Op, "(")); t.Insert(i + 2, new Tok(K.Op, ")")); continue; }
             if (x.Is("WITH") && i + 3 < t.Count && t[i + 1].Is("(") && t[i + 2].Is("NOLOCK") && t[i + 3].Is(")"))
             { t.RemoveRange(i, 4); i--; continue; }

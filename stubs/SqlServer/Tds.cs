@@ -16,7 +16,7 @@ static class Types
     static (TK, int, int, int)? FromDecl(string decl)
     {
         if (string.IsNullOrEmpty(decl)) return null;
-        string t = decl.ToLowerInvariant().Replace(" text", "").Replace(" ", "");
+        string t = decl.ToLowerInvariant().Replace(" text", "").Replace(" ", "").Replace("\"", "");
         string b = t.Split('(')[0];
         var a = t.Contains('(') ? t.Split('(', ')')[1].Split(',') : Array.Empty<string>();
         int A(int k, int def) => a.Length > k && int.TryParse(a[k], out var v) ? v : def;
@@ -110,13 +110,20 @@ sealed class TdsConnection : ISink
     // ---------- ISink ----------
     public void Result(List<Column> cols, List<object[]> rows)
     {
-        o.U8(0x81); o.U16(cols.Count);
-        foreach (var c in cols) { o.U32(0); o.U16(0x0009); TypeInfo(c.Resolved); o.BVar(c.Name); }
-        foreach (var r in rows)
+        // written aside first: a value that fails leaves no half result before the error
+        var keep = o; o = new Buf();
+        try
         {
-            o.U8(0xD1);
-            for (int i = 0; i < cols.Count; i++) Value(cols[i].Resolved, r[i]);
+            o.U8(0x81); o.U16(cols.Count);
+            foreach (var c in cols) { o.U32(0); o.U16(0x0009); TypeInfo(c.Resolved); o.BVar(c.Name); }
+            foreach (var r in rows)
+            {
+                o.U8(0xD1);
+                for (int i = 0; i < cols.Count; i++) Value(cols[i].Resolved, r[i]);
+            }
+            keep.Bytes(o.ToArray());
         }
+        finally { o = keep; }
     }
 
     public void Done(ushort curCmd, long? count) => DoneTok(inProc ? (byte)0xFF : (byte)0xFD, (ushort)(0x01 | (count.HasValue ? 0x10 : 0)), curCmd, count ?? 0);

@@ -60,6 +60,29 @@ Public Class DocumentoDetalleTests
     End Sub
 
     <Fact>
+    Public Sub El_listado_por_tipo_trae_las_lineas_del_periodo_con_su_mes_y_su_documento_de_origen()
+        Dim t As DBTable = Iniciar()
+        t.reportName = "Listado Tipo Documento"
+        t.Leer_Rpt(t.reportName)
+        t.Periodo = "202601"
+        t.Periodof = "202612"
+        t.Vigencia = ""
+
+        Dim proceso As Task(Of Long) = Task.Run(Function() t.CR_ProcessReport())
+        Assert.True(proceso.Wait(TimeSpan.FromMinutes(2)), "CR_ProcessReport no terminó: espera en un mensaje")
+        Assert.Equal(0L, proceso.Result)
+
+        Dim visor As New CrystalReportViewer With {.ReportSource = t.Report}
+        Dim filas As DataTable = CType(visor.Controls.OfType(Of DataGridView)().First().DataSource, DataTable)
+        ' The inventory count of db/data.sql, dated 30-04-2026: its month through { fn MONTH(...) }, and
+        ' no origin document for the subquery that compares with max() over the group.
+        Dim toma As DataRow = filas.Rows.Cast(Of DataRow)().Single(Function(r) r("TipoDocto").ToString() = "TOMA INVENTARIO")
+        Assert.Equal("4", toma("mesFecha").ToString())
+        Assert.Equal("", toma("tipodoctoorigen").ToString())
+        Assert.True(IsDBNull(toma("numeroorigen")))
+    End Sub
+
+    <Fact>
     Public Sub Las_etiquetas_del_comentario_se_leen_por_clave_tras_punto_y_coma()
         Dim t As New DBTable
         Assert.Equal("cli", t.GetTextElementIi("etiproducto=prod;eticliente=cli", "eticliente"))

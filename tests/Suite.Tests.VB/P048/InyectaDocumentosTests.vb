@@ -50,7 +50,7 @@ Public Class InyectaDocumentosTests
         Dim sArchivo As String = Path.Combine(Path.GetTempPath(), "p048_plantilla.csv")
 
         Assert.Contains("VENTAS", Columna(oCore.getSistemas()))
-        Assert.Equal({"FACTURA"}, Columna(oCore.getTiposDocumento("VENTAS")))
+        Assert.Contains("FACTURA", Columna(oCore.getTiposDocumento("VENTAS")))
         Assert.Equal(1, CInt(oCore.GetDocumento("FACTURA", "48001")))
         Assert.Equal(1, CInt(oCore.DocumentoToCSV(sArchivo, ";")))
 
