@@ -48,13 +48,6 @@ Partial Public Class DBTable
         fhc_SysMaxColumns = CInt(fhc_Vigencia)
     End Enum
 
-    ''' <summary>
-    ''' The type code that Sql2Vb takes for a date.
-    ''' </summary>
-    Public Enum enumFormatoFecha
-        VB_FECHA = VariantType.Date
-    End Enum
-
     Public Function Select_Reportemargen() As String
         Dim sSql As String
 

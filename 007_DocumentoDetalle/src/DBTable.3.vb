@@ -2,6 +2,13 @@ Imports System.Data.SqlClient
 
 Partial Public Class DBTable
 
+    ''' <summary>
+    ''' The type code that Sql2Vb takes for a date (BuscaApertura reads the opening date with it).
+    ''' </summary>
+    Public Enum enumFormatoFecha
+        VB_FECHA = VariantType.Date
+    End Enum
+
     'vars PARA API DE DETALLE DE MOVIMIENTOS
 
     '------------------------------------

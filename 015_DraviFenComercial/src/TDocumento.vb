@@ -9,6 +9,8 @@ Public Class TDocumento
     Inherits GenDocumento
 
     Private ReadOnly gConexion As String
+    ' El producto de cada línea se lee una vez, en la primera llamada a Details de esa línea.
+    Private ReadOnly gLineas As New Dictionary(Of TDocumentoDetalle, Linea)
 
     Public Sub New(ByVal Empresa As String, ByVal StrConexion As String, ByVal QueryTimeOut As String, ByVal Usuario As String)
         MyBase.New(Empresa, StrConexion, QueryTimeOut, Usuario)
@@ -19,7 +21,13 @@ Public Class TDocumento
     ''' La línea Index (desde 1) del documento, con su producto.
     ''' </summary>
     Public Shadows Function Details(ByVal Index As Integer) As Linea
-        Return New Linea(MyBase.Details(Index), Empresa, gConexion)
+        Dim oDetalle As TDocumentoDetalle = MyBase.Details(Index)
+        Dim oLinea As Linea = Nothing
+        If Not gLineas.TryGetValue(oDetalle, oLinea) Then
+            oLinea = New Linea(oDetalle, Empresa, gConexion)
+            gLineas.Add(oDetalle, oLinea)
+        End If
+        Return oLinea
     End Function
 
     Public Class Linea

@@ -49,13 +49,6 @@ Partial Public Class DBTable
 
     End Enum
 
-    ''' <summary>
-    ''' The type code that Sql2Vb takes for a date.
-    ''' </summary>
-    Public Enum enumFormatoFecha
-        VB_FECHA = VariantType.Date
-    End Enum
-
     Default Public Property Item(ByVal Column As fhc_Columns) As String
         Get
             Select Case Column

@@ -1,12 +1,30 @@
 ' Test helper: the connection string of the database stand-in (stubs/SqlServer), read from its
-' appsettings.json (port, first SQL login, database), always on this machine's loopback address.
+' appsettings.json (port, first SQL login, database), always on this machine's loopback address,
+' and Ejecutar, which runs one statement on it.
+Imports System.Data.SqlClient
 Imports System.IO
 Imports System.Text.RegularExpressions
 
-Public NotInheritable Class TestDb
-    Public Shared ReadOnly ConnectionString As String = Build()
+Public Module TestDb
+    Public ReadOnly ConnectionString As String = Build()
 
-    Private Shared Function Build() As String
+    ''' <summary>
+    ''' Runs sSql with valores as @p0, @p1, ... and returns the first column of its first row
+    ''' (Nothing when it gives no rows).
+    ''' </summary>
+    Public Function Ejecutar(sSql As String, ParamArray valores() As Object) As Object
+        Using cn As New SqlConnection(ConnectionString)
+            cn.Open()
+            Using cmd As New SqlCommand(sSql, cn)
+                For i As Integer = 0 To valores.Length - 1
+                    cmd.Parameters.AddWithValue("@p" & i, valores(i))
+                Next
+                Return cmd.ExecuteScalar()
+            End Using
+        End Using
+    End Function
+
+    Private Function Build() As String
         Dim dir As String = AppDomain.CurrentDomain.BaseDirectory
         Do While dir IsNot Nothing AndAlso Not File.Exists(Path.Combine(dir, "stubs", "SqlServer", "appsettings.json"))
             dir = Path.GetDirectoryName(dir.TrimEnd(Path.DirectorySeparatorChar))
@@ -18,4 +36,4 @@ Public NotInheritable Class TestDb
         Dim login As Match = Regex.Match(json, """Logins""\s*:\s*\{\s*""([^""]*)""\s*:\s*""([^""]*)""")
         Return "Server=127.0.0.1," & port & ";Database=" & db & ";User ID=" & login.Groups(1).Value & ";Password=" & login.Groups(2).Value
     End Function
-End Class
+End Module

@@ -1,19 +1,6 @@
-Imports System.Data.SqlClient
 Imports Xunit
 
 Public Class ArchivoRepDatTests
-
-    Private Shared Function Ejecutar(sSql As String, ParamArray valores() As Object) As Object
-        Using cn As New SqlConnection(TestDb.ConnectionString)
-            cn.Open()
-            Using cmd As New SqlCommand(sSql, cn)
-                For i As Integer = 0 To valores.Length - 1
-                    cmd.Parameters.AddWithValue("@p" & i, valores(i))
-                Next
-                Return cmd.ExecuteScalar()
-            End Using
-        End Using
-    End Function
 
     ' Company settings that Initialize_AuxArchivoDat reads before the first report.
     Private Shared Sub CargarConfiguracion(sEmpresa As String)

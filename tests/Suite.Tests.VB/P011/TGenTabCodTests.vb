@@ -1,20 +1,7 @@
-Imports System.Data.SqlClient
 Imports Xunit
 Imports DraviFen.Comunes
 
 Public Class TGenTabCodTests
-
-    Private Shared Sub Ejecutar(sSql As String, ParamArray valores() As Object)
-        Using cn As New SqlConnection(TestDb.ConnectionString)
-            cn.Open()
-            Using cmd As New SqlCommand(sSql, cn)
-                For i As Integer = 0 To valores.Length - 1
-                    cmd.Parameters.AddWithValue("@p" & i, valores(i))
-                Next
-                cmd.ExecuteNonQuery()
-            End Using
-        End Using
-    End Sub
 
     <Fact>
     Public Sub Read_trae_los_codigos_del_tipo_con_valor1_distinto_de_cero_en_orden_de_valor1()

@@ -1,20 +1,7 @@
-Imports System.Data.SqlClient
 Imports Xunit
 Imports DraviFen.Comercial
 
 Public Class TTipoDocumentoTests
-
-    Private Shared Function Ejecutar(sSql As String, ParamArray valores() As Object) As Object
-        Using cn As New SqlConnection(TestDb.ConnectionString)
-            cn.Open()
-            Using cmd As New SqlCommand(sSql, cn)
-                For i As Integer = 0 To valores.Length - 1
-                    cmd.Parameters.AddWithValue("@p" & i, valores(i))
-                Next
-                Return cmd.ExecuteScalar()
-            End Using
-        End Using
-    End Function
 
     <Fact>
     Public Sub NewNumero_reserva_el_siguiente_correlativo_libre_y_le_da_el_formato_del_tipo()

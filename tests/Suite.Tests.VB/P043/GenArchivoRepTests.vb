@@ -1,4 +1,3 @@
-Imports System.Data.SqlClient
 Imports System.Globalization
 Imports System.IO
 Imports System.Threading
@@ -14,18 +13,6 @@ Public Class GenArchivoRepTests
     Private Const Empresa As String = "T043"
     Private ReadOnly culturaPrevia As CultureInfo = Thread.CurrentThread.CurrentCulture
     Private ReadOnly carpeta As String = Path.Combine(Path.GetTempPath(), "P043_" & Guid.NewGuid().ToString("N"))
-
-    Private Shared Sub Ejecutar(sSql As String, ParamArray valores() As Object)
-        Using cn As New SqlConnection(TestDb.ConnectionString)
-            cn.Open()
-            Using cmd As New SqlCommand(sSql, cn)
-                For i As Integer = 0 To valores.Length - 1
-                    cmd.Parameters.AddWithValue("@p" & i, valores(i))
-                Next
-                cmd.ExecuteNonQuery()
-            End Using
-        End Using
-    End Sub
 
     Private Shared Sub Borrar()
         For Each tabla As String In {"gen_tabcod", "tipodocumento", "TipoDocumentoFormula", "ctacte", "producto", "documento", "documentod", "documentov"}

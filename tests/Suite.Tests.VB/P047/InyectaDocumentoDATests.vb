@@ -1,19 +1,6 @@
-Imports System.Data.SqlClient
 Imports Xunit
 
 Public Class InyectaDocumentoDATests
-
-    Private Shared Sub Ejecutar(sSql As String, ParamArray valores() As Object)
-        Using cn As New SqlConnection(TestDb.ConnectionString)
-            cn.Open()
-            Using cmd As New SqlCommand(sSql, cn)
-                For i As Integer = 0 To valores.Length - 1
-                    cmd.Parameters.AddWithValue("@p" & i, valores(i))
-                Next
-                cmd.ExecuteNonQuery()
-            End Using
-        End Using
-    End Sub
 
     <Fact>
     Public Sub Los_tipos_de_documento_se_validan_y_se_ofrecen_segun_los_permisos_del_usuario()
