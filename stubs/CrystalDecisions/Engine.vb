@@ -136,10 +136,11 @@ Namespace CrystalDecisions.CrystalReports.Engine
             lineas.Add("")
             If Datos IsNot Nothing Then
                 Dim ancho(Datos.Columns.Count - 1) As Integer
+                Dim formatos As String() = Datos.Columns.Cast(Of DataColumn).Select(Function(c) Formato(c.ColumnName)).ToArray()
                 Dim filas As New List(Of String())
                 filas.Add(Datos.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName).ToArray())
                 For Each r As DataRow In Datos.Rows
-                    filas.Add(Datos.Columns.Cast(Of DataColumn).Select(Function(c) Texto(r(c), Formato(c.ColumnName))).ToArray())
+                    filas.Add(Datos.Columns.Cast(Of DataColumn).Select(Function(c) Texto(r(c), formatos(c.Ordinal))).ToArray())
                 Next
                 For Each f As String() In filas
                     For c As Integer = 0 To f.Length - 1

@@ -425,7 +425,6 @@ sealed class Engine : IDisposable
     {
         string name = t[2].Text;
         if (t.Count > 4 && t[3].Is(".")) name = t[4].Text;
-        Exec("CREATE TABLE IF NOT EXISTS __procs (name TEXT PRIMARY KEY COLLATE NOCASE, body TEXT)");
         using var c = Conn.CreateCommand();
         c.CommandText = "INSERT OR REPLACE INTO __procs (name, body) VALUES (@n, @b)";
         c.Parameters.AddWithValue("@n", name);
@@ -444,7 +443,6 @@ sealed class Engine : IDisposable
 
     string ProcText(string name)
     {
-        Exec("CREATE TABLE IF NOT EXISTS __procs (name TEXT PRIMARY KEY COLLATE NOCASE, body TEXT)");
         using var c = Conn.CreateCommand();
         c.CommandText = "SELECT body FROM __procs WHERE name = @n";
         c.Parameters.AddWithValue("@n", name);
@@ -709,7 +707,7 @@ sealed class Engine : IDisposable
             if (name.Text.StartsWith("#") && !name.Text.StartsWith("##")) u.Add(new Tok(K.Word, "TEMP"));
             u.AddRange(new[] { new Tok(K.Word, "TABLE"), name, new(K.Word, "AS") });
             u.AddRange(t.Take(into)); u.AddRange(t.Skip(into + 2));
-            Run(TSql.ToSqlite(Prepare(u)), sc, out _);
+            Query(u, sc);
             long n = Convert.ToInt64(Scalar(new List<Tok> { new(K.Word, "SELECT"), new(K.Word, "COUNT"), new(K.Op, "("), new(K.Op, "*"), new(K.Op, ")"), new(K.Word, "FROM"), name }, sc));
             rowCount = n;
             if (!NoCount) Out?.Done(0xC1, n);

@@ -12,6 +12,23 @@ static class Functions
 
     public static string FormatDate(DateTime d) => d.ToString("yyyy-MM-dd HH:mm:ss.fff", Inv);
 
+    static readonly string[] IsoFormats = { "yyyy-MM-dd HH:mm:ss.FFFFFFF", "yyyy-MM-dd HH:mm:ss", "yyyy-MM-dd HH:mm", "yyyy-MM-dd", "yyyy-MM-ddTHH:mm:ss.FFFFFFF",
+        "yyyy-MM-ddTHH:mm:ss", "yyyyMMdd", "yyyyMMdd HH:mm:ss", "yyyyMMdd HH:mm:ss.FFF", "HH:mm:ss", "HH:mm", "HH:mm:ss.FFF", "yyyy/MM/dd", "yyyy/MM/dd HH:mm:ss" };
+    static readonly string[] DmyFormats = DayMonthFormats("d/M/yyyy"), MdyFormats = DayMonthFormats("M/d/yyyy");
+
+    // The forms of a day-month date with each separator and time, four- or two-digit year.
+    static string[] DayMonthFormats(string f)
+    {
+        var fmts = new List<string>();
+        foreach (var sep in new[] { "/", "-", "." })
+            foreach (var tail in new[] { "", " H:mm:ss", " H:mm", " H:mm:ss.FFF", " h:mm:ss tt", " h:mmtt" })
+            {
+                fmts.Add(f.Replace("/", sep) + tail);
+                fmts.Add(f.Replace("/", sep).Replace("yyyy", "yy") + tail);
+            }
+        return fmts.ToArray();
+    }
+
     public static bool TryDate(object v, out DateTime d, int style = 0)
     {
         d = default;
@@ -25,9 +42,7 @@ static class Functions
         if (v is not string s) return false;
         s = s.Trim();
         if (s.Length < 5) return false;
-        string[] iso = { "yyyy-MM-dd HH:mm:ss.FFFFFFF", "yyyy-MM-dd HH:mm:ss", "yyyy-MM-dd HH:mm", "yyyy-MM-dd", "yyyy-MM-ddTHH:mm:ss.FFFFFFF",
-            "yyyy-MM-ddTHH:mm:ss", "yyyyMMdd", "yyyyMMdd HH:mm:ss", "yyyyMMdd HH:mm:ss.FFF", "HH:mm:ss", "HH:mm", "HH:mm:ss.FFF", "yyyy/MM/dd", "yyyy/MM/dd HH:mm:ss" };
-        if (DateTime.TryParseExact(s, iso, Inv, DateTimeStyles.NoCurrentDateDefault, out d))
+        if (DateTime.TryParseExact(s, IsoFormats, Inv, DateTimeStyles.NoCurrentDateDefault, out d))
         {
             if (d.Year == 1) d = new DateTime(1900, 1, 1) + d.TimeOfDay;
             return true;
@@ -35,15 +50,7 @@ static class Functions
         // a one-digit year is a two-digit one: '1/1/1' is 2001-01-01
         if (System.Text.RegularExpressions.Regex.IsMatch(s, @"^\d{1,2}[/.-]\d{1,2}[/.-]\d(\s|$)")) s = s.Insert(s.LastIndexOfAny(new[] { '/', '.', '-' }) + 1, "0");
         bool mdy = style is 101 or 110 || (style == 0 && DateOrder == "mdy");
-        string f = mdy ? "M/d/yyyy" : "d/M/yyyy";
-        var fmts = new List<string>();
-        foreach (var sep in new[] { "/", "-", "." })
-            foreach (var tail in new[] { "", " H:mm:ss", " H:mm", " H:mm:ss.FFF", " h:mm:ss tt", " h:mmtt" })
-            {
-                fmts.Add(f.Replace("/", sep) + tail);
-                fmts.Add(f.Replace("/", sep).Replace("yyyy", "yy") + tail);
-            }
-        if (DateTime.TryParseExact(s, fmts.ToArray(), Inv, DateTimeStyles.AllowWhiteSpaces, out d)) return true;
+        if (DateTime.TryParseExact(s, mdy ? MdyFormats : DmyFormats, Inv, DateTimeStyles.AllowWhiteSpaces, out d)) return true;
         return DateTime.TryParseExact(s, new[] { "MMM d yyyy h:mmtt", "MMM d yyyy", "MMM d yyyy  h:mmtt" }, Inv, DateTimeStyles.AllowWhiteSpaces, out d);
     }
 

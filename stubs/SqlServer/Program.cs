@@ -88,7 +88,8 @@ static class Program
         Console.WriteLine($"Building the database from {Engine.DbDir}");
         using (var c = e.Conn.CreateCommand())
         {
-            c.CommandText = "PRAGMA journal_mode = WAL; CREATE TABLE IF NOT EXISTS __procs (name TEXT PRIMARY KEY COLLATE NOCASE, body TEXT);" +
+            // __procs itself is made by Engine.Open
+            c.CommandText = "PRAGMA journal_mode = WAL; " +
                 "CREATE VIEW IF NOT EXISTS sysobjects AS SELECT name, 'U' AS xtype, 'U' AS type FROM sqlite_master WHERE type = 'table' " +
                 "UNION ALL SELECT name, 'V', 'V' FROM sqlite_master WHERE type = 'view' UNION ALL SELECT name, 'P', 'P' FROM __procs;";
             c.ExecuteNonQuery();

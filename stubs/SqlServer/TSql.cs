@@ -478,28 +478,17 @@ static class TSql
             if (e < 0) { k++; continue; }
             if (e >= end || !(t[e].Is("+") || t[e].Is("-"))) { k = e; continue; }
             // chain of terms joined by + / -
-            var acc = t.GetRange(k, e - k); bool hasPlus = false; int p = e;
+            // a plain subtraction goes through tsql_sub too, for dates
+            var acc = t.GetRange(k, e - k); int p = e;
             while (p < end && (t[p].Is("+") || t[p].Is("-")))
             {
                 int q = Term(t, p + 1, end);
                 if (q < 0) break;
-                var rhs = t.GetRange(p + 1, q - p - 1);
-                if (t[p].Is("+"))
-                {
-                    hasPlus = true;
-                    var nacc = new List<Tok> { new(K.Word, "tsql_add"), new(K.Op, "(") };
-                    nacc.AddRange(acc); nacc.Add(new Tok(K.Op, ",")); nacc.AddRange(rhs); nacc.Add(new Tok(K.Op, ")"));
-                    acc = nacc;
-                }
-                else
-                {
-                    var nacc = new List<Tok> { new(K.Word, "tsql_sub"), new(K.Op, "(") };
-                    nacc.AddRange(acc); nacc.Add(new Tok(K.Op, ",")); nacc.AddRange(rhs); nacc.Add(new Tok(K.Op, ")"));
-                    acc = nacc;
-                }
+                var nacc = new List<Tok> { new(K.Word, t[p].Is("+") ? "tsql_add" : "tsql_sub"), new(K.Op, "(") };
+                nacc.AddRange(acc); nacc.Add(new Tok(K.Op, ",")); nacc.AddRange(t.GetRange(p + 1, q - p - 1)); nacc.Add(new Tok(K.Op, ")"));
+                acc = nacc;
                 p = q;
             }
-            if (!hasPlus && acc.Count > 0 && acc[0].Text == "tsql_sub") { /* plain subtraction: still through tsql_sub for dates */ }
             t.RemoveRange(k, p - k); t.InsertRange(k, acc);
             end += acc.Count - (p - k);
             k += acc.Count;
