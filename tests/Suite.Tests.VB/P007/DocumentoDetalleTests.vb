@@ -83,6 +83,43 @@ Public Class DocumentoDetalleTests
     End Sub
 
     <Fact>
+    Public Sub El_analisis_de_margen_quita_el_impuesto_incluido_y_no_cuenta_dos_veces_lo_devuelto()
+        ' A tax-included invoice (IGV 18 % on slot 1), a credit note, and the sales return that moves
+        ' the credit note's goods (its associated type).
+        Ejecutar("INSERT INTO producto (Empresa, Producto, Glosa, TipoProducto, Vigente, Unidad, Decimales, Factor1) VALUES ('01', 'PMARGEN', 'Margen', 'PRODUCTO', 'S', 'UN', 0, 1)")
+        Ejecutar("INSERT INTO tipodocumento (Empresa, TipoDocto, Sistema, Clase, FactorMonto, FactorInventario, ImptoIncluido, DoctoFiscal, TipoDoctoAsociado) VALUES " &
+                 "('01', 'FACTURA MARGEN', 'Ventas', 'Factura (v)', 1, -1, 'S', 'S', ''), ('01', 'NCR MARGEN', 'Ventas', 'NCR (v)', -1, 1, 'N', 'S', ''), " &
+                 "('01', 'DEVOL MARGEN', 'Ventas', 'Devolucion (v)', 0, 1, 'N', 'N', 'NCR MARGEN')")
+        Ejecutar("INSERT INTO TipoDocumentoSeg (Empresa, TipoDocto, Usr, Permisos) SELECT Empresa, TipoDocto, '*', 'r' FROM tipodocumento WHERE TipoDocto LIKE '% MARGEN'")
+        For Each doc As Object() In {New Object() {"FACTURA MARGEN", 10, 1180, 1000, 950}, New Object() {"NCR MARGEN", 2, 200, 200, 200}, New Object() {"DEVOL MARGEN", 2, 200, 200, 200}}
+            Ejecutar("INSERT INTO documento (Empresa, TipoDocto, Numero, Correlativo, Fecha, IdCtaCte, TipoCtaCte, Moneda, Vigencia) VALUES ('01', @p0, '1', 1, '2025-07-15', 'C001', 'CLIENTE', 'PESO', 'S')", doc(0))
+            Ejecutar("INSERT INTO documentod (Empresa, TipoDocto, Correlativo, Secuencia, Linea, Producto, Cantidad, Precio, PrecioAjustado, SubTotal, Neto, Total, Costo, Cup, Fecha) " &
+                     "VALUES ('01', @p0, 1, 1, 1, 'PMARGEN', @p1, 100, 100, @p2, @p3, @p4, 60, 60, '2025-07-15')", doc)
+        Next
+
+        Dim t As DBTable = Iniciar()
+        Assert.True(t.DBInitialize())
+        t.reportName = "Analisis Margen"
+        t.Leer_Rpt(t.reportName)
+        t.FechaIni = New Date(2025, 7, 1)
+        t.FechaFin = New Date(2025, 7, 31)
+        t.ProdIni = "PMARGEN"
+        t.ProdFin = "PMARGEN"
+        t.Vigencia = ""
+        Dim proceso As Task(Of Long) = Task.Run(Function() t.CR_ProcessReport())
+        Assert.True(proceso.Wait(TimeSpan.FromMinutes(2)), "CR_ProcessReport no terminó: espera en un mensaje")
+        Assert.Equal(0L, proceso.Result)
+
+        Dim visor As New CrystalReportViewer With {.ReportSource = t.Report}
+        Dim filas As DataRow() = CType(visor.Controls.OfType(Of DataGridView)().First().DataSource, DataTable).Rows.Cast(Of DataRow)().ToArray()
+        ' The invoice's global discount is its total less its subtotal without the 18 %: 950 - 1000.
+        Assert.Equal(-50D, filas.Sum(Function(r) CDec(r("descuentoGlobal"))))
+        ' Ten sold, two back through the return only: the credit note adds no quantity or cost.
+        Assert.Equal(8D, filas.Sum(Function(r) CDec(r("cantidad"))))
+        Assert.Equal(480D, filas.Sum(Function(r) CDec(r("costo_margen"))))
+    End Sub
+
+    <Fact>
     Public Sub Las_etiquetas_del_comentario_se_leen_por_clave_tras_punto_y_coma()
         Dim t As New DBTable
         Assert.Equal("cli", t.GetTextElementIi("etiproducto=prod;eticliente=cli", "eticliente"))
