@@ -88,8 +88,8 @@ Public Class DocumentoDetalleTests
         ' the credit note's goods (its associated type).
         Ejecutar("INSERT INTO producto (Empresa, Producto, Glosa, TipoProducto, Vigente, Unidad, Decimales, Factor1) VALUES ('01', 'PMARGEN', 'Margen', 'PRODUCTO', 'S', 'UN', 0, 1)")
         Ejecutar("INSERT INTO tipodocumento (Empresa, TipoDocto, Sistema, Clase, FactorMonto, FactorInventario, ImptoIncluido, DoctoFiscal, TipoDoctoAsociado) VALUES " &
-                 "('01', 'FACTURA MARGEN', 'Ventas', 'Factura (v)', 1, -1, 'S', 'S', ''), ('01', 'NCR MARGEN', 'Ventas', 'NCR (v)', -1, 1, 'N', 'S', ''), " &
-                 "('01', 'DEVOL MARGEN', 'Ventas', 'Devolucion (v)', 0, 1, 'N', 'N', 'NCR MARGEN')")
+                 "('01', 'FACTURA MARGEN', 'VENTAS', 'Factura (v)', 1, -1, 'S', 'S', ''), ('01', 'NCR MARGEN', 'VENTAS', 'NCR (v)', -1, 1, 'N', 'S', ''), " &
+                 "('01', 'DEVOL MARGEN', 'VENTAS', 'Devolucion (v)', 0, 1, 'N', 'N', 'NCR MARGEN')")
         Ejecutar("INSERT INTO TipoDocumentoSeg (Empresa, TipoDocto, Usr, Permisos) SELECT Empresa, TipoDocto, '*', 'r' FROM tipodocumento WHERE TipoDocto LIKE '% MARGEN'")
         For Each doc As Object() In {New Object() {"FACTURA MARGEN", 10, 1180, 1000, 950}, New Object() {"NCR MARGEN", 2, 200, 200, 200}, New Object() {"DEVOL MARGEN", 2, 200, 200, 200}}
             Ejecutar("INSERT INTO documento (Empresa, TipoDocto, Numero, Correlativo, Fecha, IdCtaCte, TipoCtaCte, Moneda, Vigencia) VALUES ('01', @p0, '1', 1, '2025-07-15', 'C001', 'CLIENTE', 'PESO', 'S')", doc(0))
