@@ -34,6 +34,18 @@ Public Class DocumentoDetalleTests
         Return t
     End Function
 
+    ''' <summary>
+    ''' Runs the report as Vista previa does and returns the rows its viewer shows. Without rows the
+    ''' program answers with a message box, which would wait for a click.
+    ''' </summary>
+    Private Shared Function FilasDelInforme(t As DBTable) As DataTable
+        Dim proceso As Task(Of Long) = Task.Run(Function() t.CR_ProcessReport())
+        Assert.True(proceso.Wait(TimeSpan.FromMinutes(2)), "CR_ProcessReport no terminó: espera en un mensaje")
+        Assert.Equal(0L, proceso.Result)
+        Dim visor As New CrystalReportViewer With {.ReportSource = t.Report}
+        Return CType(visor.Controls.OfType(Of DataGridView)().First().DataSource, DataTable)
+    End Function
+
     <Fact>
     Public Sub El_informe_de_foliacion_trae_los_documentos_de_compra_de_la_clase_y_las_fechas()
         Dim t As DBTable = Iniciar()
@@ -46,13 +58,7 @@ Public Class DocumentoDetalleTests
         t.ClaseFol = "FOLIO COMPRAS"
         t.Vigencia = ""
 
-        ' Without rows the program answers with a message box, which would wait for a click.
-        Dim proceso As Task(Of Long) = Task.Run(Function() t.CR_ProcessReport())
-        Assert.True(proceso.Wait(TimeSpan.FromMinutes(2)), "CR_ProcessReport no terminó: espera en un mensaje")
-        Assert.Equal(0L, proceso.Result)
-
-        Dim visor As New CrystalReportViewer With {.ReportSource = t.Report}
-        Dim filas As DataTable = CType(visor.Controls.OfType(Of DataGridView)().First().DataSource, DataTable)
+        Dim filas As DataTable = FilasDelInforme(t)
         ' db/data.sql holds purchase documents of other parts too: all are of the class, one is 007's.
         Assert.NotEmpty(filas.Rows)
         Assert.All(filas.Rows.Cast(Of DataRow)(), Sub(r) Assert.Equal("FOLIO COMPRAS", r("folioclase").ToString()))
@@ -68,12 +74,7 @@ Public Class DocumentoDetalleTests
         t.Periodof = "202612"
         t.Vigencia = ""
 
-        Dim proceso As Task(Of Long) = Task.Run(Function() t.CR_ProcessReport())
-        Assert.True(proceso.Wait(TimeSpan.FromMinutes(2)), "CR_ProcessReport no terminó: espera en un mensaje")
-        Assert.Equal(0L, proceso.Result)
-
-        Dim visor As New CrystalReportViewer With {.ReportSource = t.Report}
-        Dim filas As DataTable = CType(visor.Controls.OfType(Of DataGridView)().First().DataSource, DataTable)
+        Dim filas As DataTable = FilasDelInforme(t)
         ' The inventory count of db/data.sql, dated 30-04-2026: its month through { fn MONTH(...) }, and
         ' no origin document for the subquery that compares with max() over the group.
         Dim toma As DataRow = filas.Rows.Cast(Of DataRow)().Single(Function(r) r("TipoDocto").ToString() = "TOMA INVENTARIO")
@@ -106,12 +107,7 @@ Public Class DocumentoDetalleTests
         t.ProdIni = "PMARGEN"
         t.ProdFin = "PMARGEN"
         t.Vigencia = ""
-        Dim proceso As Task(Of Long) = Task.Run(Function() t.CR_ProcessReport())
-        Assert.True(proceso.Wait(TimeSpan.FromMinutes(2)), "CR_ProcessReport no terminó: espera en un mensaje")
-        Assert.Equal(0L, proceso.Result)
-
-        Dim visor As New CrystalReportViewer With {.ReportSource = t.Report}
-        Dim filas As DataRow() = CType(visor.Controls.OfType(Of DataGridView)().First().DataSource, DataTable).Rows.Cast(Of DataRow)().ToArray()
+        Dim filas As DataRow() = FilasDelInforme(t).Rows.Cast(Of DataRow)().ToArray()
         ' The invoice's global discount is its total less its subtotal without the 18 %: 950 - 1000.
         Assert.Equal(-50D, filas.Sum(Function(r) CDec(r("descuentoGlobal"))))
         ' Ten sold, two back through the return only: the credit note adds no quantity or cost.
