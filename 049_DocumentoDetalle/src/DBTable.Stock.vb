@@ -28,7 +28,8 @@ Partial Public Class DBTable
     End Property
 
     ''' <summary>
-    ''' The values are the constants that FrmMain hands Control2Table (2 to 6, 9 and 10).
+    ''' The values are the constants that FrmMain hands Control2Table (2 to 6, 9 and 10); fhc_Vigencia
+    ''' is read by nothing of 049's, but 007's linked DBTable.vb (ListValue) names it.
     ''' </summary>
     Public Enum fhc_Columns
 

@@ -1,6 +1,6 @@
 ' Test helper: the connection string of the database stand-in (stubs/SqlServer), read from its
 ' appsettings.json (port, first SQL login, database), always on this machine's loopback address,
-' and Ejecutar, which runs one statement on it.
+' Ejecutar, which runs one statement on it, and FirmarCon, which signs in through the Flex32 stand-in.
 Imports System.Data.SqlClient
 Imports System.IO
 Imports System.Text.RegularExpressions
@@ -23,6 +23,25 @@ Public Module TestDb
             End Using
         End Using
     End Function
+
+    ''' <summary>
+    ''' Runs oJob signed in through the Flex32 stand-in, pointed (FLEX32_INI) at a settings file that
+    ''' names company sEmpresa, user sUsuario and this database on server sServidor.
+    ''' </summary>
+    Public Sub FirmarCon(sEmpresa As String, sUsuario As String, sServidor As String, oJob As Action)
+        Dim oCnn As New SqlConnectionStringBuilder(ConnectionString)
+        Dim sIni As String = Path.GetTempFileName()
+        File.WriteAllLines(sIni, {"Empresa=" & sEmpresa, "Usuario=" & sUsuario, "NombreEmpresa=Empresa " & sEmpresa, "TipoBD=SQLSERVER",
+                                  "NivelAuditoria=1", "Servidor=" & sServidor, "UsuarioBD=" & oCnn.UserID, "PasswordBD=" & oCnn.Password,
+                                  "BaseDatos=" & oCnn.InitialCatalog, "BaseDatosSeguridad=" & oCnn.InitialCatalog})
+        Environment.SetEnvironmentVariable("FLEX32_INI", sIni)
+        Try
+            oJob()
+        Finally
+            Environment.SetEnvironmentVariable("FLEX32_INI", Nothing)
+            File.Delete(sIni)
+        End Try
+    End Sub
 
     Private Function Build() As String
         Dim dir As String = AppDomain.CurrentDomain.BaseDirectory

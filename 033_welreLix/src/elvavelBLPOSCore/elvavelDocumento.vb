@@ -240,6 +240,12 @@ Partial Public Class elvavelDocumento
     Private pAnalisis58 As String
     Private pAnalisis59 As String
     Private pAnalisis60 As String
+    ''' <summary>
+    ''' Every String field here starts as Nothing, not as an empty string, and the setters accept
+    ''' any value, including Nothing, with no check on length or content. The Visual Basic =
+    ''' operator treats Nothing and "" as equal, but calling a member such as Trim or Length on an
+    ''' unset value throws NullReferenceException.
+    ''' </summary>
     Private pBAnalisis1 As String
     Private pBAnalisis2 As String
     Private pBAnalisis3 As String
@@ -366,6 +372,10 @@ Partial Public Class elvavelDocumento
     Private pConexionGL As SqlClient.SqlConnection
     Private pBNuevo As Boolean
     Private pEsSap As Boolean
+    ''' <summary>
+    ''' Company code for the ERP link; stored exactly as given, with no trimming or format check,
+    ''' and Nothing until assigned.
+    ''' </summary>
     Private pEmpresaSap As String
     ''' <summary>
     ''' These collections and tables are created with the object, so they are not Nothing unless a
@@ -471,8 +481,17 @@ Partial Public Class elvavelDocumento
     Private pSave_Analisis56 As String
     Private pSave_Analisis57 As String
     Private pSave_Analisis58 As String
+    ''' <summary>
+    ''' These two fields are separate from pBAnalisis59 and pBAnalisis60; no code here copies
+    ''' between them, so setting BAnalisis59 leaves Save_Analisis59 unchanged and the other way
+    ''' round.
+    ''' </summary>
     Private pSave_Analisis59 As String
     Private pSave_Analisis60 As String
+    ''' <summary>
+    ''' Thirty attachment classification values under the same rules as the analysis fields: Nothing
+    ''' until set and no validation on assignment.
+    ''' </summary>
     Private psave_AdjuntoCla1 As String
     Private psave_AdjuntoCla2 As String
     Private psave_AdjuntoCla3 As String

@@ -61,29 +61,6 @@ Partial Public Class elvavelDocumento
 #End Region
 
 
-    ''' <summary>
-    ''' Every String field here starts as Nothing, not as an empty string, and the setters accept
-    ''' any value, including Nothing, with no check on length or content. The Visual Basic =
-    ''' operator treats Nothing and "" as equal, but calling a member such as Trim or Length on an
-    ''' unset value throws NullReferenceException.
-    ''' </summary>
-    
-    ''' <summary>
-    ''' Company code for the ERP link; stored exactly as given, with no trimming or format check,
-    ''' and Nothing until assigned.
-    ''' </summary>
-
-    ''' <summary>
-    ''' These two fields are separate from pBAnalisis59 and pBAnalisis60; no code here copies
-    ''' between them, so setting BAnalisis59 leaves Save_Analisis59 unchanged and the other way
-    ''' round.
-    ''' </summary>
-
-    ''' <summary>
-    ''' Thirty attachment classification values under the same rules as the analysis fields: Nothing
-    ''' until set and no validation on assignment.
-    ''' </summary>
-
     Public Property Save_Analisis59 As String Implements brimeMex.brimeMex.Idocumento.Save_Analisis59
         Get
             Return pSave_Analisis59

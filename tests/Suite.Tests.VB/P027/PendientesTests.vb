@@ -9,27 +9,20 @@ Imports welreLix
 Public Class PendientesTests
     Private Const Emp As String = "T27"
 
-    Private Shared Sub Ejecutar(cn As SqlConnection, sql As String)
-        Using cmd As New SqlCommand(sql, cn)
-            cmd.Parameters.AddWithValue("@e", Emp)
-            cmd.ExecuteNonQuery()
-        End Using
-    End Sub
-
     ' Order 1 has 2 of 5 units delivered, order 2 all of them; type NV is open to every user and
     ' type RE only to another one.
     Private Shared Function Preparar(cn As SqlConnection) As elvavelComercial
         For Each t In {"DocumentoD", "Documento", "TipoDocumento", "TipoDocumentoSeg", "CtaCte"}
-            Ejecutar(cn, "DELETE FROM " & t & " WHERE Empresa = @e")
+            Ejecutar("DELETE FROM " & t & " WHERE Empresa = @p0", Emp)
         Next
-        Ejecutar(cn, "INSERT INTO TipoDocumento (Empresa, TipoDocto, Cliente, Proveedor, Emision) VALUES (@e, 'NV', 'S', 'N', 'N'), (@e, 'RE', 'S', 'N', 'N')")
-        Ejecutar(cn, "INSERT INTO TipoDocumentoSeg (Empresa, TipoDocto, Usr) VALUES (@e, 'NV', '*'), (@e, 'RE', 'otro')")
-        Ejecutar(cn, "INSERT INTO CtaCte (Empresa, CtaCte, TipoCtaCte, CodLegal, RazonSocial, AgruparDoctoSig) VALUES (@e, 'C1', 'CLIENTE', '11111111-1', 'Cliente Uno', 'N')")
-        Ejecutar(cn, "INSERT INTO Documento (Empresa, TipoDocto, Correlativo, Numero, CtaCte, IdCtaCte, Fecha, FechaVcto, Total, Aprobacion, Vigencia, Emitido) VALUES " &
-                     "(@e, 'NV', 1, '101', 'C1', 'C1', '2024-03-05', '2024-04-04', 100, 'S', 'S', 'N'), (@e, 'NV', 2, '102', 'C1', 'C1', '2024-03-05', '2024-04-04', 100, 'S', 'S', 'N'), " &
-                     "(@e, 'RE', 1, '201', 'C1', 'C1', '2024-03-05', '2024-04-04', 100, 'S', 'S', 'N')")
-        Ejecutar(cn, "INSERT INTO DocumentoD (Empresa, TipoDocto, Correlativo, Secuencia, Cantidad, CantidadAsignada, SubTotal, MontoAsignado) VALUES " &
-                     "(@e, 'NV', 1, 1, 5, 2, 100, 0), (@e, 'NV', 2, 1, 5, 5, 100, 0), (@e, 'RE', 1, 1, 5, 0, 100, 0)")
+        Ejecutar("INSERT INTO TipoDocumento (Empresa, TipoDocto, Cliente, Proveedor, Emision) VALUES (@p0, 'NV', 'S', 'N', 'N'), (@p0, 'RE', 'S', 'N', 'N')", Emp)
+        Ejecutar("INSERT INTO TipoDocumentoSeg (Empresa, TipoDocto, Usr) VALUES (@p0, 'NV', '*'), (@p0, 'RE', 'otro')", Emp)
+        Ejecutar("INSERT INTO CtaCte (Empresa, CtaCte, TipoCtaCte, CodLegal, RazonSocial, AgruparDoctoSig) VALUES (@p0, 'C1', 'CLIENTE', '11111111-1', 'Cliente Uno', 'N')", Emp)
+        Ejecutar("INSERT INTO Documento (Empresa, TipoDocto, Correlativo, Numero, CtaCte, IdCtaCte, Fecha, FechaVcto, Total, Aprobacion, Vigencia, Emitido) VALUES " &
+                     "(@p0, 'NV', 1, '101', 'C1', 'C1', '2024-03-05', '2024-04-04', 100, 'S', 'S', 'N'), (@p0, 'NV', 2, '102', 'C1', 'C1', '2024-03-05', '2024-04-04', 100, 'S', 'S', 'N'), " &
+                     "(@p0, 'RE', 1, '201', 'C1', 'C1', '2024-03-05', '2024-04-04', 100, 'S', 'S', 'N')", Emp)
+        Ejecutar("INSERT INTO DocumentoD (Empresa, TipoDocto, Correlativo, Secuencia, Cantidad, CantidadAsignada, SubTotal, MontoAsignado) VALUES " &
+                     "(@p0, 'NV', 1, 1, 5, 2, 100, 0), (@p0, 'NV', 2, 1, 5, 5, 100, 0), (@p0, 'RE', 1, 1, 5, 0, 100, 0)", Emp)
         Dim com As New elvavelComercial
         com.Empresa = Emp
         com.ConexionGL = cn

@@ -1,5 +1,4 @@
 Imports System.Data.SqlClient
-Imports System.IO
 Imports Xunit
 
 ''' <summary>
@@ -8,24 +7,10 @@ Imports Xunit
 ''' </summary>
 Public Class ElvavelConexionTests
 
-    Private Shared Sub FirmarCon(ByVal sServidor As String, ByVal oJob As Action)
-        Dim oCnn As New SqlConnectionStringBuilder(TestDb.ConnectionString)
-        Dim sIni As String = Path.GetTempFileName()
-        File.WriteAllLines(sIni, {"Empresa=T38", "Usuario=ANA", "NombreEmpresa=Empresa T38", "Servidor=" & sServidor,
-                                  "UsuarioBD=" & oCnn.UserID, "PasswordBD=" & oCnn.Password, "BaseDatos=" & oCnn.InitialCatalog})
-        Environment.SetEnvironmentVariable("FLEX32_INI", sIni)
-        Try
-            oJob()
-        Finally
-            Environment.SetEnvironmentVariable("FLEX32_INI", Nothing)
-            File.Delete(sIni)
-        End Try
-    End Sub
-
     <Fact>
     Public Sub Logon_deja_la_empresa_el_usuario_y_una_conexion_SqlClient_que_abre()
         Dim oCnn As New SqlConnectionStringBuilder(TestDb.ConnectionString)
-        FirmarCon(oCnn.DataSource, Sub()
+        FirmarCon("T38", "ANA", oCnn.DataSource, Sub()
             Dim oLogin As New DraviFen.Servicios.ElvavelConexion
             Dim sMensaje As String = Nothing
 
@@ -44,7 +29,7 @@ Public Class ElvavelConexionTests
 
     <Fact>
     Public Sub Un_logon_rechazado_devuelve_Cancel_con_su_mensaje()
-        FirmarCon("", Sub()
+        FirmarCon("T38", "ANA", "", Sub()
             Dim sMensaje As String = Nothing
             Assert.Equal(CLng(DraviFen.Servicios.Results.Cancel), New DraviFen.Servicios.ElvavelConexion().Logon("COMERCIAL", "INYECTADOCUMENTO ", "7.12", sMensaje))
             Assert.Equal("Imposible establecer conexion con Raltaren ERP", sMensaje)

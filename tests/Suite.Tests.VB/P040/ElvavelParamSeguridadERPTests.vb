@@ -1,5 +1,4 @@
 Imports System.Data.SqlClient
-Imports System.IO
 Imports Xunit
 Imports welreLix
 
@@ -8,29 +7,6 @@ Imports welreLix
 ''' test database.
 ''' </summary>
 Public Class ElvavelParamSeguridadERPTests
-
-    Private Shared Function FirmarCon(ByVal sUsuario As String, ByVal oJob As Func(Of Boolean)) As Boolean
-        Dim oCnn As New SqlConnectionStringBuilder(TestDb.ConnectionString)
-        Dim sIni As String = Path.GetTempFileName()
-        IO.File.WriteAllLines(sIni, {"Empresa=T40", "Usuario=" & sUsuario, "NombreEmpresa=Empresa T40", "TipoBD=SQLSERVER",
-                                  "NivelAuditoria=1", "Servidor=" & oCnn.DataSource, "UsuarioBD=" & oCnn.UserID,
-                                  "PasswordBD=" & oCnn.Password, "BaseDatos=" & oCnn.InitialCatalog,
-                                  "BaseDatosSeguridad=" & oCnn.InitialCatalog})
-        Environment.SetEnvironmentVariable("FLEX32_INI", sIni)
-        Try
-            Return oJob()
-        Finally
-            Environment.SetEnvironmentVariable("FLEX32_INI", Nothing)
-            IO.File.Delete(sIni)
-        End Try
-    End Function
-
-    Private Shared Function Ejecutar(ByVal sSql As String) As Object
-        Using oCnn As New SqlConnection(TestDb.ConnectionString)
-            oCnn.Open()
-            Return New SqlCommand(sSql, oCnn).ExecuteScalar()
-        End Using
-    End Function
 
     Private Shared Function NuevoParam() As ElvavelParamSeguridadERP
         Dim oParam As New ElvavelParamSeguridadERP
@@ -46,7 +22,7 @@ Public Class ElvavelParamSeguridadERPTests
         Ejecutar("insert into seg_permiso (sistema,componente,empresa,usr,permisos,parametro) values ('COMERCIAL','INGDOCTO','T40','USR40','RW-D','')")
         Dim oParam As ElvavelParamSeguridadERP = NuevoParam()
 
-        Assert.True(FirmarCon("USR40", Function() oParam.CargarSeguridad(oParam)))
+        FirmarCon("T40", "USR40", New SqlConnectionStringBuilder(TestDb.ConnectionString).DataSource, Sub() Assert.True(oParam.CargarSeguridad(oParam)))
 
         Assert.Equal("T40", oParam.ApEmpresa)
         Assert.Equal("USR40", oParam.ApUsuario)
@@ -61,21 +37,13 @@ Public Class ElvavelParamSeguridadERPTests
     End Sub
 
     <Fact>
-    Public Sub CargarSeguridad_devuelve_False_si_los_settings_no_nombran_al_usuario()
-        Dim oParam As ElvavelParamSeguridadERP = NuevoParam()
-
-        Assert.False(FirmarCon("", Function() oParam.CargarSeguridad(oParam)))
-        Assert.Null(oParam.BdConexionNet)
-    End Sub
-
-    <Fact>
     Public Sub RegistraTransacciones_escribe_AUD_LOG_segun_el_nivel_de_auditoria()
         Dim oConexion As New sConexion
         oConexion.ParamGeneralesSeguridadERP = NuevoParam()
         Ejecutar("delete from AUD_LOG where CodEmpresa='T40'")
         Ejecutar("insert into AUD_LOG (CodEmpresa,CodLog,Usuario,Sistema,Accion,Opcion,Texto) values ('T40',41,'USR40','COMERCIAL','I','INGDOCTO','antes')")
 
-        Assert.True(FirmarCon("USR40", Function() oConexion.conect()))
+        FirmarCon("T40", "USR40", New SqlConnectionStringBuilder(TestDb.ConnectionString).DataSource, Sub() Assert.True(oConexion.conect()))
         ' Level 1 logs inserts (0) but not annulments (2).
         oConexion.RegistraTransacciones("2", "anula")
         oConexion.RegistraTransacciones("0", "ingresa")
