@@ -10,51 +10,37 @@ Imports welreLix.elvavelBLPOSCore
 Public Class DocumentoTests
     Private Const Emp As String = "T33D"
 
-    Private Shared Sub Ejecutar(cn As SqlConnection, sql As String)
-        Using cmd As New SqlCommand(sql, cn)
-            cmd.Parameters.AddWithValue("@e", Emp)
-            cmd.ExecuteNonQuery()
-        End Using
-    End Sub
-
-    Private Shared Function Leer(cn As SqlConnection, sql As String) As Object
-        Using cmd As New SqlCommand(sql, cn)
-            cmd.Parameters.AddWithValue("@e", Emp)
-            Return cmd.ExecuteScalar()
-        End Using
-    End Function
-
     Private Shared Sub Preparar(cn As SqlConnection)
         For Each t In {"DocumentoV", "DocumentoP", "DocumentoD", "Documento", "TipoDocumentoFormula", "TipoDocumentoRel", "TipoDocumentoProd", "TipoDocumentoSeg", "TipoDocumento", "Producto", "CtaCte", "gen_tabcod"}
-            Ejecutar(cn, "DELETE FROM " & t & " WHERE Empresa = @e")
+            Ejecutar("DELETE FROM " & t & " WHERE Empresa = @p0", Emp)
         Next
         For Each t In {"con_secaux", "con_enccom"}
-            Ejecutar(cn, "DELETE FROM " & t & " WHERE Empresa = @e")
+            Ejecutar("DELETE FROM " & t & " WHERE Empresa = @p0", Emp)
         Next
-        Ejecutar(cn, "INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion, Texto) VALUES (@e, 'CONFIG.EMPRESA', 'MONEDA', 'Moneda base', 'PESO'), (@e, 'CONFIG.CONTAB', 'BIMONEDA', 'Bimoneda', 'PESO'), " &
-                     "(@e, 'CONFIG.COMERCIAL', 'CTACTE.CLIENTE', 'Clientes', 'CLIENTE'), (@e, 'CONFIG.EMPRESA', 'RAZON', 'Razon social', 'Empresa T33')")
-        Ejecutar(cn, "INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion, Valor1) VALUES (@e, 'CONFIG.COMERCIAL', 'DECIMALES.CANTIDAD', 'Decimales de cantidad', 0)")
+        Ejecutar("INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion, Texto) VALUES (@p0, 'CONFIG.EMPRESA', 'MONEDA', 'Moneda base', 'PESO'), (@p0, 'CONFIG.CONTAB', 'BIMONEDA', 'Bimoneda', 'PESO'), " &
+                     "(@p0, 'CONFIG.COMERCIAL', 'CTACTE.CLIENTE', 'Clientes', 'CLIENTE'), (@p0, 'CONFIG.EMPRESA', 'RAZON', 'Razon social', 'Empresa T33')", Emp)
+        Ejecutar("INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion, Valor1) VALUES (@p0, 'CONFIG.COMERCIAL', 'DECIMALES.CANTIDAD', 'Decimales de cantidad', 0)", Emp)
         For i As Integer = 1 To 60
-            Ejecutar(cn, "INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Texto1) VALUES (@e, 'CONFIG.TABDOC', 'AnalisisE" & i & "', 'N')")
-            If i <= 30 Then Ejecutar(cn, "INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Texto1) VALUES (@e, 'CONFIG.TABDOC', 'Analisis" & i & "', 'N')")
+            Ejecutar("INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Texto1) VALUES (@p0, 'CONFIG.TABDOC', 'AnalisisE" & i & "', 'N')", Emp)
+            If i <= 30 Then Ejecutar("INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Texto1) VALUES (@p0, 'CONFIG.TABDOC', 'Analisis" & i & "', 'N')", Emp)
         Next
-        Ejecutar(cn, "INSERT INTO con_enccom (Empresa, Proceso, Fecha) VALUES (@e, 'APERTURA', '2024-01-01')")
-        Ejecutar(cn, "INSERT INTO con_secaux (Empresa, Tipo, Secuencia, Ind_Codigo_Valor, Titulo, Codigo_Valor) VALUES (@e, 'CLIENTE', 1, 'C', 'Cliente', 'CLIENTE')")
-        Ejecutar(cn, "INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion, Valor1, Valor2, Valor3) VALUES (@e, 'GEN_MONEDA', 'PESO', 'Peso', 1, 0, 0)")
-        Ejecutar(cn, "INSERT INTO TipoDocumento (Empresa, TipoDocto, Sistema, Clase, AsignaNumero, Vigente, TipoCtaCte, Cliente, FactorMonto, FactorInventario, FactorInvProyectado, FactorMontoProyectado, Aprobacion, Emision) VALUES " &
-                     "(@e, 'FV', 'VENTAS', 'Factura', 'S', 'S', 'CLIENTE', 'S', 1, 0, 0, 0, 'N', 'N'), (@e, 'NV', 'VENTAS', 'Nota de Venta', 'S', 'S', 'CLIENTE', 'S', 0, 0, 0, 0, 'N', 'N')")
-        Ejecutar(cn, "INSERT INTO TipoDocumentoRel (Empresa, TipoDoctoOrigen, TipoDoctoDestino) VALUES (@e, 'NV', 'FV')")
-        Ejecutar(cn, "INSERT INTO TipoDocumentoProd (Empresa, TipoDocto, TipoProducto) VALUES (@e, 'FV', 'PRODUCTO')")
-        Ejecutar(cn, "INSERT INTO TipoDocumentoSeg (Empresa, TipoDocto, Usr, Permisos) VALUES (@e, 'FV', '*', 'RWXD')")
-        Ejecutar(cn, "INSERT INTO TipoDocumentoFormula (Empresa, TipoDocto, Nombre, Orden, Visible, Porcentaje, Expresion, Titulo, FechaInicio, FechaFin, Cuenta, Factor, Validacion, ValidacionMsg, Prorrateo, Tipo, DistDescGlobal) " &
-                     "VALUES (@e, 'FV', 'IVA', 1, 1, 19, 'Base * 0.19', 'IVA', '2000-01-01', '2099-12-31', '', 1, '', '', 0, 'M', 0)")
-        Ejecutar(cn, "INSERT INTO CtaCte (Empresa, CtaCte, IdCtaCte, TipoCtaCte, CodLegal, RazonSocial, Vigencia) VALUES (@e, 'C1', 1, 'CLIENTE', '11111111-1', 'Cliente Uno', 'S')")
-        Ejecutar(cn, "INSERT INTO Producto (Empresa, Producto, Glosa, TipoProducto, Unidad, Decimales, Factor1) VALUES (@e, 'P1', 'Tornillo', 'PRODUCTO', 'UN', 0, 1)")
-        Ejecutar(cn, "INSERT INTO Documento (Empresa, TipoDocto, Correlativo, Numero, CtaCte, IdCtaCte, Fecha, FechaVcto, Moneda, Paridad, Neto, SubTotal, Total, Aprobacion, Vigencia, Emitido) VALUES " &
-                     "(@e, 'FV', 7, '1007', 'C1', 'C1', '2024-03-05', '2024-04-04', 'PESO', 1, 1000, 1000, 1190, 'S', 'S', 'N'), (@e, 'NV', 1, '501', 'C1', 'C1', '2024-03-01', '2024-03-01', 'PESO', 1, 2500, 2500, 2500, 'S', 'S', 'N')")
-        Ejecutar(cn, "INSERT INTO DocumentoD (Empresa, TipoDocto, Correlativo, Secuencia, Linea, Producto, UnidadIngreso, Cantidad, CantidadIngreso, CantidadAsignada, Precio, PrecioIngreso, SubTotal, SubTotalIngreso, Neto, NetoIngreso, Total, TotalIngreso, Vigente) VALUES " &
-                     "(@e, 'FV', 7, 1, 1, 'P1', 'UN', 2, 2, 0, 500, 500, 1000, 1000, 1000, 1000, 1000, 1000, 'S'), (@e, 'NV', 1, 1, 1, 'P1', 'UN', 5, 5, 2, 500, 500, 2500, 2500, 2500, 2500, 2500, 2500, 'S')")
-        Ejecutar(cn, "INSERT INTO DocumentoV (Empresa, TipoDocto, Correlativo, Nombre, Orden, Factor, Monto, MontoIngreso) VALUES (@e, 'FV', 7, 'IVA', 1, 1, 190, 190)")
+        Ejecutar("INSERT INTO con_enccom (Empresa, Proceso, Fecha) VALUES (@p0, 'APERTURA', '2024-01-01')", Emp)
+        Ejecutar("INSERT INTO con_secaux (Empresa, Tipo, Secuencia, Ind_Codigo_Valor, Titulo, Codigo_Valor) VALUES (@p0, 'CLIENTE', 1, 'C', 'Cliente', 'CLIENTE')", Emp)
+        Ejecutar("INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion, Valor1, Valor2, Valor3) VALUES (@p0, 'GEN_MONEDA', 'PESO', 'Peso', 1, 0, 0)", Emp)
+        Ejecutar("INSERT INTO TipoDocumento (Empresa, TipoDocto, Sistema, Clase, AsignaNumero, Vigente, TipoCtaCte, Cliente, FactorMonto, FactorInventario, FactorInvProyectado, FactorMontoProyectado, Aprobacion, Emision) VALUES " &
+                     "(@p0, 'FV', 'VENTAS', 'Factura', 'S', 'S', 'CLIENTE', 'S', 1, 0, 0, 0, 'N', 'N'), (@p0, 'NV', 'VENTAS', 'Nota de Venta', 'S', 'S', 'CLIENTE', 'S', 0, 0, 0, 0, 'N', 'N')", Emp)
+        Ejecutar("INSERT INTO TipoDocumentoRel (Empresa, TipoDoctoOrigen, TipoDoctoDestino) VALUES (@p0, 'NV', 'FV')", Emp)
+        Ejecutar("INSERT INTO TipoDocumentoProd (Empresa, TipoDocto, TipoProducto) VALUES (@p0, 'FV', 'PRODUCTO')", Emp)
+        Ejecutar("INSERT INTO TipoDocumentoSeg (Empresa, TipoDocto, Usr, Permisos) VALUES (@p0, 'FV', '*', 'RWXD')", Emp)
+        Ejecutar("INSERT INTO TipoDocumentoFormula (Empresa, TipoDocto, Nombre, Orden, Visible, Porcentaje, Expresion, Titulo, FechaInicio, FechaFin, Cuenta, Factor, Validacion, ValidacionMsg, Prorrateo, Tipo, DistDescGlobal) " &
+                     "VALUES (@p0, 'FV', 'IVA', 1, 1, 19, 'Base * 0.19', 'IVA', '2000-01-01', '2099-12-31', '', 1, '', '', 0, 'M', 0)", Emp)
+        Ejecutar("INSERT INTO CtaCte (Empresa, CtaCte, IdCtaCte, TipoCtaCte, CodLegal, RazonSocial, Vigencia) VALUES (@p0, 'C1', 1, 'CLIENTE', '11111111-1', 'Cliente Uno', 'S')", Emp)
+        Ejecutar("INSERT INTO Producto (Empresa, Producto, Glosa, TipoProducto, Unidad, Decimales, Factor1) VALUES (@p0, 'P1', 'Tornillo', 'PRODUCTO', 'UN', 0, 1)", Emp)
+        Ejecutar("INSERT INTO Documento (Empresa, TipoDocto, Correlativo, Numero, CtaCte, IdCtaCte, Fecha, FechaVcto, Moneda, Paridad, Neto, SubTotal, Total, Aprobacion, Vigencia, Emitido) VALUES " &
+                     "(@p0, 'FV', 7, '1007', 'C1', 'C1', '2024-03-05', '2024-04-04', 'PESO', 1, 1000, 1000, 1190, 'S', 'S', 'N'), (@p0, 'NV', 1, '501', 'C1', 'C1', '2024-03-01', '2024-03-01', 'PESO', 1, 2500, 2500, 2500, 'S', 'S', 'N')", Emp)
+        Ejecutar("INSERT INTO DocumentoD (Empresa, TipoDocto, Correlativo, Secuencia, Linea, Producto, UnidadIngreso, Cantidad, CantidadIngreso, CantidadAsignada, Precio, PrecioIngreso, SubTotal, SubTotalIngreso, Neto, NetoIngreso, Total, TotalIngreso, Vigente) VALUES " &
+                     "(@p0, 'FV', 7, 1, 1, 'P1', 'UN', 2, 2, 0, 500, 500, 1000, 1000, 1000, 1000, 1000, 1000, 'S'), (@p0, 'NV', 1, 1, 1, 'P1', 'UN', 5, 5, 2, 500, 500, 2500, 2500, 2500, 2500, 2500, 2500, 'S')", Emp)
+        Ejecutar("INSERT INTO DocumentoV (Empresa, TipoDocto, Correlativo, Nombre, Orden, Factor, Monto, MontoIngreso) VALUES (@p0, 'FV', 7, 'IVA', 1, 1, 190, 190)", Emp)
     End Sub
 
     ' The sequence of the integration: external classes, company parameters, data, type.
@@ -92,9 +78,9 @@ Public Class DocumentoTests
             l.CantidadIngreso = 3
             d.Glosa = "Tres unidades"
             Assert.True(d.SaveDocumento(d))
-            Assert.Equal(3.0, CDbl(Leer(cn, "SELECT Cantidad FROM DocumentoD WHERE Empresa = @e and Correlativo = 7")))
-            Assert.Equal("Tres unidades", Leer(cn, "SELECT Glosa FROM Documento WHERE Empresa = @e and Correlativo = 7"))
-            Assert.Equal(1785.0, CDbl(Leer(cn, "SELECT Total FROM Documento WHERE Empresa = @e and Correlativo = 7")))
+            Assert.Equal(3.0, CDbl(Ejecutar("SELECT Cantidad FROM DocumentoD WHERE Empresa = @p0 and Correlativo = 7", Emp)))
+            Assert.Equal("Tres unidades", Ejecutar("SELECT Glosa FROM Documento WHERE Empresa = @p0 and Correlativo = 7", Emp))
+            Assert.Equal(1785.0, CDbl(Ejecutar("SELECT Total FROM Documento WHERE Empresa = @p0 and Correlativo = 7", Emp)))
         End Using
     End Sub
     ' The next document of an order: the lines still pending come in, and saving assigns them in
@@ -115,9 +101,9 @@ Public Class DocumentoTests
             Assert.Equal(3.0, CType(d.Productos(1), elvavelDocumentoD).Cantidad)
             d.Numero = "2001" : d.Correlativo = 20
             Assert.True(d.SaveDocumento(d))
-            Assert.Equal(5.0, CDbl(Leer(cn, "SELECT CantidadAsignada FROM DocumentoD WHERE Empresa = @e and TipoDocto = 'NV' and Correlativo = 1")))
-            Assert.Equal("N", Leer(cn, "SELECT Vigencia FROM Documento WHERE Empresa = @e and TipoDocto = 'NV' and Correlativo = 1"))
-            Assert.Equal(3.0, CDbl(Leer(cn, "SELECT Cantidad FROM DocumentoD WHERE Empresa = @e and TipoDocto = 'FV' and Correlativo = 20")))
+            Assert.Equal(5.0, CDbl(Ejecutar("SELECT CantidadAsignada FROM DocumentoD WHERE Empresa = @p0 and TipoDocto = 'NV' and Correlativo = 1", Emp)))
+            Assert.Equal("N", Ejecutar("SELECT Vigencia FROM Documento WHERE Empresa = @p0 and TipoDocto = 'NV' and Correlativo = 1", Emp))
+            Assert.Equal(3.0, CDbl(Ejecutar("SELECT Cantidad FROM DocumentoD WHERE Empresa = @p0 and TipoDocto = 'FV' and Correlativo = 20", Emp)))
         End Using
     End Sub
 End Class

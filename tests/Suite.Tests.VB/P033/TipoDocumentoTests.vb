@@ -9,23 +9,16 @@ Imports welreLix.elvavelBLPOSCore
 Public Class TipoDocumentoTests
     Private Const Emp As String = "T33"
 
-    Private Shared Sub Ejecutar(cn As SqlConnection, sql As String)
-        Using cmd As New SqlCommand(sql, cn)
-            cmd.Parameters.AddWithValue("@e", Emp)
-            cmd.ExecuteNonQuery()
-        End Using
-    End Sub
-
     ' NV leads to FV, which numbers its documents, to GD, which does not, and from the "*" row
     ' to nothing; OC leads to FV.
     Private Shared Function Preparar(cn As SqlConnection) As ElvavelTipoDocumento
         For Each t In {"TipoDocumentoRel", "TipoDocumentoSeg", "TipoDocumento"}
-            Ejecutar(cn, "DELETE FROM " & t & " WHERE Empresa = @e")
+            Ejecutar("DELETE FROM " & t & " WHERE Empresa = @p0", Emp)
         Next
-        Ejecutar(cn, "INSERT INTO TipoDocumento (Empresa, TipoDocto, Sistema, Clase, AsignaNumero, Vigente, FactorMonto, FactorInventario, FactorInvProyectado, FactorMontoProyectado) VALUES " &
-                     "(@e, 'NV', 'VENTAS', 'Nota de Venta', 'S', 'S', 0, 0, 1, 0), (@e, 'FV', 'VENTAS', 'Factura', 'S', 'S', 1, -1, 0, 0), " &
-                     "(@e, 'GD', 'VENTAS', 'Guia', 'N', 'S', 0, -1, 0, 0), (@e, 'OC', 'COMPRAS', 'Orden de Compra', 'S', 'S', 0, 0, 1, 0)")
-        Ejecutar(cn, "INSERT INTO TipoDocumentoRel (Empresa, TipoDoctoOrigen, TipoDoctoDestino) VALUES (@e, 'NV', 'FV'), (@e, 'NV', 'GD'), (@e, '*', 'NV'), (@e, 'OC', 'FV')")
+        Ejecutar("INSERT INTO TipoDocumento (Empresa, TipoDocto, Sistema, Clase, AsignaNumero, Vigente, FactorMonto, FactorInventario, FactorInvProyectado, FactorMontoProyectado) VALUES " &
+                     "(@p0, 'NV', 'VENTAS', 'Nota de Venta', 'S', 'S', 0, 0, 1, 0), (@p0, 'FV', 'VENTAS', 'Factura', 'S', 'S', 1, -1, 0, 0), " &
+                     "(@p0, 'GD', 'VENTAS', 'Guia', 'N', 'S', 0, -1, 0, 0), (@p0, 'OC', 'COMPRAS', 'Orden de Compra', 'S', 'S', 0, 0, 1, 0)", Emp)
+        Ejecutar("INSERT INTO TipoDocumentoRel (Empresa, TipoDoctoOrigen, TipoDoctoDestino) VALUES (@p0, 'NV', 'FV'), (@p0, 'NV', 'GD'), (@p0, '*', 'NV'), (@p0, 'OC', 'FV')", Emp)
         Dim td As New ElvavelTipoDocumento
         td.ConexionGL = cn
         td.Empresa = Emp

@@ -10,13 +10,6 @@ Imports Doc = brimeMex.brimeMex
 Public Class DocumentosTests
     Private Const Emp As String = "T37"
 
-    Private Shared Sub Ejecutar(cn As SqlConnection, sql As String)
-        Using cmd As New SqlCommand(sql, cn)
-            cmd.Parameters.AddWithValue("@e", Emp)
-            cmd.ExecuteNonQuery()
-        End Using
-    End Sub
-
     Private Shared Function Contar(cn As SqlConnection, tabla As String) As Integer
         Using cmd As New SqlCommand("SELECT COUNT(*) FROM " & tabla & " WHERE Empresa = @e", cn)
             cmd.Parameters.AddWithValue("@e", Emp)
@@ -28,11 +21,11 @@ Public Class DocumentosTests
         Dim cn As New SqlConnection(TestDb.ConnectionString)
         cn.Open()
         For Each t In {"DocumentoV", "DocumentoP", "DocumentoD", "Documento", "TipoDocumento", "Producto"}
-            Ejecutar(cn, "DELETE FROM " & t & " WHERE Empresa = @e")
+            Ejecutar("DELETE FROM " & t & " WHERE Empresa = @p0", Emp)
         Next
-        Ejecutar(cn, "INSERT INTO TipoDocumento (Empresa, TipoDocto, Emision) VALUES (@e, 'FV', 'N')")
-        Ejecutar(cn, "INSERT INTO TipoDocumentoFormula (Empresa, TipoDocto, Nombre, DistDescGlobal) SELECT @e, 'FV', 'IVA', 0 WHERE NOT EXISTS (SELECT 1 FROM TipoDocumentoFormula WHERE Empresa = @e)")
-        Ejecutar(cn, "INSERT INTO Producto (Empresa, Producto, Glosa, Unidad, Decimales) VALUES (@e, 'P1', 'Tornillo', 'UN', 0)")
+        Ejecutar("INSERT INTO TipoDocumento (Empresa, TipoDocto, Emision) VALUES (@p0, 'FV', 'N')", Emp)
+        Ejecutar("INSERT INTO TipoDocumentoFormula (Empresa, TipoDocto, Nombre, DistDescGlobal) SELECT @p0, 'FV', 'IVA', 0 WHERE NOT EXISTS (SELECT 1 FROM TipoDocumentoFormula WHERE Empresa = @p0)", Emp)
+        Ejecutar("INSERT INTO Producto (Empresa, Producto, Glosa, Unidad, Decimales) VALUES (@p0, 'P1', 'Tornillo', 'UN', 0)", Emp)
         Return cn
     End Function
 
@@ -131,8 +124,8 @@ Public Class DocumentosTests
     <Fact>
     Public Sub Tomar_todo_el_saldo_cierra_el_documento_de_origen()
         Using cn = Abrir()
-            Ejecutar(cn, "INSERT INTO Documento (Empresa, TipoDocto, Correlativo, Numero, Vigencia, Aprobacion) VALUES (@e, 'NV', 1, '101', 'S', 'S')")
-            Ejecutar(cn, "INSERT INTO DocumentoD (Empresa, TipoDocto, Correlativo, Secuencia, Producto, Cantidad, CantidadAsignada) VALUES (@e, 'NV', 1, 1, 'P1', 5, 2)")
+            Ejecutar("INSERT INTO Documento (Empresa, TipoDocto, Correlativo, Numero, Vigencia, Aprobacion) VALUES (@p0, 'NV', 1, '101', 'S', 'S')", Emp)
+            Ejecutar("INSERT INTO DocumentoD (Empresa, TipoDocto, Correlativo, Secuencia, Producto, Cantidad, CantidadAsignada) VALUES (@p0, 'NV', 1, 1, 'P1', 5, 2)", Emp)
             Dim da = Acceso(Documento(cn))
             Dim p = Linea(1, 3, 10)
             p.TipodoctoOrigen = "NV" : p.CorrelativoOrigen = 1 : p.SecuenciaOrigen = 1
