@@ -378,7 +378,7 @@ Public Class elvavelBlob
                 End If
                 StrSQLI.ExecuteNonQuery()
             Else
-                StrSQL = "UPDATETEXT " & NombreTablaBlob & "." & NombreCampoImagen & " @Pointer @Offset 0 @Bytes"
+                StrSQL = "UPDATETEXT " & NombreTablaBlob & "." & NombreCampoImagen & " @Pointer @Offset NULL @Bytes"
                 Dim Unir As New SqlClient.SqlCommand(StrSQL, pConexionGL)
                 Dim ParamBlob As SqlClient.SqlParameter = Unir.Parameters.Add("@Pointer", SqlDbType.Binary, 16)
                 Dim ParamBytes As SqlClient.SqlParameter = Unir.Parameters.Add("@Bytes", SqlDbType.Image, ChunkSize)

@@ -147,7 +147,7 @@ Public Class uFlSetControls
         Dim sDescrTmp As String
         Dim bIsDefault As Boolean
 
-        ' These column names also become ValueMember and DisplayMember.
+        ' The columns read for each item's code and description.
         If sCodigo.Trim.Length = 0 Then sCodigo = "Codigo"
         If sDesc.Trim.Length = 0 Then sDesc = "Descripcion"
 
@@ -181,8 +181,8 @@ Public Class uFlSetControls
         If oData.Tables(0).Rows.Count > 0 Or sCodDefault.Trim.Length > 0 Then
             With ctlList
                 .DataSource = colList
-                .ValueMember = sCodigo
-                .DisplayMember = sDesc
+                .ValueMember = "Codigo"
+                .DisplayMember = "Descripcion"
             End With
         End If
     End Sub

@@ -391,7 +391,7 @@ Public Class valsaVik
             Next
         Else
             iMax = oRow.ItemArray.Length
-            Array.Copy(aValues, 0, oRow.ItemArray, 0, iMax)
+            Array.Copy(Array.ConvertAll(oRow.ItemArray, Function(v) v.ToString), 0, aValues, 0, iMax)
         End If
 
     End Sub

@@ -40,6 +40,11 @@ Public Class ElvavelBlobTests
             Assert.Equal("segunda version", New StreamReader(oBlob.BlobStream).ReadToEnd())
             Assert.Equal(1, New SqlCommand("SELECT COUNT(*) FROM blob_documentos WHERE Empresa = 'T41'", oCnn).ExecuteScalar())
 
+            ' Without the stream the file goes in by chunks (UPDATETEXT), and comes back as it went in.
+            oBlob.NoElimina = False
+            Assert.Equal("", oBlob.GuardarBlob("blob_documentos", sDir & "\doc41.bin", "fname", "blobimg"))
+            Assert.Equal(aDatos, IO.File.ReadAllBytes(oBlob.CargaBlob("blob_documentos", sIni, "fname", "blobimg")))
+
             Call New SqlCommand("DELETE FROM blob_documentos WHERE Empresa = 'T41'", oCnn).ExecuteNonQuery()
         End Using
         Directory.Delete(sDir, True)

@@ -59,6 +59,9 @@ Public Class UtilidadesTests
         Assert.Equal({"Glosa", "Cod"}, oLista.Columns.Cast(Of ColumnHeader).Select(Function(c) c.Text).ToArray())
         Assert.Equal(120, oLista.Columns(0).Width)
         Assert.Equal({"Uno|01", "Tres|03"}, oLista.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & "|" & i.SubItems(1).Text).ToArray())
+        ' With no field list every column shows, in the table's order.
+        uFlSetControls.LoadListView(oDs, oLista)
+        Assert.Equal({"01|Uno", "02|", "03|Tres"}, oLista.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & "|" & i.SubItems(1).Text).ToArray())
 
         Dim oCombo As New ComboBox
         uFlSetControls.LoadListControl(oCombo, oDs, "01", "(Todos)")
@@ -69,6 +72,18 @@ Public Class UtilidadesTests
         uFlSetControls.ResetListControl(oCombo)
         Assert.Empty(aItems)
         Assert.Null(oCombo.DataSource)
+
+        ' Other column names are read for the items; the combo still binds the item's own members.
+        oTabla.Columns(0).ColumnName = "Cod"
+        oTabla.Columns(1).ColumnName = "Nombre"
+        Dim oForm As New Form
+        oForm.Controls.Add(oCombo)
+        oForm.Show()
+        uFlSetControls.LoadListControl(oCombo, oDs, "", "", "Cod", "Nombre")
+        oCombo.SelectedIndex = 2
+        Assert.Equal("03", oCombo.SelectedValue)
+        Assert.Equal("Tres", oCombo.Text)
+        oForm.Close()
     End Sub
 
     <Fact>
