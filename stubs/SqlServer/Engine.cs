@@ -798,6 +798,8 @@ sealed class Engine : IDisposable
         bool identity = c.Skip(i).Any(x => x.Is("IDENTITY"));
         if (identity) { r.AddRange(new[] { new Tok(K.Word, "INTEGER"), new(K.Word, "PRIMARY"), new(K.Word, "KEY"), new(K.Word, "AUTOINCREMENT") }); }
         else if (DateTypes.Contains(type)) { r.Add(new Tok(K.Word, full + " text")); r.Add(new Tok(K.Word, "COLLATE")); r.Add(new Tok(K.Word, "TSQLDATE")); }
+        // exact numerics keep REAL affinity, so that a whole value stays a decimal and / does not truncate
+        else if (type.ToLowerInvariant() is "decimal" or "numeric" or "money" or "smallmoney") r.Add(new Tok(K.Word, full.Insert(type.Length, " real")));
         else
         {
             r.Add(new Tok(full.EndsWith("(max)", StringComparison.OrdinalIgnoreCase) ? K.QIdent : K.Word, full));   // SQLite takes (max) only quoted

@@ -183,6 +183,7 @@ static class TSql
     // as SQL Server's default collation does: left(x, 2) = 'RW' -> ... = 'RW' COLLATE TSQL.
     static void Collate(List<Tok> t)
     {
+        static bool Nulls(Tok x) => x.Is("ifnull") || x.Is("coalesce");
         bool Column(int i, int next) => IsName(t[i]) && !NotOperand.Contains(t[i].Text) && !t[i].Is("NULL") && !(next < t.Count && t[next].Is("("));
         for (int i = 1; i + 1 < t.Count; i++)
         {
@@ -190,7 +191,11 @@ static class TSql
             if (Column(i - 1, i) || Column(i + 1, i + 2)) continue;
             int e = Term(t, i + 1, t.Count);
             if (e < 0 || e < t.Count && t[e].Is("COLLATE")) continue;
-            t.InsertRange(e, new[] { new Tok(K.Word, "COLLATE"), new(K.Word, "TSQL") });
+            // through ISNULL/COALESCE a date still compares as a date
+            int o = i - 1, d = 0;
+            if (t[o].Is(")")) while (o > 0 && !(t[o].Is("(") && --d == 0)) { if (t[o].Is(")")) d++; o--; }
+            bool nulls = o < i - 1 && o > 0 && Nulls(t[o - 1]) || Nulls(t[i + 1]);
+            t.InsertRange(e, new[] { new Tok(K.Word, "COLLATE"), new(K.Word, nulls ? "TSQLDATE" : "TSQL") });
         }
     }
 
@@ -459,11 +464,12 @@ static class TSql
     // a + b -> tsql_add(a, b) so that strings join and numbers add, as in T-SQL.
     static void Plus(List<Tok> t, int start, int end)
     {
-        // inner groups first
+        // inner groups first: parentheses and the parts of a CASE
         for (int i = start; i < end; i++)
         {
-            if (!t[i].Is("(")) continue;
-            int c = Close(t, i);
+            if (!t[i].Is("(") && !t[i].Is("CASE")) continue;
+            int c = t[i].Is("(") ? Close(t, i) : Primary(t, i, end) - 1;
+            if (c < 0) continue;
             int before = t.Count;
             Plus(t, i + 1, c);
             int grow = t.Count - before;

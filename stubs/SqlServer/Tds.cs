@@ -16,7 +16,7 @@ static class Types
     static (TK, int, int, int)? FromDecl(string decl)
     {
         if (string.IsNullOrEmpty(decl)) return null;
-        string t = decl.ToLowerInvariant().Replace(" text", "").Replace(" ", "").Replace("\"", "");
+        string t = decl.ToLowerInvariant().Replace(" text", "").Replace(" real", "").Replace(" ", "").Replace("\"", "");
         string b = t.Split('(')[0];
         var a = t.Contains('(') ? t.Split('(', ')')[1].Split(',') : Array.Empty<string>();
         int A(int k, int def) => a.Length > k && int.TryParse(a[k], out var v) ? v : def;
@@ -73,7 +73,9 @@ static class Types
                     case long l: any = true; if (l > int.MaxValue || l < int.MinValue) big = true; break;
                 }
             }
-            bool dates = anyStr && !anyDbl && !anyBlob && rows.All(x => x[i] is null || x[i] is string s && (s.Length == 10 || s.Length >= 19 && s[10] == ' ' && s[13] == ':') && s[4] == '-' && s[7] == '-' && Functions.TryDate(s, out _));
+            // stored datetimes, and with them dates written otherwise (a UNION's text literal converts as on SQL Server)
+            bool dates = anyStr && !anyDbl && !anyBlob && rows.Any(x => x[i] is string s && (s.Length == 10 || s.Length >= 19 && s[10] == ' ' && s[13] == ':') && s[4] == '-' && s[7] == '-')
+                && rows.All(x => x[i] is null || x[i] is string s && Functions.TryDate(s, out _));
             c.Resolved = dates ? (TK.DateTime, 8, 0, 0) : anyBlob ? (TK.VarBinaryMax, 0, 0, 0)
                 : anyStr || !any ? (maxLen > 4000 ? (TK.NVarCharMax, 0, 0, 0) : (TK.NVarChar, 4000, 0, 0))
                 : anyDbl ? (huge ? (TK.Float, 8, 0, 0) : (TK.Decimal, 0, 38, Scale(rows, i))) : big ? (TK.BigInt, 8, 0, 0) : (TK.Int, 4, 0, 0);

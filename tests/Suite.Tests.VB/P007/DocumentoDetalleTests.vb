@@ -113,6 +113,29 @@ Public Class DocumentoDetalleTests
         ' Ten sold, two back through the return only: the credit note adds no quantity or cost.
         Assert.Equal(8D, filas.Sum(Function(r) CDec(r("cantidad"))))
         Assert.Equal(480D, filas.Sum(Function(r) CDec(r("costo_margen"))))
+        ' The invoice's margin divides decimals: (1000 - 600) / 950 is 42.11 %, not 0.
+        Assert.Equal(42.11D, filas.Max(Function(r) Math.Round(CDec(r("porc_Margen")), 2)))
+    End Sub
+
+    <Fact>
+    Public Sub Las_compras_por_articulo_filtran_por_la_fecha_de_entrega_de_cada_linea()
+        ' A purchase order with one delivery inside the range and one after it.
+        Ejecutar("INSERT INTO documento (Empresa, TipoDocto, Numero, Correlativo, Fecha, IdCtaCte, TipoCtaCte, FactorMonto, Vigencia) VALUES ('01', 'OC', '7001', 7001, '2025-08-20', 2, 'PROVEEDOR', 1, 'S')")
+        For Each linea As Object() In {New Object() {1, "2025-09-05"}, New Object() {2, "2025-10-20"}}
+            Ejecutar("INSERT INTO documentod (Empresa, TipoDocto, Correlativo, Secuencia, Linea, Producto, Cantidad, Fecha, FechaEntrega) VALUES ('01', 'OC', 7001, @p0, @p0, 'P001', 5, '2025-08-20', @p1)", linea)
+        Next
+
+        Dim t As DBTable = Iniciar()
+        t.reportName = "Compras por Articulo"
+        t.Leer_Rpt(t.reportName)
+        Assert.True(t.EtiFechaEntrega)
+        t.FechaIni = New Date(2025, 8, 1)
+        t.FechaFin = New Date(2025, 8, 31)
+        t.FechaEntregaIni = "01/09/2025"
+        t.FechaEntregaFin = "15/09/2025"
+        t.Vigencia = ""
+        ' The delivery date is compared as a date through its COALESCE, not as text.
+        Assert.Equal({"1"}, FilasDelInforme(t).Rows.Cast(Of DataRow)().Select(Function(r) r("Linea").ToString()).ToArray())
     End Sub
 
     <Fact>

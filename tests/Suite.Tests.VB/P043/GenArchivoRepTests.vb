@@ -82,29 +82,33 @@ Public Class GenArchivoRepTests
 
     <Fact>
     Public Sub LibroMayorAuxiliar_parte_del_saldo_inicial_y_lleva_los_saldos_corridos()
-        Dim oNeg = Preparar("Libro Mayor Auxiliar", New Date(2026, 2, 1), New Date(2026, 12, 31))
+        Dim oNeg = Preparar("Libro Mayor Auxiliar", New Date(2026, 3, 1), New Date(2026, 12, 31))
 
         Assert.True(oNeg.GenerarArchivo("LibroMayorAux.csv", 0, 0))
 
         Dim lineas() As String = File.ReadAllLines(Path.Combine(carpeta, "LibroMayorAux.csv"))
-        Assert.Equal(5, lineas.Length)
-        ' Opening row: the 10 units of the opening document, valued 1,400, dated the day before the start.
-        Assert.Equal("PT1|Producto costeable|Saldo Inicial|31/01/2026|||10|0|10|0|140|1,400|0|1,400|", lineas(1))
-        ' Columns 7-9 are in, out and running quantity; 12-14 debit, credit and running value.
-        Dim saldos = lineas.Skip(2).Select(Function(l) l.Split("|"c)).Select(Function(c) String.Join("|", c(6), c(7), c(8), c(11), c(12), c(13))).ToArray()
-        Assert.Equal({"30|0|40|4,500|0|5,900", "10|0|50|1,600|0|7,500", "0|20|30|0|3,000|4,500"}, saldos)
+        Assert.Equal(4, lineas.Length)
+        ' Opening row, dated the day before the start: the opening 10 units and the 30 bought in February,
+        ' valued 5,900 at an average cost of 147.5 (a division of decimals, 147 if it truncated), shown as 148.
+        Assert.Equal("PT1|Producto costeable|Saldo Inicial|28/02/2026|||40|0|40|0|148|5,900|0|5,900|", lineas(1))
+        ' Column 4 is the date, as the opening row's; 7-9 are in, out and running quantity; 12-14 debit, credit and running value.
+        Dim saldos = lineas.Skip(2).Select(Function(l) l.Split("|"c)).Select(Function(c) String.Join("|", c(3), c(6), c(7), c(8), c(11), c(12), c(13))).ToArray()
+        Assert.Equal({"15/03/2026|10|0|50|1,600|0|7,500", "5/04/2026|0|20|30|0|3,000|4,500"}, saldos)
     End Sub
 
     <Fact>
     Public Sub InformeCostosDAOT_declara_solo_a_quien_llega_a_Cantidad_por_Monto_UIT()
         Ejecutar("insert into gen_tabcod (Empresa, Tipo, Codigo) values (@p0, 'DAOT_COSTOS', 'TOTAL')", Empresa)
+        ' PRV1 is a natural person ('01'): declared by the name parts of its CON_PROVEE entry, joined with '+'.
+        Ejecutar("update ctacte set AnalisisCtaCte3 = '01' where empresa = @p0 and ctacte = 'PRV1'", Empresa)
+        Ejecutar("insert into gen_tabcod (Empresa, Tipo, Codigo, Texto2, Texto3, Texto4, Texto5) values (@p0, 'CON_PROVEE', 'PRV1', 'Perez', 'Soto', 'Juan', 'Jose')", Empresa)
         Dim oNeg = Preparar("Informe Costos (DAOT)", New Date(2026, 1, 1), New Date(2026, 12, 31))
 
         ' PRV1 sums 6,100 and reaches 2 x 3,000; PRV2 sums 3,000 and stays below.
         Assert.True(oNeg.GenerarArchivo("Costos.txt", 3000, 2))
 
         Dim lineas() As String = File.ReadAllLines(Path.Combine(carpeta, "Costos.txt"))
-        Assert.Equal({"1|6|20999999991|2026|02|6|20100000001|6100|||||Proveedor Uno|"}, lineas)
+        Assert.Equal({"1|6|20999999991|2026|01|6|20100000001|6100|Perez|Soto|Juan|Jose|Perez Soto Juan Jose|"}, lineas)
     End Sub
 
     <Fact>
