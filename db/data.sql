@@ -179,10 +179,10 @@ GO
 -- pending sales orders =====
 INSERT INTO tipodocumento (Empresa, TipoDocto, Descripcion, Sistema, Clase, Cliente, Proveedor, TipoCtaCte, CorrelativoActual, AsignaNumero, DoctoPropio,
     FactorMonto, FactorMontoProyectado, FactorInventario, FactorInvProyectado, LargoNumero, LargoSerie, Aprobacion, vigente, DetalleSimple)
-VALUES ('01', 'NOTA VENTA', 'Nota de venta', 'Ventas', 'Nota de venta', 'S', 'N', 'CLIENTE', 3, 'S', 'N', 0, 0, 0, 0, 0, 0, 'S', 'S', 'N')
+VALUES ('01', 'NOTA VENTA', 'Nota de venta', 'VENTAS', 'Nota de venta', 'S', 'N', 'CLIENTE', 3, 'S', 'N', 0, 0, 0, 0, 0, 0, 'S', 'S', 'N')
 INSERT INTO tipodocumento (Empresa, TipoDocto, Descripcion, Sistema, Clase, Cliente, Proveedor, TipoCtaCte, CorrelativoActual, AsignaNumero, DoctoPropio,
     FactorMonto, FactorMontoProyectado, FactorInventario, FactorInvProyectado, LargoNumero, LargoSerie, Aprobacion, vigente, DetalleSimple)
-VALUES ('01', 'GUIA DESPACHO', 'Guia de despacho', 'Ventas', 'Guia', 'S', 'N', 'CLIENTE', 0, 'S', 'N', 0, 0, 0, 0, 0, 0, 'S', 'S', 'N')
+VALUES ('01', 'GUIA DESPACHO', 'Guia de despacho', 'VENTAS', 'Guia', 'S', 'N', 'CLIENTE', 0, 'S', 'N', 0, 0, 0, 0, 0, 0, 'S', 'S', 'N')
 INSERT INTO TipoDocumentoRel (Empresa, TipoDoctoOrigen, TipoDoctoDestino) VALUES ('01', 'NOTA VENTA', 'GUIA DESPACHO')
 INSERT INTO TipoDocumentoSeg (Empresa, TipoDocto, Usr, Permisos) VALUES ('01', 'NOTA VENTA', '*', 'rw')
 INSERT INTO TipoDocumentoSeg (Empresa, TipoDocto, Usr, Permisos) VALUES ('01', 'GUIA DESPACHO', '*', 'rw')
@@ -201,12 +201,14 @@ INSERT INTO documentod (Empresa, TipoDocto, Correlativo, Secuencia, Linea, Produ
 VALUES ('01', 'NOTA VENTA', 2, 1, 1, 'P001', 'UN', 6, 6, 1000, 6000, 6000, 6000, 0, 0, 'S', '2026-12-05')
 INSERT INTO documentod (Empresa, TipoDocto, Correlativo, Secuencia, Linea, Producto, UnidadIngreso, Cantidad, CantidadIngreso, Precio, SubTotal, Neto, Total, CantidadAsignada, MontoAsignado, Vigente, Fecha)
 VALUES ('01', 'NOTA VENTA', 3, 1, 1, 'P001', 'UN', 4, 4, 1000, 4000, 4000, 4000, 0, 0, 'S', '2026-12-10')
+UPDATE documentod SET PrecioIngreso = Precio, SubTotalIngreso = SubTotal, NetoIngreso = Neto, TotalIngreso = Total WHERE Empresa = '01' AND TipoDocto = 'NOTA VENTA'
+UPDATE documento SET SubTotalIngreso = SubTotal, NetoIngreso = Neto, TotalIngreso = Total WHERE Empresa = '01' AND TipoDocto = 'NOTA VENTA'
 GO
 -- ===== Part 007 (DocumentoDetalle): an inventory count that its Toma Inventario, Secuencia Documentos
 -- (an issued type) and Saldo de Documentos (a projected quantity still pending) reports select =====
 INSERT INTO tipodocumento (Empresa, TipoDocto, Descripcion, Sistema, Clase, FolioClase, Cliente, Proveedor, TipoCtaCte, CorrelativoActual, Emision,
     FactorMonto, FactorMontoProyectado, FactorInventario, FactorInvProyectado, LargoNumero, LargoSerie, CentroCosto, ProdCentroCosto, Vendedor, Comprador, Local, Zona, DoctoPropio)
-VALUES ('01', 'TOMA INVENTARIO', 'Toma de inventario', 'Inventario', 'Toma (i)', 'FOLIO INVENTARIO', 'N', 'N', '', 1, 'S', 0, 0, 0, 1, 0, 0, 'N', 'N', 'N', 'N', 'N', 'N', 'S')
+VALUES ('01', 'TOMA INVENTARIO', 'Toma de inventario', 'INVENTARIO', 'Toma (i)', 'FOLIO INVENTARIO', 'N', 'N', '', 1, 'S', 0, 0, 0, 1, 0, 0, 'N', 'N', 'N', 'N', 'N', 'N', 'S')
 INSERT INTO TipoDocumentoSeg (Empresa, TipoDocto, Usr, Permisos) VALUES ('01', 'TOMA INVENTARIO', '*', 'rw')
 INSERT INTO documento (Empresa, TipoDocto, Numero, Correlativo, Fecha, Local, PeriodoLibro, Neto, SubTotal, Total, Vigencia, NroMensaje)
 VALUES ('01', 'TOMA INVENTARIO', '1', 1, '2026-04-30', 'L01', '202604', 0, 0, 0, 'S', 0)
@@ -215,7 +217,7 @@ VALUES ('01', 'TOMA INVENTARIO', 1, 1, 1, 'P001', 12, 0, 0, 1, 500, 'S', '2026-0
 -- and a production order (line 1 the product made, line 2 what it consumes) for Consumos Detallado por Orden
 INSERT INTO tipodocumento (Empresa, TipoDocto, Descripcion, Sistema, Clase, FolioClase, Cliente, Proveedor, TipoCtaCte, CorrelativoActual,
     FactorMonto, FactorMontoProyectado, FactorInventario, FactorInvProyectado, LargoNumero, LargoSerie, CentroCosto, ProdCentroCosto, Vendedor, Comprador, Local, Zona, DoctoPropio)
-VALUES ('01', 'ORDEN PRODUCCION', 'Orden de produccion', 'Produccion', 'Orden de Producción (p)', 'FOLIO PRODUCCION', 'N', 'N', '', 1, 0, 0, 0, 0, 0, 0, 'N', 'N', 'N', 'N', 'N', 'N', 'S')
+VALUES ('01', 'ORDEN PRODUCCION', 'Orden de produccion', 'PRODUCCION', 'Orden de Producción (p)', 'FOLIO PRODUCCION', 'N', 'N', '', 1, 0, 0, 0, 0, 0, 0, 'N', 'N', 'N', 'N', 'N', 'N', 'S')
 INSERT INTO TipoDocumentoSeg (Empresa, TipoDocto, Usr, Permisos) VALUES ('01', 'ORDEN PRODUCCION', '*', 'rw')
 INSERT INTO documento (Empresa, TipoDocto, Numero, Correlativo, Fecha, Local, PeriodoLibro, Neto, SubTotal, Total, Vigencia, NroMensaje)
 VALUES ('01', 'ORDEN PRODUCCION', '1', 1, '2026-05-15', 'L01', '202605', 0, 0, 0, 'S', 0)

@@ -224,7 +224,7 @@ Partial Public Class frmWIntegracion
 
         For i = 1 To TipoDocumentosMG.DBTipoDoctos.Count
             If TipoDocumentosMG.DBTipoDoctos(i).vigente Then
-                If CType(TipoDocumentosMG.DBTipoDoctos(i), elvavelBLPOSCore.ElvavelTipoDocumento).sistema = tSistema Or tSistema = "(TODOS)" Then
+                If UCase(CType(TipoDocumentosMG.DBTipoDoctos(i), elvavelBLPOSCore.ElvavelTipoDocumento).sistema) = UCase(tSistema) Or tSistema = "(TODOS)" Then
                     Me.CmbDoctoOrigen.Items.Add(TipoDocumentosMG.DBTipoDoctos(i).Tipodocto)
                 End If
             End If

@@ -531,7 +531,7 @@ System.Reflection.Assembly.GetExecutingAssembly.Location)
             End If
         End If
 
-        clsCtrlF8.AddParametro("@CTACTE", "and C.ctacte in (" + Filtro + ")")
+        clsCtrlF8.AddParametro("@CTACTE", IIf(Filtro = "", "", "and C.ctacte in (" + Filtro + ")"))
 
         clsCtrlF8.sConexionGL = ConexionGL
         clsCtrlF8.iIcono = Me.Icon
@@ -566,7 +566,7 @@ System.Reflection.Assembly.GetExecutingAssembly.Location)
             End If
         End If
 
-        clsCtrlF8.AddParametro("@CTACTE", "and C.ctacte in (" + Filtro + ")")
+        clsCtrlF8.AddParametro("@CTACTE", IIf(Filtro = "", "", "and C.ctacte in (" + Filtro + ")"))
         clsCtrlF8.sConexionGL = ConexionGL
         clsCtrlF8.iIcono = Me.Icon
         dRow = clsCtrlF8.F8("POS", "NRODOCTOS")

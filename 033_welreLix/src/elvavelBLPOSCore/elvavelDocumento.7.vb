@@ -192,6 +192,10 @@ Partial Public Class elvavelDocumento
             End If
 
         Else
+            ' A group takes the selected date, as a single source does in LoadDocumento2SelecPendientes.
+            Documento.Fecha = Documento.FechaSel
+            Documento.FechaVcto = Documento.FechaSel
+            Documento.PeriodoLibro = Year(Documento.Fecha) * 100 + Month(Documento.Fecha)
             If Documento.FechaDS Or RFecha Then
                 ParamComercial.LeerImpuestos(ParamComercial, ParamG.CollVigencia, Documento.Fecha)
                 ParamG.Impuestos = ParamComercial.Impuestos

@@ -13,6 +13,7 @@ Imports welreLix
 Public Class GenerarDocumentosTests
     Private Const Origen As String = "NOTA VENTA"
     Private Const Destino As String = "GUIA DESPACHO"
+    Private Const Fecha As Date = #12/14/2026#
 
     Private Shared Function Ejecutar(ByVal cn As SqlConnection, ByVal sSql As String, ByVal ParamArray vCorr() As Integer) As Object
         Using cmd As New SqlCommand(sSql, cn)
@@ -79,8 +80,8 @@ Public Class GenerarDocumentosTests
             oCore.ConexionGL = cn
             oCore.ParamAgrupacion = sAgrupacion
             oCore.ParamNoVentRespuesta = True
-            ' By date: the generation is dated in the open period 202612 of db/data.sql.
-            oCore.GenerarDocumentos(Tabla, Origen, Destino, "(TODOS)", #12/15/2026#, False)
+            ' By date: the chosen date lies in the open period 202612 of db/data.sql.
+            oCore.GenerarDocumentos(Tabla, Origen, Destino, "(TODOS)", Fecha, False)
             Return oCore.DTRespuesta
         Finally
             Environment.SetEnvironmentVariable("FLEX32_INI", Nothing)
@@ -118,6 +119,10 @@ Public Class GenerarDocumentosTests
                 Assert.True(nCorrelativo > nActual)
                 Assert.Equal(nCorrelativo, CInt(Ejecutar(cn, "SELECT CorrelativoActual FROM tipodocumento WHERE Empresa = '01' AND TipoDocto = 'GUIA DESPACHO'")))
                 Assert.Equal(CStr(nCorrelativo), CStr(Ejecutar(cn, "SELECT MAX(d.Numero) " & sDestino, 9531, 9532)))
+                ' The grouped document and its lines take the chosen date, not today's.
+                For Each sFecha As String In {"MIN(d.Fecha)", "MAX(d.Fecha)", "MIN(l.Fecha)", "MAX(l.Fecha)"}
+                    Assert.Equal(Fecha, CDate(Ejecutar(cn, "SELECT " & sFecha & " " & sDestino, 9531, 9532)).Date)
+                Next
                 Assert.Equal(0, Pendientes(cn, 9531, 9532).Rows.Count)
             End Using
         Finally
