@@ -430,7 +430,7 @@ Partial Public Class frmWIntegracion
 
         Dim DRCtaCte As DataRow
 
-        DRCtaCte = oAyuda.F8("POS", "CTACTES")
+        DRCtaCte = oAyuda.Mostrar("POS", "CTACTES")
 
 
         ' The multi-selection is read from oRowSelEspecifica. If nothing was picked, GrupoCtaCte
@@ -507,7 +507,7 @@ Partial Public Class frmWIntegracion
 
         Dim drOrden As DataRow
 
-        drOrden = oAyuda.F8("POS", "NRODOCTOS")
+        drOrden = oAyuda.Mostrar("POS", "NRODOCTOS")
 
         If Not IsNothing(drOrden) Then
             ' Cancelling the lookup returns Nothing and leaves the current number unchanged.
@@ -545,7 +545,7 @@ Partial Public Class frmWIntegracion
 
         Dim drOrden As DataRow
 
-        drOrden = oAyuda.F8("POS", "NRODOCTOS")
+        drOrden = oAyuda.Mostrar("POS", "NRODOCTOS")
 
         If Not IsNothing(drOrden) Then
             ' Cancelling the lookup returns Nothing and leaves the current number unchanged.

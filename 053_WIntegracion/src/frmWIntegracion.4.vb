@@ -471,7 +471,7 @@ System.Reflection.Assembly.GetExecutingAssembly.Location)
         clsCtrlF8.iIcono = Me.Icon
         Dim dRow As DataRow
 
-        dRow = clsCtrlF8.F8("POS", "CTACTES")
+        dRow = clsCtrlF8.Mostrar("POS", "CTACTES")
 
         If Not IsNothing(clsCtrlF8.oRowSelEspecifica) Then
             If clsCtrlF8.oRowSelEspecifica.Rows.Count <> 0 Then
@@ -535,7 +535,7 @@ System.Reflection.Assembly.GetExecutingAssembly.Location)
 
         clsCtrlF8.sConexionGL = ConexionGL
         clsCtrlF8.iIcono = Me.Icon
-        dRow = clsCtrlF8.F8("POS", "NRODOCTOS")
+        dRow = clsCtrlF8.Mostrar("POS", "NRODOCTOS")
 
         If Not IsNothing(dRow) Then
             txtNroDesde.Text = dRow.Item("NUMERO")
@@ -569,7 +569,7 @@ System.Reflection.Assembly.GetExecutingAssembly.Location)
         clsCtrlF8.AddParametro("@CTACTE", IIf(Filtro = "", "", "and C.ctacte in (" + Filtro + ")"))
         clsCtrlF8.sConexionGL = ConexionGL
         clsCtrlF8.iIcono = Me.Icon
-        dRow = clsCtrlF8.F8("POS", "NRODOCTOS")
+        dRow = clsCtrlF8.Mostrar("POS", "NRODOCTOS")
 
         If Not IsNothing(dRow) Then
             txtNroHasta.Text = dRow.Item("NUMERO")
