@@ -1,6 +1,5 @@
 Imports System.Data.SqlClient
 Imports System.Globalization
-Imports System.IO
 Imports System.Threading
 Imports Xunit
 Imports welreLix
@@ -15,27 +14,18 @@ Public Class GenerarDocumentosTests
     Private Const Destino As String = "GUIA DESPACHO"
     Private Const Fecha As Date = #12/14/2026#
 
-    Private Shared Function Ejecutar(ByVal cn As SqlConnection, ByVal sSql As String, ByVal ParamArray vCorr() As Integer) As Object
-        Using cmd As New SqlCommand(sSql, cn)
-            For i As Integer = 0 To vCorr.Length - 1
-                cmd.Parameters.AddWithValue("@c" & i, vCorr(i))
-            Next
-            Return cmd.ExecuteScalar()
-        End Using
-    End Function
-
     ''' <summary>
     ''' Two pending orders of customer C002, each with one line, ready for the grid.
     ''' </summary>
     Private Shared Sub Preparar(ByVal cn As SqlConnection, ByVal c1 As Integer, ByVal c2 As Integer)
-        Ejecutar(cn, "DELETE FROM documento WHERE Empresa = '01' AND TipoDocto = 'GUIA DESPACHO' AND Correlativo IN (SELECT Correlativo FROM documentod WHERE Empresa = '01' AND TipoDocto = 'GUIA DESPACHO' AND CorrelativoOrigen IN (@c0, @c1))", c1, c2)
-        Ejecutar(cn, "DELETE FROM documentod WHERE Empresa = '01' AND ((TipoDocto = 'GUIA DESPACHO' AND CorrelativoOrigen IN (@c0, @c1)) OR (TipoDocto = 'NOTA VENTA' AND Correlativo IN (@c0, @c1)))", c1, c2)
-        Ejecutar(cn, "DELETE FROM documento WHERE Empresa = '01' AND TipoDocto = 'NOTA VENTA' AND Correlativo IN (@c0, @c1)", c1, c2)
+        Ejecutar("DELETE FROM documento WHERE Empresa = '01' AND TipoDocto = 'GUIA DESPACHO' AND Correlativo IN (SELECT Correlativo FROM documentod WHERE Empresa = '01' AND TipoDocto = 'GUIA DESPACHO' AND CorrelativoOrigen IN (@p0, @p1))", c1, c2)
+        Ejecutar("DELETE FROM documentod WHERE Empresa = '01' AND ((TipoDocto = 'GUIA DESPACHO' AND CorrelativoOrigen IN (@p0, @p1)) OR (TipoDocto = 'NOTA VENTA' AND Correlativo IN (@p0, @p1)))", c1, c2)
+        Ejecutar("DELETE FROM documento WHERE Empresa = '01' AND TipoDocto = 'NOTA VENTA' AND Correlativo IN (@p0, @p1)", c1, c2)
         For Each c As Integer In {c1, c2}
-            Ejecutar(cn, "INSERT INTO documento (Empresa, TipoDocto, CtaCte, Numero, Correlativo, Fecha, IdCtaCte, Cliente, TipoCtaCte, Moneda, Paridad, Neto, SubTotal, Total, Vigencia, Aprobacion, PeriodoLibro, FactorMonto) " &
-                         "VALUES ('01', 'NOTA VENTA', 'C002', CAST(@c0 AS varchar(10)), @c0, '2026-12-02', 'C002', 'C002', 'CLIENTE', 'PESO', 1, 3000, 3000, 3000, 'S', 'S', '202612', 0)", c)
-            Ejecutar(cn, "INSERT INTO documentod (Empresa, TipoDocto, Correlativo, Secuencia, Linea, Producto, UnidadIngreso, Cantidad, CantidadIngreso, Precio, SubTotal, Neto, Total, CantidadAsignada, MontoAsignado, Vigente, Fecha) " &
-                         "VALUES ('01', 'NOTA VENTA', @c0, 1, 1, 'P001', 'UN', 3, 3, 1000, 3000, 3000, 3000, 0, 0, 'S', '2026-12-02')", c)
+            Ejecutar("INSERT INTO documento (Empresa, TipoDocto, CtaCte, Numero, Correlativo, Fecha, IdCtaCte, Cliente, TipoCtaCte, Moneda, Paridad, Neto, SubTotal, Total, Vigencia, Aprobacion, PeriodoLibro, FactorMonto) " &
+                         "VALUES ('01', 'NOTA VENTA', 'C002', CAST(@p0 AS varchar(10)), @p0, '2026-12-02', 'C002', 'C002', 'CLIENTE', 'PESO', 1, 3000, 3000, 3000, 'S', 'S', '202612', 0)", c)
+            Ejecutar("INSERT INTO documentod (Empresa, TipoDocto, Correlativo, Secuencia, Linea, Producto, UnidadIngreso, Cantidad, CantidadIngreso, Precio, SubTotal, Neto, Total, CantidadAsignada, MontoAsignado, Vigente, Fecha) " &
+                         "VALUES ('01', 'NOTA VENTA', @p0, 1, 1, 'P001', 'UN', 3, 3, 1000, 3000, 3000, 3000, 0, 0, 'S', '2026-12-02')", c)
         Next
     End Sub
 
@@ -67,26 +57,16 @@ Public Class GenerarDocumentosTests
     End Function
 
     Private Shared Function Generar(ByVal cn As SqlConnection, ByVal Tabla As DataTable, ByVal sAgrupacion As String) As DataTable
-        Dim oCnn As New SqlConnectionStringBuilder(TestDb.ConnectionString)
-        Dim sIni As String = Path.GetTempFileName()
-        IO.File.WriteAllLines(sIni, {"Empresa=01", "Usuario=ADMIN", "NombreEmpresa=Empresa de Prueba S.A.", "TipoBD=SQLSERVER", "NivelAuditoria=1",
-                                  "Servidor=" & oCnn.DataSource, "UsuarioBD=" & oCnn.UserID, "PasswordBD=" & oCnn.Password,
-                                  "BaseDatos=" & oCnn.InitialCatalog, "BaseDatosSeguridad=" & oCnn.InitialCatalog})
-        Environment.SetEnvironmentVariable("FLEX32_INI", sIni)
-        Try
-            Dim oCore As New WIntegracionCore.WIntegracionCore
-            oCore.EmpresaGL = "01"
-            oCore.Usuario = "ADMIN"
-            oCore.ConexionGL = cn
-            oCore.ParamAgrupacion = sAgrupacion
-            oCore.ParamNoVentRespuesta = True
-            ' By date: the chosen date lies in the open period 202612 of db/data.sql.
-            oCore.GenerarDocumentos(Tabla, Origen, Destino, "(TODOS)", Fecha, False)
-            Return oCore.DTRespuesta
-        Finally
-            Environment.SetEnvironmentVariable("FLEX32_INI", Nothing)
-            IO.File.Delete(sIni)
-        End Try
+        Dim oCore As New WIntegracionCore.WIntegracionCore
+        oCore.EmpresaGL = "01"
+        oCore.Usuario = "ADMIN"
+        oCore.ConexionGL = cn
+        oCore.ParamAgrupacion = sAgrupacion
+        oCore.ParamNoVentRespuesta = True
+        ' By date: the chosen date lies in the open period 202612 of db/data.sql.
+        FirmarCon("01", "ADMIN", New SqlConnectionStringBuilder(TestDb.ConnectionString).DataSource,
+                  Sub() oCore.GenerarDocumentos(Tabla, Origen, Destino, "(TODOS)", Fecha, False))
+        Return oCore.DTRespuesta
     End Function
 
     <Fact>
@@ -100,7 +80,7 @@ Public Class GenerarDocumentosTests
                 Preparar(cn, 9531, 9532)
                 Dim dtGrid As DataTable = Pendientes(cn, 9531, 9532)
                 Assert.Equal(2, dtGrid.Rows.Count)
-                Dim nActual As Integer = CInt(Ejecutar(cn, "SELECT CorrelativoActual FROM tipodocumento WHERE Empresa = '01' AND TipoDocto = 'GUIA DESPACHO'"))
+                Dim nActual As Integer = CInt(Ejecutar("SELECT CorrelativoActual FROM tipodocumento WHERE Empresa = '01' AND TipoDocto = 'GUIA DESPACHO'"))
 
                 Dim dtResp As DataTable = Generar(cn, Seleccion(dtGrid), "Agrupar")
 
@@ -109,19 +89,19 @@ Public Class GenerarDocumentosTests
                     Assert.Equal("Creado Correctamente", dr("DoctoCreado"))
                     Assert.Equal(Destino, dr("TipoDoctoDestino"))
                 Next
-                Assert.Equal(2, CInt(Ejecutar(cn, "SELECT COUNT(*) FROM documentod WHERE Empresa = '01' AND TipoDocto = 'GUIA DESPACHO' AND TipoDoctoOrigen = 'NOTA VENTA' AND CorrelativoOrigen IN (@c0, @c1)", 9531, 9532)))
-                Assert.Equal(1, CInt(Ejecutar(cn, "SELECT COUNT(DISTINCT d.Correlativo) FROM documento d INNER JOIN documentod l ON l.Empresa = d.Empresa AND l.TipoDocto = d.TipoDocto AND l.Correlativo = d.Correlativo " &
-                                                  "WHERE d.Empresa = '01' AND d.TipoDocto = 'GUIA DESPACHO' AND d.IdCtaCte = 'C002' AND l.CorrelativoOrigen IN (@c0, @c1)", 9531, 9532)))
+                Assert.Equal(2, CInt(Ejecutar("SELECT COUNT(*) FROM documentod WHERE Empresa = '01' AND TipoDocto = 'GUIA DESPACHO' AND TipoDoctoOrigen = 'NOTA VENTA' AND CorrelativoOrigen IN (@p0, @p1)", 9531, 9532)))
+                Assert.Equal(1, CInt(Ejecutar("SELECT COUNT(DISTINCT d.Correlativo) FROM documento d INNER JOIN documentod l ON l.Empresa = d.Empresa AND l.TipoDocto = d.TipoDocto AND l.Correlativo = d.Correlativo " &
+                                                  "WHERE d.Empresa = '01' AND d.TipoDocto = 'GUIA DESPACHO' AND d.IdCtaCte = 'C002' AND l.CorrelativoOrigen IN (@p0, @p1)", 9531, 9532)))
                 ' The follow-up document takes the next correlativo of its type, and that number.
                 Dim sDestino As String = "FROM documento d INNER JOIN documentod l ON l.Empresa = d.Empresa AND l.TipoDocto = d.TipoDocto AND l.Correlativo = d.Correlativo " &
-                                         "WHERE d.Empresa = '01' AND d.TipoDocto = 'GUIA DESPACHO' AND l.CorrelativoOrigen IN (@c0, @c1)"
-                Dim nCorrelativo As Integer = CInt(Ejecutar(cn, "SELECT MAX(d.Correlativo) " & sDestino, 9531, 9532))
+                                         "WHERE d.Empresa = '01' AND d.TipoDocto = 'GUIA DESPACHO' AND l.CorrelativoOrigen IN (@p0, @p1)"
+                Dim nCorrelativo As Integer = CInt(Ejecutar("SELECT MAX(d.Correlativo) " & sDestino, 9531, 9532))
                 Assert.True(nCorrelativo > nActual)
-                Assert.Equal(nCorrelativo, CInt(Ejecutar(cn, "SELECT CorrelativoActual FROM tipodocumento WHERE Empresa = '01' AND TipoDocto = 'GUIA DESPACHO'")))
-                Assert.Equal(CStr(nCorrelativo), CStr(Ejecutar(cn, "SELECT MAX(d.Numero) " & sDestino, 9531, 9532)))
+                Assert.Equal(nCorrelativo, CInt(Ejecutar("SELECT CorrelativoActual FROM tipodocumento WHERE Empresa = '01' AND TipoDocto = 'GUIA DESPACHO'")))
+                Assert.Equal(CStr(nCorrelativo), CStr(Ejecutar("SELECT MAX(d.Numero) " & sDestino, 9531, 9532)))
                 ' The grouped document and its lines take the chosen date, not today's.
                 For Each sFecha As String In {"MIN(d.Fecha)", "MAX(d.Fecha)", "MIN(l.Fecha)", "MAX(l.Fecha)"}
-                    Assert.Equal(Fecha, CDate(Ejecutar(cn, "SELECT " & sFecha & " " & sDestino, 9531, 9532)).Date)
+                    Assert.Equal(Fecha, CDate(Ejecutar("SELECT " & sFecha & " " & sDestino, 9531, 9532)).Date)
                 Next
                 Assert.Equal(0, Pendientes(cn, 9531, 9532).Rows.Count)
             End Using
