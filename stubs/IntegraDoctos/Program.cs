@@ -1,12 +1,14 @@
 // Stand-in for IntegraDoctos.exe, the suite's document integrator (another program, not in this repository).
 // It takes "MARCA=;EMPRESA=e;TIPODOCTO=t;NUMERO=n;...;TABLELOG=TRUE", moves the staged document
 // GEN_DOCUMENTO/D/P/V that EMPRESA, TIPODOCTO and NUMERO point at into DOCUMENTO/D/P/V, and writes its
-// answer (ERROR N/S, MENSAJE) to IntegracionDoctosBAT. The database is the one of the sign-in settings
-// (Flex32.ini beside this program, or the file that FLEX32_INI names).
+// answer (ERROR N/S, MENSAJE) to IntegracionDoctosBAT. With CUADRACP=TRUE the header's amounts are worked out
+// from its lines first. The database is the one of the sign-in settings (Flex32.ini beside this program, or
+// the file that FLEX32_INI names).
 using System;
 using System.Collections.Generic;
 using System.Data.SqlClient;
 using System.IO;
+using System.Reflection;
 
 namespace IntegraDoctos
 {
@@ -19,7 +21,7 @@ namespace IntegraDoctos
             Dictionary<string, string> oParam = Leer(string.Join(" ", args).Split(';'));
             string sEmpresa = Valor(oParam, "EMPRESA"), sTipoDocto = Valor(oParam, "TIPODOCTO"), sNumero = Valor(oParam, "NUMERO");
             Dictionary<string, string> oConf = Leer(File.ReadAllLines(Environment.GetEnvironmentVariable("FLEX32_INI") ??
-                Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Flex32.ini")));
+                Path.Combine(Carpeta(), "Flex32.ini")));
             int iCorrelativo = 0;
             string sError = "N", sMensaje;
 
@@ -39,6 +41,10 @@ namespace IntegraDoctos
                             "(Numero = @n AND CtaCte IN (SELECT CtaCte FROM GEN_DOCUMENTO WHERE Empresa = @e AND TipoDocto = @t AND Correlativo = @c)))",
                             sEmpresa, sTipoDocto, sNumero, iCorrelativo).ExecuteScalar()) > 0)
                         throw new Exception("El documento " + sTipoDocto + " Numero: " + sNumero + " ya existe, no se puede integrar");
+
+                    if (Valor(oParam, "CUADRACP").ToUpper() == "TRUE")
+                        Comando(oCn, oTr, "UPDATE GEN_DOCUMENTO SET " + Cuadrar("") + ", " + Cuadrar("Ingreso") + ", " + Cuadrar("Bimoneda") +
+                                " WHERE Empresa = @e AND TipoDocto = @t AND Correlativo = @c", sEmpresa, sTipoDocto, sNumero, iCorrelativo).ExecuteNonQuery();
 
                     foreach (string sTabla in Tablas)
                     {
@@ -71,6 +77,27 @@ namespace IntegraDoctos
             }
             Console.WriteLine(sMensaje);
             return sError == "N" ? 0 : 1;
+        }
+
+        // This program's folder, also where a caller wrote its path with \ (044 adds "\IntegraDoctos.exe"), which is
+        // no separator on Unix.
+        static string Carpeta()
+        {
+            return Path.GetDirectoryName(Assembly.GetEntryAssembly().Location.Replace('\\', Path.DirectorySeparatorChar));
+        }
+
+        // The header's net, subtotal and total in one currency ("", "Ingreso", "Bimoneda") as the sums of its lines':
+        // the total is their net and tax.
+        static string Cuadrar(string sMoneda)
+        {
+            return "Neto" + sMoneda + " = " + Suma("Neto" + sMoneda) + ", SubTotal" + sMoneda + " = " + Suma("SubTotal" + sMoneda) +
+                   ", Total" + sMoneda + " = " + Suma("Neto" + sMoneda, "Impuesto" + sMoneda);
+        }
+
+        static string Suma(params string[] arrColumnas)
+        {
+            return "(SELECT COALESCE(SUM(CAST(" + string.Join(" AS decimal(18,4)) + CAST(", arrColumnas) + " AS decimal(18,4))), 0) " +
+                   "FROM GEN_DOCUMENTOD WHERE Empresa = @e AND TipoDocto = @t AND Correlativo = @c)";
         }
 
         // The columns that a table and its staging table GEN_<table> share.

@@ -26,14 +26,14 @@ namespace Suite.Tests.CS.P044
             Compras.Borrar();
         }
 
-        static DataSet Cargar(DocumentoBC oBC, DataTable oDtCsv, out DataSet oDsSnProcesar, out DataSet oDsOrden)
+        static DataSet Cargar(DocumentoBC oBC, DataTable oDtCsv, out DataSet oDsSnProcesar, out DataSet oDsOrden, out DataSet oDsDif)
         {
             var oGen = new Gen_TabCodBC(TestDb.ConnectionString, Compras.Empresa);
             string sMsg, sValidaciones;
             DataSet oDsConfig = oGen.TipoDoctoFactura(out sMsg);
             Assert.Equal("", sMsg);
             DataTable oDtExentos = oGen.Rutexentos(out sMsg);
-            DataSet oDsDirecta, oDsConRef, oDsDif;
+            DataSet oDsDirecta, oDsConRef;
             BackgroundWorker bg = null;
             Assert.True(oBC.ProcesaDocumentoCSV(oDtCsv, oDsConfig, oDtExentos, out sValidaciones, out oDsDirecta, out oDsConRef, out oDsSnProcesar,
                 out oDsOrden, out oDsDif, out sMsg, ref bg, false, oDsConfig.Tables["IMP.COM.ANALISISE.OC"]), sValidaciones + sMsg);
@@ -44,8 +44,8 @@ namespace Suite.Tests.CS.P044
         public void Cargar_y_generar_los_documentos_conciliados_integra_la_factura_y_la_deja_procesada()
         {
             var oBC = new DocumentoBC(TestDb.ConnectionString, Compras.Empresa, "ADMIN") { PeriodoLibro = "202612" };
-            DataSet oDsSn, oDsOrden;
-            DataSet oDsDirecta = Cargar(oBC, Compras.Csv("33;76123456-7;501;100000;119000"), out oDsSn, out oDsOrden);
+            DataSet oDsSn, oDsOrden, oDsDif;
+            DataSet oDsDirecta = Cargar(oBC, Compras.Csv("33;76123456-7;501;100000;119000"), out oDsSn, out oDsOrden, out oDsDif);
 
             DataRow oFila = Assert.Single(oDsDirecta.Tables["Encabezado"].Rows.Cast<DataRow>());
             Assert.Equal("OC", oFila["TipoDoctoRaltaren"]);
@@ -59,13 +59,15 @@ namespace Suite.Tests.CS.P044
             DataRow oDoc = Assert.Single(Compras.Leer("SELECT * FROM documento WHERE Empresa = @e AND TipoDocto = 'FACTURA COMPRA'").Rows.Cast<DataRow>());
             Assert.Equal("IMPORTACION COMPRAS", oDoc["Origen"]);
             Assert.Equal("DTE: 33, Folio: 501, RUT: 76123456-7", oDoc["Origen_Glosa"]);
+            Assert.Equal(100000m, Convert.ToDecimal(oDoc["Neto"]));
+            Assert.Equal(119000m, Convert.ToDecimal(oDoc["Total"]));
             Assert.Equal(1, Convert.ToInt32(oDoc["NroMensaje"]));
             Assert.Equal("OC", Compras.Leer("SELECT TipoDoctoOrigen FROM documentod WHERE Empresa = @e AND TipoDocto = 'FACTURA COMPRA'").Rows[0][0]);
             Assert.Equal(0, Compras.Leer("SELECT * FROM gen_documento WHERE Empresa = @e").Rows.Count);
             Assert.Equal(1, Convert.ToInt32(Compras.Leer("SELECT Correlativo FROM TipoCorrelativo WHERE Empresa = @e").Rows[0][0]));
 
             // Loaded again, the invoice is no longer offered: it is listed as processed.
-            oDsDirecta = Cargar(oBC, Compras.Csv("33;76123456-7;501;100000;119000"), out oDsSn, out oDsOrden);
+            oDsDirecta = Cargar(oBC, Compras.Csv("33;76123456-7;501;100000;119000"), out oDsSn, out oDsOrden, out oDsDif);
             Assert.Empty(oDsDirecta.Tables["Encabezado"].Rows);
             Assert.Equal("Documento ya procesado por Importación de Compras", oDsSn.Tables["Encabezado"].Rows[0]["Comentario"]);
         }
@@ -76,8 +78,8 @@ namespace Suite.Tests.CS.P044
             // The correlative that the import takes next is already used by another invoice.
             Compras.Ejecutar("INSERT INTO documento (Empresa, TipoDocto, CtaCte, Numero, Correlativo, Fecha, Vigencia) VALUES (@e, 'FACTURA COMPRA', 'X', '9', 1, '2026-12-01', 'S')");
             var oBC = new DocumentoBC(TestDb.ConnectionString, Compras.Empresa, "ADMIN") { PeriodoLibro = "202612" };
-            DataSet oDsSn, oDsOrden;
-            DataSet oDsDirecta = Cargar(oBC, Compras.Csv("33;76123456-7;501;100000;119000"), out oDsSn, out oDsOrden);
+            DataSet oDsSn, oDsOrden, oDsDif;
+            DataSet oDsDirecta = Cargar(oBC, Compras.Csv("33;76123456-7;501;100000;119000"), out oDsSn, out oDsOrden, out oDsDif);
             oDsDirecta.Tables["Encabezado"].Rows[0][0] = true;
 
             string sMsgIntegrador, sMsg;
@@ -95,8 +97,8 @@ namespace Suite.Tests.CS.P044
         public void Generar_por_orden_salda_la_linea_indicada_y_exige_una_linea()
         {
             var oBC = new DocumentoBC(TestDb.ConnectionString, Compras.Empresa, "ADMIN") { PeriodoLibro = "202612" };
-            DataSet oDsSn, oDsOrden;
-            Cargar(oBC, Compras.Csv("33;76123456-7;505;30000;35700"), out oDsSn, out oDsOrden);
+            DataSet oDsSn, oDsOrden, oDsDif;
+            Cargar(oBC, Compras.Csv("33;76123456-7;505;30000;35700"), out oDsSn, out oDsOrden, out oDsDif);
             DataRow oEnc = Assert.Single(oDsOrden.Tables["Encabezado"].Rows.Cast<DataRow>());
             Assert.Equal("2", oEnc["Correlativo"]);
             DataRow oDet = Assert.Single(oDsOrden.Tables["Detalle"].Rows.Cast<DataRow>());
@@ -116,6 +118,30 @@ namespace Suite.Tests.CS.P044
             DataRow oLinea = Assert.Single(Compras.Leer("SELECT * FROM documentod WHERE Empresa = @e AND TipoDocto = 'FACTURA COMPRA'").Rows.Cast<DataRow>());
             Assert.Equal(2, Convert.ToInt32(oLinea["CorrelativoOrigen"]));
             Assert.Equal(1, Convert.ToInt32(oLinea["SecuenciaOrigen"]));
+            // Staged with total 0, the invoice takes its amounts from its line (net 30000, tax 5700).
+            DataRow oDoc = Assert.Single(Compras.Leer("SELECT * FROM documento WHERE Empresa = @e AND TipoDocto = 'FACTURA COMPRA'").Rows.Cast<DataRow>());
+            Assert.Equal(30000m, Convert.ToDecimal(oDoc["Neto"]));
+            Assert.Equal(35700m, Convert.ToDecimal(oDoc["Total"]));
+        }
+
+        [Fact]
+        public void Generar_por_diferencia_de_total_factura_la_orden_entera_con_el_total_de_sus_lineas()
+        {
+            var oBC = new DocumentoBC(TestDb.ConnectionString, Compras.Empresa, "ADMIN") { PeriodoLibro = "202612" };
+            DataSet oDsSn, oDsOrden, oDsDif;
+            Cargar(oBC, Compras.Csv("33;76123456-7;507;100003;119003"), out oDsSn, out oDsOrden, out oDsDif);
+            DataRow oEnc = Assert.Single(oDsDif.Tables["Encabezado"].Rows.Cast<DataRow>());
+            Assert.Equal("1", oEnc["Correlativo"]);
+            oEnc[0] = true;
+            Assert.Single(oDsDif.Tables["Detalle"].Rows.Cast<DataRow>())[0] = true;
+
+            string sMsgProceso, sMsg;
+            oBC.GeneraFacturaxOrden(oDsDif, Compras.Integrador, out sMsgProceso, out sMsg);
+            Assert.Equal("", sMsg);
+            Assert.Contains("INTEGRADO: TIPODOCTO: FACTURA COMPRA Numero: 507", sMsgProceso);
+            DataRow oDoc = Assert.Single(Compras.Leer("SELECT * FROM documento WHERE Empresa = @e AND TipoDocto = 'FACTURA COMPRA'").Rows.Cast<DataRow>());
+            Assert.Equal(100000m, Convert.ToDecimal(oDoc["Neto"]));
+            Assert.Equal(119000m, Convert.ToDecimal(oDoc["Total"]));
         }
     }
 }
