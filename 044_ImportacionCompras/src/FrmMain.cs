@@ -1601,7 +1601,7 @@ namespace Importacion_Compras
             if (!RevisaFilaAnterior)
             {
                 if (ugrRowFactura != null)
-                    if (e.Cell.Value.ToString() != "")
+                    if (e.Cell.Value.ToString() == "True")
                         if (e.Cell.Band.Key != "Encabezado")
                         {
                             DataSet ds;
@@ -1630,9 +1630,8 @@ namespace Importacion_Compras
                                 {
                                     if (ds.Tables["DETALLE"].Rows.Count > 0)
                                     {
-                                        // The filter reads the table after the edit is written, so
-                                        // the count can include the row just checked. That depends
-                                        // on when the grid commits the value to the DataRow.
+                                        // The grid commits the row's edit after this event, so the
+                                        // count holds only the other rows already checked.
                                         DataRow[] arrDrEncFilas = ds.Tables["DETALLE"].Select("IDRelacion = '" + IDRelacion + "' AND CHECK = 'True'");
                                         if (arrDrEncFilas.Count() > 0)
                                         {

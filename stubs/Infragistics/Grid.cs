@@ -17,9 +17,6 @@ namespace Infragistics.Win.UltraWinGrid
         private UltraGridBand activeBand;
         private UltraGridCell revert;
         private object revertValue;
-        internal object EditItem;
-        internal UltraGridColumn EditColumn;
-        internal object EditOriginal;
 
         public event InitializeLayoutEventHandler InitializeLayout;
         public event InitializeRowEventHandler InitializeRow;
@@ -196,9 +193,13 @@ namespace Infragistics.Win.UltraWinGrid
         {
             var band = new UltraGridBand(this) { Key = relation.Name, ParentBand = parent, Relation = relation };
             band.Source = new BindingSource(parent.Source, relation.Name);
-            // Mono's BindingSource keeps the rows under the parent's first row: follow the current one.
+            // Mono's BindingSource keeps the rows under the parent's first row: follow the current one, from
+            // the first of the old rows, as Mono's grid moves to the old position in the new rows.
             parent.Source.CurrentChanged += (s, e) =>
+            {
+                band.Source.Position = 0;
                 band.Source.DataSource = parent.Source.Current == null ? null : relation.GetValue(parent.Source.Current);
+            };
             band.View = NewView(band);
             band.View.Dock = DockStyle.Bottom;
             band.View.Height = Height / 3;
@@ -357,22 +358,17 @@ namespace Infragistics.Win.UltraWinGrid
                 if (e.RowIndex >= 0 && e.ColumnIndex >= 0 && v.Columns[e.ColumnIndex] is DataGridViewButtonColumn && ClickCellButton != null)
                     ClickCellButton(this, new CellEventArgs(CellAt(band, e.RowIndex, e.ColumnIndex)));
             };
-            v.CellBeginEdit += (s, e) =>
-            {
-                var cell = CellAt(band, e.RowIndex, e.ColumnIndex);
-                EditItem = UltraGridRow.ItemKey(cell.Row.ListObject);
-                EditColumn = cell.Column;
-                EditOriginal = cell.Value;
-            };
-            // A changed value is about to be committed; BeforeCellUpdate may keep the old one.
+            // A changed value is about to be committed; BeforeCellUpdate may keep the old one. Else the row
+            // takes it as a pending edit, so that AfterCellUpdate sees the bound rows as they were.
             v.CellValidating += (s, e) =>
             {
-                if (BeforeCellUpdate == null || !v.IsCurrentCellInEditMode || e.RowIndex >= band.Source.List.Count) return;
+                if (!v.IsCurrentCellInEditMode || e.RowIndex >= band.Source.List.Count) return;
                 if (Equals(Convert.ToString(e.FormattedValue), Convert.ToString(v.Rows[e.RowIndex].Cells[e.ColumnIndex].FormattedValue))) return;
                 var cell = CellAt(band, e.RowIndex, e.ColumnIndex);
                 var args = new BeforeCellUpdateEventArgs(cell);
-                BeforeCellUpdate(this, args);
+                if (BeforeCellUpdate != null) BeforeCellUpdate(this, args);
                 if (args.Cancel) { revert = cell; revertValue = cell.Value; }
+                else cell.BeginEdit();
             };
             // A cancelled update puts the old value back once the grid has committed the new one.
             v.CellEndEdit += (s, e) =>
@@ -387,7 +383,7 @@ namespace Infragistics.Win.UltraWinGrid
             v.CellValueChanged += (s, e) =>
             {
                 if (e.RowIndex < 0 || e.ColumnIndex < 0 || revert != null) return;
-                if (AfterCellUpdate != null) AfterCellUpdate(this, new CellEventArgs(CellAt(band, e.RowIndex, e.ColumnIndex)));
+                CellAt(band, e.RowIndex, e.ColumnIndex).AfterUpdate();
             };
             v.CellFormatting += (s, e) => FormatCell(band, e);
             return v;

@@ -397,11 +397,25 @@ namespace Infragistics.Win.UltraWinGrid
             get { return Column.Prop.GetValue(Row.ListObject); }
             set
             {
+                BeginEdit();
                 Column.Prop.SetValue(Row.ListObject, value);
-                var edit = Row.ListObject as IEditableObject;
-                if (edit != null) edit.EndEdit();
-                Band.Grid.OnAfterCellUpdate(this);
+                AfterUpdate();
             }
+        }
+
+        // A value set from here on stays pending in its row (DataTable.Select doesn't see it yet).
+        internal void BeginEdit()
+        {
+            var edit = Row.ListObject as IEditableObject;
+            if (edit != null) edit.BeginEdit();
+        }
+
+        // AfterCellUpdate, while the new value is still pending in its row; the row commits it afterwards.
+        internal void AfterUpdate()
+        {
+            Band.Grid.OnAfterCellUpdate(this);
+            var edit = Row.ListObject as IEditableObject;
+            if (edit != null) edit.EndEdit();
         }
 
         // The editor's text while the cell is being edited, else the value as the column shows it.
@@ -416,13 +430,13 @@ namespace Infragistics.Win.UltraWinGrid
             }
         }
 
-        // The value the cell held before its last edit in the grid.
+        // The value the cell held before the edit that its row has not committed yet.
         public object OriginalValue
         {
             get
             {
-                var g = Band.Grid;
-                return Equals(g.EditItem, UltraGridRow.ItemKey(Row.ListObject)) && g.EditColumn == Column ? g.EditOriginal : Value;
+                var view = Row.ListObject as DataRowView;
+                return view != null && view.Row.HasVersion(DataRowVersion.Proposed) ? view.Row[Column.Key, DataRowVersion.Current] : Value;
             }
         }
 
