@@ -81,6 +81,12 @@ Public Class DocumentoDetalleTests
         Assert.Equal("4", toma("mesFecha").ToString())
         Assert.Equal("", toma("tipodoctoorigen").ToString())
         Assert.True(IsDBNull(toma("numeroorigen")))
+
+        ' The supplier range holds the account code, as the lookup fills it and as the documents keep it.
+        t.ProvIni = "P001"
+        t.ProvFin = "P001"
+        Dim compra As DataRow = FilasDelInforme(t).Rows.Cast(Of DataRow)().Single()
+        Assert.Equal("1001", compra("Numero").ToString())
     End Sub
 
     <Fact>
