@@ -284,7 +284,7 @@ Partial Public Class FrmMain
         DBTable.reportName = DD_Format.Text
         ' When EtiPeriodo is set, a period filter is required and the report is not processed
         ' without it.
-        If DBTable.EtiPeriodo AndAlso (DBTable.Periodo = "" Or DBTable.Periodo = "") Then
+        If DBTable.EtiPeriodo AndAlso (DBTable.Periodo = "" Or DBTable.Periodof = "") Then
             MsgBox("Debe seleccionar los periodos a procesar", MsgBoxStyle.Information)
             Exit Sub
         End If
@@ -410,7 +410,7 @@ Partial Public Class FrmMain
 
         Cursor.Current = Cursors.WaitCursor
         DBTable.reportName = DD_Format.Text
-        If DBTable.EtiPeriodo AndAlso (DBTable.Periodo = "" Or DBTable.Periodo = "") Then
+        If DBTable.EtiPeriodo AndAlso (DBTable.Periodo = "" Or DBTable.Periodof = "") Then
             MsgBox("Debe ingresar el filtro de periodos", MsgBoxStyle.Information)
             Exit Sub
         End If
