@@ -51,7 +51,7 @@ End Sub
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        ' Hides rather than closes, keeping the instance.
-        Me.Hide()
+        ' Closing ends ShowDialog and gives the owner back; a modal dialog keeps its instance.
+        Me.Close()
     End Sub
 End Class
