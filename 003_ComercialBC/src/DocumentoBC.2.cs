@@ -436,6 +436,9 @@ namespace ComercialBC
                                 doctoRaltaren.Rut = "";
                                 doctoRaltaren.FechaDocto = doctoxProcesObj.FechaDocto;
                                 doctoRaltaren.Monto = doctoxProcesObj.Monto;
+                                // No order, no analysis values: the direct table below skips empty ones.
+                                doctoRaltaren.AnalisisEConfig1 = doctoRaltaren.AnalisisEConfig2 = doctoRaltaren.AnalisisEConfig3 = doctoRaltaren.AnalisisEConfig4 = doctoRaltaren.AnalisisEConfig5 =
+                                    doctoRaltaren.AnalisisEConfig6 = doctoRaltaren.AnalisisEConfig7 = doctoRaltaren.AnalisisEConfig8 = doctoRaltaren.AnalisisEConfig9 = doctoRaltaren.AnalisisEConfig10 = "";
                                 doctoxProcesObj.ListDoctosRaltaren = new List<DoctoRaltarenObj>();
                                 doctoxProcesObj.ListDoctosRaltaren.Add(doctoRaltaren);
                             }

@@ -31,6 +31,7 @@ namespace Suite.Tests.CS.P003
         [InlineData("33;76123456-7;504;42017;50000", false, "No se han encontrado Órdenes para saldar con esta factura")]
         [InlineData("33;76123456-7;507;42017;50000", false, "Documento ya procesado por Importación de Compras")]
         [InlineData("33;76123456-7;504;42017;50000", true, "")]
+        [InlineData("33;77777777-7;508;20000;23800", true, "")]
         public void Una_factura_sin_orden_que_saldar_queda_sin_procesar_con_su_motivo(string sFactura, bool bFacturarSinOC, string sMotivo)
         {
             Compras.Ejecutar("INSERT INTO documento (Empresa, TipoDocto, CtaCte, Numero, Correlativo, Fecha, Vigencia, Origen, Origen_Glosa) " +
@@ -50,7 +51,7 @@ namespace Suite.Tests.CS.P003
             Assert.Equal("501", oDirecta.Rows[0]["Folio"]);
             if (bFacturarSinOC)
             {
-                // Invoicing without an order takes it as a service invoice of the service definition.
+                // Invoicing without an order, or from a service supplier, takes it as a service invoice of the service definition.
                 Assert.Empty(oSn.Rows);
                 Assert.Equal("SI", oDirecta.Rows[1]["Fact.Servicio"]);
                 Assert.Equal("FACTURA COMPRA", oDirecta.Rows[1]["NuevoTipoDocto"]);
