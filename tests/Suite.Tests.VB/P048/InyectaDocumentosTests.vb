@@ -11,8 +11,11 @@ Public Class InyectaDocumentosTests
     Implements IDisposable
 
     Private ReadOnly oCnn As New SqlConnection(TestDb.ConnectionString)
+    Private ReadOnly oCulturaPrevia As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
 
     Public Sub New()
+        ' The program runs in the culture it was written for (the README's start line): dates day first.
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("es-CL")
         oCnn.Open()
         Limpiar()
     End Sub
@@ -20,6 +23,7 @@ Public Class InyectaDocumentosTests
     Public Sub Dispose() Implements IDisposable.Dispose
         Limpiar()
         oCnn.Close()
+        Threading.Thread.CurrentThread.CurrentCulture = oCulturaPrevia
     End Sub
 
     Private Sub Ejecutar(ByVal sSql As String)
@@ -43,8 +47,8 @@ Public Class InyectaDocumentosTests
     <Fact>
     Public Sub Plantilla_escribe_el_documento_elegido_como_un_CSV_que_se_puede_inyectar()
         Ejecutar("insert into TipoDocumentoSeg (Empresa, TipoDocto, Usr, Permisos) values (@e, 'FACTURA', 'P048', 'RW')")
-        Ejecutar("insert into documento (Empresa, TipoDocto, Numero, Correlativo, Fecha, Vigencia) values (@e, 'FACTURA', '48001', 48001, '2026-12-01', 'S')")
-        Ejecutar("insert into documentod (Empresa, TipoDocto, Correlativo, Secuencia, Linea, Producto, Cantidad, Fecha) values (@e, 'FACTURA', 48001, 1, 1, 'P001', 3, '2026-12-01')")
+        Ejecutar("insert into documento (Empresa, TipoDocto, Numero, Correlativo, Fecha, Vigencia) values (@e, 'FACTURA', '48001', 48001, '2026-12-15', 'S')")
+        Ejecutar("insert into documentod (Empresa, TipoDocto, Correlativo, Secuencia, Linea, Producto, Cantidad, Fecha) values (@e, 'FACTURA', 48001, 1, 1, 'P001', 3, '2026-12-15')")
         Ejecutar("insert into documentov (Empresa, TipoDocto, Correlativo, Nombre, Monto) values (@e, 'FACTURA', 48001, 'TOTAL', 300)")
         Dim oCore As New welreLix.InyectaDocumento_Core("01", TestDb.ConnectionString, 30, "P048")
         Dim sArchivo As String = Path.Combine(Path.GetTempPath(), "p048_plantilla.csv")
@@ -74,7 +78,7 @@ Public Class InyectaDocumentosTests
                 Case "Empresa" : sValor = "01"
                 Case "TipoDocto" : sValor = "FACTURA"
                 Case "Correlativo", "Numero" : sValor = "48002"
-                Case Else : If sNombre.StartsWith("Fecha", StringComparison.OrdinalIgnoreCase) Then sValor = "01/12/2026"
+                Case Else : If sNombre.StartsWith("Fecha", StringComparison.OrdinalIgnoreCase) Then sValor = "15/12/2026"
             End Select
             oNodos(oCampo.Name(0)).Append("<" & sNombre & ">" & sValor & "</" & sNombre & ">")
         Next
