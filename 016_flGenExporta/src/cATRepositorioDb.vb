@@ -435,9 +435,7 @@ Public Class cATRepositorioDb
                 bInsert = True
             End If
 
-            ' Only DatoSql has its quotes doubled here; the other values are handed to GetQVal as
-            ' given.
-            sDatoSql = sDatoSql.Replace("'", "''")
+            ' GetQVal doubles the quotes of each value it quotes, DatoSql's too.
 
             With sFld
                 ' The same builder serves both statements. For an insert the values go in bare and

@@ -466,7 +466,6 @@ Public Class flGenSP
         For nI = 0 To oDr.Table.Columns.Count - 1
             oDc = oDr.Table.Columns(nI)
             sVal = GetDbVal(oDr(nI), "")
-            sVal = sVal.Replace("'", "''")
             sVal = GetQVal(sVal, "")
             sSql.Append(IIf(sSql.Length > 0, ", ", "") & sVal)
         Next

@@ -89,6 +89,7 @@ Public Class GenExportaTests
         Assert.Equal(18, oRows.Count)
         Assert.Equal("02", oRows(17)("Empresa"))
         Assert.Equal("d.Iva", oRows(17)("DatoSql"))
+        Assert.Equal("@Area='COMPRAS'", oRows(3)("DatoSql"))
     End Sub
 
     ' Editar Especificación: Grabar a new row (next Linea), Grabar it changed, Eliminar it.
@@ -98,9 +99,9 @@ Public Class GenExportaTests
         Dim sSelect As String = "Linea, Tag, DatoSql, Habilitado"
         oRep.SetConfig(oConfig, "01")
         Assert.True(oRep.SaveATDataMap(-1, "01", "COMPRAS", "TOTAL", "documento", "d.Total", "S", "total", "ATCompras", 1), oRep.Status)
-        Assert.True(oRep.SaveATDataMap(19, "01", "COMPRAS", "TOTAL", "documento", "d.Total * 2", "S", "total", "ATCompras", 0), oRep.Status)
+        Assert.True(oRep.SaveATDataMap(19, "01", "COMPRAS", "TOTAL", "documento", "COALESCE(d.Numero, 'S/N')", "S", "total", "ATCompras", 0), oRep.Status)
         Dim oRow As DataRow = oRep.GetDCDataMap("", , , , , sSelect, True).Tables(0).Rows(18)
-        Assert.Equal({"19", "TOTAL", "d.Total * 2", "0"}, Array.ConvertAll(oRow.ItemArray, Function(o) CStr(o)))
+        Assert.Equal({"19", "TOTAL", "COALESCE(d.Numero, 'S/N')", "0"}, Array.ConvertAll(oRow.ItemArray, Function(o) CStr(o)))
         Assert.True(oRep.DeleteATDataMap(19), oRep.Status)
         Assert.Equal(18, oRep.GetDCDataMap("", , , , , sSelect, True).Tables(0).Rows.Count)
     End Sub
