@@ -157,7 +157,7 @@ namespace ComercialBC
                         // rejected for a missing definition, an already-processed document or a
                         // missing current account always go to the unprocessed list, even when
                         // invoicing without a purchase order is allowed.
-                        if (bFacturarSinOrdenCompra && sErrorComercial == "No se han encontrado Órdenes para saldar con esta factura")
+                        if (bFacturarSinOrdenCompra && t2.Count > 0 && sErrorComercial == "No se han encontrado Órdenes para saldar con esta factura")
                         {
                             DataRow oDrFacturas = oDsFactDirecta.Tables["Encabezado"].NewRow();
                             // Column 0 of the direct invoice header is set to false on each new
