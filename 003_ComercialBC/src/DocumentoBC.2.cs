@@ -33,6 +33,7 @@ namespace ComercialBC
             string sRutsExcentos = "";
             oDsOrdenFactura = new DataSet();
             oDsOrdenFactDif = new DataSet();
+            if (oDtColsAnalisisE == null) oDtColsAnalisisE = new DataTable();
 
             try
             {
@@ -274,8 +275,6 @@ namespace ComercialBC
                                             // Each analysis field is filled only when the
                                             // configuration table has enough rows; for example,
                                             // with 3 configured rows, fields 4 to 10 stay empty.
-                                            // This needs oDtColsAnalisisE to be non-null even
-                                            // though its parameter defaults to null.
                                             doctoRaltaren.AnalisisEConfig1 = oDtColsAnalisisE.Rows.Count > 0 ? rowDoctos[oDtColsAnalisisE.Rows[0][0].ToString()].ToString() : "";
                                             doctoRaltaren.AnalisisEConfig2 = oDtColsAnalisisE.Rows.Count > 1 ? rowDoctos[oDtColsAnalisisE.Rows[1][0].ToString()].ToString() : "";
                                             doctoRaltaren.AnalisisEConfig3 = oDtColsAnalisisE.Rows.Count > 2 ? rowDoctos[oDtColsAnalisisE.Rows[2][0].ToString()].ToString() : "";
@@ -297,7 +296,7 @@ namespace ComercialBC
                                         // false.
                                         foreach (DataRow rowDoctos in rowsDocumentos)
                                         {
-                                            if (oDocumentoDC.SelectCantAsignada(oTipoDocFac.TipoDocto, dtDoctosRaltaren.Rows[0]["CORRELATIVO"].ToString(), out Msg) == false)
+                                            if (oDocumentoDC.SelectCantAsignada(oTipoDocFac.TipoDocto, rowDoctos["CORRELATIVO"].ToString(), out Msg) == false)
                                             {
                                                 //Orden de compra y/o Certificado de Recepción
                                                 DoctoRaltarenObj doctoRaltaren = new DoctoRaltarenObj();
@@ -313,16 +312,16 @@ namespace ComercialBC
                                                 doctoRaltaren.Paridad = rowDoctos["PARIDAD"].ToString();
                                                 doctoRaltaren.TipoDoctoRef = rowDoctos["REFTIPODOCTO"].ToString();
                                                 doctoRaltaren.CorrelativoRef = rowDoctos["REFCORRELATIVO"].ToString();
-                                                doctoRaltaren.AnalisisEConfig1 = oDtColsAnalisisE.Rows.Count > 0 ? row[oDtColsAnalisisE.Rows[0][0].ToString()].ToString() : "";
-                                                doctoRaltaren.AnalisisEConfig2 = oDtColsAnalisisE.Rows.Count > 1 ? row[oDtColsAnalisisE.Rows[1][0].ToString()].ToString() : "";
-                                                doctoRaltaren.AnalisisEConfig3 = oDtColsAnalisisE.Rows.Count > 2 ? row[oDtColsAnalisisE.Rows[2][0].ToString()].ToString() : "";
-                                                doctoRaltaren.AnalisisEConfig4 = oDtColsAnalisisE.Rows.Count > 3 ? row[oDtColsAnalisisE.Rows[3][0].ToString()].ToString() : "";
-                                                doctoRaltaren.AnalisisEConfig5 = oDtColsAnalisisE.Rows.Count > 4 ? row[oDtColsAnalisisE.Rows[4][0].ToString()].ToString() : "";
-                                                doctoRaltaren.AnalisisEConfig6 = oDtColsAnalisisE.Rows.Count > 5 ? row[oDtColsAnalisisE.Rows[5][0].ToString()].ToString() : "";
-                                                doctoRaltaren.AnalisisEConfig7 = oDtColsAnalisisE.Rows.Count > 6 ? row[oDtColsAnalisisE.Rows[6][0].ToString()].ToString() : "";
-                                                doctoRaltaren.AnalisisEConfig8 = oDtColsAnalisisE.Rows.Count > 7 ? row[oDtColsAnalisisE.Rows[7][0].ToString()].ToString() : "";
-                                                doctoRaltaren.AnalisisEConfig9 = oDtColsAnalisisE.Rows.Count > 8 ? row[oDtColsAnalisisE.Rows[8][0].ToString()].ToString() : "";
-                                                doctoRaltaren.AnalisisEConfig10 = oDtColsAnalisisE.Rows.Count > 9 ? row[oDtColsAnalisisE.Rows[9][0].ToString()].ToString() : "";
+                                                doctoRaltaren.AnalisisEConfig1 = oDtColsAnalisisE.Rows.Count > 0 ? rowDoctos[oDtColsAnalisisE.Rows[0][0].ToString()].ToString() : "";
+                                                doctoRaltaren.AnalisisEConfig2 = oDtColsAnalisisE.Rows.Count > 1 ? rowDoctos[oDtColsAnalisisE.Rows[1][0].ToString()].ToString() : "";
+                                                doctoRaltaren.AnalisisEConfig3 = oDtColsAnalisisE.Rows.Count > 2 ? rowDoctos[oDtColsAnalisisE.Rows[2][0].ToString()].ToString() : "";
+                                                doctoRaltaren.AnalisisEConfig4 = oDtColsAnalisisE.Rows.Count > 3 ? rowDoctos[oDtColsAnalisisE.Rows[3][0].ToString()].ToString() : "";
+                                                doctoRaltaren.AnalisisEConfig5 = oDtColsAnalisisE.Rows.Count > 4 ? rowDoctos[oDtColsAnalisisE.Rows[4][0].ToString()].ToString() : "";
+                                                doctoRaltaren.AnalisisEConfig6 = oDtColsAnalisisE.Rows.Count > 5 ? rowDoctos[oDtColsAnalisisE.Rows[5][0].ToString()].ToString() : "";
+                                                doctoRaltaren.AnalisisEConfig7 = oDtColsAnalisisE.Rows.Count > 6 ? rowDoctos[oDtColsAnalisisE.Rows[6][0].ToString()].ToString() : "";
+                                                doctoRaltaren.AnalisisEConfig8 = oDtColsAnalisisE.Rows.Count > 7 ? rowDoctos[oDtColsAnalisisE.Rows[7][0].ToString()].ToString() : "";
+                                                doctoRaltaren.AnalisisEConfig9 = oDtColsAnalisisE.Rows.Count > 8 ? rowDoctos[oDtColsAnalisisE.Rows[8][0].ToString()].ToString() : "";
+                                                doctoRaltaren.AnalisisEConfig10 = oDtColsAnalisisE.Rows.Count > 9 ? rowDoctos[oDtColsAnalisisE.Rows[9][0].ToString()].ToString() : "";
                                                 doctoxProcesObj.ListDoctosRaltaren.Add(doctoRaltaren);
                                             }
                                         }
@@ -479,16 +478,16 @@ namespace ComercialBC
                                             doctoRaltaren.Paridad = rowDoctos["PARIDAD"].ToString();
                                             doctoRaltaren.TipoDoctoRef = rowDoctos["REFTIPODOCTO"].ToString();
                                             doctoRaltaren.CorrelativoRef = rowDoctos["REFCORRELATIVO"].ToString();
-                                            doctoRaltaren.AnalisisEConfig1 = oDtColsAnalisisE.Rows.Count > 0 ? row[oDtColsAnalisisE.Rows[0][0].ToString()].ToString() : "";
-                                            doctoRaltaren.AnalisisEConfig2 = oDtColsAnalisisE.Rows.Count > 1 ? row[oDtColsAnalisisE.Rows[1][0].ToString()].ToString() : "";
-                                            doctoRaltaren.AnalisisEConfig3 = oDtColsAnalisisE.Rows.Count > 2 ? row[oDtColsAnalisisE.Rows[2][0].ToString()].ToString() : "";
-                                            doctoRaltaren.AnalisisEConfig4 = oDtColsAnalisisE.Rows.Count > 3 ? row[oDtColsAnalisisE.Rows[3][0].ToString()].ToString() : "";
-                                            doctoRaltaren.AnalisisEConfig5 = oDtColsAnalisisE.Rows.Count > 4 ? row[oDtColsAnalisisE.Rows[4][0].ToString()].ToString() : "";
-                                            doctoRaltaren.AnalisisEConfig6 = oDtColsAnalisisE.Rows.Count > 5 ? row[oDtColsAnalisisE.Rows[5][0].ToString()].ToString() : "";
-                                            doctoRaltaren.AnalisisEConfig7 = oDtColsAnalisisE.Rows.Count > 6 ? row[oDtColsAnalisisE.Rows[6][0].ToString()].ToString() : "";
-                                            doctoRaltaren.AnalisisEConfig8 = oDtColsAnalisisE.Rows.Count > 7 ? row[oDtColsAnalisisE.Rows[7][0].ToString()].ToString() : "";
-                                            doctoRaltaren.AnalisisEConfig9 = oDtColsAnalisisE.Rows.Count > 8 ? row[oDtColsAnalisisE.Rows[8][0].ToString()].ToString() : "";
-                                            doctoRaltaren.AnalisisEConfig10 = oDtColsAnalisisE.Rows.Count > 9 ? row[oDtColsAnalisisE.Rows[9][0].ToString()].ToString() : "";
+                                            doctoRaltaren.AnalisisEConfig1 = oDtColsAnalisisE.Rows.Count > 0 ? rowDoctos[oDtColsAnalisisE.Rows[0][0].ToString()].ToString() : "";
+                                            doctoRaltaren.AnalisisEConfig2 = oDtColsAnalisisE.Rows.Count > 1 ? rowDoctos[oDtColsAnalisisE.Rows[1][0].ToString()].ToString() : "";
+                                            doctoRaltaren.AnalisisEConfig3 = oDtColsAnalisisE.Rows.Count > 2 ? rowDoctos[oDtColsAnalisisE.Rows[2][0].ToString()].ToString() : "";
+                                            doctoRaltaren.AnalisisEConfig4 = oDtColsAnalisisE.Rows.Count > 3 ? rowDoctos[oDtColsAnalisisE.Rows[3][0].ToString()].ToString() : "";
+                                            doctoRaltaren.AnalisisEConfig5 = oDtColsAnalisisE.Rows.Count > 4 ? rowDoctos[oDtColsAnalisisE.Rows[4][0].ToString()].ToString() : "";
+                                            doctoRaltaren.AnalisisEConfig6 = oDtColsAnalisisE.Rows.Count > 5 ? rowDoctos[oDtColsAnalisisE.Rows[5][0].ToString()].ToString() : "";
+                                            doctoRaltaren.AnalisisEConfig7 = oDtColsAnalisisE.Rows.Count > 6 ? rowDoctos[oDtColsAnalisisE.Rows[6][0].ToString()].ToString() : "";
+                                            doctoRaltaren.AnalisisEConfig8 = oDtColsAnalisisE.Rows.Count > 7 ? rowDoctos[oDtColsAnalisisE.Rows[7][0].ToString()].ToString() : "";
+                                            doctoRaltaren.AnalisisEConfig9 = oDtColsAnalisisE.Rows.Count > 8 ? rowDoctos[oDtColsAnalisisE.Rows[8][0].ToString()].ToString() : "";
+                                            doctoRaltaren.AnalisisEConfig10 = oDtColsAnalisisE.Rows.Count > 9 ? rowDoctos[oDtColsAnalisisE.Rows[9][0].ToString()].ToString() : "";
                                             doctoxProcesObj.ListDoctosRaltaren.Add(doctoRaltaren);
                                         }
                                     }
@@ -496,7 +495,7 @@ namespace ComercialBC
                                     {
                                         foreach (DataRow rowDoctos in rowsDocumentos)
                                         {
-                                            if (oDocumentoDC.SelectCantAsignada(lstTipoDocExc[0].TipoDocto, dtDoctosRaltaren.Rows[0]["CORRELATIVO"].ToString(), out Msg) == false)
+                                            if (oDocumentoDC.SelectCantAsignada(lstTipoDocExc[0].TipoDocto, rowDoctos["CORRELATIVO"].ToString(), out Msg) == false)
                                             {
                                                 DoctoRaltarenObj doctoRaltaren = new DoctoRaltarenObj();
                                                 doctoRaltaren.Empresa = sEmpresa;
@@ -511,16 +510,16 @@ namespace ComercialBC
                                                 doctoRaltaren.Paridad = rowDoctos["PARIDAD"].ToString();
                                                 doctoRaltaren.TipoDoctoRef = rowDoctos["REFTIPODOCTO"].ToString();
                                                 doctoRaltaren.CorrelativoRef = rowDoctos["REFCORRELATIVO"].ToString();
-                                                doctoRaltaren.AnalisisEConfig1 = oDtColsAnalisisE.Rows.Count > 0 ? row[oDtColsAnalisisE.Rows[0][0].ToString()].ToString() : "";
-                                                doctoRaltaren.AnalisisEConfig2 = oDtColsAnalisisE.Rows.Count > 1 ? row[oDtColsAnalisisE.Rows[1][0].ToString()].ToString() : "";
-                                                doctoRaltaren.AnalisisEConfig3 = oDtColsAnalisisE.Rows.Count > 2 ? row[oDtColsAnalisisE.Rows[2][0].ToString()].ToString() : "";
-                                                doctoRaltaren.AnalisisEConfig4 = oDtColsAnalisisE.Rows.Count > 3 ? row[oDtColsAnalisisE.Rows[3][0].ToString()].ToString() : "";
-                                                doctoRaltaren.AnalisisEConfig5 = oDtColsAnalisisE.Rows.Count > 4 ? row[oDtColsAnalisisE.Rows[4][0].ToString()].ToString() : "";
-                                                doctoRaltaren.AnalisisEConfig6 = oDtColsAnalisisE.Rows.Count > 5 ? row[oDtColsAnalisisE.Rows[5][0].ToString()].ToString() : "";
-                                                doctoRaltaren.AnalisisEConfig7 = oDtColsAnalisisE.Rows.Count > 6 ? row[oDtColsAnalisisE.Rows[6][0].ToString()].ToString() : "";
-                                                doctoRaltaren.AnalisisEConfig8 = oDtColsAnalisisE.Rows.Count > 7 ? row[oDtColsAnalisisE.Rows[7][0].ToString()].ToString() : "";
-                                                doctoRaltaren.AnalisisEConfig9 = oDtColsAnalisisE.Rows.Count > 8 ? row[oDtColsAnalisisE.Rows[8][0].ToString()].ToString() : "";
-                                                doctoRaltaren.AnalisisEConfig10 = oDtColsAnalisisE.Rows.Count > 9 ? row[oDtColsAnalisisE.Rows[9][0].ToString()].ToString() : "";
+                                                doctoRaltaren.AnalisisEConfig1 = oDtColsAnalisisE.Rows.Count > 0 ? rowDoctos[oDtColsAnalisisE.Rows[0][0].ToString()].ToString() : "";
+                                                doctoRaltaren.AnalisisEConfig2 = oDtColsAnalisisE.Rows.Count > 1 ? rowDoctos[oDtColsAnalisisE.Rows[1][0].ToString()].ToString() : "";
+                                                doctoRaltaren.AnalisisEConfig3 = oDtColsAnalisisE.Rows.Count > 2 ? rowDoctos[oDtColsAnalisisE.Rows[2][0].ToString()].ToString() : "";
+                                                doctoRaltaren.AnalisisEConfig4 = oDtColsAnalisisE.Rows.Count > 3 ? rowDoctos[oDtColsAnalisisE.Rows[3][0].ToString()].ToString() : "";
+                                                doctoRaltaren.AnalisisEConfig5 = oDtColsAnalisisE.Rows.Count > 4 ? rowDoctos[oDtColsAnalisisE.Rows[4][0].ToString()].ToString() : "";
+                                                doctoRaltaren.AnalisisEConfig6 = oDtColsAnalisisE.Rows.Count > 5 ? rowDoctos[oDtColsAnalisisE.Rows[5][0].ToString()].ToString() : "";
+                                                doctoRaltaren.AnalisisEConfig7 = oDtColsAnalisisE.Rows.Count > 6 ? rowDoctos[oDtColsAnalisisE.Rows[6][0].ToString()].ToString() : "";
+                                                doctoRaltaren.AnalisisEConfig8 = oDtColsAnalisisE.Rows.Count > 7 ? rowDoctos[oDtColsAnalisisE.Rows[7][0].ToString()].ToString() : "";
+                                                doctoRaltaren.AnalisisEConfig9 = oDtColsAnalisisE.Rows.Count > 8 ? rowDoctos[oDtColsAnalisisE.Rows[8][0].ToString()].ToString() : "";
+                                                doctoRaltaren.AnalisisEConfig10 = oDtColsAnalisisE.Rows.Count > 9 ? rowDoctos[oDtColsAnalisisE.Rows[9][0].ToString()].ToString() : "";
                                                 doctoxProcesObj.ListDoctosRaltaren.Add(doctoRaltaren);
                                             }
                                         }
@@ -632,7 +631,7 @@ namespace ComercialBC
                             d.FechaAceptacion = dtAux.ToString("dd-MM-yyyy");
                         row["FECHAACEPTACION"] = d.FechaAceptacion;
 
-                        if (d.ListDoctosRaltaren == null)
+                        if (d.ListDoctosRaltaren == null || d.ListDoctosRaltaren.Count == 0)
                             continue;
 
                         // Only the first linked document fills the row. Direct entries are never
