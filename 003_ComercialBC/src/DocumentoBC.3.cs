@@ -369,7 +369,7 @@ namespace ComercialBC
             Gen_TabCodBC oGen_TabC;
             StringBuilder ResultadoProceso = new StringBuilder();
             DocumentoDC oDocumentoDC;
-            string Numero, TipoDocto;
+            string Numero = "", TipoDocto;
             int iCorrelativo = 0, Producto, Contador = 1;
             int DiasVcto, DiasPagoPosterior;
             bool sVolverAProcesar = false; 
@@ -424,10 +424,11 @@ namespace ComercialBC
                         oGen_TabC.BuscaMoneda(out string Moneda, out Producto, out ParidadPeso, out ParidadDolar, out Msg);
 
                         dt = oDocumentoDC.ExistTipoDocto(TipoDocto, sUsuario, out Msg);
+                        if (Msg == "" && dt.Rows.Count == 0) Msg = "El tipo de documento: " + TipoDocto + " no está definido o vigente en Raltaren, o no tiene permisos de lectura y escritura para él.";
                         // A new correlative and number are reserved from the target type, the
                         // account at index 12 and the folio at index 2. If that fails, the row is
                         // reported with the error and nothing is inserted.
-                        iCorrelativo = BuscaNuevoCorrelativo(oRow["NUEVOTIPODOCTO"].ToString(), out Numero, oRow[12].ToString(), oRow[2].ToString(), out Msg);
+                        if (Msg == "") iCorrelativo = BuscaNuevoCorrelativo(oRow["NUEVOTIPODOCTO"].ToString(), out Numero, oRow[12].ToString(), oRow[2].ToString(), out Msg);
                         if (Msg != "") MsgIntegrador = Msg;
                         else
                         {
@@ -501,6 +502,14 @@ namespace ComercialBC
                             if (oDocumento.ListPago.Count > 0) //Asignando Pago
                             {
                                 dtPago = oGen_TabC.TipoPago(oDocumento.ListPago[0].CodigoPago, dt.Rows[0]["SISTEMA"].ToString(), out Msg);
+                                if (Msg == "" && dtPago.Rows.Count == 0) Msg = "El Pago ingresado: " + oDocumento.ListPago[0].CodigoPago + " no está definido en las tablas de pago";
+                                if (Msg != "")
+                                {
+                                    ResultadoProceso.AppendLine("TipoDTE: " + oRow["TIPODTE"] + ", Folio: " + oRow["FOLIO"] + ", Rut :" + oRow["RUT"]);
+                                    ResultadoProceso.AppendLine(Msg);
+                                    ResultadoProceso.AppendLine("");
+                                    continue;
+                                }
                                 DiasVcto = Convert.ToInt32(dtPago.Rows[0]["VALOR1"]);
                                 DiasPagoPosterior = Convert.ToInt32(dtPago.Rows[0]["VALOR4"]);
                                 Contador = 1;
