@@ -343,6 +343,12 @@ namespace ComercialBC
                         //Trae nuevo correlativo
                         iCorrelativo = BuscaNuevoCorrelativo(oWkRow[9].ToString(), out sNroDocumento,
                                                              sProveedor, oWkRow[2].ToString(), out Msg);
+                        if (Msg != "")
+                        {
+                            MsgProceso = MsgProceso + "TipoDTE: " + oWkRow["TIPODTE"] + ", Folio: " + oWkRow["FOLIO"] + ", Rut :" + oWkRow["RUT"] + Environment.NewLine;
+                            MsgProceso = MsgProceso + "    - " + Msg + Environment.NewLine;
+                            continue;
+                        }
 
                         //Insertar cabecera
                         oDocumento = ArmaObjDocumento(ListDocumentos[0].TipoDocto,  ListDocumentos[0].Correlativo.ToString(), out Msg, "", "");
@@ -485,6 +491,7 @@ namespace ComercialBC
                             oDocumentoP.FechaVcto  = (iCantDias == 1 ? oDocumento.Fecha.AddDays(iDiasPlazo) : oDocumento.Fecha.AddDays(iFrecuencia * iCantDias));
                             oDocumentoP.FechaVctoDocto = oDocumentoP.FechaVcto;
                             oDocumentoP.MonedaPago = oDocumento.Moneda;
+                            oDocumentoP.Monto = dTotalPago;
                             oDocumentoP.MontoPago = dTotalPago;
                             oDocumentoP.MontoIngreso = oDocumentoP.Monto;
                             oDocumentoP.ParidadPago = 1;
