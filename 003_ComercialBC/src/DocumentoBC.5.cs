@@ -117,6 +117,7 @@ namespace ComercialBC
                     sMonedaOrigen = "";
                     TipoAnulacion = "";
                     Documento oDocumentoA = new Documento();
+                    Documento_V oValorAjuste = null;
 
 
                     oDocumentoA = ArmaObjDocumento(oDrEncabezado["TIPODOCTO"].ToString(), oDrEncabezado["CORRELATIVO"].ToString(), out Msg);
@@ -376,7 +377,9 @@ namespace ComercialBC
 
 
                                 // Cuando solo se integran servicios, revisamos que la diferencia.
-                                if (lstDocDetalle.Count == 0) nDiferenciaOriginal = (Convert.ToDouble(oDrDet["TOTALFACTURA"].ToString()) - oDocumento.Total);
+                                nDiferenciaOriginal = lstDocDetalle.Count == 0 ? (Convert.ToDouble(oDrDet["TOTALFACTURA"].ToString()) - oDocumento.Total) : 0;
+                                if (oValorAjuste != null) oDocumentoA.ListValores.Remove(oValorAjuste);
+                                oValorAjuste = null;
 
                                 if (nDiferenciaOriginal != 0)
                                 {
@@ -410,6 +413,7 @@ namespace ComercialBC
                                         // the same object as oCabecera, so it is saved with the
                                         // invoice.
                                         oDocumentoA.ListValores.Add(oValores);
+                                        oValorAjuste = oValores;
                                     }
                                 }
 
@@ -458,13 +462,14 @@ namespace ComercialBC
                     }
                 }
                 
+                return true;
             }
             catch (Exception ex)
             {
                 Msg = ex.Message;
             }
-            // The method returns false on every path, including success. Results and errors are
-            // reported only through MsgProceso and Msg.
+            // The method returns true when the run completes and false otherwise. Results and
+            // errors are reported through MsgProceso and Msg.
             return false;
         }
 
