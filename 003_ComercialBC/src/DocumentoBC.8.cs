@@ -135,8 +135,7 @@ namespace ComercialBC
                     ovDocto_D.VALOR18 = oDr["VALOR18"].ToString();
                     ovDocto_D.VALOR19 = oDr["VALOR19"].ToString();
                     ovDocto_D.VALOR20 = oDr["VALOR20"].ToString();
-                    // CUP is a double with 0 for empty. The same column is read again further down
-                    // for UniMedDynamic.
+                    // CUP is a double with 0 for empty.
                     ovDocto_D.CUP = string.IsNullOrEmpty(oDr["CUP"].ToString()) ? 0 : Convert.ToDouble(oDr["CUP"]);
                     ovDocto_D.Ubicacion = oDr["UBICACION"].ToString();
                     ovDocto_D.Ubicacion2 = oDr["UBICACION2"].ToString();
@@ -178,9 +177,8 @@ namespace ComercialBC
                     ovDocto_D.Analisis18 = oDr["Analisis18"].ToString();
                     ovDocto_D.Analisis19 = oDr["Analisis19"].ToString();
                     ovDocto_D.Analisis20 = oDr["Analisis20"].ToString();
-                    // This line reads the CUP column, not a column of its own name. Both fields
-                    // therefore always hold the same value.
-                    ovDocto_D.UniMedDynamic = string.IsNullOrEmpty(oDr["CUP"].ToString()) ? 0 : Convert.ToDouble(oDr["CUP"]);
+                    // UniMedDynamic is read from its own column, with 0 for empty.
+                    ovDocto_D.UniMedDynamic = string.IsNullOrEmpty(oDr["UniMedDynamic"].ToString()) ? 0 : Convert.ToDouble(oDr["UniMedDynamic"]);
                     ovDocto_D.ProdAlias = oDr["ProdAlias"].ToString();
                     ovDocto_D.FechaVigenciaLp = string.IsNullOrEmpty(oDr["FechaVigenciaLp"].ToString()) ? Convert.ToDateTime("01-01-1900") : Convert.ToDateTime(oDr["FechaVigenciaLp"].ToString());
                     ovDocto_D.LoteDestino = oDr["LoteDestino"].ToString();
@@ -367,9 +365,8 @@ namespace ComercialBC
                     ovDoctoPago_P.PropietarioTarjeta = oDrPago["PropietarioTarjeta"].ToString();
                     ovDoctoPago_P.FechaVctoDocto = string.IsNullOrEmpty(oDrPago["FechaVctoDocto"].ToString()) ? Convert.ToDateTime("01-01-1900") : Convert.ToDateTime(oDrPago["FechaVctoDocto"].ToString());
                     ovDoctoPago_P.RutComprador = oDrPago["RutComprador"].ToString();
-                    // RutGirador is filled from the EMPRESA column, not from a column of its own
-                    // name. It always equals Empresa on the same object.
-                    ovDoctoPago_P.RutGirador = oDrPago["EMPRESA"].ToString();
+                    // RutGirador is filled from its own column.
+                    ovDoctoPago_P.RutGirador = oDrPago["RutGirador"].ToString();
                     ovDoctoPago_P.MonedaPago = oDrPago["MonedaPago"].ToString();
                     ovDoctoPago_P.MontoPago = string.IsNullOrEmpty(oDrPago["MontoPago"].ToString()) ? 0 : Convert.ToDouble(oDrPago["MontoPago"]);
                     // An empty or NULL rate becomes 0 here, not 1. Any code that multiplies by
