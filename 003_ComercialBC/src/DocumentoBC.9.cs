@@ -80,6 +80,7 @@ namespace ComercialBC
             }
             catch (Exception e)
             {
+                Numero = "";
                 Msg = e.Message;
             }
             return Correlativo;
