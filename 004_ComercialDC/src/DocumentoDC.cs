@@ -1073,8 +1073,11 @@ namespace ComercialDC
                 strSql = new StringBuilder();
                 strSql.AppendLine("SELECT TipoDocto, Correlativo, (CASE WHEN CtaCte <> '' THEN CtaCte ELSE Proveedor END) CtaCte ");
                 strSql.AppendLine("FROM DOCUMENTO ");
-                strSql.AppendLine("WHERE EMPRESA = '$EMPRESA$' AND TipoDocto = '$TIPODOCTO$' AND Proveedor = '$PROVEEDOR$' AND Vigencia = 'S' AND Aprobacion = 'S' AND ");
-                strSql.AppendLine("	   EXISTS (SELECT TOP 1 '1' FROM DOCUMENTOD WHERE EMPRESA = '$EMPRESA$' AND MontoAsignado < Total AND LINEA > 0) ");
+                strSql.AppendLine("WHERE EMPRESA = '$EMPRESA$' AND TipoDocto = '$TIPODOCTO$' AND Proveedor IN ($PROVEEDOR$) AND Vigencia = 'S' AND Aprobacion = 'S' AND ");
+                strSql.AppendLine("	   EXISTS (SELECT TOP 1 '1' FROM DOCUMENTOD DD WHERE DD.EMPRESA = DOCUMENTO.EMPRESA AND DD.TipoDocto = DOCUMENTO.TipoDocto AND DD.Correlativo = DOCUMENTO.Correlativo AND DD.MontoAsignado < DD.Total AND DD.LINEA > 0) ");
+                strSql = strSql.Replace("$EMPRESA$", this.sEmpresa);
+                strSql = strSql.Replace("$TIPODOCTO$", EscapaTexto(TipoDocto));
+                strSql = strSql.Replace("$PROVEEDOR$", "'" + String.Join("', '", ListCtaCte.ConvertAll(EscapaTexto)) + "'");
 
                 oSql.ConnectionOpen(sConn);
                 bCxconexion = true;
@@ -1105,8 +1108,8 @@ namespace ComercialDC
             try
             {
                 strSql = new StringBuilder();
-                strSql.AppendLine("Select CorrelativoActual ");
-                strSql.AppendLine("From TipoDocumento ");
+                strSql.AppendLine("Update TipoDocumento Set CorrelativoActual = CorrelativoActual + 1 ");
+                strSql.AppendLine("Output deleted.CorrelativoActual ");
                 strSql.AppendLine("Where Empresa = '$EMPRESA$' and TipoDocto = '$TIPODOCTO$'");
                 strSql = strSql.Replace("$EMPRESA$", this.sEmpresa);
                 strSql = strSql.Replace("$TIPODOCTO$", EscapaTexto(TipoDocto));
@@ -1131,7 +1134,7 @@ namespace ComercialDC
                 strSql = new StringBuilder();
                 strSql.AppendLine("Update TipoDocumento ");
                 strSql.AppendLine("Set  CorrelativoActual = '$CORRELATIVO$' ");
-                strSql.AppendLine("Where Empresa = '$EMPRESA$' And TipoDocto = '$TIPODOCTO$'");
+                strSql.AppendLine("Where Empresa = '$EMPRESA$' And TipoDocto = '$TIPODOCTO$' And CorrelativoActual = '$CORRELATIVO$'");
                 strSql = strSql.Replace("$EMPRESA$", this.sEmpresa);
                 strSql = strSql.Replace("$CORRELATIVO$", iCorrelativo.ToString());
                 strSql = strSql.Replace("$TIPODOCTO$", EscapaTexto(TipoDocto));
@@ -1481,7 +1484,7 @@ namespace ComercialDC
                 strSql = strSql.Replace("$UsuarioModif$", EscapaTexto(oDocumento.UsuarioModif));
                 strSql = strSql.Replace("$ComisionCantidad$", oDocumento.ComisionCantidad.ToString().Replace(",", "."));
                 strSql = strSql.Replace("$ComisionLPrecio$", oDocumento.ComisionLPrecio.ToString().Replace(",", "."));
-                strSql = strSql.Replace("$ComisionMonto$", oDocumento.ComisionLPrecio.ToString().Replace(",", "."));
+                strSql = strSql.Replace("$ComisionMonto$", oDocumento.ComisionMonto.ToString().Replace(",", "."));
                 strSql = strSql.Replace("$Hora$", EscapaTexto(oDocumento.Hora));
                 strSql = strSql.Replace("$Caja$", EscapaTexto(oDocumento.Caja));
                 strSql = strSql.Replace("$Pago$", oDocumento.Pago.ToString().Replace(",", "."));
@@ -1776,15 +1779,15 @@ namespace ComercialDC
                     strSql = strSql.Replace("$Correlativo$", oValo.Correlativo.ToString());
                     strSql = strSql.Replace("$Nombre$", EscapaTexto(oValo.Nombre));
                     strSql = strSql.Replace("$Orden$", oValo.Orden.ToString());
-                    strSql = strSql.Replace("$Factor$", oValo.Factor.ToString());
-                    strSql = strSql.Replace("$Monto$", oValo.Monto.ToString());
-                    strSql = strSql.Replace("$MontoIngreso$", oValo.MontoIngreso.ToString());
-                    strSql = strSql.Replace("$Ajuste$", oValo.Ajuste.ToString());
-                    strSql = strSql.Replace("$AjusteIngreso$", oValo.AjusteIngreso.ToString());
+                    strSql = strSql.Replace("$Factor$", oValo.Factor.ToString().Replace(",", "."));
+                    strSql = strSql.Replace("$Monto$", oValo.Monto.ToString().Replace(",", "."));
+                    strSql = strSql.Replace("$MontoIngreso$", oValo.MontoIngreso.ToString().Replace(",", "."));
+                    strSql = strSql.Replace("$Ajuste$", oValo.Ajuste.ToString().Replace(",", "."));
+                    strSql = strSql.Replace("$AjusteIngreso$", oValo.AjusteIngreso.ToString().Replace(",", "."));
                     strSql = strSql.Replace("$Texto$", EscapaTexto(oValo.Texto));
-                    strSql = strSql.Replace("$Porcentaje$", oValo.Porcentaje.ToString());
-                    strSql = strSql.Replace("$MontoBimoneda$", oValo.MontoBimoneda.ToString());
-                    strSql = strSql.Replace("$AjusteBimoneda$", oValo.AjusteBimoneda.ToString());
+                    strSql = strSql.Replace("$Porcentaje$", oValo.Porcentaje.ToString().Replace(",", "."));
+                    strSql = strSql.Replace("$MontoBimoneda$", oValo.MontoBimoneda.ToString().Replace(",", "."));
+                    strSql = strSql.Replace("$AjusteBimoneda$", oValo.AjusteBimoneda.ToString().Replace(",", "."));
 
                     //ejecutar valores
                     oSql.Write(strSql.ToString(), out iRet);
@@ -1942,7 +1945,7 @@ namespace ComercialDC
                     strSql = strSql.Replace("$CTACTE$", "AND D.CTACTE IN (" + ListString + ")");
 
                 if (UsaTotal)
-                    strSql = strSql.Replace("$TOTAL$", "AND TOTAL = " + Total.ToString());
+                    strSql = strSql.Replace("$TOTAL$", "AND D.TOTAL = " + Total.ToString().Replace(",", "."));
                 else
                     strSql = strSql.Replace("$TOTAL$", "");
 
@@ -1978,7 +1981,7 @@ namespace ComercialDC
                 strSql.AppendLine("SELECT TipoDocto, Correlativo, (CASE WHEN CtaCte <> '' THEN CtaCte ELSE Proveedor END) CtaCte ");
                 strSql.AppendLine("FROM DOCUMENTO ");
                 strSql.AppendLine("WHERE EMPRESA = '$EMPRESA$' AND TipoDocto IN ($TIPODOCTO$) AND Proveedor IN ($PROVEEDOR$) AND Vigencia = 'S' AND Aprobacion = 'S' AND ");
-                strSql.AppendLine("	   EXISTS (SELECT TOP 1 '1' FROM DOCUMENTOD WHERE EMPRESA = '$EMPRESA$' AND MontoAsignado < Total AND LINEA > 0) ");
+                strSql.AppendLine("	   EXISTS (SELECT TOP 1 '1' FROM DOCUMENTOD DD WHERE DD.EMPRESA = DOCUMENTO.EMPRESA AND DD.TipoDocto = DOCUMENTO.TipoDocto AND DD.Correlativo = DOCUMENTO.Correlativo AND DD.MontoAsignado < DD.Total AND DD.LINEA > 0) ");
 
                 foreach (String sList in ListTipoDocto)
                 {
@@ -2377,7 +2380,7 @@ namespace ComercialDC
             {
                 strSql = new StringBuilder();
                 strSql.AppendLine("SELECT VIGENCIA ");
-                strSql.AppendLine("FROM DocumentoD ");
+                strSql.AppendLine("FROM Documento ");
                 strSql.AppendLine("WHERE EMPRESA = '$EMPRESA$' AND TipoDocto = '$TIPODOCTO$' AND Correlativo = '$CORRELATIVO$'");
                 strSql = strSql.Replace("$EMPRESA$", this.sEmpresa);
                 strSql = strSql.Replace("$TIPODOCTO$", EscapaTexto(TipoDocto));

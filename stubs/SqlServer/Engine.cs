@@ -300,6 +300,7 @@ sealed class Engine : IDisposable
                     u.AddRange(new[] { new Tok(K.Op, ")"), new(K.Word, "WHERE"), new(K.Word, "rowid"), new(K.Op, "="), new(K.Num, BitConverter.ToInt64(ptr, 0).ToString()) });
                     Dml(u, sc, true); return;
                 }
+            case "UPDATE" when t.Any(k => k.Is("OUTPUT")): UpdateOutput(t, sc); return;
             default: Dml(t, sc, false); return;
         }
     }
@@ -729,6 +730,50 @@ sealed class Engine : IDisposable
         rowCount = counts ? n : 0;
         if (quiet || !counts) { Out?.Done(0, null); return; }
         Out?.Done((ushort)(w0 == "INSERT" ? 0xC3 : w0 == "DELETE" ? 0xC4 : 0xC5), NoCount ? null : n);
+    }
+
+    // UPDATE table SET ... OUTPUT deleted.c | inserted.c, ... WHERE ...: the rows' values before
+    // and after the update, read around it inside one transaction.
+    void UpdateOutput(List<Tok> t, Scope sc)
+    {
+        int s = t.FindIndex(k => k.Is("SET")), o = t.FindIndex(k => k.Is("OUTPUT"));
+        int w = t.FindIndex(o, k => k.Is("WHERE")); if (w < 0) w = t.Count;
+        var deleted = new List<bool>();
+        var sel = new List<Tok> { new(K.Word, "SELECT"), new(K.Word, "rowid") };
+        for (int i = o + 1, st = i, d = 0; i <= w; i++)
+        {
+            if (i < w && t[i].Is("(")) d++; else if (i < w && t[i].Is(")")) d--;
+            else if (i == w || d == 0 && t[i].Is(","))
+            {
+                var e = t.GetRange(st, i - st); st = i + 1;
+                deleted.Add(e[0].Is("deleted"));
+                if ((e[0].Is("deleted") || e[0].Is("inserted")) && e.Count > 2 && e[1].Is(".")) e.RemoveRange(0, 2);
+                sel.Add(new Tok(K.Op, ",")); sel.AddRange(e);
+            }
+        }
+        sel.Add(new Tok(K.Word, "FROM")); sel.AddRange(t.GetRange(1, s - 1));
+        bool own = TranCount == 0;
+        if (own) Exec("BEGIN IMMEDIATE");
+        try
+        {
+            var (cols, before) = Query(sel.Concat(t.Skip(w)).ToList(), sc);
+            Run(TSql.ToSqlite(Prepare(t.Take(o).Concat(t.Skip(w)).ToList())), sc, out int n);
+            var byId = new Dictionary<object, object[]>();
+            if (before.Count > 0)
+            {
+                var ids = new List<Tok> { new(K.Word, "WHERE"), new(K.Word, "rowid"), new(K.Word, "IN"), new(K.Op, "(") };
+                foreach (var r in before) { if (ids.Count > 4) ids.Add(new Tok(K.Op, ",")); ids.Add(new Tok(K.Num, Convert.ToString(r[0], CultureInfo.InvariantCulture))); }
+                ids.Add(new Tok(K.Op, ")"));
+                foreach (var r in Query(sel.Concat(ids).ToList(), sc).rows) byId[r[0]] = r;
+            }
+            var rows = before.Select(b => deleted.Select((del, k) => (del ? b : byId[b[0]])[k + 1]).ToArray()).ToList();
+            if (own) { own = false; Exec("COMMIT"); }
+            cols.RemoveAt(0);
+            rowCount = n;
+            Types.Resolve(cols, rows); Out?.Result(cols, rows);
+            Out?.Done(0xC5, NoCount ? null : n);
+        }
+        finally { if (own) Exec("ROLLBACK"); }
     }
 
     // CREATE TABLE: T-SQL types are kept as declared (the stand-in maps them back to the wire);
