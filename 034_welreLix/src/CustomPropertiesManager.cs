@@ -83,6 +83,7 @@ namespace welreLix
             foreach (PropertyDescriptor oProp in TypeDescriptor.GetProperties(this, true))
             {
                 oKey = GetInKeyPropertyDescriptor(oProp.Name);
+                bKey = true;
 
                 if (oKey != null)
                     bKey = oKey.bInkey;
