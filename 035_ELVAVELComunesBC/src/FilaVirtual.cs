@@ -186,7 +186,7 @@ namespace ELVAVEL.Comunes.BC
             this.oProductoRep = new ELVAVEL.Comercial.BC.Repositories.ProductosRepository();
             this.oProductoRep.Init(this.moSession);
 
-            this.oTabDoc = new TablaVirtual();
+            this.oTabDoc = new TablaVirtual(this.moSession);
             this.oTabDoc.Init(this.moSession);
 
             this.Cuenta = new ELVAVEL.Contabilidad.BC.Repositories.CuentasContablesRepository();
@@ -248,8 +248,14 @@ namespace ELVAVEL.Comunes.BC
                 // The table type and its code must be known before the column, table and special
                 // checks, which all branch on them.
                 GetTypeTabla(out _TypeTabla, out _Codigo);
+                string sStatusPrevio = oStatus.Status;
+                oStatus.Status = "";
                 ValidateColumnas(_TypeTabla, _Codigo);
-                ValidateDBTable(_Codigo);
+                if (!string.IsNullOrEmpty(oStatus.Status))
+                    return false;
+                oStatus.Status = sStatusPrevio;
+                if (!ValidateDBTable(_Codigo) && _oDto.CODIGO != "")
+                    return false;
 
                 #region ValidacionTablasEspeciales
                 if (_TypeTabla == "TABDOC")
@@ -439,7 +445,7 @@ namespace ELVAVEL.Comunes.BC
                                 // A numeric CODIGO shorter than four characters makes Substring
                                 // throw; the exception is rethrown and ends up in oStatus through
                                 // the outer catch.
-                                _oDto.VALOR3 = decimal.Parse(_oDto.CODIGO.Substring(4));
+                                _oDto.VALOR3 = _oDto.CODIGO.Length > 4 ? decimal.Parse(_oDto.CODIGO.Substring(4)) : 0;
                                 _oDto.VALOR4 = decimal.Parse(_oDto.CODIGO.Substring(0, 4));
                                 _oDto.VALOR5 = decimal.Parse(_oDto.CODIGO.ToString());
                             }
@@ -487,6 +493,7 @@ namespace ELVAVEL.Comunes.BC
             {
                 // Exceptions are recorded in oStatus instead of being thrown to the caller.
                 this.oStatus.SetException(ex);
+                bValido = false;
             }
             return bValido;
         }
@@ -495,7 +502,7 @@ namespace ELVAVEL.Comunes.BC
         #region Métodos_de_Validacion
         private bool ValidateDBTable(string Codigo)
         {
-            bool bvalido = false;
+            bool bvalido = true;
             try
             {
                 if (this._oDto.CODIGO == "")
@@ -516,7 +523,7 @@ namespace ELVAVEL.Comunes.BC
                     // A GEN_PAGOVENTAS row may set the days to the first instalment (VALOR4) or
                     // the instalment day (VALOR5), not both.
                     case "GEN_PAGOVENTAS":
-                        if ((_oDto.VALOR4 != 0) && (_oDto.VALOR5 != 0))
+                        if (((_oDto.VALOR4 ?? 0) != 0) && ((_oDto.VALOR5 ?? 0) != 0))
                         {
                             oStatus.Status = "Existen registros que tienen asignado NUMERO DE DIAS 1° CUOTA y DIA CUOTA, debe asignar solamente uno de estos, por favor revise.";
                             return false;
@@ -555,7 +562,8 @@ namespace ELVAVEL.Comunes.BC
             {
                 // COSTOINSUMOS codes are rebuilt as upper-case CODIGO plus ":" plus VALOR1, e.g.
                 // "abc" with VALOR1 5 becomes "ABC:5".
-                if (Codigo == "COSTOINSUMOS" && _oDto.DESCRIPCION != "")
+                if (Codigo == "COSTOINSUMOS" && _oDto.DESCRIPCION != "" &&
+                    !_oDto.CODIGO.ToUpper().EndsWith(":" + _oDto.VALOR1.ToString().Trim().ToUpper()))
                     this._oDto.CODIGO = _oDto.CODIGO.ToUpper() + ":" + _oDto.VALOR1.ToString().Trim().ToUpper();
                 else if (_oDto.TIPO == "CTA_SALDOCLIENTE" || _oDto.TIPO == "CTA_DEUDACLIENTE")
                     this._oDto.CODIGO = this._oDto.CODIGO;
@@ -633,7 +641,7 @@ namespace ELVAVEL.Comunes.BC
 
             // VALOR1 to VALOR5 are nullable decimals; each is checked by formatting it and parsing
             // it back. For GEN_PAGOVENTAS the messages use the column captions shown to the user.
-            if (!Double.TryParse(_oDto.VALOR1.ToString(), out n))
+            if (!Double.TryParse((_oDto.VALOR1 ?? 0).ToString(), out n))
             {
                 if (_oDto.TIPO == "GEN_PAGOVENTAS")
                     oStatus.Status = "Valor para Columna  No. DE DIAS, inválido(a)";
@@ -642,7 +650,7 @@ namespace ELVAVEL.Comunes.BC
                 return;
             }
             else
-                if (!Double.TryParse(_oDto.VALOR2.ToString(), out n))
+                if (!Double.TryParse((_oDto.VALOR2 ?? 0).ToString(), out n))
                 {
                     if (_oDto.TIPO == "GEN_PAGOVENTAS")
                         oStatus.Status = "Valor para Columna  No. DE DIAS, inválido(a)";
@@ -651,7 +659,7 @@ namespace ELVAVEL.Comunes.BC
                     return;
                 }
                 else
-                    if (!Double.TryParse(_oDto.VALOR3.ToString(), out n))
+                    if (!Double.TryParse((_oDto.VALOR3 ?? 0).ToString(), out n))
                     {
                         if (_oDto.TIPO == "GEN_PAGOVENTAS")
                             oStatus.Status = "Valor para Columna % D/R , inválido(a)";
@@ -665,13 +673,13 @@ namespace ELVAVEL.Comunes.BC
                             {
                                 oStatus.Status = "Porcentaje inválido(a)";
                             }
-            if (!Double.TryParse(_oDto.VALOR4.ToString(), out n))
+            if (!Double.TryParse((_oDto.VALOR4 ?? 0).ToString(), out n))
                 if (_oDto.TIPO == "GEN_PAGOVENTAS")
                     oStatus.Status = "Valor para Columna No. DIAS 1ra. CUOTA, inválido(a)";
                 else
                     oStatus.Status = "Valor4 inválido(a)";
             else
-                if (!Double.TryParse(_oDto.VALOR5.ToString(), out n))
+                if (!Double.TryParse((_oDto.VALOR5 ?? 0).ToString(), out n))
                     if (_oDto.TIPO == "GEN_PAGOVENTAS")
                         oStatus.Status = "Valor para Columna DIA CUOTA, inválido(a)";
                     else
