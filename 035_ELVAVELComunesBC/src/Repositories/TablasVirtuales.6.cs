@@ -632,7 +632,7 @@ namespace ELVAVEL.Comunes.BC.Repositories
 
         /// <summary>
         /// Returns true unless a matching product was not found. If an exception is recorded in
-        /// oStatus, the result is still true, so callers must also check oStatus.
+        /// oStatus, the result is false.
         /// </summary>
         public Boolean ExisteProducto(String codproducto)
         {
@@ -663,6 +663,7 @@ namespace ELVAVEL.Comunes.BC.Repositories
             catch (Exception e)
             {
                 oStatus.SetException(e);
+                resp = false;
             }
 
             return resp;
