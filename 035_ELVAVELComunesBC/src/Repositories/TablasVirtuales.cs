@@ -234,9 +234,9 @@ namespace ELVAVEL.Comunes.BC.Repositories
                     throw new Exception("DTO de tabla virtual no puede ser nulo");
                 }
                 dto.EMPRESA = moSession.CodEmpresa;
-                // Unlike row creation, which sets idEmpresa, this assigns the company id to the
-                // header's own Id before saving through oEncTabla, not the dto.
-                dto.Id = moSession.oEmpresa.Id;
+                // As in row creation, the company id goes to idEmpresa; the header is then saved
+                // through oEncTabla, not the dto.
+                dto.idEmpresa = moSession.oEmpresa.Id;
                 dto.DateModif = DateTime.Today;
                 _oGenRep.Save(oEncTabla);
             }
