@@ -260,7 +260,7 @@ namespace ELVAVEL.Comunes.BC
         public bool ValidaDBTable()
         {
             bool result = true;
-            double Sum = 0;
+            decimal Sum = 0;
             // With no rows the loop never runs, so an empty CODIGO passes. For GEN_DIST, Sum stays
             // 0 and the check after the loop fails.
             foreach (FilaVirtual oFila in this.oListDetails)
@@ -290,8 +290,8 @@ namespace ELVAVEL.Comunes.BC
                 else
                     if (this._oDto.CODIGO.StartsWith("GEN_PAGOVENTAS"))
                     {
-                        if ((this._oDto.VALOR4 ?? 0) != 0
-                            && (this._oDto.VALOR5 ?? 0) != 0)
+                        if ((((GEN_TABCOD_DTO)oFila.oEntityData).VALOR4 ?? 0) != 0
+                            && (((GEN_TABCOD_DTO)oFila.oEntityData).VALOR5 ?? 0) != 0)
                         {
 
                             this.oStatus.Status = "Existen registros que tienen asignado NUMERO DE DIAS 1° CUOTA y DIA CUOTA, debe asignar solamente uno de estos, por favor revise.";
@@ -303,7 +303,7 @@ namespace ELVAVEL.Comunes.BC
                 {
                     // Only GEN_DIST tables add up Valor1 here. The total is checked once, after
                     // all rows are seen.
-                    Sum = Sum + oFila.Valor1;
+                    Sum = Sum + (decimal)oFila.Valor1;
                 }
                 else
                     if (this._oDto.CODIGO == "GEN_SUPERVISOR")
