@@ -127,6 +127,8 @@ namespace syneNia
                 // ''Declaro el Objeto Comando
                 SqlCommand Comando = new SqlCommand(sSql, this.oConexion);
                 Comando.CommandTimeout = this.gTimeOut;
+                if (this.InTrans)
+                    Comando.Transaction = this.oTransaccion;
 
                 // ''Ejecuto la sentencia
                 SqlDataAdapter DataAdapter = new SqlDataAdapter(Comando);
@@ -150,6 +152,8 @@ namespace syneNia
                 // ''Declaro el Objeto Comando
                 SqlCommand Comando = new SqlCommand(sSql, this.oConexion);
                 Comando.CommandTimeout = this.gTimeOut;
+                if (this.InTrans)
+                    Comando.Transaction = this.oTransaccion;
 
                 // ''Ejecuto la sentencia
                 SqlDataAdapter DataAdapter = new SqlDataAdapter(Comando);
