@@ -52,11 +52,8 @@ namespace SYSADEX.Framework
             String sProps = "";
 
             moSkinFramework.LoadSkin(sPath, sProps);
-            // This overwrites whatever colour the caller passed, so every control gets the same
-            // light blue (227, 239, 255).
-            oColor = Color.FromArgb(227, 239, 255);
-
-            moForm.BackColor = Color.FromArgb(227, 239, 255);
+            // The requested colour is applied to the form and to every styled control.
+            moForm.BackColor = oColor;
 
             if (oLst != null)
             {
@@ -71,7 +68,7 @@ namespace SYSADEX.Framework
                 // not visited.
                 foreach (Control oControl in moForm.Controls)
                 {
-                    ApplyCustomStyle(oControl, Color.FromArgb(227, 239, 255));
+                    ApplyCustomStyle(oControl, oColor);
 
                 }
             }
