@@ -235,6 +235,11 @@ namespace ComercialBC
                                 // Buscaos el siguiente numero correlativo del 
                                 // tipo de documento que estamos integrando
                                 iCorrelativo = BuscaNuevoCorrelativo(sTipoDocto, out NumeroDocto, sCtaCte, oDrDet["FOLIO"].ToString(), out Msg);
+                                if (Msg != "")
+                                {
+                                    MsgProceso += Environment.NewLine + "    - TipoDTE: " + oDrDet["TIPODTE"] + ", Folio: " + oDrDet["FOLIO"] + ", Rut :" + oDrDet["RUT"] + "   - " + Msg;
+                                    continue;
+                                }
 
                                 Documento oCabecera;
 
@@ -334,6 +339,12 @@ namespace ComercialBC
 
                                 // Creamos los pagos
                                 DataTable dtTipoPago = oGen_TabCodBC.TipoPago(oDocumentoA.ListPago[0].CodigoPago, dtTipoDocto.Rows[0]["SISTEMA"].ToString(), out Msg);
+                                if (Msg == "" && dtTipoPago.Rows.Count == 0) Msg = "El Pago ingresado: " + oDocumentoA.ListPago[0].CodigoPago + " no está definido en las tablas de pago";
+                                if (Msg != "")
+                                {
+                                    MsgProceso += Environment.NewLine + "    - TipoDTE: " + oDrDet["TIPODTE"] + ", Folio: " + oDrDet["FOLIO"] + ", Rut :" + oDrDet["RUT"] + "   - " + Msg;
+                                    continue;
+                                }
 
                                 int iDias = Convert.ToInt32(dtTipoPago.Rows[0]["VALOR1"]);
                                 int iDiasV1 = Convert.ToInt32(dtTipoPago.Rows[0]["VALOR4"]);
