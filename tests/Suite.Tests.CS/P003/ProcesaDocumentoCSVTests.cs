@@ -2,6 +2,7 @@ using System;
 using System.ComponentModel;
 using System.Data;
 using System.Globalization;
+using System.Linq;
 using System.Threading;
 using ComercialBC;
 using ComunesBC;
@@ -77,6 +78,30 @@ namespace Suite.Tests.CS.P003
             Assert.Contains("El tipo de documento: NO EXISTE no está definido o vigente", sValidaciones);
             Assert.Contains("La Clasificación ingresada en la tabla genérica no pertenece a un número correcto", sValidaciones);
             Assert.Empty(oDsDirecta.Tables);
+        }
+
+        [Fact]
+        public void Una_factura_exenta_con_orden_lleva_el_analisis_de_la_orden()
+        {
+            Compras.Ejecutar(@"INSERT INTO documento (Empresa, TipoDocto, CtaCte, Numero, Correlativo, Fecha, Proveedor, TipoCtaCte, Moneda, Paridad, Neto, SubTotal, Total, Vigencia, Aprobacion, Emitido, FactorMonto, AnalisisE1)
+VALUES (@e, 'OC', '77777777-7', '3', 3, '2026-12-01', '77777777-7', 'PROVEEDOR', 'PESO', 1, 23800, 23800, 23800, 'S', 'S', 'S', 1, 'PRJ1')
+INSERT INTO gen_tabcod (Empresa, Tipo, Codigo) VALUES (@e, 'IMP.COM.ANALISISE.OC', 'ANALISISE1')
+INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Texto2) VALUES (@e, 'CONFIG.TABDOC', 'ANALISISE1', 'Proyecto')
+UPDATE gen_tabcod SET Texto3 = '' WHERE Empresa = @e AND Tipo = 'IMP.COM.FACTURA'");
+            var oGen = new Gen_TabCodBC(TestDb.ConnectionString, Compras.Empresa);
+            string sMsg, sValidaciones;
+            DataSet oDsConfig = oGen.TipoDoctoFactura(out sMsg);
+            DataSet oDsDirecta, oDsConRef, oDsSn, oDsOrden, oDsDif;
+            BackgroundWorker bg = null;
+
+            Assert.True(new DocumentoBC(TestDb.ConnectionString, Compras.Empresa, "ADMIN").ProcesaDocumentoCSV(
+                Compras.Csv("33;77777777-7;508;20000;23800"), oDsConfig, oGen.Rutexentos(out sMsg), out sValidaciones,
+                out oDsDirecta, out oDsConRef, out oDsSn, out oDsOrden, out oDsDif, out sMsg, ref bg, false,
+                oDsConfig.Tables["IMP.COM.ANALISISE.OC"]), sValidaciones + sMsg);
+            Assert.Equal("", sMsg);
+            DataRow oFila = Assert.Single(oDsDirecta.Tables["Encabezado"].Rows.Cast<DataRow>());
+            Assert.Equal("3", oFila["CorrelativoDoctoFlex"]);
+            Assert.Equal("PRJ1", oFila["ANALISISE1"]);
         }
     }
 }

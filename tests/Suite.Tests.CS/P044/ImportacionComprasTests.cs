@@ -143,5 +143,42 @@ namespace Suite.Tests.CS.P044
             Assert.Equal(100000m, Convert.ToDecimal(oDoc["Neto"]));
             Assert.Equal(119000m, Convert.ToDecimal(oDoc["Total"]));
         }
+
+        [Fact]
+        public void Generar_por_orden_no_integra_un_folio_que_el_proveedor_ya_tiene()
+        {
+            Compras.Ejecutar("INSERT INTO documento (Empresa, TipoDocto, CtaCte, Numero, Correlativo, Fecha, Vigencia) VALUES (@e, 'FACTURA COMPRA', '76123456-7', '505', 9, '2026-12-01', 'S')");
+            var oBC = new DocumentoBC(TestDb.ConnectionString, Compras.Empresa, "ADMIN") { PeriodoLibro = "202612" };
+            DataSet oDsSn, oDsOrden, oDsDif;
+            Cargar(oBC, Compras.Csv("33;76123456-7;505;30000;35700"), out oDsSn, out oDsOrden, out oDsDif);
+            Assert.Single(oDsOrden.Tables["Encabezado"].Rows.Cast<DataRow>())[0] = true;
+            DataRow oDet = Assert.Single(oDsOrden.Tables["Detalle"].Rows.Cast<DataRow>());
+            oDet[0] = true;
+            oDet["Linea"] = "1";
+
+            string sMsgProceso, sMsg;
+            oBC.GeneraFacturaxOrden(oDsOrden, Compras.Integrador, out sMsgProceso, out sMsg);
+            Assert.Contains("La Factura con número: 505, Proveedor: 76123456-7 ya existe en el sistema", sMsgProceso);
+            Assert.Equal("505", Assert.Single(Compras.Leer("SELECT Numero FROM documento WHERE Empresa = @e AND TipoDocto = 'FACTURA COMPRA'").Rows.Cast<DataRow>())[0]);
+            Assert.Equal(0, Compras.Leer("SELECT * FROM gen_documento WHERE Empresa = @e").Rows.Count);
+        }
+
+        [Fact]
+        public void Generar_por_diferencia_dos_facturas_de_una_orden_llevan_cada_una_su_ajuste()
+        {
+            var oBC = new DocumentoBC(TestDb.ConnectionString, Compras.Empresa, "ADMIN") { PeriodoLibro = "202612" };
+            DataSet oDsSn, oDsOrden, oDsDif;
+            Cargar(oBC, Compras.Csv("33;76123456-7;507;100003;119003", "33;76123456-7;508;99998;118998"), out oDsSn, out oDsOrden, out oDsDif);
+            foreach (DataTable oTabla in oDsDif.Tables)
+                foreach (DataRow oFila in oTabla.Rows)
+                    oFila[0] = true;
+
+            string sMsgProceso, sMsg;
+            Assert.True(oBC.GeneraFacturaxOrden(oDsDif, Compras.Integrador, out sMsgProceso, out sMsg), sMsg);
+            DataTable oValores = Compras.Leer("SELECT d.Numero, v.Nombre, v.Monto FROM documentov v INNER JOIN documento d ON d.Empresa = v.Empresa AND d.TipoDocto = v.TipoDocto " +
+                                              "AND d.Correlativo = v.Correlativo WHERE v.Empresa = @e AND v.TipoDocto = 'FACTURA COMPRA' ORDER BY d.Numero");
+            Assert.Equal(new[] { "507 Recargo 3", "508 Descto 2" }, oValores.Rows.Cast<DataRow>().Select(r => r[0] + " " + r[1] + " " + Convert.ToDouble(r[2])));
+            Assert.Equal(0, Compras.Leer("SELECT * FROM gen_documentov WHERE Empresa = @e").Rows.Count);
+        }
     }
 }
