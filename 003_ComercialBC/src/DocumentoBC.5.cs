@@ -117,6 +117,7 @@ namespace ComercialBC
                     sMonedaOrigen = "";
                     TipoAnulacion = "";
                     Documento oDocumentoA = new Documento();
+                    Documento_V oValorAjuste = null;
 
 
                     oDocumentoA = ArmaObjDocumento(oDrEncabezado["TIPODOCTO"].ToString(), oDrEncabezado["CORRELATIVO"].ToString(), out Msg);
@@ -234,6 +235,11 @@ namespace ComercialBC
                                 // Buscaos el siguiente numero correlativo del 
                                 // tipo de documento que estamos integrando
                                 iCorrelativo = BuscaNuevoCorrelativo(sTipoDocto, out NumeroDocto, sCtaCte, oDrDet["FOLIO"].ToString(), out Msg);
+                                if (Msg != "")
+                                {
+                                    MsgProceso += Environment.NewLine + "    - TipoDTE: " + oDrDet["TIPODTE"] + ", Folio: " + oDrDet["FOLIO"] + ", Rut :" + oDrDet["RUT"] + "   - " + Msg;
+                                    continue;
+                                }
 
                                 Documento oCabecera;
 
@@ -333,6 +339,12 @@ namespace ComercialBC
 
                                 // Creamos los pagos
                                 DataTable dtTipoPago = oGen_TabCodBC.TipoPago(oDocumentoA.ListPago[0].CodigoPago, dtTipoDocto.Rows[0]["SISTEMA"].ToString(), out Msg);
+                                if (Msg == "" && dtTipoPago.Rows.Count == 0) Msg = "El Pago ingresado: " + oDocumentoA.ListPago[0].CodigoPago + " no está definido en las tablas de pago";
+                                if (Msg != "")
+                                {
+                                    MsgProceso += Environment.NewLine + "    - TipoDTE: " + oDrDet["TIPODTE"] + ", Folio: " + oDrDet["FOLIO"] + ", Rut :" + oDrDet["RUT"] + "   - " + Msg;
+                                    continue;
+                                }
 
                                 int iDias = Convert.ToInt32(dtTipoPago.Rows[0]["VALOR1"]);
                                 int iDiasV1 = Convert.ToInt32(dtTipoPago.Rows[0]["VALOR4"]);
@@ -376,7 +388,9 @@ namespace ComercialBC
 
 
                                 // Cuando solo se integran servicios, revisamos que la diferencia.
-                                if (lstDocDetalle.Count == 0) nDiferenciaOriginal = (Convert.ToDouble(oDrDet["TOTALFACTURA"].ToString()) - oDocumento.Total);
+                                nDiferenciaOriginal = lstDocDetalle.Count == 0 ? (Convert.ToDouble(oDrDet["TOTALFACTURA"].ToString()) - oDocumento.Total) : 0;
+                                if (oValorAjuste != null) oDocumentoA.ListValores.Remove(oValorAjuste);
+                                oValorAjuste = null;
 
                                 if (nDiferenciaOriginal != 0)
                                 {
@@ -410,6 +424,7 @@ namespace ComercialBC
                                         // the same object as oCabecera, so it is saved with the
                                         // invoice.
                                         oDocumentoA.ListValores.Add(oValores);
+                                        oValorAjuste = oValores;
                                     }
                                 }
 
@@ -458,13 +473,14 @@ namespace ComercialBC
                     }
                 }
                 
+                return true;
             }
             catch (Exception ex)
             {
                 Msg = ex.Message;
             }
-            // The method returns false on every path, including success. Results and errors are
-            // reported only through MsgProceso and Msg.
+            // The method returns true when the run completes and false otherwise. Results and
+            // errors are reported through MsgProceso and Msg.
             return false;
         }
 
