@@ -290,8 +290,7 @@ namespace ELVAVEL.Comunes.BC
                 else
                     if (this._oDto.CODIGO.StartsWith("GEN_PAGOVENTAS"))
                     {
-                        if ((((GEN_TABCOD_DTO)oFila.oEntityData).VALOR4 ?? 0) != 0
-                            && (((GEN_TABCOD_DTO)oFila.oEntityData).VALOR5 ?? 0) != 0)
+                        if (oFila.Valor4 != 0 && oFila.Valor5 != 0)
                         {
 
                             this.oStatus.Status = "Existen registros que tienen asignado NUMERO DE DIAS 1° CUOTA y DIA CUOTA, debe asignar solamente uno de estos, por favor revise.";
