@@ -4,7 +4,7 @@
 -- ===== Part 007 (DocumentoDetalle): the margin reports =====
 
 -- How many document types a type comes from: the relations naming it as destination (other than
--- the '*' ones). DBTable.13 and DBTable.10 spell the same test out inline.
+-- the '*' ones). DBTable.MargenClientes and DBTable.ConsumoOrden spell the same test out inline.
 CREATE FUNCTION raltaren.DOCTORELDESTINO (@Empresa varchar(20), @TipoDocto varchar(50))
 RETURNS int
 AS
@@ -25,8 +25,8 @@ BEGIN
 END
 GO
 
--- The cost of a virtual kit in one document: its lines' cost times quantity, as DBTable.12 takes
--- a kit line's cost.
+-- The cost of a virtual kit in one document: its lines' cost times quantity, as
+-- DBTable.DocumentosValorizado takes a kit line's cost.
 CREATE FUNCTION raltaren.COSTOPRODKIT (@Empresa varchar(20), @TipoDocto varchar(50), @Correlativo int, @Producto varchar(50))
 RETURNS decimal(18,4)
 AS
@@ -37,10 +37,11 @@ END
 GO
 
 -- An amount of a product without the taxes it carries, rounded to the currency's decimals
--- (GEN_MONEDA Valor2). DBTable.8, .9 and .13 take it from a tax-included line's subtotal, so that
--- the line's global discount is its total less its subtotal without tax, as for other types. The
--- taxes are the CONFIG.IMPUESTO rows in Codigo order; the product carries tax slot n when its
--- Factor<n> is not 0 (as DBCAlc reads Prod_Factor).
+-- (GEN_MONEDA Valor2). DBTable.AnalisisMargen, .MargenKit and .MargenClientes take it from a
+-- tax-included line's subtotal, so that the line's global discount is its total less its
+-- subtotal without tax, as for other types. The taxes are the CONFIG.IMPUESTO rows in Codigo
+-- order; the product carries tax slot n when its Factor<n> is not 0 (as DBCAlc reads
+-- Prod_Factor).
 CREATE FUNCTION raltaren.IMPPROD (@Empresa varchar(20), @Producto varchar(50), @Moneda varchar(50), @Monto decimal(18,4))
 RETURNS decimal(18,4)
 AS
@@ -60,8 +61,8 @@ END
 GO
 
 -- How many sales return types (class 'Devolucion (v)', no amount factor) name a type as their
--- associated document type. DBTable.8 counts such a return's quantity and cost itself, so the
--- associated type's lines leave theirs out when this is not 0.
+-- associated document type. DBTable.AnalisisMargen counts such a return's quantity and cost
+-- itself, so the associated type's lines leave theirs out when this is not 0.
 CREATE FUNCTION raltaren.DOCTOMV (@Empresa varchar(20), @TipoDocto varchar(50))
 RETURNS int
 AS
