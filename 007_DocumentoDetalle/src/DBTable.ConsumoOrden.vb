@@ -105,9 +105,9 @@ Partial Public Class DBTable
         If NroDoctoIni <> "" And NroDoctoFin = "" Then
             strsql = strsql + "AND d.numero >= '$NroDoctoIni$'"
         ElseIf NroDoctoIni = "" And NroDoctoFin <> "" Then
-            strsql = strsql + "AND d.numero <= '$NroDoctoFin$$'"
+            strsql = strsql + "AND d.numero <= '$NroDoctoFin$'"
         ElseIf NroDoctoIni <> "" And NroDoctoFin <> "" Then
-            strsql = strsql + "AND d.numero >= '$NroDoctoIni$' AND d.numero <= '$NroDoctoFin$$' "
+            strsql = strsql + "AND d.numero >= '$NroDoctoIni$' AND d.numero <= '$NroDoctoFin$' "
         End If
         ' Each bound also restricts to customers. Turning on both the customer and supplier
         ' filters with bounds therefore returns no rows.
