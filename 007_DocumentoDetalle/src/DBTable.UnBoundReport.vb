@@ -254,7 +254,7 @@ Partial Public Class DBTable
                     ' Each column name must match a formula field of the same name. Columns the
                     ' report lacks throw, and the error is swallowed. The value is wrapped in
                     ' double quotes so the formula reads it as a string literal.
-                    Report.DataDefinition.FormulaFields("" & dr.GetName(i) & "").Text = """" & dr("" & dr.GetName(i) & "") & """"  'Encerrar comillas
+                    Report.DataDefinition.FormulaFields("" & dr.GetName(i) & "").Text = """" & Replace(dr("" & dr.GetName(i) & "") & "", """", """""") & """"  'Encerrar comillas
                 Catch ex As Exception
                 End Try
             Next
@@ -297,17 +297,17 @@ Partial Public Class DBTable
 
                         ' Only numeric fields left at exactly 2 decimals take the inventory
                         ' decimal setting. Fields with other decimal counts keep their own unless
-                        ' they exceed 5. Rounding is set to Decimaref + 1, for example 4 for 3
-                        ' decimals.
+                        ' they exceed 5. Rounding follows the decimals shown: 11 - decimals, for
+                        ' example 8 for 3 decimals.
                         If oField.FieldFormat.NumericFormat.DecimalPlaces = 2 Then
                             oField.FieldFormat.NumericFormat.DecimalPlaces = Decimaref
-                            oField.FieldFormat.NumericFormat.RoundingFormat = Decimaref + 1
+                            oField.FieldFormat.NumericFormat.RoundingFormat = 11 - Decimaref
                             oField.FieldFormat.NumericFormat.DecimalPlaces = Decimaref
                         End If
                         '05-04-2007
                         If oField.FieldFormat.NumericFormat.DecimalPlaces > 5 Then
                             oField.FieldFormat.NumericFormat.DecimalPlaces = 2
-                            oField.FieldFormat.NumericFormat.RoundingFormat = Decimaref + 1
+                            oField.FieldFormat.NumericFormat.RoundingFormat = 9
                             oField.FieldFormat.NumericFormat.DecimalPlaces = 2
                         End If
 

@@ -25,7 +25,7 @@ Namespace CrystalDecisions.Shared
     End Enum
 
     ''' <summary>
-    ''' The callers set it to the number of decimals plus one; the stand-in keeps it and formats by
+    ''' The callers set it to 11 less the number of decimals; the stand-in keeps it and formats by
     ''' DecimalPlaces alone.
     ''' </summary>
     Public Enum RoundingFormat
