@@ -78,7 +78,7 @@ Partial Public Class DBTable
             PsqlSelect = PsqlSelect & " Sum(Case When ({ fn YEAR(Dd1.Fecha) } * 100 + { fn MONTH(Dd1.Fecha) } < '$Periodo$')  Then Dd1.Cantidad Else 0 End)  As 'CntMermaAnt',"
             PsqlSelect = PsqlSelect & " Sum(Case When ({ fn YEAR(Dd1.Fecha) } * 100 + { fn MONTH(Dd1.Fecha) } >= '$Periodo$') Then Dd1.Cantidad Else 0 End)  As 'CntMermaPer',"
         Else
-            PsqlSelect = PsqlSelect & "Null as 'CntReal', Null as 'CntRealPer', Null As 'CntMermaAnt', Null as 'CntMermaPer',"
+            PsqlSelect = PsqlSelect & "Null as 'CntRealAnt', Null as 'CntRealPer', Null As 'CntMermaAnt', Null as 'CntMermaPer',"
         End If
         PsqlSelect = PsqlSelect & " Coalesce(Stock.Stock, 0) As 'Stock', Coalesce(StockP.Stock, 0) As 'StockP',"
         PsqlSelect = PsqlSelect & " Plazo = CASE  When Dd.FactorInvProyectado<>0 Then case WHEN Convert(Int, Dd.FechaEntrega-getdate()) < 0  THEN 'Atrasado' WHEN Convert(Int, Dd.FechaEntrega-getdate()) <= 30 THEN '30 Dias'"
