@@ -72,7 +72,7 @@ Partial Public Class DBTable
                 "(select count(*) from tipodocumentorel where empresa = d.empresa and " & _
                 " tipodoctoorigen = dd.tipodocto and tipodoctodestino<> '*')=0 " & _
                 " then 0 else sum(cantidad*dd.costo*t.factormonto) end)else sum(cantidad*dd.costo*t.factormonto) end) end as costo_margen , " & _
-                " sum( ((dd.precio * cantidad) * t.factormonto) + ((dd.precioajustado-dd.precio)* cantidad) ) as Margen, " & _
+                " sum( ((dd.precio * cantidad) * t.factormonto) + ((dd.precioajustado-dd.precio)* cantidad * t.factormonto) ) as Margen, " & _
                 "((sum((dd.precioajustado * cantidad) * t.factormonto) - sum(cantidad * dd.cup * t.factormonto)) / " & _
                 "case when sum(dd.total * t.factormonto) = 0 then 1 else  sum(dd.total * t.factormonto) End  ) * 100 as porc_Margen," & _
                 " c.razonsocial ,  /* sum((dd.precioajustado-dd.precio)*dd.cantidad )*/ " & _
@@ -188,31 +188,36 @@ Partial Public Class DBTable
                 oComando.Connection = oConexion
                 oComando.CommandTimeout = 0
                 oReader = oComando.ExecuteReader
-                If oReader.Read Then
-                    CliIni = oReader.GetString(1)
-                    CliFin = oReader.GetString(0)
+                Try
+                    If oReader.Read AndAlso Not oReader.IsDBNull(0) Then
+                        CliIni = oReader.GetString(1)
+                        CliFin = oReader.GetString(0)
+                    End If
+                Finally
                     oReader.Close()
-                End If
-            Else
+                End Try
+            ElseIf CliIni = "" And CliFin = "" Then
                 CliIni = ""
                 CliFin = ""
             End If
         End If
         If EtiProveedor Then
             If ProvIni = "" And ProvFin = "" And EtiProveedor And TipoCtaCte = "Proveedor" Then
-                sSql = "Select ctacte from Ctacte Where Empresa = '$Empresa$' and Tipoctacte = 'Proveedor'"
+                sSql = "Select min(ctacte) minimo, max(ctacte) maximo from Ctacte Where Empresa = '$Empresa$' and Tipoctacte = 'Proveedor'"
                 sSql = Replace(sSql, "$Empresa$", TextoSql(MyAudit.empresa))
                 oComando.CommandText = sSql
                 oComando.Connection = oConexion
                 oComando.CommandTimeout = 0
                 oReader = oComando.ExecuteReader
-                If oReader.Read Then
-                    ProvIni = CType(oReader.Item("Ctacte"), String)
-                    oReader.Read()
-                    ProvFin = CType(oReader.Item("Ctacte"), String)
+                Try
+                    If oReader.Read AndAlso Not oReader.IsDBNull(0) Then
+                        ProvIni = CType(oReader.Item("minimo"), String)
+                        ProvFin = CType(oReader.Item("maximo"), String)
+                    End If
+                Finally
                     oReader.Close()
-                End If
-            Else
+                End Try
+            ElseIf ProvIni = "" And ProvFin = "" Then
                 ProvIni = ""
                 ProvFin = ""
             End If
