@@ -69,21 +69,21 @@ Partial Public Class DBTable
             Select Case Column
                 Case 1 : Call Text2Vb(Value, vbString, VbValue, 40) : Periodo = VbValue
                 Case 2 : Call Text2Vb(Value, vbString, VbValue, 40) : Periodof = VbValue
-                Case 3 : Producto = VbValue
+                Case 3 : Call Text2Vb(Value, vbString, VbValue) : Producto = VbValue
                 Case 4 : Call Text2Vb(Value, vbString, VbValue, 40) : ClaseDocto = VbValue
                 Case 5 : Call Text2Vb(Value, vbString, VbValue, 40) : TipoDocto = VbValue
-                Case 6 : CliProv = VbValue
-                Case 7 : ClaseFol = VbValue
+                Case 6 : Call Text2Vb(Value, vbString, VbValue) : CliProv = VbValue
+                Case 7 : Call Text2Vb(Value, vbString, VbValue) : ClaseFol = VbValue
                 Case 8 : Call Text2Vb(Value, vbString, VbValue, 40) : NroDoctoIni = VbValue
                 Case 9 : Call Text2Vb(Value, vbString, VbValue, 40) : NroDoctoFin = VbValue
                 Case 10 : If Text2Vb(Value, vbDate, VbValue) = False Then MsgBox("Fecha Final inválido(a)", MsgBoxStyle.Exclamation) : Exit Property Else FechaFin = VbValue
                 Case 11 : If Text2Vb(Value, vbDate, VbValue) = False Then MsgBox("Fecha Inicial inválido(a)", MsgBoxStyle.Exclamation) : Exit Property Else FechaIni = VbValue
                 Case 12 : Call Text2Vb(Value, vbString, VbValue, 40) : TipoProd = VbValue
-                Case 13 : Cliente = VbValue
-                Case 14 : Proveedor = VbValue
+                Case 13 : Call Text2Vb(Value, vbString, VbValue) : Cliente = VbValue
+                Case 14 : Call Text2Vb(Value, vbString, VbValue) : Proveedor = VbValue
                 Case 15 : Call Text2Vb(Value, vbString, VbValue, 40) : ProdIni = VbValue
                 Case 16 : Call Text2Vb(Value, vbString, VbValue, 40) : ProdFin = VbValue
-                Case 17 : DoctoPropio = VbValue
+                Case 17 : Call Text2Vb(Value, vbString, VbValue) : DoctoPropio = VbValue
                 Case 18 : Call Text2Vb(Value, vbString, VbValue, 40) : CliIni = VbValue
                 Case 19 : Call Text2Vb(Value, vbString, VbValue, 40) : CliFin = VbValue
                 Case 20 : Call Text2Vb(Value, vbString, VbValue, 40) : ProvIni = VbValue
@@ -337,6 +337,9 @@ Err_Text2Vb:
         Catch ex As System.InvalidCastException
             CR_ProcessReport = Err.Number
             MsgBox("Error : En la generación del reporte : " & ex.ToString)
+        Finally
+            If Not rs Is Nothing AndAlso rs.State <> ADODB.ObjectStateEnum.adStateClosed Then rs.Close()
+            If Not cn Is Nothing AndAlso cn.State <> ADODB.ObjectStateEnum.adStateClosed Then cn.Close()
         End Try
 
     End Function

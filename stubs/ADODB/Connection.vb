@@ -12,6 +12,12 @@ Public Class Connection
     ''' </summary>
     Public Property CommandTimeout As Integer = 30
 
+    Public ReadOnly Property State As ObjectStateEnum
+        Get
+            Return If(cn IsNot Nothing AndAlso cn.State = ConnectionState.Open, ObjectStateEnum.adStateOpen, ObjectStateEnum.adStateClosed)
+        End Get
+    End Property
+
     Public Sub Open(ByVal ConnectionString As String)
         Dim b As New SqlConnectionStringBuilder
         For Each par As String In Split(ConnectionString, ";")
@@ -48,3 +54,8 @@ Public Class Connection
         If cn IsNot Nothing Then cn.Close()
     End Sub
 End Class
+
+Public Enum ObjectStateEnum
+    adStateClosed = 0
+    adStateOpen = 1
+End Enum

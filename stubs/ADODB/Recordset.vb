@@ -5,4 +5,14 @@ Imports System.Data
 
 Public Class Recordset
     Inherits DataTable
+
+    Public Property State As ObjectStateEnum = ObjectStateEnum.adStateOpen
+
+    ''' <summary>
+    ''' Lets the rows go; a closed recordset holds none.
+    ''' </summary>
+    Public Sub Close()
+        Clear()
+        State = ObjectStateEnum.adStateClosed
+    End Sub
 End Class
