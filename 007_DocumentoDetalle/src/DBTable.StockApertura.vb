@@ -131,7 +131,7 @@ Partial Public Class DBTable
 
                     If Not ConceptoB = "(Ninguno)" And Not ConceptoB = "Ubicacion" Then
                         ' Logico joins the two concepts with AND, otherwise with OR.
-                        Where = Where & " " & IIf(Logico, " AND ", " OR ") & " " & ArmaWhere(ColumnaProducto(ConceptoB), CondicionB, ValorB) + IIf(("pr." & ConceptoA) <> "Ubicacion", " )", "") & " and " & ColumnaProducto(ConceptoB) & "<>''"
+                        Where = Where & " " & IIf(Not ConceptoA = "(Ninguno)" And Not ConceptoA = "Ubicacion", IIf(Logico, " AND ", " OR "), " and ( ") & " " & ArmaWhere(ColumnaProducto(ConceptoB), CondicionB, ValorB) + " )" & " and " & ColumnaProducto(ConceptoB) & "<>''"
                     Else
                         Where = IIf(Not ConceptoA = "(Ninguno)" And Not ConceptoA = "Ubicacion", Where & " )", Where & "")
                     End If
@@ -141,7 +141,7 @@ Partial Public Class DBTable
                     End If
 
                     If Not ConceptoB = "(Ninguno)" And ConceptoB = "Ubicacion" Then
-                        Where = Where & " " & IIf(Logico, " AND ", " or ") & " " & ArmaWhere(ColumnaProducto(ConceptoB), CondicionB, ValorB) + " )" + " and " & ColumnaProducto(ConceptoB) & "<>''"
+                        Where = Where & " " & IIf(Where <> "", IIf(Logico, " AND ", " or "), " and ( ") & " " & ArmaWhere(ColumnaProducto(ConceptoB), CondicionB, ValorB) + " )" + " and " & ColumnaProducto(ConceptoB) & "<>''"
                     Else
                         ' Without a Ubicacion second concept, the group is closed only if the
                         ' first concept opened it; otherwise the result is empty.
@@ -274,14 +274,14 @@ Partial Public Class DBTable
                         " and Dd.Producto = Pr.Producto " & _
                         " and pr.kitvirtual = 'N'" & _
                         " AND pr.costeable = 'S'  " & _
-                        " and d.tipodocto in (select tipoDocto from tipoDocumento where clase in ('apertura (i)') )   " & _
+                        " and d.tipodocto in (select tipoDocto from tipoDocumento where empresa = @EMPRESA and clase in ('apertura (i)') )   " & _
                         " And Pr.Tipoproducto = 'EXISTENCIA'  " & _
                         " AND  D.fecha  >= @PerIniApertura  " & _
                         " AND  d.fecha  <= @PerFinApertura  " & _
                         " group by  Dd.Empresa , " & _
                         " Dd.Producto"
 
-            sql = sql & " union "
+            sql = sql & " union all "
 
             ' Opening and closing documents are excluded here, so opening stock comes only from
             ' the first part of the union.
@@ -315,8 +315,8 @@ Partial Public Class DBTable
             sql = sql & " ) Stock group by  empresa,producto "
             oComando.Parameters.Clear()
             oComando.Parameters.AddWithValue("@EMPRESA", MyAudit.empresa)
-            oComando.Parameters.AddWithValue("@FECHAINI", Format(Me.FechaIni, "dd/MM/yyyy"))
-            oComando.Parameters.AddWithValue("@FECHAFIN", Format(Me.FechaFin, "dd/MM/yyyy"))
+            oComando.Parameters.AddWithValue("@FECHAINI", CDate(Me.FechaIni).Date)
+            oComando.Parameters.AddWithValue("@FECHAFIN", CDate(Me.FechaFin).Date)
             ' $USER$ is replaced only after the whole statement is built, using the user name in
             ' upper case.
             sql = Replace(sql, "$USER$", UCase(MyAudit.Usuario))
@@ -381,14 +381,14 @@ Partial Public Class DBTable
                         " and Dd.Producto = Pr.Producto " & _
                         " and pr.kitvirtual = 'N'" & _
                         " AND pr.costeable = 'S'  " & _
-                        " and d.tipodocto in (select tipoDocto from tipoDocumento where clase in ('apertura (i)') )   " & _
+                        " and d.tipodocto in (select tipoDocto from tipoDocumento where empresa = @EMPRESA and clase in ('apertura (i)') )   " & _
                         " And Pr.Tipoproducto = 'EXISTENCIA'  " & _
                         " AND  D.fecha  >= @PerIniApertura  " & _
                         " AND  d.fecha  <= @PerFinApertura  " & _
                         " group by  Dd.Empresa , " & _
                         " Dd.Producto"
 
-            sql = sql & " union "
+            sql = sql & " union all "
 
             ' Lines of documents with Vigencia 'N' count here only if they move actual inventory,
             ' so their projected quantity is left out.
@@ -423,8 +423,8 @@ Partial Public Class DBTable
             sql = sql & " ) StockP group by  empresa,producto "
             oComando.Parameters.Clear()
             oComando.Parameters.AddWithValue("@EMPRESA", MyAudit.empresa)
-            oComando.Parameters.AddWithValue("@FECHAINI", Format(Me.FechaIni, "dd/MM/yyyy"))
-            oComando.Parameters.AddWithValue("@FECHAFIN", Format(Me.FechaFin, "dd/MM/yyyy"))
+            oComando.Parameters.AddWithValue("@FECHAINI", CDate(Me.FechaIni).Date)
+            oComando.Parameters.AddWithValue("@FECHAFIN", CDate(Me.FechaFin).Date)
             sql = Replace(sql, "$USER$", UCase(MyAudit.Usuario))
             oComando.Parameters.AddWithValue("@PerIniApertura", PerIniApertura)
             oComando.Parameters.AddWithValue("@PerFinApertura", PerIniA)
