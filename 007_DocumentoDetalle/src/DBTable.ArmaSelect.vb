@@ -53,7 +53,7 @@ Partial Public Class DBTable
         If EtiCentroCosto And CcostoIni <> "" Then
             sql &= " and  (coalesce(dd.Centrocosto,'') = '' or dd.Centrocosto >= '$CcostoIni$' ) "
         End If
-        If EtiCentroCosto And CcostoIni <> "" And CcostoFin <> "" Then
+        If EtiCentroCosto And CcostoFin <> "" Then
             sql &= " and  (coalesce(dd.Centrocosto,'') = '' or dd.Centrocosto <= '$CcostoFin$' ) "
         End If
         If EtiProveedor And ProvIni <> "" Then
@@ -112,7 +112,8 @@ Partial Public Class DBTable
             If EtiTipoDocto And TipoDocto <> "" Then
                 sql = sql & " and T.tipodocto = '$TipoDocto$' "
                 If TipoDoctoFilter Then
-                    sql = sql & " And d.Numero >= '$NroDoctoIni$' And d.Numero <= '$NroDoctoFin$' "
+                    If NroDoctoIni <> "" Then sql = sql & " And d.Numero >= '$NroDoctoIni$' "
+                    If NroDoctoFin <> "" Then sql = sql & " And d.Numero <= '$NroDoctoFin$' "
                 End If
                 If Len(TipoDoctoSeg) > 0 Then
                     sql = sql & " And d.tipodocto not in (" & TipoDoctoSeg & ")"
