@@ -85,7 +85,7 @@ Partial Public Class DBTable
 
         ' The leading comma appends this to the caller's GROUP BY. Every column added to
         ' PsqlSelect outside an aggregate must also be listed here, or the grouped query fails.
-        PsqlGroupBy = ", d.vigencia, Pr.STOCKMINIMO,Pr.STOCKMAXIMO,Dd.FactorInventario, StockP.Stock, Stock.Stock," & _
+        PsqlGroupBy = ", d.vigencia $COSTO$,Dd.FactorInventario, StockP.Stock, Stock.Stock," & _
         "Dd.CantidadAsignada , pr.lotecompra, pr.loteproduccion, " & _
         " dd.analisis1, dd.analisis2, dd.analisis3, dd.analisis4, dd.analisis5, dd.analisis6, dd.analisis7, dd.analisis8, dd.analisis9, dd.analisis10," & _
         " dd.analisis11, dd.analisis12, dd.analisis13, dd.analisis14, dd.analisis15, dd.analisis16, dd.analisis17, dd.analisis18, dd.analisis19, dd.analisis20,pr.tipoproducto" & _
