@@ -12,7 +12,7 @@ Partial Public Class DBTable
     ''' </summary>
     Public ReportsCount As Long 'Keep count of the number of Reports
     ''' <summary>
-    ''' Holds indexes 0 to 50, so at most 51 report names fit.
+    ''' Starts with indexes 0 to 50 and grows when more report names are found.
     ''' </summary>
     Public pReportsFile(50) As String 'Contents of all files information
     Public reportName As String 'Current Folder name (PRODUCTOS / UBICACION / ..)
@@ -256,6 +256,7 @@ Partial Public Class DBTable
                 If UCase(Right(FileName, 3)) = "RPT" Then
                     ' Keeps the name up to the last dot, e.g. "Ventas.rpt" becomes "Ventas"
                     ' and "a.b.rpt" becomes "a.b".
+                    If ReportsCount > UBound(pReportsFile) Then ReDim Preserve pReportsFile(ReportsCount)
                     pReportsFile(ReportsCount) = Mid(FileName, 1, (InStrRev(FileName, ".", -1, CompareMethod.Binary) - 1))
                     ReportsCount = ReportsCount + 1
                 End If
@@ -359,6 +360,9 @@ Partial Public Class DBTable
 
         EtiTInvTxt = GetTextElementIi(LCase(txtStr), LCase("EtiTInv"))
         EtiTInv = IIf(EtiTInvTxt <> "", True, False)
+
+        Myrpt.Close()
+        Myrpt.Dispose()
 
     End Function
 
