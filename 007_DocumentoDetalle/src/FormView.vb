@@ -8,7 +8,7 @@ Public Class FormView
         oCambioFacing = New cambioFacingCore
         oCambioFacing.Init(Me)
     End Sub
-    Private Shared bCambiarSkin As Boolean = True
+    Private bCambiarSkin As Boolean = True
     Private Sub CambioSkin()
 
         If Not bCambiarSkin Then Exit Sub
