@@ -210,7 +210,7 @@ Partial Public Class FrmMain
 
             With Ctrl
                 Select Case TypeName(Ctrl)
-                    Case "Combobox"
+                    Case "ComboBox"
                         X = Ctrl
                         X.SelectedIndex = -1
                         ' A trailing "-" or "+" is stripped before matching, so "CLIENTE+" is
@@ -219,10 +219,10 @@ Partial Public Class FrmMain
                             EtiquetaTxt = Strings.Left(EtiquetaTxt, Len(EtiquetaTxt) - 1)
                         End If
                         For I = 0 To X.Items.Count - 1
-                            ' Items are upper-cased before comparing, so EtiquetaTxt must already
-                            ' be upper case to match. The first match wins, and no match leaves
-                            ' nothing selected.
-                            If EtiquetaTxt = UCase(X.Items.Item(I)) Then
+                            ' Both sides are upper-cased before comparing, since Leer_Rpt hands
+                            ' the text back in lower case. The first match wins, and no match
+                            ' leaves nothing selected.
+                            If UCase(EtiquetaTxt) = UCase(X.Items.Item(I)) Then
                                 X.SelectedIndex = I
                                 Exit For
                             End If
@@ -240,7 +240,7 @@ Partial Public Class FrmMain
             End With
         Else
             Select Case TypeName(Ctrl)
-                Case "Combobox"
+                Case "ComboBox"
                     X = Ctrl
                     X.SelectedIndex = -1
                 Case "TextBox"
