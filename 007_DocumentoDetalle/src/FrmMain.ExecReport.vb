@@ -247,18 +247,18 @@ Partial Public Class FrmMain
         End If
         ' Only a DropDownList limits the value to its items; any other style takes the text as
         ' given.
-        If cbo.style <> ComboBoxStyle.DropDownList Then
+        If cbo.DropDownStyle <> ComboBoxStyle.DropDownList Then
             cbo.Text = Value
             Return True
         End If
         ' The search ignores case and selects the first matching item.
-        For i = 0 To cbo.ListCount - 1
-            If StrComp(cbo.List(i), Value, vbTextCompare) = 0 Then
-                cbo.ListIndex = i
+        For i = 0 To cbo.Items.Count - 1
+            If StrComp(cbo.GetItemText(cbo.Items(i)), Value, vbTextCompare) = 0 Then
+                cbo.SelectedIndex = i
                 Return True
             End If
         Next
-        cbo.ListIndex = -1
+        cbo.SelectedIndex = -1
         ' With no match the selection is cleared. The result is True only for an empty Value, and
         ' the message appears only for a non-empty Value with ShowError True.
         ListBox_Set = (Len(Value) = 0)
@@ -321,6 +321,7 @@ Partial Public Class FrmMain
                 End If
             End With
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
         End Try
     End Sub
 #End Region
