@@ -126,10 +126,8 @@ Partial Public Class FrmMain
     End Sub
 
     Private Sub ChkAgrCliente_CheckedChanged(sender As Object, e As EventArgs) Handles ChkAgrCliente.CheckedChanged
-        ' Unchecking leaves DBTable.ChkAgrCliente unchanged; only checking writes to it.
-        If ChkAgrCliente.Checked Then
-            DBTable.ChkAgrCliente = True
-        End If
+        ' Copies the check box state into DBTable.ChkAgrCliente, whether checked or unchecked.
+        DBTable.ChkAgrCliente = ChkAgrCliente.Checked
     End Sub
 
     ''' <summary>
