@@ -68,8 +68,8 @@ Module Module1
                 Total = Total + 1
                 VParam(Total) = Mid(Resultado, i)
             End If
-            ' Once the array has grown past its first 50 slots, trim it so UBound equals Total.
-            If UBound(VParam) > 50 Then ReDim Preserve VParam(Total)
+            ' Trim the array so UBound equals Total.
+            ReDim Preserve VParam(Total)
         End If
 
         VParam(0) = Total
@@ -113,7 +113,7 @@ Module Module1
                     Vb2Sql = ""
                 Else
                     ' Escaped slashes keep "/" whatever the locale's date separator.
-                    Vb2Sql = Format(VbValue, "dd\/mm\/yyyy")
+                    Vb2Sql = Format(VbValue, "dd\/MM\/yyyy")
                 End If
 
             Case vbBoolean
