@@ -4,20 +4,20 @@ Public Class ObtieneVersion
 
     Public oNameSistema, oVerSistema, oNameApp, oVerApp As String
 
-    Private Shared oCambioFacing As SYSADEX.Framework.cambioFacingCore
+    Private oCambioFacing As SYSADEX.Framework.cambioFacingCore
 
     Public Sub New()
         IniciarSkin()
         InitializeComponent()
     End Sub
 
-    Private Shared bCambiarSkin As Boolean = True
+    Private bCambiarSkin As Boolean = True
     Private Sub IniciarSkin()
         oCambioFacing = New SYSADEX.Framework.cambioFacingCore
         oCambioFacing.Init(Me)
     End Sub
     Private Sub CambioSkin()
-        ' The flag is Shared, so only the first paint in the process restyles.
+        ' The flag is per instance, so only the first paint of each form restyles.
         If Not bCambiarSkin Then Exit Sub
         bCambiarSkin = False
         Dim sExtras = ""
