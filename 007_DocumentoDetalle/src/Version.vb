@@ -11,7 +11,7 @@ Public Class Version
     Private Shared oCambioFacing As cambioFacingCore
 
 #Region " Código generado por el Diseñador de Windows Forms "
-    Private Shared bCambiarSkin As Boolean = True
+    Private bCambiarSkin As Boolean = True
 
     Private Sub IniciarSkin()
         oCambioFacing = New SYSADEX.Framework.cambioFacingCore
@@ -22,8 +22,8 @@ Public Class Version
         If bCambiarSkin = False Then
             Exit Sub
         End If
-        ' Cleared before applying so later paints return at once. Being Shared, it also skips the
-        ' skin for every later Version instance.
+        ' Cleared before applying so later paints return at once. Each Version instance
+        ' applies its own skin once.
         bCambiarSkin = False
         Dim ComboTipoAplicacion As String = ""
 
