@@ -63,6 +63,7 @@ Public Class TGenTabCod
         gCodigo = Codigo
         gStrconexion = StrConexion
         gTimeOut = QueryTimeOut
+        oDetails = New Collection
     End Sub
 
     ''' <summary>
@@ -91,9 +92,14 @@ Public Class TGenTabCod
                 For Each oRow As TGenTabCodD In oDetails
                     If Not oRow.RecordNull() Then
                         plResultadoSql = oRow.Create(oSql)
+                        If plResultadoSql <> SQL.Results.Exito Then
+                            Return plResultadoSql
+                        End If
                     End If
                 Next
             End If
+
+            Return plResultadoSql
 
         Catch ex As Exception
             Throw ex
@@ -348,8 +354,8 @@ Public Class TGenTabCod
     ''' Lee todos los registros de una tabla determinada de la GEN_TABCOD.
     ''' </summary>
     Public Function Read() As Long
+        Dim loSql As SQL = Nothing
         Try
-            Dim loSql As SQL
             Dim loRowDRead As SqlDataReader = Nothing
             Dim plResultadoSql As SQL.Results
             Dim tSql As String
@@ -363,6 +369,7 @@ Public Class TGenTabCod
 
             plResultadoSql = loSql.Read(tSql, loRowDRead)
             If Not (plResultadoSql = SQL.Results.Exito) Then
+                loSql.ConnectionClose()
                 Return plResultadoSql
             End If
 
@@ -379,10 +386,14 @@ Public Class TGenTabCod
                 gRecordFound = True
                 Return SQL.Results.Exito
             Else
+                gRecordFound = False
                 Return SQL.Results.SinRegistros
             End If
 
         Catch ex As Exception
+            If loSql IsNot Nothing Then
+                loSql.ConnectionClose()
+            End If
             Throw ex
         End Try
 
@@ -393,8 +404,8 @@ Public Class TGenTabCod
     ''' </summary>
     ''' <param name="SqlWhere">Condición en el where.</param>
     Public Function Read(ByVal SqlWhere As String) As Long
+        Dim loSql As SQL = Nothing
         Try
-            Dim loSql As SQL
             Dim loRowDRead As SqlDataReader = Nothing
             Dim plResultadoSql As SQL.Results
             Dim tSql As String
@@ -408,6 +419,7 @@ Public Class TGenTabCod
 
             plResultadoSql = loSql.Read(tSql, loRowDRead)
             If Not (plResultadoSql = SQL.Results.Exito) Then
+                loSql.ConnectionClose()
                 Return plResultadoSql
             End If
 
@@ -424,10 +436,14 @@ Public Class TGenTabCod
                 gRecordFound = True
                 Return SQL.Results.Exito
             Else
+                gRecordFound = False
                 Return SQL.Results.SinRegistros
             End If
 
         Catch ex As Exception
+            If loSql IsNot Nothing Then
+                loSql.ConnectionClose()
+            End If
 
             Throw ex
         End Try
@@ -448,11 +464,19 @@ Public Class TGenTabCod
                 With loTabCodD
                     If .RecordFound And .RecordModified And Not .RecordNull Then
                         plResultadoSql = .Save(oSql)
+                        If plResultadoSql <> SQL.Results.Exito Then
+                            Return plResultadoSql
+                        End If
                     ElseIf Not .RecordFound And Not .RecordNull Then
                         plResultadoSql = .Create(oSql)
+                        If plResultadoSql <> SQL.Results.Exito Then
+                            Return plResultadoSql
+                        End If
                     End If
                 End With
             Next
+
+            Return plResultadoSql
 
         Catch ex As Exception
             Throw ex
