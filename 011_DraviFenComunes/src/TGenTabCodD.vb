@@ -1,5 +1,6 @@
 Imports DraviFen.AccesoDatos
 Imports System.Data.SqlClient
+Imports System.Globalization
 
 ''' <summary>
 ''' One row of gen_tabcod, identified by empresa, tipo and codigo. Load fills it from a reader
@@ -277,8 +278,8 @@ Public Class TGenTabCodD
     ''' </summary>
     Private Shared Function SqlText(ByVal Value As String) As String
         If Value Is Nothing Then Return Value
-        ' Only quotes are escaped. Backslashes in values are still affected by the later
-        ' line-break replacement.
+        ' Only quotes are escaped. Backslashes in values are kept as they are, because the
+        ' line-break replacement runs on the template before values are substituted.
         Return Value.Replace("'", "''")
     End Function
 
@@ -298,9 +299,10 @@ Public Class TGenTabCodD
 
     Public Function GetSqlInsert() As String
         Dim lsql As String
-        ' Each backslash in the template marks a line break and is swapped for vbNewLine at
-        ' the end. The closing $ on each token keeps $TEXTO$ from matching inside $TEXTO1$.
+        ' Each backslash in the template marks a line break and is swapped for vbNewLine
+        ' before any value is substituted. The closing $ on each token keeps $TEXTO$ from matching inside $TEXTO1$.
         lsql = "insert into Gen_TabCod (empresa,tipo,codigo,nemotecnico,descripcion,texto,texto1,texto2,texto3,\texto4,texto5,valor1,valor2,valor3,valor4,valor5) \values ('$EMPRESA$','$TIPO$','$CODIGO$','$NEMOTECNICO$','$DESCRIPCION$','$TEXTO$','$TEXTO1$',\'$TEXTO2$','$TEXTO3$','$TEXTO4$','$TEXTO5$',$VALOR1$,$VALOR2$,$VALOR3$,\$VALOR4$,$VALOR5$)"
+        lsql = lsql.Replace("\", vbNewLine)
 
         lsql = lsql.Replace("$EMPRESA$", SqlText(gEmpresa))
         lsql = lsql.Replace("$TIPO$", SqlText(gTipo))
@@ -315,16 +317,12 @@ Public Class TGenTabCodD
         lsql = lsql.Replace("$TEXTO4$", SqlText(Texto4))
         lsql = lsql.Replace("$TEXTO5$", SqlText(Texto5))
         ' Numeric tokens sit unquoted in the template. The Double is converted to text
-        ' implicitly as it is passed to Replace.
-        lsql = lsql.Replace("$VALOR1$", Valor1)
-        lsql = lsql.Replace("$VALOR2$", Valor2)
-        lsql = lsql.Replace("$VALOR3$", Valor3)
-        lsql = lsql.Replace("$VALOR4$", Valor4)
-        lsql = lsql.Replace("$VALOR5$", Valor5)
-
-        ' This must run last, after every value has been substituted. As a result, a backslash
-        ' inside any value is also turned into a line break.
-        lsql = lsql.Replace("\", vbNewLine)
+        ' with the invariant culture as it is passed to Replace.
+        lsql = lsql.Replace("$VALOR1$", Valor1.ToString(CultureInfo.InvariantCulture))
+        lsql = lsql.Replace("$VALOR2$", Valor2.ToString(CultureInfo.InvariantCulture))
+        lsql = lsql.Replace("$VALOR3$", Valor3.ToString(CultureInfo.InvariantCulture))
+        lsql = lsql.Replace("$VALOR4$", Valor4.ToString(CultureInfo.InvariantCulture))
+        lsql = lsql.Replace("$VALOR5$", Valor5.ToString(CultureInfo.InvariantCulture))
         Return lsql
 
     End Function
@@ -335,6 +333,7 @@ Public Class TGenTabCodD
         ' The key columns appear only in the where clause. Changing gCodigo before Save
         ' targets a different row instead of renaming this one.
         lsql = "Update Gen_TabCod set descripcion='$DESCRIPCION$',Texto='$TEXTO$',Texto1='$TEXTO1$',\Texto2='$TEXTO2$',Texto3='$TEXTO3$',Texto4='$TEXTO4$',Texto5='$TEXTO5$',\valor1=$VALOR1$,valor2=$VALOR2$,valor3=$VALOR3$,valor4=$VALOR4$,valor5=$VALOR5$ \where empresa='$EMPRESA$' and tipo='$TIPO$' and codigo='$CODIGO$' "
+        lsql = lsql.Replace("\", vbNewLine)
 
         lsql = lsql.Replace("$EMPRESA$", SqlText(gEmpresa))
         lsql = lsql.Replace("$TIPO$", SqlText(gTipo))
@@ -347,13 +346,11 @@ Public Class TGenTabCodD
         lsql = lsql.Replace("$TEXTO3$", SqlText(gTexto3))
         lsql = lsql.Replace("$TEXTO4$", SqlText(gTexto4))
         lsql = lsql.Replace("$TEXTO5$", SqlText(gTexto5))
-        lsql = lsql.Replace("$VALOR1$", gValor1)
-        lsql = lsql.Replace("$VALOR2$", gValor2)
-        lsql = lsql.Replace("$VALOR3$", gValor3)
-        lsql = lsql.Replace("$VALOR4$", gValor4)
-        lsql = lsql.Replace("$VALOR5$", gValor5)
-
-        lsql = lsql.Replace("\", vbNewLine)
+        lsql = lsql.Replace("$VALOR1$", gValor1.ToString(CultureInfo.InvariantCulture))
+        lsql = lsql.Replace("$VALOR2$", gValor2.ToString(CultureInfo.InvariantCulture))
+        lsql = lsql.Replace("$VALOR3$", gValor3.ToString(CultureInfo.InvariantCulture))
+        lsql = lsql.Replace("$VALOR4$", gValor4.ToString(CultureInfo.InvariantCulture))
+        lsql = lsql.Replace("$VALOR5$", gValor5.ToString(CultureInfo.InvariantCulture))
         Return lsql
 
     End Function
