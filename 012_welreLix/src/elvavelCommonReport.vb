@@ -54,6 +54,7 @@ Public Class elvavelCommonReport
 
 
         ' 0 removes the ADO command time limit, so long report queries are not cut off.
+        Try
         CrCn.CommandTimeout = 0
         CrCn.Open(StrConexionODBC)
 
@@ -78,10 +79,12 @@ Public Class elvavelCommonReport
                     MsgBox("Error al leer variables UnBound ", MsgBoxStyle.Information, "Raltaren ERP - Comercial")
                 End If
                 ' The data source is set only when the subreport logon succeeds. Otherwise the
-                ' report still returns "1" with no data bound.
+                ' report returns "2" with no data bound.
                 If Logon(Report) Then
                     Report.SetDataSource(CrDdt)
                     Report.Refresh() ' se mueve a proceso
+                Else
+                    Return ReturnErr
                 End If
                 If Not IsNothing(ParamDec) Then
                     If IsNothing(MaxDec) Then MaxDec = 2
@@ -103,6 +106,10 @@ Public Class elvavelCommonReport
             CrCn.Close()
             Return ReturnErr
         End If
+        Finally
+            If Not IsNothing(CrRs) AndAlso CrRs.State = ObjectStateEnum.adStateOpen Then CrRs.Close()
+            If CrCn.State = ObjectStateEnum.adStateOpen Then CrCn.Close()
+        End Try
 
     End Function
 
@@ -203,7 +210,7 @@ Public Class elvavelCommonReport
                     If Fld.DataSource.ValueType = FieldValueType.NumberField Or Fld.DataSource.ValueType = FieldValueType.CurrencyField Then
                         'Recorre los valores de Correción de decimales permitidos por el sistema
                         Dim UBR As Integer
-                        UBR = UBound(ParamDec, 2)
+                        UBR = UBound(ParamDec, 1)
                         For i = 0 To UBR
                             ' Rows are applied in order, so a later row can match a value set by
                             ' an earlier one. With rows (4,3) then (3,2), a 4-decimal field ends
@@ -211,7 +218,7 @@ Public Class elvavelCommonReport
                             If Fld.FieldFormat.NumericFormat.DecimalPlaces = ParamDec(i, 0) Then
                                 'Si los decimales son iguales a la linea de los valores de decimales y dólares 
                                 Fld.FieldFormat.NumericFormat.DecimalPlaces = ParamDec(i, 1)
-                                Fld.FieldFormat.NumericFormat.RoundingFormat = CType(ParamDec(i, 1) + 1, RoundingFormat)
+                                Fld.FieldFormat.NumericFormat.RoundingFormat = CType(11 - ParamDec(i, 1), RoundingFormat)
                                 Fld.FieldFormat.NumericFormat.DecimalPlaces = ParamDec(i, 1)
                             End If
                         Next
@@ -226,6 +233,7 @@ Public Class elvavelCommonReport
                 End If
             Next
         Next
+        Return ReturnOk
 
     End Function
 
