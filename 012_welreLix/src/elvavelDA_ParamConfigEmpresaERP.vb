@@ -98,9 +98,9 @@ Public Class elvavelDA_ParamConfigEmpresaERP
             i = i + 1
         Next
 
-        ' Runs once for each value from 0 to z, so position 1 is removed z + 1 times. With z = 3,
-        ' the first four entries are removed.
-        For i = 0 To z
+        ' Runs once for each value from 1 to z, so position 1 is removed z times. With z = 3,
+        ' the first three entries are removed.
+        For i = 1 To z
             ParamConfigEmpresaERP.ConfigEmpresa.Remove(1)
         Next
 
