@@ -51,6 +51,7 @@ Public Class elvavelDLSecurityCore
         ' Must run before any lookup that relies on the default company.
         _oConfig = objConfig
         _EmpresaSecurity = sEmpresa
+        Return True
     End Function
 
 #End Region
@@ -67,7 +68,7 @@ Public Class elvavelDLSecurityCore
             ' value given to SetConfig.
             If sEmpresa.Length = 0 Then
                 sEmpresa = oUsr.CodEmpresaSecurity
-                If sEmpresa.Length = 0 Then sEmpresa = _EmpresaSecurity
+                If String.IsNullOrEmpty(sEmpresa) Then sEmpresa = _EmpresaSecurity
             End If
             If sEmpresa Is Nothing Then Throw New Exception("La empresa de seguridad proporcionada a 'GetDataUsuarioSecurity', no puede ser Nula")
             If sEmpresa.Length = 0 Then Throw New Exception("La empresa de seguridad proporcionada a 'GetDataUsuarioSecurity', no puede tener largo cero")
