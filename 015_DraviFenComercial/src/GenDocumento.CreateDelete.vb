@@ -109,15 +109,18 @@ Partial Public Class GenDocumento
         Dim oTable As Data.DataTable = Nothing
         oSql = New DraviFen.AccesoDatos.SQL(gTimeOut)
         oSql.ConnectionOpen(gStrConexion)
-        MySQL = GetExiste()
-        oSql.Read(MySQL, oTable)
-        If (oTable.Rows.Count > 0) Then
-            EXISTE = True
-        Else
-            EXISTE = False
-        End If
-        oTable = Nothing
-        oSql.ConnectionClose()
+        Try
+            MySQL = GetExiste()
+            oSql.Read(MySQL, oTable)
+            If (oTable.Rows.Count > 0) Then
+                EXISTE = True
+            Else
+                EXISTE = False
+            End If
+            oTable = Nothing
+        Finally
+            oSql.ConnectionClose()
+        End Try
         Return EXISTE
     End Function
 
@@ -358,13 +361,18 @@ Partial Public Class GenDocumento
             ' The detail lines are written only when the header insert reports SQL_EXECUTED_OK.
             Resultado = oSql.Write(Mysql, NumChr)
             If Resultado = SQL.Results.SQL_EXECUTED_OK Then
-                ' Each line overwrites Resultado, so the returned value is the result of the last
-                ' line. With no lines, it is the header's result.
+                ' Writing stops at the first line that does not succeed, and its result is
+                ' returned. With no lines, it is the header's result.
                 For Each oDetails In oDetalle
                     Resultado = oDetails.Create(oSql)
+                    If Resultado <> SQL.Results.SQL_EXECUTED_OK Then Exit For
                 Next
             End If
-            oSql.Commit()
+            If Resultado = SQL.Results.SQL_EXECUTED_OK Then
+                oSql.Commit()
+            Else
+                oSql.Rollback()
+            End If
             oSql.ConnectionClose()
             Return Resultado
         Catch f As System.Exception
@@ -392,12 +400,14 @@ Partial Public Class GenDocumento
             If Resultado = SQL.Results.SQL_EXECUTED_OK Then
                 For Each oDetails In oDetalle
                     Resultado = oDetails.Create(oSql)
+                    If Resultado <> SQL.Results.SQL_EXECUTED_OK Then Exit For
                 Next
                 ' Payments are gated on the last detail result. With zero detail lines this is
                 ' still the header result, so payments are written whenever the header was.
                 If Resultado = SQL.Results.SQL_EXECUTED_OK Then
                     For Each oPago In opagos
                         Resultado = oPago.Create(oSql)
+                        If Resultado <> SQL.Results.SQL_EXECUTED_OK Then Exit For
                     Next
                 End If
                 ' Values are gated on whichever result came last: the last payment, or, with no
@@ -405,6 +415,7 @@ Partial Public Class GenDocumento
                 If Resultado = SQL.Results.SQL_EXECUTED_OK Then
                     For Each oValor In oValores
                         Resultado = oValor.Create(oSql)
+                        If Resultado <> SQL.Results.SQL_EXECUTED_OK Then Exit For
                     Next
                 End If
             End If
@@ -466,6 +477,7 @@ Partial Public Class GenDocumento
             Mysql = Mysql.Replace("$TIPODOCTO$", Replace(gTipoDocto, "'", "''"))
             Mysql = Mysql.Replace("$CORRELATIVO$", Replace(gCorrelativo, "'", "''"))
             Resultado = oSql.Write(Mysql, NumChr)
+            If Resultado <> SQL.Results.SQL_EXECUTED_OK Then Return Resultado
 
             ' The detail rows are matched on the same company, document type and correlativo as
             ' the header.
@@ -474,6 +486,7 @@ Partial Public Class GenDocumento
             Mysql = Mysql.Replace("$TIPODOCTO$", Replace(gTipoDocto, "'", "''"))
             Mysql = Mysql.Replace("$CORRELATIVO$", Replace(gCorrelativo, "'", "''"))
             Resultado = oSql.Write(Mysql, NumChr)
+            Return Resultado
 
         Catch f As System.Exception
             Throw f
