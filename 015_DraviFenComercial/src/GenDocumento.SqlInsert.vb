@@ -59,6 +59,8 @@ Partial Public Class GenDocumento
         ' contains the exact text of a later placeholder, dollar signs included, is rewritten by
         ' that later call. String.Replace is ordinal and case-sensitive, so a placeholder whose
         ' spelling or case differs from the template is left in the SQL as literal text.
+        ' The "\@" markers become line breaks before any value is filled, so a "\@" inside a value stays.
+        lsql = lsql.Replace("\@", vbCrLf)
         lsql = lsql.Replace("$Empresa$", Vb2Sql(gEmpresa, FuncionesSQL.VB2SQLType.TipoString))
         lsql = lsql.Replace("$TipoDocto$", Vb2Sql(gTipoDocto, FuncionesSQL.VB2SQLType.TipoString))
         lsql = lsql.Replace("$Correlativo$", Vb2Sql(gCorrelativo, FuncionesSQL.VB2SQLType.TipoString))
@@ -75,7 +77,7 @@ Partial Public Class GenDocumento
         lsql = lsql.Replace("$Local$", Vb2Sql(gLocal, FuncionesSQL.VB2SQLType.TipoString))
         lsql = lsql.Replace("$Comprador$", Vb2Sql(gComprador, FuncionesSQL.VB2SQLType.TipoString))
         lsql = lsql.Replace("$Vendedor$", Vb2Sql(gVendedor, FuncionesSQL.VB2SQLType.TipoString))
-        lsql = lsql.Replace("$CentroCosto$", Vb2Sql(gCentroCosto, FuncionesSQL.VB2SQLType.TipoFecha))
+        lsql = lsql.Replace("$CentroCosto$", Vb2Sql(gCentroCosto, FuncionesSQL.VB2SQLType.TipoString))
         lsql = lsql.Replace("$FechaVcto$", Vb2Sql(gFechaVcto, FuncionesSQL.VB2SQLType.TipoFecha))
         lsql = lsql.Replace("$ListaPrecio$", Vb2Sql(gListaPrecio, FuncionesSQL.VB2SQLType.TipoString))
         lsql = lsql.Replace("$Analisis$", Vb2Sql(gAnalisis, FuncionesSQL.VB2SQLType.TipoString))
@@ -225,10 +227,6 @@ Partial Public Class GenDocumento
         lsql = lsql.Replace("$fax$", Vb2Sql(gFax, FuncionesSQL.VB2SQLType.TipoString))
         lsql = lsql.Replace("$clasificacion$", Vb2Sql(gClasificacion, FuncionesSQL.VB2SQLType.TipoString))
 
-        ' This runs after every placeholder has been filled, so a "\@" sequence anywhere in the
-        ' finished text becomes a line break. That includes sequences inside substituted values as
-        ' well as in the template.
-        lsql = lsql.Replace("\@", vbCrLf)
 
 
         ' The gSave_ copies are taken only after the SQL text has been built, and this method
