@@ -22,8 +22,8 @@ Partial Public Class GenDocumento
 
         Dim Resp As SQL.Results
 
+        Dim BD2 As New SQL(Me.gTimeOut)
         Try
-            Dim BD2 As New SQL(Me.gTimeOut)
             BD2.ConnectionOpen(gStrConexion)
 
             Sql = GetSqlSelect()
@@ -51,6 +51,8 @@ Partial Public Class GenDocumento
             gRecordEnabled = True
             Return 1
         Catch ex As Exception
+            If Bd IsNot Nothing Then Bd.Close()
+            BD2.ConnectionClose()
             Throw ex
         End Try
 
@@ -66,9 +68,9 @@ Partial Public Class GenDocumento
         Dim oT As TDocumentoDetalle
 
         Dim Resp As SQL.Results
+        Dim BD2 As New SQL(Me.gTimeOut)
         Try
 
-            Dim BD2 As New SQL(Me.gTimeOut)
             BD2.ConnectionOpen(gStrConexion)
 
             Sql = GetSqlSelectdocto()
@@ -90,6 +92,7 @@ Partial Public Class GenDocumento
             gRecordEnabled = True
             Return 1
         Catch ex As Exception
+            BD2.ConnectionClose()
             Throw ex
         End Try
 
@@ -106,9 +109,9 @@ Partial Public Class GenDocumento
         Dim oT As TDocumentoDetalle
 
         Dim Resp As SQL.Results
+        Dim BD2 As New SQL(Me.gTimeOut)
         Try
 
-            Dim BD2 As New SQL(Me.gTimeOut)
             BD2.ConnectionOpen(gStrConexion)
 
             Sql = GetSqlSelect(tTipoDocto, tCorrelativo)
@@ -130,6 +133,7 @@ Partial Public Class GenDocumento
             gRecordEnabled = True
             Return 1
         Catch ex As Exception
+            BD2.ConnectionClose()
             Throw ex
         End Try
     End Function
@@ -143,10 +147,10 @@ Partial Public Class GenDocumento
                          ByVal IdCtaCte As String) As String
         Dim Bd As SqlClient.SqlDataReader = Nothing
         Dim otdoc As GenDocumento
+        Dim BD1 As New SQL(Me.gTimeOut)
 
         Try
 
-            Dim BD1 As New SQL(Me.gTimeOut)
             Dim Sql As String
             Sql = GetSqlSelect(TipoDocto, TipoCtaCte, IdCtaCte)
             BD1.ConnectionOpen(gStrConexion)
@@ -160,6 +164,7 @@ Partial Public Class GenDocumento
 
             Return 1
         Catch ex As Exception
+            If BD1.oConexion IsNot Nothing Then BD1.ConnectionClose()
             Throw ex
         End Try
     End Function
@@ -218,6 +223,7 @@ Partial Public Class GenDocumento
             BD1.ConnectionClose()
             Return Resp
         Catch ex As Exception
+            If BD1 IsNot Nothing AndAlso BD1.oConexion IsNot Nothing Then BD1.ConnectionClose()
             Throw ex
         End Try
     End Function
@@ -273,6 +279,7 @@ Partial Public Class GenDocumento
             BD1.ConnectionClose()
             Return Resp
         Catch ex As Exception
+            If BD1 IsNot Nothing AndAlso BD1.oConexion IsNot Nothing Then BD1.ConnectionClose()
             Throw ex
         End Try
     End Function
@@ -322,6 +329,7 @@ Partial Public Class GenDocumento
             BD1.ConnectionClose()
             Return Resp
         Catch ex As Exception
+            If BD1 IsNot Nothing AndAlso BD1.oConexion IsNot Nothing Then BD1.ConnectionClose()
             Throw ex
         End Try
     End Function
