@@ -79,25 +79,25 @@ Partial Public Class TDocumentoDetalle
                gSave_Aux_valor19 <> gAux_valor19 Or _
                gSave_Aux_valor20 <> gAux_valor20 Or _
                gSave_Valor1 <> gValor1 Or _
-               gSave_Valor1 <> gValor2 Or _
-               gSave_Valor1 <> gValor3 Or _
-               gSave_Valor1 <> gValor4 Or _
-               gSave_Valor1 <> gValor5 Or _
-               gSave_Valor1 <> gValor6 Or _
-               gSave_Valor1 <> gValor7 Or _
-               gSave_Valor1 <> gValor8 Or _
-               gSave_Valor1 <> gValor9 Or _
-               gSave_Valor1 <> gValor10 Or _
-               gSave_Valor1 <> gValor11 Or _
-               gSave_Valor1 <> gValor12 Or _
-               gSave_Valor1 <> gValor13 Or _
-               gSave_Valor1 <> gValor14 Or _
-               gSave_Valor1 <> gValor15 Or _
-               gSave_Valor1 <> gValor16 Or _
-               gSave_Valor1 <> gValor17 Or _
-               gSave_Valor1 <> gValor18 Or _
-               gSave_Valor1 <> gValor19 Or _
-               gSave_Valor1 <> gValor20 Or _
+               gSave_Valor2 <> gValor2 Or _
+               gSave_Valor3 <> gValor3 Or _
+               gSave_Valor4 <> gValor4 Or _
+               gSave_Valor5 <> gValor5 Or _
+               gSave_Valor6 <> gValor6 Or _
+               gSave_Valor7 <> gValor7 Or _
+               gSave_Valor8 <> gValor8 Or _
+               gSave_Valor9 <> gValor9 Or _
+               gSave_Valor10 <> gValor10 Or _
+               gSave_Valor11 <> gValor11 Or _
+               gSave_Valor12 <> gValor12 Or _
+               gSave_Valor13 <> gValor13 Or _
+               gSave_Valor14 <> gValor14 Or _
+               gSave_Valor15 <> gValor15 Or _
+               gSave_Valor16 <> gValor16 Or _
+               gSave_Valor17 <> gValor17 Or _
+               gSave_Valor18 <> gValor18 Or _
+               gSave_Valor19 <> gValor19 Or _
+               gSave_Valor20 <> gValor20 Or _
                gSave_CUP <> gCUP Or _
                gSave_Ubicacion <> gUbicacion Or _
                gSave_Ubicacion2 <> gUbicacion2 Or _
