@@ -84,7 +84,12 @@ Partial Public Class TDocumentoDetalle
         ' String.Replace changes every occurrence of the slot and compares characters exactly,
         ' including case. The slot name in each call must be spelled exactly as it is in the
         ' template.
-        _sql = k_formato_insert.Replace("$EMPRESA$", Vb2Sql(gEmpresa, 8))
+        ' This must run before any slot is filled, because every "\@" in the template becomes
+        ' a CR LF, and a filled value may itself contain "\@". For example, "Linea," followed by
+        ' "\@Producto" becomes "Linea," then a new line, then "Producto". SQL reads the line
+        ' breaks as whitespace, so the breaks only affect how the statement text is laid out.
+        _sql = k_formato_insert.Replace("\@", vbCrLf)
+        _sql = _sql.Replace("$EMPRESA$", Vb2Sql(gEmpresa, 8))
 
         ' The second argument to Vb2Sql follows the slot's quoting in the template. 8 and 7 fill
         ' quoted slots, and 5, 20 and 3 fill bare ones. Changing a field's argument without
@@ -292,11 +297,6 @@ Partial Public Class TDocumentoDetalle
         _sql = _sql.Replace("$OrigenIngreso$", Vb2Sql(gOrigenIngreso, 8))
         _sql = _sql.Replace("$OrigenCodigo$", Vb2Sql(gOrigenCodigo, 8))
 
-        ' This must run after all the slots are filled, because every "\@" in the template becomes
-        ' a CR LF. For example, "Linea," followed by "\@Producto" becomes "Linea," then a new
-        ' line, then "Producto". SQL reads the line breaks as whitespace, so the breaks only
-        ' affect how the statement text is laid out.
-        _sql = _sql.Replace("\@", vbCrLf)
         GetSqlInsert = _sql
     End Function
 
