@@ -52,9 +52,13 @@ Public Class Area
         sSql = sSql.Replace("$CODIGO$", pCodigo.Replace("'", "''"))
         oReader = _oDAL.ExecDataReader(sSql, CommandType.Text)
         If Not oReader Is Nothing Then
-            oReader.Read()
-            pCodTipoDocto = oReader("TipoDocto")
-            oReader.Close()
+            Try
+                If oReader.Read() Then
+                    pCodTipoDocto = oReader("TipoDocto")
+                End If
+            Finally
+                oReader.Close()
+            End Try
         End If
         Return bReturnValue
     End Function
