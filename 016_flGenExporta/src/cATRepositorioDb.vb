@@ -130,6 +130,7 @@ Public Class cATRepositorioDb
 
         Dim bOk As Boolean = True
         sLst = ""
+        sLstGroup = ""
 
         Dim oColl As New Collection
         Dim bAgrupa As Boolean = False
@@ -154,9 +155,8 @@ Public Class cATRepositorioDb
                     End If
                 Else
                     sLst = sLst & IIf(sLst.Length > 0, ",", "") & oCampo.Nombre
-                    ' sLstGroup copies the whole list up to and including this field, so its final
-                    ' value is the list as it stood at the last grouping field in Orden order.
-                    sLstGroup = sLst
+                    ' sLstGroup collects only the grouping fields, in Orden order.
+                    sLstGroup = sLstGroup & IIf(sLstGroup.Length > 0, ",", "") & oCampo.Nombre
                 End If
             End If
         Next
@@ -199,6 +199,8 @@ Public Class cATRepositorioDb
             Next
         End If
 
+        Return True
+
     End Function
 
 
@@ -227,7 +229,7 @@ Public Class cATRepositorioDb
         Dim oDs As DataSet
         oDs = _oDAL.ExecDataSet(sql, CommandType.Text)
 
-        If Not oDs Is Nothing Then sCond = oDs.Tables(0).Rows(0)(0)
+        If Not oDs Is Nothing AndAlso oDs.Tables(0).Rows.Count > 0 Then sCond = oDs.Tables(0).Rows(0)(0)
 
         Return sCond
 
@@ -298,6 +300,9 @@ Public Class cATRepositorioDb
                 .Append("Where len(Tabla_Destino)>0 and len(Campo_Destino)>0 ")
                 .Append(" and Area<>'*' and len(Area)>0")
                 .Append(" and Habilitado=1")
+                If strEmpresa.Trim.Length > 0 Then
+                    .Append(" and Empresa='$EMPRESA$' ")
+                End If
                 If sArea.Trim.Length > 0 Then
                     .Append(" and Area='$AREA$' ")
                 End If
@@ -316,6 +321,7 @@ Public Class cATRepositorioDb
             .Replace("$AREA$", sArea.Replace("'", "''"))
             .Replace("$TBLDEST$", sTablaDestino.Replace("'", "''"))
             .Replace("$OBLIG$", sObligatorio.Replace("'", "''"))
+            .Replace("$EMPRESA$", strEmpresa.Replace("'", "''"))
         End With
 
         Return sql.ToString
@@ -545,7 +551,7 @@ Public Class cATRepositorioDb
 
         'Estas areas son las que no tienen tablas asociadas (registros con area<>*)
         'No pueden ser las constantes Area_Ventas, etc.. de ClsFactura
-        Dim sql As String = "Select m.* from " & IIf(UsrEsquema.Length > 0, UsrEsquema & ".", "") & "ATMapTDoctos m, (Select Distinct Empresa, Area from raltaren.ATCodigos Where Empresa='$EMPRESA$' and Area<>'*') a Where m.Empresa = a.Empresa and m.Area= a.Area"
+        Dim sql As String = "Select m.* from " & IIf(UsrEsquema.Length > 0, UsrEsquema & ".", "") & "ATMapTDoctos m, (Select Distinct Empresa, Area from " & IIf(UsrEsquema.Length > 0, UsrEsquema & ".", "") & "ATCodigos Where Empresa='$EMPRESA$' and Area<>'*') a Where m.Empresa = a.Empresa and m.Area= a.Area"
         sql = sql.Replace("$EMPRESA$", sEmpresa.Replace("'", "''"))
 
         oReader = _oDAL.ExecDataReader(sql, CommandType.Text)
