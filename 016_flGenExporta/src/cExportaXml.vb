@@ -118,6 +118,7 @@ Public Class cExportaXml
         ' given without a trailing separator.
         XmlDTE.Load(strRutaArchivoTemplate & "\" & sNombreArchivoTemplate)
         oRepAT.SetConfig(_oConfig, TEmpresa, _Usuario, "", "")
+        Return True
 
     End Function
 
@@ -237,6 +238,9 @@ Public Class cExportaXml
                             Me.RucContador = Resultlect.Item("texto")
                     End Select
                 Catch ex As Exception
+                    MsgErr = "Error al leer datos de Identificación  -" & ex.Message
+                    Resultlect.Close()
+                    ResetStatus(True, MsgErr)
                     Return False
                 End Try
                 If Not Resultlect.Read Then Resp = False
@@ -293,7 +297,10 @@ Public Class cExportaXml
                 End While
             End If
         Catch ex As Exception
-            ResetStatus(True, ex.Message)
+            MsgErr = ex.Message
+            xmllect2.Close()
+            ResetStatus(True, MsgErr)
+            Return False
         End Try
         xmllect2.Close()
         Dim sCadenaCompras As String = "<compras>" & CadenaTodo & "</compras>"
@@ -333,7 +340,7 @@ Public Class cExportaXml
         oRepAT.GetCollCamposTablaDestino(oCamposAtVentas, "ATVentas", oGroupByFields)
 
 
-        Dim xsql As String = "select " & oCamposAtVentas & " from " & IIf(UsrEsquema.Length > 0, UsrEsquema & ".", "") & "AtVentas "
+        Dim xsql As String = "select " & oCamposAtVentas & " from " & IIf(UsrEsquema.Length > 0, UsrEsquema & ".", "") & "AtVentas detalleVentas "
 
         xsql = xsql & " Where Empresa='$EMPRESA$'"
 
@@ -360,15 +367,21 @@ Public Class cExportaXml
                 End While
             End If
         Catch ex As Exception
-            ResetStatus(True, ex.Message)
+            MsgErr = ex.Message
+            xmllect.Close()
+            ResetStatus(True, MsgErr)
+            Return False
         End Try
         xmllect.Close()
         Dim sCadenaVentas As String = "<ventas>" & CadenaTodo & "</ventas>"
 
         ' For sales, the air wrapper opens after </retPresuntiva>, which uses the same replace
-        ' order as purchases.
-        sCadenaVentas = Replace(sCadenaVentas, "</retPresuntiva>", "</retPresuntiva><air>")
-        sCadenaVentas = Replace(sCadenaVentas, "</detalleVentas>", "</air></detalleVentas>")
+        ' order as purchases; it closes only where it opened, so a specification without
+        ' retPresuntiva gives no air element.
+        If InStr(sCadenaVentas, "</retPresuntiva>") > 0 Then
+            sCadenaVentas = Replace(sCadenaVentas, "</retPresuntiva>", "</retPresuntiva><air>")
+            sCadenaVentas = Replace(sCadenaVentas, "</detalleVentas>", "</air></detalleVentas>")
+        End If
         sCadenaVentas = Replace(sCadenaVentas, "<air><detalleAir/></air>", "<air></air>")
 
         XmlDTE.LoadXml(sCadenaVentas)
@@ -386,8 +399,9 @@ Public Class cExportaXml
         Dim xmllect As SqlClient.SqlDataReader
         Dim CadenaTodo As String
         Dim sql As String = "select * from " & _
-        IIf(UsrEsquema.Length > 0, UsrEsquema & ".", "") & "Atimportacion detalleImportaciones left join AtimportacionAir detalleAir on detalleimportaciones.idImportacion = detalleAir.idImportacion"
+        IIf(UsrEsquema.Length > 0, UsrEsquema & ".", "") & "Atimportacion detalleImportaciones left join " & IIf(UsrEsquema.Length > 0, UsrEsquema & ".", "") & "AtimportacionAir detalleAir on detalleimportaciones.idImportacion = detalleAir.idImportacion"
 
+        sql &= " Where detalleImportaciones.Empresa='" & Replace(TEmpresa, "'", "''") & "'"
         sql &= " order by detalleimportaciones.idImportacion for xml auto,elements"
 
         xmllect = _oDAL.ExecDataReader(sql, CommandType.Text)
@@ -401,7 +415,10 @@ Public Class cExportaXml
                 End While
             End If
         Catch ex As Exception
-            ResetStatus(True, ex.Message)
+            MsgErr = ex.Message
+            xmllect.Close()
+            ResetStatus(True, MsgErr)
+            Return False
         End Try
         xmllect.Close()
         Dim sCadenaImportacion As String = "<importaciones>" & CadenaTodo & "</importaciones>"
@@ -428,6 +445,7 @@ Public Class cExportaXml
         Dim sql As String = "select * from " & _
         IIf(UsrEsquema.Length > 0, UsrEsquema & ".", "") & "Atexportacion detalleExportaciones "
 
+        sql &= " Where detalleExportaciones.Empresa='" & Replace(TEmpresa, "'", "''") & "'"
         sql &= " order by detalleexportaciones.idExportacion for xml auto,elements"
         xmllect = _oDAL.ExecDataReader(sql, CommandType.Text)
         Dim Resp As Boolean = True
@@ -439,7 +457,10 @@ Public Class cExportaXml
                 End While
             End If
         Catch ex As Exception
-            ResetStatus(True, ex.Message)
+            MsgErr = ex.Message
+            xmllect.Close()
+            ResetStatus(True, MsgErr)
+            Return False
         End Try
         xmllect.Close()
         Dim sCadenaExportacion As String = "<exportaciones>" & CadenaTodo & "</exportaciones>"
@@ -454,19 +475,19 @@ Public Class cExportaXml
 
         Try
 
-            ' Values are concatenated as raw text. An ampersand or an angle bracket in any of
-            ' them makes the LoadXml in GenerarXml throw, and GenerarXml then returns False.
-            cadenaIdentificacion &= "<numeroRuc>" & RucInformante & "</numeroRuc>"
-            cadenaIdentificacion &= "<razonSocial>" & RazonSocial & "</razonSocial>"
-            cadenaIdentificacion &= "<direccionMatriz>" & Direccion & "</direccionMatriz>"
-            cadenaIdentificacion &= "<telefono>" & Telefono & "</telefono>"
-            cadenaIdentificacion &= "<fax>" & fax & "</fax>"
-            cadenaIdentificacion &= "<email>" & Email & "</email>"
+            ' Values are escaped before they are concatenated, so an ampersand or an angle
+            ' bracket in any of them stays text for the LoadXml in GenerarXml.
+            cadenaIdentificacion &= "<numeroRuc>" & System.Security.SecurityElement.Escape(RucInformante) & "</numeroRuc>"
+            cadenaIdentificacion &= "<razonSocial>" & System.Security.SecurityElement.Escape(RazonSocial) & "</razonSocial>"
+            cadenaIdentificacion &= "<direccionMatriz>" & System.Security.SecurityElement.Escape(Direccion) & "</direccionMatriz>"
+            cadenaIdentificacion &= "<telefono>" & System.Security.SecurityElement.Escape(Telefono) & "</telefono>"
+            cadenaIdentificacion &= "<fax>" & System.Security.SecurityElement.Escape(fax) & "</fax>"
+            cadenaIdentificacion &= "<email>" & System.Security.SecurityElement.Escape(Email) & "</email>"
             ' The representative type is written as the literal C. TipoRepLegal is not read
             ' here.
             cadenaIdentificacion &= "<tpIdRepre>C</tpIdRepre>"
-            cadenaIdentificacion &= "<idRepre>" & idRepLegal & "</idRepre>"
-            cadenaIdentificacion &= "<rucContador>" & RucContador & "</rucContador>"
+            cadenaIdentificacion &= "<idRepre>" & System.Security.SecurityElement.Escape(idRepLegal) & "</idRepre>"
+            cadenaIdentificacion &= "<rucContador>" & System.Security.SecurityElement.Escape(RucContador) & "</rucContador>"
             ' The period is written from these literals. AnoInformado and MesInformado are not
             ' read here.
             cadenaIdentificacion &= "<anio>2006</anio>"

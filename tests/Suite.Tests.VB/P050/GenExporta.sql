@@ -7,7 +7,7 @@ DELETE FROM raltaren.Documento
 DELETE FROM raltaren.CtaCte
 DELETE FROM raltaren.TipoDocumento
 DELETE FROM raltaren.ATImportacion
-DELETE FROM ATImportacionAir
+DELETE FROM raltaren.ATImportacionAir
 INSERT INTO raltaren.ATMapTDoctos VALUES ('01', 'COMPRAS', 'FACTURA COMPRA')
 INSERT INTO raltaren.ATMapTDoctos VALUES ('01', 'VENTAS', 'FACTURA')
 INSERT INTO raltaren.ATCodigos VALUES (1, '01', '*', '', '@@CondTipoDocto', 'd.Empresa=@pEmpresa And d.TipoDocto=@CurTipoDocumento And d.Fecha Between @FechaDesde And @FechaHasta', '', '', 1, 'S')
@@ -53,5 +53,5 @@ INSERT INTO raltaren.Documento VALUES ('01', 'FACTURA', 2, 'C001', NULL, 'S', '2
 INSERT INTO raltaren.Documento VALUES ('01', 'FACTURA', 3, 'C001', NULL, 'S', '2003', '2026-04-02', 900, 171, 1071)
 INSERT INTO raltaren.ATImportacion VALUES (1, '01', '33333333-3', 2500.5, 12)
 INSERT INTO raltaren.ATImportacion VALUES (2, '01', '33333333-3', 700, 0)
-INSERT INTO ATImportacionAir VALUES (1, '303', 25)
-INSERT INTO ATImportacionAir VALUES (1, '304', 5.5)
+INSERT INTO raltaren.ATImportacionAir VALUES (1, '303', 25)
+INSERT INTO raltaren.ATImportacionAir VALUES (1, '304', 5.5)
