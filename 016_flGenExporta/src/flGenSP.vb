@@ -117,7 +117,7 @@ Public Class flGenSP
         Return sPeriodo
     End Function
 
-    Private _ErrorFound As String = ""
+    Private _ErrorFound As String = CStr(False)
     Private _Status As String = ""
     Public ReadOnly Property ErrorFound() As Boolean
         Get
@@ -644,7 +644,7 @@ Public Class flGenSP
                     End If
                 End If
 
-                If sArea.Length > 0 Then
+                If sEmpresa.Length > 0 Then
                     .Add("pEmpresa", sEmpresa, "", ParameterDirection.Input, System.Data.DbType.String)
                 End If
             End With
@@ -831,7 +831,7 @@ Public Class flGenSP
 
         sSql.Append(") " & System.Environment.NewLine & "VALUES (")
 
-        sCorr = "@" & sCorr
+        If sCorr.Length > 0 Then sCorr = "@" & sCorr
         For Each oCampo In oCollCampos
             sPref = ""
             If oCampo.Nombre = "Empresa" Then sPref = "Cur"
