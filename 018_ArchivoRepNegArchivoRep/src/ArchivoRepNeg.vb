@@ -130,7 +130,7 @@ Public Class ArchivoRepNeg
     Public Function ColumnDef(ByVal iRpt As Integer, ByVal iCol As Integer, ByVal iFormula As Integer) As String
         ' Out-of-range input ends early and returns Nothing, not an empty string. After
         ' ColumnDefLoad the bounds come from the loaded array.
-        If iFormula > UBound(RptCols, 2) Or iCol > 19 Or iRpt > UBound(RptCols, 1) Or iRpt < 0 Then
+        If iFormula > UBound(RptCols, 3) Or iCol > UBound(RptCols, 2) Or iRpt > UBound(RptCols, 1) Or iRpt < 0 Then
             Exit Function
         End If
         If Len(RptCols(iRpt, iCol, iFormula, 1)) > 0 Then
