@@ -10,7 +10,7 @@ Private _Usuario As String = ""
 Private _oCollTablas As New Collection
 Private _oCollTablasFuente As New Collection
 Private _oCollTablasDestino As New Collection
-Private _ErrorFound As String = ""
+Private _ErrorFound As String = "False"
 Private _Status As String = ""
 '----------------------------------------------------------------------
 Public ReadOnly Property ErrorFound() As Boolean
@@ -139,7 +139,7 @@ End Function
 ''' Empties the caller's collection object in place. References held elsewhere see it empty too.
 ''' </summary>
 Public Function ClearColl(ByRef oColl As Collection) As Boolean
-    Dim bRet As Boolean
+    Dim bRet As Boolean = True
     Dim tempColl As Collection
     If Not oColl Is Nothing Then
     tempColl = oColl
@@ -150,6 +150,7 @@ Public Function ClearColl(ByRef oColl As Collection) As Boolean
     End With
     tempColl = Nothing
     End If
+    Return bRet
 End Function
 Public Function AddTablaFuente(ByVal sNombre As String, Optional ByVal sTablaDestino As String = "") As Boolean
     Dim bRet As Boolean = True
@@ -165,9 +166,10 @@ Public Function AddTablaFuente(ByVal oTabla As cTable, Optional ByVal sNombre As
     ' An existing source table with this name is kept, not replaced.
     bExiste = GetTablaFuente(sNombre)
     If Not bExiste Then
-        ' oTabla is passed by reference. The table registered under this key or alias is the one
+        ' The table registered under this key or alias, if any, is the one
         ' that gets added.
-        GetTabla(sNombre, oTabla)
+        Dim oTablaReg As cTable = Nothing
+        If GetTabla(sNombre, oTablaReg) Then oTabla = oTablaReg
         oTabla.SetTablaDestino(sTablaDestino)
         _oCollTablasFuente.Add(oTabla, oTabla.Nombre)
     End If
