@@ -411,8 +411,8 @@ Public Class cTable
                 If FindCampoNombreCualif(oCampo(sAlias), oCollCamposExcept) Then
                     bAdd = False
                 End If
-                If bAdd And (oTabla.GetCampo(oCampo.Nombre) And Not oCampo(oTabla.sAlias) = oCampo(sNombreCualif)) Then
-                    sLogic = sLogic & IIf(sLogic.Length = 0, "", " " & sConector & " ") & oCampo(oTabla.sAlias) & "=" & oCampo(sNombreCualif)
+                If bAdd And (oTabla.GetCampo(oCampo.Nombre) And Not oCampo(sAlias) = oCampo(sNombreCualif)) Then
+                    sLogic = sLogic & IIf(sLogic.Length = 0, "", " " & sConector & " ") & oCampo(sAlias) & "=" & oCampo(sNombreCualif)
                 End If
             Next
         Next
@@ -427,8 +427,13 @@ Public Class cTable
                 If FindCampoNombreCualif(oCampo(sAlias), oCollCamposExcept) Then
                     bAdd = False
                 End If
+                bNoEnLlaveLocal = True
                 If aLlaveLocal.Count > 0 Then
-                    bNoEnLlaveLocal = aLlaveLocal.IndexOf(oCampo.Nombre) < 0
+                    For Each oCampoLlave As cCampo In aLlaveLocal
+                        If String.Compare(oCampoLlave.Nombre, oCampo.Nombre, True) = 0 Then
+                            bNoEnLlaveLocal = False
+                        End If
+                    Next
                 End If
                 If bAdd And (GetCampo(oCampo.Nombre) And Not oCampo(sAlias) = oCampo(sNombreCualif) And bNoEnLlaveLocal) Then
                     sLogic = sLogic & IIf(sLogic.Length = 0, "", " " & sConector & " ") & oCampo(sAlias) & "=" & oCampo(sNombreCualif)
@@ -540,7 +545,7 @@ Public Class cTable
     ''' duplicate name throws.
     ''' </summary>
     Public Function AddCampo(ByVal oCampo As cCampo, Optional ByVal sNombre As String = "", Optional ByVal EnLlave As Boolean = False, Optional ByVal sNombreTipo As String = "", Optional ByVal EnLlaveLocal As Boolean = False, Optional ByVal sDefTipo As String = "", Optional ByVal sCampoDiscAutoenlace As String = "", Optional ByVal blnIsVirtual As Boolean = False, Optional ByVal blnEsAdicional As Boolean = False, Optional ByVal iLargo As Integer = 0, Optional ByVal strEval As String = "", Optional ByVal iIdInterno As Integer = 0) As Boolean
-        Dim bGet As Boolean
+        Dim bGet As Boolean = True
 
         If oCampo Is Nothing Then
             oCampo = New cCampo
