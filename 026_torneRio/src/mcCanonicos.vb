@@ -6,7 +6,7 @@ Namespace Enumeraciones
   Public Enum eEstadoCivil
     Soltero = 0
     Casado = 1
-    Separado = 1
+    Separado = 2
   End Enum
 
   Public Enum eSexo
