@@ -178,8 +178,7 @@ Public Class elvavelImpuestos
         End Set
     End Property
     ''' <summary>
-    ''' Precedente calls Text2Vb, but this setter then stores the argument it was given rather than
-    ''' varValue.
+    ''' Precedente calls Text2Vb and stores the result that call leaves in varValue.
     ''' </summary>
     Public Property Precedente() As String Implements IParamImpuestos.Precedente
         Get
@@ -188,7 +187,7 @@ Public Class elvavelImpuestos
 
         Set(ByVal Value As String)
             funGeneral.Text2Vb(Value, 8, varValue)
-            pPrecedente = Value
+            pPrecedente = varValue
 
         End Set
     End Property
