@@ -397,6 +397,7 @@ Public Class elvavelComercial
                 MsgBox("No existen parametros de comercial.", MsgBoxStyle.Information, "Parametros de Comercial")
                 Return ReturnVac
             Case Else
+                Return ReturnOk
         End Select
     End Function
 
@@ -417,6 +418,7 @@ Public Class elvavelComercial
                 MsgBox("No existen parametros de  contabilidad.", MsgBoxStyle.Information, "Parametros de Comercial")
                 Return ReturnVac
             Case Else
+                Return ReturnOk
         End Select
     End Function
 
@@ -437,6 +439,7 @@ Public Class elvavelComercial
                 MsgBox("No existe paridad del dia.", MsgBoxStyle.Information, "Parametros de Comercial")
                 Return ReturnVac
             Case Else
+                Return ReturnOk
 
         End Select
     End Function
@@ -1498,6 +1501,7 @@ tNroFin As String) As Char
                 MsgBox("No existe fecha del servidor", MsgBoxStyle.Information, "Parametros de Comercial")
                 Return ReturnVac
             Case Else
+                Return ReturnOk
 
         End Select
     End Function
@@ -1518,6 +1522,7 @@ tNroFin As String) As Char
                 fecha = CDate("01/01/1900")
                 Return ReturnErr
             Case Else
+                Return ReturnOk
 
         End Select
     End Function
@@ -1535,6 +1540,7 @@ tNroFin As String) As Char
                 MsgBox("Error al obtener documento de ubicaciones", MsgBoxStyle.Critical, "Parametros de Comercial")
                 Return ReturnErr
             Case Else
+                Return ReturnOk
 
         End Select
     End Function
@@ -1555,6 +1561,7 @@ tNroFin As String) As Char
                 MsgBox("No existe fecha del servidor", MsgBoxStyle.Information, "Parametros de Comercial")
                 Return ReturnVac
             Case Else
+                Return ReturnOk
 
         End Select
     End Function
@@ -1606,6 +1613,7 @@ tNroFin As String) As Char
                 MsgBox("No existen auxiliares contables", MsgBoxStyle.Information, "Parametros de Comercial")
                 Return ReturnVac
             Case Else
+                Return ReturnOk
 
 
         End Select
