@@ -44,9 +44,9 @@ Public Class TreeItemManager
 		End Property
 
 		Public Function LoadXml(ByVal sXml As String) As Boolean Implements ITreeItemManager.LoadXml
-			LoadXml = True
+			LoadXml = False
 			If Not pXmlNode Is Nothing Then
-				pXmlNode.LoadXml(sXml)
+				LoadXml = pXmlNode.LoadXml(sXml)
 			End If
 		End Function
 		Public Function RemoveProperty(ByVal sName As String, ByVal Value As Object) As Boolean Implements ITreeItemManager.RemoveProperty
@@ -57,6 +57,7 @@ Public Class TreeItemManager
 		End Function
 		Friend Function SetIsLeaf(Optional ByVal Value As Boolean = True) As Boolean Implements ITreeItemManager.SetIsLeaf
 			pIsLeaf = Value
+			Return (True)
 		End Function
 
 		Public Function GetXmlIdNode(ByRef IdNode As Integer) As Boolean Implements ITreeItemManager.GetXmlIdNode
@@ -65,9 +66,10 @@ Public Class TreeItemManager
 		End Function
 		Public Function GetFirstChild(ByRef oChild As ITreeItemManager) As Boolean Implements ITreeItemManager.GetFirstChild
 			Dim oXmlChild As Chilkat.Xml
-			GetFirstChild = True
+			GetFirstChild = False
 			If Not pXmlNode Is Nothing Then
 				oXmlChild = pXmlNode.FirstChild()
+				GetFirstChild = Not oXmlChild Is Nothing
 				If oChild Is Nothing Then
 					oChild = New TreeItemManager
 				End If
@@ -102,6 +104,7 @@ Public Class TreeItemManager
 		End Function
 		Friend Function SetXmlIdNode(ByVal IdNode As Integer) As Boolean Implements ITreeItemManager.SetXmlIdNode
 			pCurrentSubTreeId = IdNode
+			Return (True)
 		End Function
 		Friend Function SetXmlNode(ByVal oXml As Chilkat.Xml) As Boolean Implements ITreeItemManager.SetXmlNode
 			pXmlNode = oXml
