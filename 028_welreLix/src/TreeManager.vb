@@ -31,7 +31,7 @@ Public Class TreeManager
            poTreePersistProvider = oPersistProvider
            If poTreePersistProvider Is Nothing Then
                poTreePersistProvider = New TreePersistProvider
-               poTreePersistProvider.Init(sCnn, sBase)
+               poTreePersistProvider.Init(sBase, sCnn)
            End If
 
            ' Empty arguments fall back to defaults. For example, Init() yields Name="Root" and
@@ -69,9 +69,13 @@ Public Class TreeManager
 
            oXmlParentNode = poXml
            If sToNodeKey.Trim.Length > 0 Then
-               ' The parent is searched only among elements with the new node's own tag. When no
-               ' element has that Key, the node is attached to the document element.
+               ' The parent is searched among elements with the new node's own tag, then among
+               ' "Node" elements. When no element has that Key, the node is attached to the
+               ' document element.
                oXmlFoundNode = poXml.SearchForAttribute(Nothing, sTagName, "Key", sToNodeKey)
+               If oXmlFoundNode Is Nothing And sTagName <> "Node" Then
+                   oXmlFoundNode = poXml.SearchForAttribute(Nothing, "Node", "Key", sToNodeKey)
+               End If
                If Not oXmlFoundNode Is Nothing Then
                    oXmlParentNode = oXmlFoundNode
                End If
@@ -111,7 +115,7 @@ Public Class TreeManager
                        If oXmlProp.NumChildren = 0 Then 'el xml properties no trae el tag node
                            sAux = Split(oXmlProp.Content, "=")
 
-                           .AddAttribute(sAux(0), sAux(1))
+                           If UBound(sAux) > 0 Then .AddAttribute(sAux(0), sAux(1))
 
                        Else
                            ' Each child element becomes one attribute, with its tag as the name
@@ -267,7 +271,7 @@ Public Class TreeManager
                oNode.SetXmlNode(oXmlAux)
                GetNodeByAttrValue = True
            End If
-           If Not oNode Is Nothing Then
+           If Not oXmlAux Is Nothing And Not oNode Is Nothing Then
                GetNodeByAttrValue = True
            End If
        End Function
@@ -285,6 +289,7 @@ Public Class TreeManager
        End Function
        Public Function Clear() As Boolean Implements ITreeManager.Clear
            poXml.Clear()
+           Clear = True
        End Function
 
        Public ReadOnly Property ErrorFound As Boolean Implements IGetStatus.ErrorFound
