@@ -82,6 +82,7 @@ Namespace valsaVik
             If sFilename.Trim.Length > 0 Then
                 strFilename = sFilename
             End If
+            Dim fd As System.IO.StreamReader = Nothing
             Try
                 Dim l As Integer
                 Dim sb As StringBuilder
@@ -90,13 +91,13 @@ Namespace valsaVik
                 Dim f As New ASCIIEncoding
                 ' Encoding.Default reads in the system ANSI code page, the same one the Ansi API
                 ' calls use.
-                Dim fd As New System.IO.StreamReader(strFilename, System.Text.Encoding.Default)
+                fd = New System.IO.StreamReader(strFilename, System.Text.Encoding.Default)
 
                 Dim bAutorizarBusqueda As Boolean = False
                 section = section.Trim.ToUpper()
                 Dim linea As String = fd.ReadLine()
                 'Leer el archivo linea por linea ignorando las que no necesito
-                While linea.Length > 0
+                While linea IsNot Nothing
                     Dim linea_get As String = String.Copy(linea).Trim()
                     'Buscar la seccion recibida por parámetro
                     If linea_get.ToUpper = "[" & section & "]" Then
@@ -136,6 +137,8 @@ Namespace valsaVik
             Catch e As Exception
                 _ErrorFound = True
                 _Status = e.Message
+            Finally
+                If fd IsNot Nothing Then fd.Close()
             End Try
             Return ret
         End Function
@@ -182,7 +185,9 @@ Namespace valsaVik
                 strFilename = sFilename
             End If
             Try
-                WritePrivateProfileString(section, key, value, strFilename)
+                If WritePrivateProfileString(section, key, value, strFilename) = 0 Then
+                    Throw New System.ComponentModel.Win32Exception()
+                End If
                 Flush()
             Catch e As Exception
                 _ErrorFound = True
@@ -197,7 +202,7 @@ Namespace valsaVik
             End If
             Try
                 WriteString(section, key, CType(value, String))
-                Flush()
+                If Not _ErrorFound Then Flush()
             Catch e As Exception
                 _ErrorFound = True
                 _Status = e.Message
@@ -213,7 +218,7 @@ Namespace valsaVik
                 ' CInt(True) is -1, so True is written as "-1" and False as "0". GetBoolean reads
                 ' both back correctly.
                 WriteString(section, key, CType(CInt(value), String))
-                Flush()
+                If Not _ErrorFound Then Flush()
             Catch e As Exception
                 _ErrorFound = True
                 _Status = e.Message
