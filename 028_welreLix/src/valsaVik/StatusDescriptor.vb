@@ -72,6 +72,7 @@ Namespace valsaVik
                 End If
             End With
             bErrorFound = True
+            SetStatus = True
         End Function
         ''' <summary>
         ''' Resets the error flag and both ByRef outputs, and replaces the stored context. Show uses
@@ -154,6 +155,9 @@ Namespace valsaVik
                 MessageBox.Show(strStatus, _
                                 sContext, _
                                 MessageBoxButtons.OK, icon)
+            End If
+            If bClear Then
+                Clear()
             End If
         End Sub
 
