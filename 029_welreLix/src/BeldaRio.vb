@@ -171,7 +171,7 @@ Public Class BeldaRio
             Case vbEmpty
                 If TextValue = "" Then TextValue = "0"
                 vstr = TextValue
-                vstrFecha = FormatDateTime(CDate(vstr), vbGeneralDate)
+                If Len(TextValue) > 1 Then vstrFecha = FormatDateTime(CDate(vstr), vbGeneralDate)
                 vstrHora = Mid(vstrFecha, 12, 8) 'solo la hora
                 ' Single-character text, including empty text changed to "0", gives "".
                 If Len(TextValue) > 1 Then
