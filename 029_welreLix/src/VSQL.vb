@@ -77,7 +77,7 @@ Public Class VSQL
     ''' </summary>
     Public Sub Open()
         Dim Ex As Exception
-        If strPConexion.Length = 0 Then
+        If String.IsNullOrEmpty(strPConexion) Then
             Throw New Exception("No se ha definido el string de Conexión")
         End If
         Try
