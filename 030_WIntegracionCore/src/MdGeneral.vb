@@ -163,6 +163,9 @@ Public Module MdGeneral
                     ' The sale failed after the return was stored, so the return is deleted to
                     ' avoid leaving it without its sale.
                     If DocumentoDV.BorrarDocumento(DocumentoDV, True) Then
+                    Else
+                        MsgBox("No se pudo eliminar " & DocumentoDV.TipoDocto & " número " & DocumentoDV.Numero,
+                               vbExclamation + vbOKOnly, "Ingreso de movimientos de venta")
                     End If
                     SwGuardarPago = False
                     GuardarDocumento = False
@@ -180,6 +183,7 @@ Public Module MdGeneral
                 ProductosDV = Nothing
                 GuardarDocumento = True
             Else
+                SwGuardarPago = False
                 GuardarDocumento = False
             End If
         End If
