@@ -662,6 +662,7 @@ Public Class WIntegracionCore
                                 'Verificar que la fecha indicada corresponda a algun período abierto en el
                                 'comercial.
 
+                                SinMensajeErrores = False
                                 If ValidaPeriodoComercial(DocumentoMG.Fecha) = False Then
                                     For Each row As DataRow In DTError.Rows
                                         row("DoctoCreado") = "No Creado - Fecha asignada no corresponde a un período abierto en comercial."
@@ -1364,8 +1365,8 @@ Public Class WIntegracionCore
             DtsFunc = VsqlFunc.GetDataSet()
 
             If Not IsNothing(DtsFunc) Then
-                ' With no matching row, Rows(0) throws. The empty Catch then leaves Numero and
-                ' CtaCte with the values the caller passed in, as it does for any other exception.
+                ' With no matching row, Rows(0) throws. The Catch then clears Numero and CtaCte
+                ' and closes the VSQL access, as it does for any other exception.
                 Numero = DtsFunc.Tables(0).Rows(0).Item("Numero").ToString
                 CtaCte = DtsFunc.Tables(0).Rows(0).Item("IdCtaCte").ToString
             End If
@@ -1374,7 +1375,12 @@ Public Class WIntegracionCore
             VsqlFunc.Close()
 
         Catch ex As Exception
-
+            Numero = ""
+            CtaCte = ""
+            Try
+                VsqlFunc.Close()
+            Catch
+            End Try
         End Try
 
     End Sub
