@@ -242,7 +242,9 @@ Public Class CylaLia
             Next
         Else
             m_UpperBound = oRow.ItemArray.Length
-            Array.Copy(aValues, 0, oRow.ItemArray, 0, m_UpperBound)
+            For i = 0 To m_UpperBound - 1
+                aValues(i) = oRow(i).ToString
+            Next
         End If
 
     End Sub
@@ -674,7 +676,7 @@ Public Class TreeManager
 
         If poTreePersistProvider Is Nothing Then
             poTreePersistProvider = New TreePersistProvider
-            poTreePersistProvider.Init(sCnn, sBase, "")
+            poTreePersistProvider.Init(sBase, sCnn, "")
         End If
 
         ' An empty tree name becomes "Root", and an empty key then takes the tree name.
@@ -716,9 +718,12 @@ Public Class TreeManager
         oDestNode = poXml
 
         If sToNodeKey.Trim.Length > 0 Then
-            ' The parent is searched with the same tag as the new element. A parent with another
-            ' tag is not found, and then the new element goes under the root.
+            ' The parent is searched with the same tag as the new element, then among "Node"
+            ' elements. When neither is found, the new element goes under the root.
             oFound = poXml.SearchForAttribute(Nothing, sTagName, "Key", sToNodeKey)
+            If oFound Is Nothing And sTagName <> "Node" Then
+                oFound = poXml.SearchForAttribute(Nothing, "Node", "Key", sToNodeKey)
+            End If
             If Not oFound Is Nothing Then
                 oDestNode = oFound
             End If
@@ -753,7 +758,7 @@ Public Class TreeManager
                     oXmlProp.LoadXml(sXmlProperties)
                     If oXmlProp.NumChildren = 0 Then
                         s = Split(oXmlProp.Content, "=")
-                        .AddAttribute(s(0), s(1))
+                        If UBound(s) > 0 Then .AddAttribute(s(0), s(1))
                     Else
                         oProp = oXmlProp.FirstChild
                         Do While Not oProp Is Nothing
@@ -998,9 +1003,8 @@ Public Class TreeManager
             bRet = True
         End If
 
-        ' A caller-supplied oNode makes the result True whether or not a match was found. On a
-        ' miss it keeps the element it held before.
-        If Not oNode Is Nothing Then bRet = True
+        ' A miss returns False. A caller-supplied oNode then keeps the element it held before.
+        If poXmlNode Is Nothing Then bRet = False
 
         Return bRet
 
@@ -1037,7 +1041,7 @@ Public Class TreeManager
 
     Public Function Clear() As Boolean Implements ITreeManager.Clear
 
-        Dim bRet As Boolean
+        Dim bRet As Boolean = True
         poXml.Clear()
         Return bRet
 
@@ -1116,12 +1120,12 @@ Public Class TreeItemManager
 
     Public Function LoadXml(ByVal sXml As String) As Boolean Implements ITreeItemManager.LoadXml
 
-        Dim bRet As Boolean = True
+        Dim bRet As Boolean = False
 
         If Not pXmlNode Is Nothing Then
             ' Replaces the content of the wrapped element. Without an element nothing happens and
-            ' True is still returned.
-            pXmlNode.LoadXml(sXml)
+            ' False is returned.
+            bRet = pXmlNode.LoadXml(sXml)
         End If
 
         Return bRet
@@ -1139,6 +1143,7 @@ Public Class TreeItemManager
 
     Friend Function SetIsLeaf(Optional ByVal Value As Boolean = True) As Boolean Implements ITreeItemManager.SetIsLeaf
         pIsLeaf = Value
+        Return True
     End Function
 
     Public Function GetXmlIdNode(ByRef IdNode As Integer) As Boolean Implements ITreeItemManager.GetXmlIdNode
@@ -1150,11 +1155,12 @@ Public Class TreeItemManager
     End Function
 
     Public Function GetFirstChild(ByRef oChild As ITreeItemManager) As Boolean Implements ITreeItemManager.GetFirstChild
-        Dim bRet As Boolean = True
+        Dim bRet As Boolean = False
         Dim oXmlNode As Chilkat.Xml
 
         If Not pXmlNode Is Nothing Then
             oXmlNode = pXmlNode.FirstChild()
+            bRet = Not oXmlNode Is Nothing
             ' An existing oChild is repointed rather than replaced. A node without children leaves
             ' it pointing at Nothing.
             If oChild Is Nothing Then
@@ -1205,6 +1211,7 @@ Public Class TreeItemManager
 
     Friend Function SetXmlIdNode(ByVal IdNode As Integer) As Boolean Implements ITreeItemManager.SetXmlIdNode
         pCurrentSubTreeId = IdNode
+        Return True
     End Function
 
     Friend Function SetXmlNode(ByVal oXml As Chilkat.Xml) As Boolean Implements ITreeItemManager.SetXmlNode
