@@ -207,7 +207,9 @@ Public Class IniFile
         If sFilename.Trim.Length > 0 Then strFilename = sFilename
 
         Try
-            WritePrivateProfileString(section, key, value, strFilename)
+            If WritePrivateProfileString(section, key, value, strFilename) = 0 Then
+                Throw New System.ComponentModel.Win32Exception()
+            End If
             Me.Flush()
 
         Catch ex As Exception
@@ -226,7 +228,7 @@ Public Class IniFile
             ' The file name was already applied above, so "" keeps it. The Integer becomes its
             ' decimal text.
             WriteString(section, key, value, "")
-            Me.Flush()
+            If Not _ErrorFound Then Me.Flush()
 
         Catch ex As Exception
             _ErrorFound = True
@@ -244,7 +246,7 @@ Public Class IniFile
             ' CInt(True) is -1, so True is written as "-1" and False as "0". Both read back
             ' correctly through GetBoolean.
             WriteString(section, key, CInt(value), "")
-            Me.Flush()
+            If Not _ErrorFound Then Me.Flush()
 
         Catch ex As Exception
             _ErrorFound = True
