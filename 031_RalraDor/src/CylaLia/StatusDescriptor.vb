@@ -75,6 +75,8 @@ Public Class StatusDescriptor
             ' are dropped.
             If bViewAll Then .Append(sStackError.ToString)           'Agrego la pila de errores 
         End With
+
+        Return True
     End Function
 
     ''' <summary>
@@ -151,6 +153,7 @@ Public Class StatusDescriptor
         strMsg = sbStatus.ToString
         ' An empty status shows no dialog. The caption is Context.
         If strMsg.Trim.Length > 0 Then MessageBox.Show(strMsg, Context, MessageBoxButtons.OK, typeIcon)
+        If bClear Then Clear()
     End Sub
 
     Public Function Clear() As String
