@@ -171,7 +171,7 @@ Public Class ElvavelDA_paramGeneralesPOS
                     strSQL.Append(tSql)
                     strSQL.Replace("$EMPRESA$", FunGeneral.Vb2Sql(ParamGeneralesPOSERP.Empresa, 8))
                     strSQL.Replace("$FORMAPAGO$", FunGeneral.Vb2Sql(ParametroCondPago.Formapago, 8))
-                    strSQL.Replace("$SAVE_FORMAPAGO$", FunGeneral.Vb2Sql(ParametroCondPago.Formapago, 8))
+                    strSQL.Replace("$SAVE_FORMAPAGO$", FunGeneral.Vb2Sql(ParametroCondPago.Save_FormaPago, 8))
                     strSQL.Replace("$DESCRIPCION$", FunGeneral.Vb2Sql(ParametroCondPago.Descripcion, 8))
                     strSQL.Replace("$CODIGOASIGNADO$", FunGeneral.Vb2Sql(ParametroCondPago.CodAsignado, 8))
                     strSQL.Replace("$EFECTIVO$", FunGeneral.Vb2Sql(ParametroCondPago.Efectivo, 11))
@@ -218,7 +218,7 @@ Public Class ElvavelDA_paramGeneralesPOS
                 strSQL.Remove(0, strSQL.Length)
                 strSQL.Append(tSql)
                 strSQL.Replace("$EMPRESA$", FunGeneral.Vb2Sql(ParamGeneralesPOSERP.Empresa, 8))
-                strSQL.Replace("$FORMAPAGO$", FunGeneral.Vb2Sql(ParametroCondPago.Formapago, 8))
+                strSQL.Replace("$FORMAPAGO$", FunGeneral.Vb2Sql(ParametroCondPago.Save_FormaPago, 8))
 
                 DbSql.tSql = strSQL.ToString
                 Rd = DbSql.ExecuteSql(Msgerr)
