@@ -171,7 +171,6 @@ Public Class elvavelDA_ParamGeneralesComercial
                 Return ReturnVac
             End If
         Else
-            rdrConf.Close()
             Return ReturnErr
         End If
     End Function
@@ -201,7 +200,6 @@ Public Class elvavelDA_ParamGeneralesComercial
                 Return ReturnVac
             End If
         Else
-            rdrConf.Close()
             Return ReturnErr
         End If
     End Function
@@ -298,6 +296,7 @@ Public Class elvavelDA_ParamGeneralesComercial
         sqlStr.Append(sql)
         vSql.tSql = sqlStr.ToString
         rdrConf = vSql.ExecuteSql(msgErr)
+        If IsNothing(rdrConf) Then Return ReturnErr
 
         If rdrConf.Read Then
 
@@ -360,6 +359,7 @@ Public Class elvavelDA_ParamGeneralesComercial
         End If
 
         rdrConf.Close()
+        Return ReturnOk
 
     End Function
 
@@ -383,6 +383,7 @@ Public Class elvavelDA_ParamGeneralesComercial
         sqlStr.Append(sql)
         vSql.tSql = sqlStr.ToString
         rdrConf = vSql.ExecuteSql(msgErr)
+        If IsNothing(rdrConf) Then Return ReturnErr
 
         If rdrConf.Read Then
 
@@ -393,6 +394,7 @@ Public Class elvavelDA_ParamGeneralesComercial
         End If
 
         rdrConf.Close()
+        Return ReturnOk
 
     End Function
     '_________________________________________________________________________________________
@@ -653,6 +655,7 @@ Public Class elvavelDA_ParamGeneralesComercial
         sqlStr.Append(sql)
         vSql.tSql = sqlStr.ToString
         rdrdia = vSql.ExecuteSql(MsgErr)
+        If IsNothing(rdrdia) Then Return ReturnErr
         If rdrdia.Read Then
             ParamGeneralesComercialERP.ParidadDia = FunGeneral.Sql2Vb(rdrdia("valor").ToString, eTipoDato.String)
         Else
@@ -660,6 +663,7 @@ Public Class elvavelDA_ParamGeneralesComercial
         End If
 
         rdrdia.Close()
+        Return ReturnOk
 
     End Function
     Public Function LoadPagos(Optional ByVal sistema As String = "VENTAS") As Char
@@ -789,6 +793,7 @@ Public Class elvavelDA_ParamGeneralesComercial
                 ParametroVigencia.VarsvigF = Valores
                 ParametroVigencia.VarsvigP = vfec
                 ParamGeneralesComercialERP.CollVigencia.Add(ParametroVigencia, ParametroVigencia.Formula)
+                i = i + 1
                 ReDim Valores(20)
                 ReDim vfec(20)
                 varImp = FunGeneral.Sql2Vb(dr("codigo").ToString, eTipoDato.String)
@@ -804,9 +809,15 @@ Public Class elvavelDA_ParamGeneralesComercial
             vfec(Cont) = Math.Abs(FunGeneral.Sql2Vb(dr("valor").ToString, eTipoDato.decimales) / 100)
 
             Cont = Cont + 1
-            i = i + 1
         Next
 
+        ParametroVigencia = ParamGeneralesComercialERP.CollVigencia.Item(i)
+        ParametroVigencia.Formula = varImp
+        ReDim Preserve Valores(Cont)
+        ReDim Preserve vfec(Cont)
+        ParametroVigencia.VarsvigF = Valores
+        ParametroVigencia.VarsvigP = vfec
+        ParamGeneralesComercialERP.CollVigencia.Add(ParametroVigencia, ParametroVigencia.Formula)
 
         For i = 1 To dt.Rows.Count
             ParamGeneralesComercialERP.CollVigencia.Remove(1)
@@ -1303,7 +1314,7 @@ Public Class elvavelDA_ParamGeneralesComercial
 
         Else
             sql = Replace(sql, "$Empresa$", ParamGeneralesComercialERP.Empresa)
-            sql = Replace(sql, "$FechaApertura$", fechaApertura)
+            sql = Replace(sql, "$FechaApertura$", FunGeneral.Vb2Sql(fechaApertura, eTipoDato.Fecha))
 
             If BUbicacion Then
                 sql = Replace(sql, "$UbicacionS$", " documentod.ubicacion ")
@@ -1554,7 +1565,7 @@ Public Class elvavelDA_ParamGeneralesComercial
 
         Reader = vSql.ExecuteSql()
 
-        If IsNothing(dts) = False Then
+        If IsNothing(Reader) = False Then
             If Reader.Read Then
                 stock.Producto = Producto
                 stock.Stock = FunGeneral.Sql2Vb(Reader("stock"), eTipoDato.decimales)
@@ -1563,10 +1574,11 @@ Public Class elvavelDA_ParamGeneralesComercial
                 stock.StockPFuturo = FunGeneral.Sql2Vb(Reader("stockPFuturo"), eTipoDato.decimales)
                 stock.fecha = fecha
                 stock.StockMinimo = FunGeneral.Sql2Vb(Reader("stockMinimo"), eTipoDato.decimales)
-                stock.Bodega = FunGeneral.Sql2Vb(Reader("stock"), eTipoDato.decimales)
+                stock.Bodega = bodega
                 Reader.Close()
                 Return ReturnOk
             Else
+                Reader.Close()
                 Return ReturnVac
             End If
         Else
@@ -1749,7 +1761,7 @@ Public Class elvavelDA_ParamGeneralesComercial
         sql = Replace(sql, "$Serie$", IIf(Tipo = "SerieLote", "Serie,", ""))
         sql = Replace(sql, "'$PRODUCTO$'", "@producto")
         sql = Replace(sql, "$EMPRESA$", ParamGeneralesComercialERP.Empresa)
-        sql = Replace(sql, "$FECHAAPERTURA$", Fechaapertura)
+        sql = Replace(sql, "$FECHAAPERTURA$", FunGeneral.Vb2Sql(Fechaapertura, eTipoDato.Fecha))
         sql = Replace(sql, "$PRODUCTO$", Producto)
         sql = Replace(sql, "$TieneLote$", IIf(Lote <> "", " and Lote='$Lote$' ", " "))
         sql = Replace(sql, "'$Lote$'", "@lote")
@@ -1882,13 +1894,13 @@ Public Class elvavelDA_ParamGeneralesComercial
         End If
 
         If FechaIni <> "01/01/1900" Then
-            sql = Replace(sql, "$FechaIni$", " and fecha >= '" & FechaIni & "'")
+            sql = Replace(sql, "$FechaIni$", " and fecha >= '" & FunGeneral.Vb2Sql(FechaIni, eTipoDato.Fecha) & "'")
         Else
             sql = Replace(sql, "$FechaIni$", "")
         End If
 
         If fechaFin <> "01/01/1900" Then
-            sql = Replace(sql, "$FechaFin$", " and fecha <= '" & fechaFin & "'")
+            sql = Replace(sql, "$FechaFin$", " and fecha <= '" & FunGeneral.Vb2Sql(fechaFin, eTipoDato.Fecha) & "'")
         Else
             sql = Replace(sql, "$FechaFin$", "")
         End If
@@ -2038,13 +2050,13 @@ Public Class elvavelDA_ParamGeneralesComercial
         End If
 
         If FechaIni <> "01/01/1900" Then
-            sql = Replace(sql, "$FechaIni$", " and fecha >= '" & FechaIni & "'")
+            sql = Replace(sql, "$FechaIni$", " and fecha >= '" & FunGeneral.Vb2Sql(FechaIni, eTipoDato.Fecha) & "'")
         Else
             sql = Replace(sql, "$FechaIni$", "")
         End If
 
         If fechaFin <> "01/01/1900" Then
-            sql = Replace(sql, "$FechaFin$", " and fecha <= '" & fechaFin & "'")
+            sql = Replace(sql, "$FechaFin$", " and fecha <= '" & FunGeneral.Vb2Sql(fechaFin, eTipoDato.Fecha) & "'")
         Else
             sql = Replace(sql, "$FechaFin$", "")
         End If
@@ -2311,14 +2323,14 @@ Public Class elvavelDA_ParamGeneralesComercial
         rdrConf = vSql.ExecuteSql()
 
         If IsNothing(rdrConf) = False Then
-            If rdrConf.Read Then
+            While rdrConf.Read
                 Select Case FunGeneral.Sql2Vb(rdrConf("Tipo"), eTipoDato.String)
                     Case "CLIENTE"
                         AuxCli = FunGeneral.Sql2Vb(rdrConf("Secuencia"), eTipoDato.Correlativo)
                     Case "PROVEEDOR"
                         AuxProv = FunGeneral.Sql2Vb(rdrConf("Secuencia"), eTipoDato.Correlativo)
                 End Select
-            End If
+            End While
             rdrConf.Close()
         Else
             Return ReturnErr
@@ -2333,15 +2345,15 @@ Public Class elvavelDA_ParamGeneralesComercial
         vSql.tSql = sqlStr.ToString
         rdrConf = vSql.ExecuteSql()
         If IsNothing(rdrConf) = False Then
-            If rdrConf.Read Then
+            While rdrConf.Read
                 Select Case FunGeneral.Sql2Vb(rdrConf("Codigo"), eTipoDato.String)
                     Case "CTACTE.CLIENTE"
                         TAuxCli = UCase(FunGeneral.Sql2Vb(rdrConf("Texto"), eTipoDato.String))
                     Case "CTACTE.PROVEEDOR"
                         TAux = UCase(FunGeneral.Sql2Vb(rdrConf("Texto"), eTipoDato.String))
                 End Select
-                rdrConf.Close()
-            End If
+            End While
+            rdrConf.Close()
         Else
             Return ReturnErr
         End If
@@ -2614,7 +2626,7 @@ Public Class elvavelDA_ParamGeneralesComercial
 
         Reader = vSql.ExecuteSql()
 
-        If IsNothing(dts) = False Then
+        If IsNothing(Reader) = False Then
             If Reader.Read Then
                 fecha = FunGeneral.Sql2Vb(Reader("SysDate"), eTipoDato.Fecha)
                 Reader.Close()
@@ -2648,12 +2660,13 @@ Public Class elvavelDA_ParamGeneralesComercial
 
         Reader = vSql.ExecuteSql()
 
-        If IsNothing(dts) = False Then
+        If IsNothing(Reader) = False Then
             If Reader.Read Then
                 fecha = FunGeneral.Sql2Vb(Reader("fecha"), eTipoDato.Fecha)
                 Reader.Close()
                 Return ReturnOk
             Else
+                Reader.Close()
                 fecha = Now
                 Return ReturnOk
             End If
