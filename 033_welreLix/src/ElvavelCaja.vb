@@ -398,7 +398,7 @@ Public Class ElvavelCajaAbierta
     Dim pFechaApertura As Date
     Dim pHoraApertura As String
     Dim CajasAbiertas As Collection
-    Dim pSubcontratoGalnodorLocal As Int64
+    Dim pSubcontratoGalnodorLocal As String
     Dim pIdApertura As Int64
     Dim pImpresoraFiscal As String
     Dim pSerialImpFiscal As String
