@@ -609,6 +609,10 @@ Public Class ElvavelCtaCte
         ' dbl starts at 0 and is used afterwards as the account's outstanding balance in base
         ' currency.
         vOkf = pCta.Check_Credito(Me.Id, Modoctacte, auxcliente, tipodocto, numero, dbl, ParamG.FechaContab)
+        If vOkf = ReturnErr Then
+            MsgErrorInt = "Error al obtener el saldo de la cuenta corriente"
+            Return (False)
+        End If
 
         ' The current document adds to the balance only when it is not of payment type "T", has a
         ' non-zero total and factor sum, and the account's Vigencia is not "A".
@@ -662,12 +666,14 @@ Public Class ElvavelCtaCte
             sMsg = sMsg & vbCrLf
         End If
         ' The overdue check runs only when there is a balance, RetrasoCredito is positive,
-        ' auxcliente is set, and either the mode is not "L" or the account has a rut. Once it
-        ' runs, the result is always False, and the text from Check_retraso becomes the message.
+        ' auxcliente is set, and either the mode is not "L" or the account has a rut. When it
+        ' runs and Check_retraso returns text, the result is False and that text becomes the message.
         If dbl > 0 And ctacte.RetrasoCredito > 0 And auxcliente > 0 And (Modoctacte <> "L" Or Len(ctacte.rut) <> 0) Then
             sMsg = sMsg & pCta.Check_retraso(Modoctacte, auxcliente, tipodocto, numero, documento.Fecha, MonedaBase, documento.Moneda, FormatMonedaBase, ParamG.FechaContab)
-            MsgErrorInt = sMsg
-            Return (False)
+            If Len(sMsg) <> 0 Then
+                MsgErrorInt = sMsg
+                Return (False)
+            End If
         End If
         ' Reaching this point means every check passed.
         Return (Len(sMsg) = 0)
@@ -713,6 +719,9 @@ Public Class ElvavelCtaCte
                 End If
             End If
         Catch ex As Exception
+            MsgErrorInt = "Error al obtener los saldos pendientes de la cuenta corriente"
+            MsgBox(MsgErrorInt, MsgBoxStyle.Critical, "Ingreso de movimientos de venta")
+            Return (False)
         End Try
         Try
             For i = 1 To ColPaso.Count
@@ -826,7 +835,7 @@ Public Class ElvavelCtaCte
             Else
 
                 ' Documento actual
-                If Documento.CurTipoDocto.Tipopago <> "T" And Documento.calc.total <> 0 And (Documento.FactorMonto + Documento.FactorMontoProyectado) <> 0 And Documento.Vigencia <> "A" Then
+                If Documento.Tipopago <> "T" And Documento.calc.total <> 0 And (Documento.FactorMonto + Documento.FactorMontoProyectado) <> 0 And Documento.Vigencia <> "A" Then
 
                     sCta = IIf(Documento.FechaVcto = CDate("01/01/1900"), Documento.Fecha, Documento.FechaVcto)
                     CreditoAFavor = 0
@@ -944,6 +953,9 @@ Public Class ElvavelCtaCte
                 End If
             End If
         Catch ex As Exception
+            MsgErrorInt = "Error al obtener los saldos pendientes de la cuenta corriente"
+            MsgBox(MsgErrorInt, MsgBoxStyle.Critical, "Ingreso de movimientos de venta")
+            Return (False)
         End Try
         Try
             For i = 1 To ColPaso.Count
