@@ -109,7 +109,7 @@ Public Class ElvavelDefinicionFormulas
     ''' </summary>
     Public Sub ClearValue(ByVal IsErase As Boolean)
         Monto = 0
-        MontoIngreso = 0
+        pMontoIngreso = 0
         Ajuste = 0
         AjusteIngreso = 0
         Texto = ""
@@ -459,7 +459,7 @@ Public Class ElvavelDefinicionFormulas
             If Moneda = MonedaBase Then
                 pMontoIngreso = RoundB(RoundB(value, decMB) + AjusteIngreso, decMB)
             Else
-                MontoIngreso = RoundB(RoundB(value, 8) + AjusteIngreso, decMB)
+                pMontoIngreso = RoundB(RoundB(value, 8) + AjusteIngreso, decMB)
             End If
 
         End Set
@@ -500,7 +500,7 @@ Public Class ElvavelDefinicionFormulas
         End Get
         Set(ByVal value As String)
             Dim i As New ElvavelParamGenerales
-            Dim j As VariantType
+            Dim j As Object
 
             ' The percent sign is stripped, so "12.5%" and "12.5" are read the same way, matching
             ' the text the getter shows.
