@@ -87,6 +87,7 @@ Partial Public Class elvavelDocumento
                 If (MsgBox(MsgErrorInt & ControlChars.CrLf & ControlChars.CrLf & "¿ Desea grabar dejando Stock Proyectado FALTANTE ?" & ControlChars.CrLf & "   (Si acepta afectará a pedidos ya comprometidos)", MsgBoxStyle.Question + MsgBoxStyle.YesNo, NombreAPP) = MsgBoxResult.No) Then
                     Exit Function
                 End If
+                Return True
             Else
                 bResp = True
             End If
