@@ -80,6 +80,7 @@ Partial Public Class elvavelDocumento
                         Exit Function
                     End If
                 End If
+            End If
 
                 If CtrlCant <> -1 Then
                     '---Stock Proyectado
@@ -98,14 +99,13 @@ Partial Public Class elvavelDocumento
                         OkStock = False
                         CtrlCant = cantidad
                         If Not Check_Stocks_GetMsg(Me, cantidad, CurProdData.key, CurProdData.unidad,
-                                                  IIf(UsaStockFuturo, Format(ParamG.Sysdate, "short date"), CurProdData.fecha),
-                                                  CurProdData.linea, True, UsaStockFuturo,
-                                                  CBool(ProductoK), IsUpdate, CInt(StockP)) Then
+                                                  IIf(NewoKITuSARIOFUTURO, Format(ParamG.Sysdate, "short date"), CurProdData.fecha),
+                                                  CurProdData.linea, False, NewoKITuSARIOFUTURO,
+                                                  IsUpdate, False, CInt(StockP)) Then
                             Exit Function
                         End If
                     End If
                 End If
-            End If
         Next
 
         ' And binds tighter than Or, so this reads OkStock Or (Not OkStock And SysAllowStockP). If
