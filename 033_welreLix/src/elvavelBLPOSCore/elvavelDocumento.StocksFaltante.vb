@@ -174,6 +174,8 @@ SaleSinFoco:
 
         If IsReal Or Not SysAllowStockP Then
             Me.MsgErrorInt = Msgc
+        Else
+            swa = True
         End If
 
         Me.faltanteS = pFaltante
