@@ -61,7 +61,7 @@ Partial Public Class elvavelDocumento
                 ' the grouped lines exceed it.
                 If stk > itx.stockpfuturo Then stk = itx.stockpfuturo
                 If EsUnaFila And stk > itx.stock Then stk = itx.stock
-                If EsUnaFila And stk > itx.stockpfuturo Then stk = itx.stockpfuturo
+                If EsUnaFila And stk > itx.stockfuturo Then stk = itx.stockfuturo
                 Dim pDif As Double
                 pDif = itx.cantidad - stk
                 Ctd = 0
