@@ -171,30 +171,30 @@ Partial Public Class elvavelDocumento
                     Case "&" & ParamG.Tabcod.Item("AnalisisE20").titulo
                         texto = texto & Analisis20
                     Case "&" & ParamG.Tabcod.Item("AnalisisE21").titulo
-                        texto = texto & Analisis11
+                        texto = texto & Analisis21
                     Case "&" & ParamG.Tabcod.Item("AnalisisE22").titulo
-                        texto = texto & Analisis12
+                        texto = texto & Analisis22
                     Case "&" & ParamG.Tabcod.Item("AnalisisE23").titulo
-                        texto = texto & Analisis13
+                        texto = texto & Analisis23
                     Case "&" & ParamG.Tabcod.Item("AnalisisE24").titulo
-                        texto = texto & Analisis14
+                        texto = texto & Analisis24
                     Case "&" & ParamG.Tabcod.Item("AnalisisE25").titulo
-                        texto = texto & Analisis15
+                        texto = texto & Analisis25
 
                     Case "&" & ParamG.Tabcod.Item("AnalisisE26").titulo
-                        texto = texto & Analisis16
+                        texto = texto & Analisis26
 
                     Case "&" & ParamG.Tabcod.Item("AnalisisE27").titulo
-                        texto = texto & Analisis17
+                        texto = texto & Analisis27
 
                     Case "&" & ParamG.Tabcod.Item("AnalisisE28").titulo
-                        texto = texto & Analisis18
+                        texto = texto & Analisis28
 
                     Case "&" & ParamG.Tabcod.Item("AnalisisE29").titulo
-                        texto = texto & Analisis19
+                        texto = texto & Analisis29
 
                     Case "&" & ParamG.Tabcod.Item("AnalisisE30").titulo
-                        texto = texto & Analisis20
+                        texto = texto & Analisis30
 
                     Case "&CodigoLegal"
                         texto = texto & FCtacte.CodLegal
