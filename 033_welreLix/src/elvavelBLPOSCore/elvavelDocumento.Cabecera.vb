@@ -867,10 +867,10 @@ Partial Public Class elvavelDocumento
                         If ListaPrecio = "" Then
                             ListaPrecio = FCtacte.LPrecio
                         End If
-                        ' The lookup checks the account's list, FCtacte.LPrecio, as of Fecha. If
+                        ' The lookup checks the document's list, ListaPrecio, as of Fecha. If
                         ' that list is not in force, both the account's list and the document's
                         ' list are cleared. The message appears only when the document had a list.
-                        If Not LPrecio_Find(Fecha, FCtacte.LPrecio, ListaPrecioIDN, ListaPrecioNetoN) Then
+                        If Not LPrecio_Find(Fecha, ListaPrecio, ListaPrecioIDN, ListaPrecioNetoN) Then
                             If Len(ListaPrecio) <> 0 Then
                                 MsgBox("La lista de precios '" & ListaPrecio & "' a aplicar no está vigente", MsgBoxStyle.Information)
                             End If
@@ -908,7 +908,7 @@ Partial Public Class elvavelDocumento
                         If FCtacte.LPrecio = "" Then
                             FCtacte.LPrecio = ListaPrecio
                         End If
-                        If Not LPrecio_Find(Fecha, FCtacte.LPrecio, ListaPrecioIDN, ListaPrecioNetoN) Then
+                        If Not LPrecio_Find(Fecha, ListaPrecio, ListaPrecioIDN, ListaPrecioNetoN) Then
                             If Len(ListaPrecio) <> 0 Then
                                 MsgBox("La lista de precios '" & ListaPrecio & "' a aplicar no está vigente", MsgBoxStyle.Information)
                             End If
