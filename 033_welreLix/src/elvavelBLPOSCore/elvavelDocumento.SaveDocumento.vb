@@ -312,7 +312,11 @@ Partial Public Class elvavelDocumento
                      Dim vSinCtacte As Boolean = vbFalse
                      ' vSinCtacte is True whenever the type has an AsientoTipo.
                      vSinCtacte = Len(Me.CurTipoDocto.AsientoTipo) > 0
-                     daDocs.Exec_SP_Aprobacion(Msgerr, "1", UsuarioActual, PermisosParam, vSinCtacte)
+                     If daDocs.Exec_SP_Aprobacion(Msgerr, "1", UsuarioActual, PermisosParam, vSinCtacte) <> ReturnOk Then
+                        daDocs.RollbackTransaccion()
+                        MsgBox("Error al grabar los datos del documento: " & Msgerr, MsgBoxStyle.Critical, "Ingreso de movimientos de venta")
+                        Return vbFalse
+                     End If
 
                      ' Commissions are written only for types that do not recalculate, and a
                      ' failure here undoes the whole save.
@@ -324,7 +328,11 @@ Partial Public Class elvavelDocumento
                         End If
                      End If
 
-                     daDocs.Exec_SP_copiaIdDoctoComercial(Msgerr, "1")
+                     If daDocs.Exec_SP_copiaIdDoctoComercial(Msgerr, "1") <> ReturnOk Then
+                        daDocs.RollbackTransaccion()
+                        MsgBox("Error al grabar los datos del documento: " & Msgerr, MsgBoxStyle.Critical, "Ingreso de movimientos de venta")
+                        Return vbFalse
+                     End If
                      daDocs.CommitTransaccion()
 
                      ' Once this new document has used the reserved correlativo, it is released so
@@ -354,6 +362,7 @@ Partial Public Class elvavelDocumento
                Return vbFalse
             End If
          Else
+            daDocs.RollbackTransaccion()
             MsgBox("Error al grabar los datos del documento: " & Msgerr, MsgBoxStyle.Critical, "Ingreso de movimientos de venta")
             Return vbFalse
          End If
@@ -469,11 +478,11 @@ Partial Public Class elvavelDocumento
             'En esta parte se asigna un valor a la clases de acceso a datos para hacer la inserción en la bd
             If y = 1 Then
                daDocs2.BeginTransaccion(DocumentoTemp.ConexionGL)
-               ' These conditions are joined with And rather than AndAlso, so all four save steps
-               ' run even after one fails. Msgerr then holds the last step's message.
-               If daDocs2.SaveDocumentos(Msgerr, Me.CurTipoDocto.Aprobacion) = "1" And
-                  daDocs2.SaveProductos(Msgerr) = "1" And
-                  daDocs2.SaveFormulas(Msgerr) = "1" And
+               ' These conditions are joined with AndAlso, so the save steps stop at the first
+               ' failure. Msgerr then holds the failing step's message.
+               If daDocs2.SaveDocumentos(Msgerr, Me.CurTipoDocto.Aprobacion) = "1" AndAlso
+                  daDocs2.SaveProductos(Msgerr) = "1" AndAlso
+                  daDocs2.SaveFormulas(Msgerr) = "1" AndAlso
                   daDocs2.SavePagos(Msgerr) = "1" Then
 
                   'Inserta Invmov, Invmovprd, multiempresa
@@ -497,12 +506,13 @@ Partial Public Class elvavelDocumento
                End If
             Else
                daDocs.BeginTransaccion(DocumentoTemp.ConexionGL)
-               If daDocs.SaveDocumentos(Msgerr, Me.CurTipoDocto.Aprobacion) = "1" And
-                  daDocs.SaveProductos(Msgerr) = "1" And
-                  daDocs.SaveFormulas(Msgerr) = "1" And
+               If daDocs.SaveDocumentos(Msgerr, Me.CurTipoDocto.Aprobacion) = "1" AndAlso
+                  daDocs.SaveProductos(Msgerr) = "1" AndAlso
+                  daDocs.SaveFormulas(Msgerr) = "1" AndAlso
                   daDocs.SavePagos(Msgerr) = "1" Then
                   'Inserta Invmov, Invmovprd, multiempresa
                   If Program_Write_Previo(DocumentoTemp, daDocs, vbFalse, Msgerr, vbFalse, False) = vbFalse Then
+                     daDocs2.RollbackTransaccion()
                      daDocs.RollbackTransaccion()
                      MsgBox(Msgerr, MsgBoxStyle.Critical, "Ingreso de movimientos de venta")
                      Return vbFalse
@@ -527,8 +537,12 @@ Partial Public Class elvavelDocumento
                   Return vbFalse
                End If
             End If
+         Else
+            If y = 2 Then daDocs2.RollbackTransaccion()
+            Return vbFalse
          End If
       Next y
+      Return True
    End Function
 
    ''' <summary>
@@ -546,8 +560,8 @@ Partial Public Class elvavelDocumento
    End Function
 
    ''' <summary>
-   ''' Returns False as soon as any line has Exento set. It returns True when no line does, and also
-   ''' when Productos is empty.
+   ''' Returns False as soon as any line has Exento set, which the loaders set on a line that has a
+   ''' tax factor of 1 (a taxed line). It returns True when no line does, and also when Productos is empty.
    ''' </summary>
    Public Function SoloExento() As Boolean
       Dim Dproductos As elvavelDocumentoD
@@ -627,12 +641,13 @@ Partial Public Class elvavelDocumento
                PNumeroDoctoRef = rNumero
 
             End If
-            ' A reference belonging to another account blanks rNumero, yet the function still
-            ' returns True.
+            ' A reference belonging to another account blanks rNumero and the function returns
+            ' False.
             If Me.TipoCtaCte = .TipoCtaCte And Me.IdCtacte <> PIdCtacteRef Then
                MsgBox("Documento de referencia pertenece a otro " & StrConv(Me.TipoCtaCte, vbProperCase), MsgBoxStyle.Exclamation, NombreAPP)
 
                rNumero = ""
+               Exit Function
             End If
          End With
          ' Copies the correlativo from the last successful lookup, whether or not a lookup ran on
