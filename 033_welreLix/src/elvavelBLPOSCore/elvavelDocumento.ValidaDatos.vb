@@ -260,9 +260,9 @@ Partial Public Class elvavelDocumento
         Dim a As elvavelDocumentoP
         Dim paac As Int32
 
-        ' With no Pagos lines, this returns at once, so PagosT and PagosE are not numbered or
-        ' checked and ValidaCredPago is left unchanged.
-        If Pagos.Count = 0 Then
+        ' With no Pagos, PagosT or PagosE lines, this returns at once and sets ValidaCredPago.
+        If Pagos.Count = 0 And PagosT.Count = 0 And PagosE.Count = 0 Then
+            ValidaCredPago = True
             Return True
         End If
         'Valida Condición de Pago
