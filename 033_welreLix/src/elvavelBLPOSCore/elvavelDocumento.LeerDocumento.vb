@@ -249,6 +249,9 @@ Implements brimeMex.brimeMex.IVigencia           '21/08/2019
             If Program_Write_Previo(Documento, DA_Documentos, True, Mensaje, False, canje) Then
                 'Realizando commit a la transacción.
                 DA_Documentos.CommitTransaccion()
+            Else
+                DA_Documentos.RollbackTransaccion()
+                Return False
             End If
         Else
             'Como no se obtuvo un ReturnOk(1) se comporta una transacción abierta.
