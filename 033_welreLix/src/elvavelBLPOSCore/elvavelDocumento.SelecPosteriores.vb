@@ -220,10 +220,13 @@ Partial Public Class elvavelDocumento
                     Me.Productos(i).PostReadProductos()
                 Next
             End If
-            ' Only an empty result stops the grouped path.
+            ' An empty result or an error stops the grouped path.
             If ReturnInt = ReturnVac Then
                 MsgBox(" No existe ningún tipo de producto dentro del documento(s) de origen, soportado por el documento destino. ", MsgBoxStyle.Information, "")
                 Return ReturnVac
+            ElseIf ReturnInt <> ReturnOk Then
+                MsgBox("Error al obtener los datos del documento", MsgBoxStyle.Critical, "Personal")
+                Return ReturnErr
             End If
 
             Get_SaldosOrigen(Me, col, True)
@@ -356,6 +359,7 @@ Partial Public Class elvavelDocumento
             If Not IsNothing(cajaA) Then
                 Dim vli As Object
                 Dim i As Integer
+                Dim vliPrevio As Object = Nothing
 
                 For i = 1 To cajaA.ListaPrecioCajaVigente.Count
                     vli = cajaA.ListaPrecioCajaVigente(i)
@@ -368,18 +372,21 @@ Partial Public Class elvavelDocumento
                             Return True
                         ElseIf CurTipoDocto.PreviosDoc And (Not BNuevo Or ListaPrecio <> "") Then
                             If vli.LisPrecio = pLisPrecio Then
-                                pIdLisPrecio = vli.IdLisPrecio
-                                pIsLisPrecioNeto = vli.PrecioNeto
-                                Return True
+                                If vliPrevio Is Nothing Then vliPrevio = vli
                             End If
                         End If
                     End If
                 Next
+                If Not vliPrevio Is Nothing Then
+                    pIdLisPrecio = vliPrevio.IdLisPrecio
+                    pIsLisPrecioNeto = vliPrevio.PrecioNeto
+                    Return True
+                End If
 
             Else
                 ' Without a till, the document's own price list is checked instead of the caja
                 ' lists.
-                If ValidaVigenciaLisPrecio(Me, Me.ListaPrecio, pFecha) Then
+                If Me.ListaPrecio = pLisPrecio AndAlso ValidaVigenciaLisPrecio(Me, Me.ListaPrecio, pFecha) Then
                     pIdLisPrecio = Me.ListaPrecioID
                     pIsLisPrecioNeto = Me.ListaPrecioNeto
                     Return True
