@@ -269,7 +269,7 @@ Partial Public Class elvavelDocumento
         Next
         ' Any quantity not covered by the lots goes to an extra row with no lot or serial. For
         ' cantidad 10 and lots of 4 and 3, that row gets 3.
-        If cantidad <> suma Then
+        If Col.Count > 0 And cantidad <> suma Then
             nrows += 1
             Row = Productos.Count
             AgregarNuevoLoteSerie(Row, Prod1, DocumentoMG, paramgeneralMg, DbcalcMg, "", "", cantidad - suma, nrows, rowA, 0, "", "", "01/01/1900")
@@ -367,7 +367,7 @@ Partial Public Class elvavelDocumento
 
         If Len(MascaraSerie) > 0 Then
 
-            Return Dec2Base(CDbl(Base2Dec(Pserie, 16)) + i, 16)
+            Return Hex(CLng(CDbl(Base2Dec(Pserie, 16)) + i))
         Else
 
 
