@@ -73,11 +73,11 @@ Partial Public Class elvavelDocumentoD
 
                 TotalBimoneda = Math.Round(total / Documento.ParidadBimoneda, ParamGeneral.DecimalesBim)
 
-                ValPorcentajeDR1Bimoneda = Math.Round(ValPorcentajeDR1Ingreso / Documento.ParidadBimoneda, ParamGeneral.DecimalesBim)
-                ValPorcentajeDR2Bimoneda = Math.Round(ValPorcentajeDR2Ingreso / Documento.ParidadBimoneda, ParamGeneral.DecimalesBim)
-                ValPorcentajeDR3Bimoneda = Math.Round(ValPorcentajeDR3Ingreso / Documento.ParidadBimoneda, ParamGeneral.DecimalesBim)
-                ValPorcentajeDR4Bimoneda = Math.Round(ValPorcentajeDR4Ingreso / Documento.ParidadBimoneda, ParamGeneral.DecimalesBim)
-                ValPorcentajeDR5Bimoneda = Math.Round(ValPorcentajeDR5Ingreso / Documento.ParidadBimoneda, ParamGeneral.DecimalesBim)
+                ValPorcentajeDR1Bimoneda = Math.Round(ValPorcentajeDR1 / Documento.ParidadBimoneda, ParamGeneral.DecimalesBim)
+                ValPorcentajeDR2Bimoneda = Math.Round(ValPorcentajeDR2 / Documento.ParidadBimoneda, ParamGeneral.DecimalesBim)
+                ValPorcentajeDR3Bimoneda = Math.Round(ValPorcentajeDR3 / Documento.ParidadBimoneda, ParamGeneral.DecimalesBim)
+                ValPorcentajeDR4Bimoneda = Math.Round(ValPorcentajeDR4 / Documento.ParidadBimoneda, ParamGeneral.DecimalesBim)
+                ValPorcentajeDR5Bimoneda = Math.Round(ValPorcentajeDR5 / Documento.ParidadBimoneda, ParamGeneral.DecimalesBim)
 
             Else
                 PrecioBimoneda = Math.Round(PrecioIngreso, ParamGeneral.DecimalesBim)
