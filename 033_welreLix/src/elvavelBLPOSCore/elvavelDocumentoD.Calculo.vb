@@ -219,7 +219,7 @@ Namespace elvavelBLPOSCore
             ' levels. Example: gross 100 and unrounded subtotal 85.5 give 85.5 - 100 = -14.5.
             If PorcentajeDR <> PorcentajeDR1 + PorcentajeDR2 + PorcentajeDR3 + PorcentajeDR4 + PorcentajeDR5 Then
                 If wSubTotal > 0 And (PorcentajeDR1 <> 0 Or PorcentajeDR2 <> 0 Or PorcentajeDR3 <> 0 Or PorcentajeDR4 <> 0 Or PorcentajeDR5 <> 0) Then
-                    PorcentajeDR = Round(wSubTotalSR * 100 / (PrecioIngreso * CantidadIngreso), 2) - 100
+                    PorcentajeDR = Round(wSubTotalSR * 100 / (PrecioIngreso * CDbl(IIf(swUniMedDyn And DOCUMENTO.CurTipoDocto.TipoPorcentajeDr2 = "" And DOCUMENTO.CurTipoDocto.TipoPorcentajeDr3 = "" And DOCUMENTO.CurTipoDocto.TipoPorcentajeDr4 = "" And DOCUMENTO.CurTipoDocto.TipoPorcentajeDr5 = "", UniMedDynamic, CantidadIngreso))), 2) - 100
                 Else
                     PorcentajeDR = 0
                 End If
