@@ -149,7 +149,7 @@ Namespace elvavelBLPOSCore
                                                    PorcentajeDR5,
                                                    UnidadIngreso,
                                                    CantidadIngreso)
-                            DefProd.Prod_PrecioListaP = Math.Round(DefProd.Prod_LPPrecioI * Documento.Paridad)
+                            DefProd.Prod_PrecioListaP = Math.Round(DefProd.Prod_LPPrecioI * Documento.Paridad, ParamGeneral.DecimalesMonedaBase)
                         End If
 
                         Call LPrecio_SetValuesVol(DefProd.Prod_PrecioOferta, PorcentajeDR1, UnidadIngreso, CantidadIngreso)
