@@ -75,8 +75,9 @@ Namespace elvavelBLPOSCore
 
             ' Leaves early only when a message is already set and Ok is False; Enabled is then
             ' never assigned, so it returns False. When Ok is True the column checks below still
-            ' run, and a message set above stays unless a case overwrites it.
+            ' run, and a message set above is cleared first.
             If (Len(Msgerr) <> 0) And (Not Ok) Then Exit Function
+            If Ok Then Msgerr = ""
 
             Select Case Column
                 Case "Producto"
