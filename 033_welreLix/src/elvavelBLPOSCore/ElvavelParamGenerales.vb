@@ -290,6 +290,7 @@ Namespace elvavelBLPOSCore
 
             Me.ParamComercial.LeerFechaContab(Me.ParamComercial, Me.FechaContab)
 
+            Return True
         End Function
         ''' <summary>
         ''' Orders the taxes so each one comes after all its precedents. Position X in TName is the
@@ -527,8 +528,8 @@ Namespace elvavelBLPOSCore
         End Function
 
         ''' <summary>
-        ''' VbType uses VarType codes. Empty text becomes "0" for numbers and dates. Returns False
-        ''' when a conversion fails, and VbValue may then be left unchanged.
+        ''' VbType uses VarType codes. Empty text becomes 0 for numbers and Date.MinValue for dates.
+        ''' Returns False when a conversion fails, and VbValue may then be left unchanged.
         ''' </summary>
         Public Function Text2Vb(ByVal TextValue As String, ByVal VbType As Integer, ByRef VbValue As Object, Optional ByVal Size As Integer = -1) As Boolean
             'TextValue : Valor en formato texto
@@ -549,7 +550,7 @@ Namespace elvavelBLPOSCore
                 Case 3, 20 'VbLong, VbInteger
                     VbValue = CLng(IIf(TextValue = "", "0", TextValue))
                 Case 7 'VbDate
-                    VbValue = CDate(IIf(TextValue = "", "0", TextValue))
+                    VbValue = CDate(IIf(TextValue = "", Date.MinValue, TextValue))
                 Case 11 'VbBoolean
                     ' Only an exact "S" is True.
                     VbValue = TextValue = "S"
