@@ -415,7 +415,7 @@ Public Class DBCAlc
 
 
 
-    Private Sub XEval_CustomEval(ByVal FHandle As VariantType, ByVal Param As Object, ByVal Value As VariantType, ByVal Classe As welreLix.elvavelBLPOSCore.XEval.xeClass_Type, ByVal erc As Long, ByVal Msg As String) Handles XEval.CustomEval
+    Private Sub XEval_CustomEval(ByVal FHandle As VariantType, ByVal Param As Object, ByRef Value As VariantType, ByRef Classe As welreLix.elvavelBLPOSCore.XEval.xeClass_Type, ByRef erc As Long, ByRef Msg As String) Handles XEval.CustomEval
 
         If Len(Msg) > 0 Then erc = &H7224
 

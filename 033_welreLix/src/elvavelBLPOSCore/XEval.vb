@@ -195,7 +195,7 @@ Public Class XEval
     Public Event GetVarHandle(ByVal IdVar As String, ByRef Handle As Object, ByRef Classe As xeClass_Type, ByRef erc As Long)
     Public Event GetVarValue(ByVal Handle As Object, ByRef Classe As xeClass_Type, ByRef Value As Object, ByRef erc As Long)
 
-    Public Event CustomEval(ByVal FHandle As VariantType, ByVal Param As Object, ByVal Value As VariantType, ByVal Classe As xeClass_Type, ByVal erc As Long, ByVal Msg As String)
+    Public Event CustomEval(ByVal FHandle As VariantType, ByVal Param As Object, ByRef Value As VariantType, ByRef Classe As xeClass_Type, ByRef erc As Long, ByRef Msg As String)
 
 #Region "Compilador"
     Public Function Compile(ByVal Expr As String, ByRef CompiledCode As Object) As Long
@@ -413,14 +413,14 @@ ProcError:
             InVFunction = True
         End If
         i = 1
-        Dim Param(XTabFx(Fx).nOperMax - 1) As xeClass_Type
+        Dim Param(XTabFx(Fx).nOperMax) As xeClass_Type
         Dim iTxtPar As Integer
         While i <= XTabFx(Fx).nOperMax
             iTxtPar = iTxtOld
             DoEval(LevelMax)
-            Param(i - 1) = StackCompile(iStackCompile).Clase
+            Param(i) = StackCompile(iStackCompile).Clase
             If Not (((XTabFx(Fx).OClass(i) And ClassToScalar) = xeClass_Type.xeClass_Variant) _
-            Or (XTabFx(Fx).OClass(i) = Param(i - 1))) Then
+            Or (XTabFx(Fx).OClass(i) = Param(i))) Then
                 SetError(XErcValue, iTxtPar)
             End If
             If (TokenType <> xeToken_Type.xeToken_Chr) Or (TokenID <> ",") Then
@@ -750,7 +750,7 @@ ProcError:
 
     End Function
 
-    Public Function IExecute(ByVal Expr As String, ByVal Value As Object) As Long
+    Public Function IExecute(ByVal Expr As String, ByRef Value As Object) As Long
         Dim Codigo As Object
         Dim erc As Long
 
@@ -1104,7 +1104,7 @@ ProcError:
 #End Region
 
 #Region "FunctionValidate"
-    Private Sub FunctionValidate(ByVal FHandle As Object, ByVal Param() As xeClass_Type, ByVal Clase As xeClass_Type, ByVal erc As Long)
+    Private Sub FunctionValidate(ByVal FHandle As Object, ByVal Param() As xeClass_Type, ByRef Clase As xeClass_Type, ByRef erc As Long)
         Dim i As Object
         i = FHandle
 
@@ -1282,7 +1282,7 @@ ProcError:
                 Value = Math.Sqrt(Param(1).Value)
             End If
         ElseIf i = xeFx_Type.xeFx_LN Then
-            If Param(1).Value < 0 Then
+            If Param(1).Value <= 0 Then
                 erc = XErcNum
             Else
                 Value = Math.Log(Param(1).Value)
@@ -1659,7 +1659,7 @@ ProcError:
     End Structure
 
 
-    Public Function DateToText(ByVal IdxDate As Object, ByVal Text As String, ByVal Mask As String) As Boolean
+    Public Function DateToText(ByVal IdxDate As Object, ByRef Text As String, ByVal Mask As String) As Boolean
         Dim IdxD As Integer, IdxM As Integer, IdxA As Integer
         Const lgDMA As Integer = 3
         Dim DateTab(lgDMA) As DateTab_Type
@@ -1746,7 +1746,7 @@ ProcError:
 
     End Function
 
-    Public Function TimeFromText(ByVal idxTime As Object, ByVal Text As String, ByVal Mask As String) As Boolean
+    Public Function TimeFromText(ByRef idxTime As Object, ByVal Text As String, ByVal Mask As String) As Boolean
         If Len(Text) = 0 Then
             idxTime = 0
             Return True
@@ -1782,7 +1782,7 @@ ProcError:
 
     End Function
 
-    Public Function TimeToText(ByVal IdxDate As Object, ByVal Text As String, ByVal Mask As String) As Boolean
+    Public Function TimeToText(ByVal IdxDate As Object, ByRef Text As String, ByVal Mask As String) As Boolean
         If IdxDate = 0 Then
             Text = ""
             Return True
@@ -1801,7 +1801,7 @@ ProcError:
 
     End Function
 
-    Public Function DateFromText(ByVal IdxDate As Object, ByVal Text As String, ByVal Mask As String) As Boolean
+    Public Function DateFromText(ByRef IdxDate As Object, ByVal Text As String, ByVal Mask As String) As Boolean
         If Len(Text) = 0 Then
             IdxDate = 0
             Return True
@@ -1886,9 +1886,9 @@ ProcError:
         If i > 6 Then Text = Left(Text, i - 1)
 
         If (Left(Text, 1) = "+" Or Left(Text, 1) = "-") And (Val(Text) > -1000 And Val(Text) < 1000) Then  'Rescatar ++D para Hoy +D 
-            DateTab(IdxD).Value = Day(Now) + Val(Text)
-            DateTab(IdxM).Value = Month(Now) + Val(Text)
-            DateTab(IdxA).Value = Year(Now) + Val(Text)
+            DateTab(IdxD).Value = Day(Now.AddDays(Val(Text)))
+            DateTab(IdxM).Value = Month(Now.AddDays(Val(Text)))
+            DateTab(IdxA).Value = Year(Now.AddDays(Val(Text)))
         Else
             Dim xSeparator As String
             If InStr(Text, "/") > 0 Then
