@@ -31,6 +31,7 @@ Public Class elvavelAtributo
 
     Public Property Correlativo() As Int64
         Get
+            If pCorrelativo = "" Then Return 0
             Return pCorrelativo
         End Get
         Set(ByVal Value As Int64)
