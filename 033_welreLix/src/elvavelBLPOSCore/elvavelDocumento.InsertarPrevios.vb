@@ -272,7 +272,7 @@ Namespace elvavelBLPOSCore
 
 							Documento.PagosE.Add(MltPago)
 						Next
-						MltPago.Paramg = Documento.ParamG
+						If MltPago IsNot Nothing Then MltPago.Paramg = Documento.ParamG
 						DA.Documento = Documento
 						DA.CargarColeccionPagosPrevios(vl_ds, Documento.PagosE, cajaA.CondPagoCaja)
 						For x = 1 To Documento.PagosE.Count
