@@ -311,6 +311,12 @@ Partial Public Class elvavelDocumento
 
             End If
 
+            If ValorSel = ReturnErr Then
+                MsgBox("Error al obtener los datos del documento", MsgBoxStyle.Critical, "Personal")
+                LeerDocumentosSelecPosteriores = ReturnErr
+                Exit Function
+            End If
+
             If ValorSel = ReturnVac Then
                 MsgBox(" No existe ningún tipo de producto dentro del documento(s) de origen, soportado por el documento destino. ", MsgBoxStyle.Information, "")
                 LeerDocumentosSelecPosteriores = ReturnVac
