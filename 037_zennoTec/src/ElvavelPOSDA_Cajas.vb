@@ -38,12 +38,12 @@ Public Class elvavelPOSDA_Cajas
                              " and g.tipo = (select Texto from gen_tabcod  where empresa = '$Empresa$'  and tipo = 'config.tabdoc' and Codigo = 'LOCAL') \" & _
                              "  Where c.Empresa = '$Empresa$' and c.empresa = m.empresa and c.caja = m.idcaja and m.abierta = 'S' \" & _
                              " and m.usuario = '$User$' \ "
+        tSql = Replace(tSql, Chr(92), Chr(13) & Chr(10))
         ' Quotes are doubled so the company and user values stay inside their SQL string literals.
         tSql = Replace(tSql, "$Empresa$", Replace(Caja.Empresa, "'", "''"))
         tSql = Replace(tSql, "$User$", Replace(Caja.Usuario, "'", "''"))
         tSql = Replace(tSql, "$IFISCAL$", Caja.CodImpFiscalRI)
         tSql = Replace(tSql, "$SerieIFiscal$", Caja.SerieIFiscalRI)
-        tSql = Replace(tSql, Chr(92), Chr(13) & Chr(10))
         Parms.Append(tSql)
         SQL.tSql = Parms.ToString
         ds = SQL.GetDataSet
