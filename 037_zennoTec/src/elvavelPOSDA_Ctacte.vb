@@ -226,7 +226,7 @@ Public Class elvavelPOSDA_Ctacte
                          "\then case when t.seriedocto = '0' then replicate( '0', t.largonumero-len(m.referencia) + t.largoserie) + m.referencia " & _
                          "\else replicate( '0', t.largonumero-len(m.referencia)) + m.referencia end else m.referencia   end) end) as 'Referencia' " & _
                      "\from tipodocumento t where t.tipodocto='$TIPODOCTO$' and t.empresa=m.empresa )) " & _
-                   "\UNION " & _
+                   "\UNION ALL " & _
                    "\"
 
         End If
@@ -251,7 +251,7 @@ Public Class elvavelPOSDA_Ctacte
                 "\and d.Centraliza='' and d.Aprobacion='S' and d.Vigencia<>'A' and d.FactorMonto<>0 and d.Total<>0 " & _
                 "\and not (d.TipoDocto='$TIPODOCTO$' and d.Numero='$REFERENCIA$') " & _
                 "\and coalesce(p.tipopago,'') <> 'T' and coalesce(cc.texto5,'') <> 'N' " & _
-                "\   UNION " & _
+                "\   UNION ALL " & _
                 "\Select sum((" & _
                     "case when coalesce(p.monto,0)=0 then d.total else " & _
                     "coalesce(p.monto,0)" & _
@@ -789,7 +789,7 @@ Public Class elvavelPOSDA_Ctacte
                 "\sum((case when coalesce(p.monto,0)=0 then d.total else " & _
                 "coalesce(p.monto,0)" & _
                 " end)) " & _
-                "*d.FactorMonto Saldo, 0 PAsig, d.Empresa ,d.idctacte " & _
+                "*d.FactorMonto Saldo, 0 PAsig, d.Empresa ,d.idctacte codlegal " & _
                 "\FROM Documento d $SWCODLEGALF$  left outer join documentop p on " & _
                 "\d.empresa = p.empresa   and d.TipoDocto=p.TipoDocto and d.Correlativo=p.Correlativo " & _
                  "\ /*left outer join (Select * from gen_tabcod where tipo='gen_pagoventas' and empresa ='$EMPRESA$') cc on " & _
