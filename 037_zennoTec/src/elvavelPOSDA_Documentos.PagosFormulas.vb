@@ -141,7 +141,7 @@ Partial Public Class elvavelPOSDA_Documentos
         KCorrelativo = ""
         KTipoDocto = ""
         ' Every row adds its Correlativo to the list. TipoDocto is overwritten on each pass, so
-        ' only the last row's type is used. An empty table leaves both strings empty.
+        ' only the last row's type is used. An empty table leaves the type empty and the list as NULL.
         For Each dr As DataRow In dt.Rows
             KCorrelativo = KCorrelativo & dr("Correlativo") & ","
             KTipoDocto = dr("Tipodocto")
@@ -149,6 +149,8 @@ Partial Public Class elvavelPOSDA_Documentos
         If KCorrelativo <> "" Then
             ' Drops the trailing comma. Example: rows 15 and 22 give "15,22".
             KCorrelativo = Left(Trim(KCorrelativo), KCorrelativo.Length - 1)
+        Else
+            KCorrelativo = "NULL"
         End If
 
 
@@ -266,13 +268,14 @@ Partial Public Class elvavelPOSDA_Documentos
 
                 winDSDoc = SQL.GetDataSet
                 If Not IsNothing(winDSDoc) Then
-                    ' If the fallback also returns no rows, neither the result nor ReturnDS is
-                    ' assigned. The function then returns the Char default, and ReturnDS keeps its
-                    ' previous value.
+                    ' If the fallback also returns no rows, ReturnDS gets the empty dataset and the
+                    ' function returns ReturnVac.
                     If winDSDoc.Tables(0).Rows.Count > 0 Then
                         ReturnDS = winDSDoc
                         LoadImpuestosLP = ReturnOk
                     Else
+                        ReturnDS = winDSDoc
+                        LoadImpuestosLP = ReturnVac
                     End If
                 Else
                     ReturnDS = Nothing
@@ -351,7 +354,7 @@ Partial Public Class elvavelPOSDA_Documentos
         KCorrelativo = ""
         KTipoDocto = ""
         ' Same list building as LoadPagosPendientes: the type comes from the last row, and an
-        ' empty table leaves both strings empty.
+        ' empty table leaves the type empty and the list as NULL.
         For Each dr As DataRow In dt.Rows
             KCorrelativo = KCorrelativo & dr("Correlativo") & ","
             KTipoDocto = dr("Tipodocto")
@@ -360,6 +363,8 @@ Partial Public Class elvavelPOSDA_Documentos
             ' Drops the trailing comma. Unlike LoadPagosPendientes, the string is not trimmed
             ' first.
             KCorrelativo = Left(KCorrelativo, KCorrelativo.Length - 1)
+        Else
+            KCorrelativo = "NULL"
         End If
         tSQL = Replace(tSQL, "$TipoDocto$", Me.FuncGeneral.Vb2Sql(KTipoDocto, 8), , , CompareMethod.Text)
         tSQL = Replace(tSQL, "$Correlativo$", Me.FuncGeneral.Vb2Sql(KCorrelativo, 8), , , CompareMethod.Text)
