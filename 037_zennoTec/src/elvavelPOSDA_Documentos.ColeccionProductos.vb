@@ -13,7 +13,7 @@ Partial Public Class elvavelPOSDA_Documentos
         Dim dt As DataTable
         Dim UltCol As Integer
         Dim i As Integer
-        ' The same array is filled in again for every row. Index 0 is never written; the factors
+        ' A new array is made for every row. Index 0 is never written; the factors
         ' occupy 1..20 to match columns Factor1..Factor20.
         Dim vecFactor(20) As Integer
         UltCol = 2 'Segun el flujo del punto de venta
@@ -28,6 +28,7 @@ Partial Public Class elvavelPOSDA_Documentos
                 'Recuperamos el producto 
                 Producto = Documento.Productos(i)
                 Producto.swValidaProd = True
+                ReDim vecFactor(20)
 
                 For c As Integer = 1 To 20
                     vecFactor(c) = Sql2Vb(dr("Factor" & c.ToString), Tipo.Long)
