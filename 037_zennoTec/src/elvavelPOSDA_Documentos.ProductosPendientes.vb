@@ -315,6 +315,7 @@ Partial Public Class elvavelPOSDA_Documentos
                 Producto.swValidaProd = False
 
                 cont = cont + 1
+                secuencia = secuencia + 1
             Next
         End If
 
