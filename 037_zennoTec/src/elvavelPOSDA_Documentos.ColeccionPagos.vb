@@ -88,7 +88,7 @@ Partial Public Class elvavelPOSDA_Documentos
                 Pago.FechaVctoTarjeta = FuncGeneral.Sql2Vb(Dr("FechaVctoTarjeta"), 8)
                 ' A 1900-01-01 due date, written with either separator, is replaced by today's
                 ' short date.
-                Pago.FechaVctoDocto = IIf(Dr("FechaVctoDocto") = "01/01/1900" Or Dr("FechaVctoDocto") = "01-01-1900", Format(Now, "SHort Date"), FuncGeneral.Sql2Vb(Dr("FechaVctoDocto"), 7))
+                Pago.FechaVctoDocto = IIf(FuncGeneral.Sql2Vb(Dr("FechaVctoDocto"), 7) = "01/01/1900" Or FuncGeneral.Sql2Vb(Dr("FechaVctoDocto"), 7) = "01-01-1900", Format(Now, "SHort Date"), FuncGeneral.Sql2Vb(Dr("FechaVctoDocto"), 7))
                 Pago.RutComprador = FuncGeneral.Sql2Vb(Dr("RutComprador"), 8)
                 Pago.RutGirador = FuncGeneral.Sql2Vb(Dr("RutGirador"), 8)
                 Pago.MonedaPago = FuncGeneral.Sql2Vb(Dr("MonedaPago"), 8)
