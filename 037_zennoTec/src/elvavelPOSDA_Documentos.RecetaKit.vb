@@ -171,6 +171,7 @@ Partial Public Class elvavelPOSDA_Documentos
             SqlCommand.Append(SQLStmtD)
             SQL.tSql = SqlCommand.ToString
             DR = SQL.ExecuteSql
+            If IsNothing(DR) = False Then DR.Close()
         End If
 
 
@@ -264,6 +265,8 @@ Partial Public Class elvavelPOSDA_Documentos
                     Else
                         Vacio = True
                     End If
+                Else
+                    Vacio = True
                 End If
                 If Vacio Then Exit While
             End While
