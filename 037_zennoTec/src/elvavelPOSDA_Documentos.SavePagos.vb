@@ -99,6 +99,11 @@ Partial Public Class elvavelPOSDA_Documentos
         ' further commands on the same connection.
         MiReader.Close()
 
+        If MiReader.RecordsAffected = 0 Then
+            MsgErr = "El documento fue modificado por otro usuario"
+            Return ReturnErr
+        End If
+
         'Actualizo la vigencia en DocumentoD
         If Documento.Vigencia = "A" Then
             ' The "A" header marks every line 'A'. The Vigente<>'A' filter skips lines already
@@ -418,10 +423,17 @@ Partial Public Class elvavelPOSDA_Documentos
         sqltext = Replace(sqltext, "$TipoDocto$", FuncGeneral.Vb2Sql(Documento.TipoDocto, TIPO_STRING))
         sqltext = Replace(sqltext, "$Correlativo$", FuncGeneral.Vb2Sql(Documento.Correlativo, TIPO_NUMBER))
 
-        ' Only Pagos is passed to the insert step here.
+        ' Pagos, PagosT and PagosE are passed to the insert step here, each row under its own Linea.
         line = 1
         If (Documento.Pagos.Count > 0) Then
             If GrabarDatosPago("I", Documento.Pagos, sqltext, OBD, msgErr, line) = ReturnErr Then Return ReturnErr
+        End If
+
+        If (Documento.PagosT.Count > 0) Then
+            If GrabarDatosPago("I", Documento.PagosT, sqltext, OBD, msgErr, line) = ReturnErr Then Return ReturnErr
+        End If
+        If (Documento.PagosE.Count > 0) Then
+            If GrabarDatosPago("I", Documento.PagosE, sqltext, OBD, msgErr, line) = ReturnErr Then Return ReturnErr
         End If
 
         Return ReturnOk
