@@ -10,7 +10,7 @@ Partial Public Class elvavelPOSDA_Documentos
     ''' placeholders in a SQL template. Inherited analysis files are copied before the statement
     ''' runs, and the statement runs on Documento.ConexionGL with the class-level Trans.
     ''' DoctoRequiereAprobacion only decides whether the current user and date are stamped as
-    ''' approver. Returns ReturnOk or ReturnErr, or the default Char when an attachment copy fails.
+    ''' approver. Returns ReturnOk, or ReturnErr when the statement or an attachment copy fails.
     ''' </summary>
     Public Function SaveDocumentos(ByRef MsgErr As String, ByVal DoctoRequiereAprobacion As Boolean) As Char
         Dim cmd As New welreLix.VSQL, dr As SqlDataReader, Connection As SqlConnection
@@ -66,9 +66,8 @@ Partial Public Class elvavelPOSDA_Documentos
         'ACA ENTRAMOS A MODIFICAR LO PRIMERO PARA (EXISTE ANALISIS MANUAL) 
         If GetTextElement(Documento.BAnalisis1, "TipodoctoO") <> "" And GetTextElement(Documento.BAnalisis1, "Archivo") = Documento.Analisis1 Then
             ' A failed copy jumps to Salida, so the header is neither inserted nor updated. Copies
-            ' already made for lower-numbered slots are not undone here. The function then ends
-            ' without an explicit Return, so the caller gets the default Char value rather than
-            ' ReturnOk or ReturnErr.
+            ' already made for lower-numbered slots are not undone here. The function then returns
+            ' ReturnErr.
             If Not CopiaBlobPrecedenteDocumento(MsgErr, Documento.Empresa, Documento.TipoDocto, GetTextElement(Documento.BAnalisis1, "TipodoctoO"), Documento.Correlativo, GetTextElement(Documento.BAnalisis1, "CorrelativoO"), "Analisis1", Documento.Analisis1) Then GoTo Salida
             sqlstr = Replace(sqlstr, "$ANALISIS1$", Vb2Sql("", vbString))
         Else
@@ -483,5 +482,6 @@ Partial Public Class elvavelPOSDA_Documentos
         dr.Close()
         Return ReturnOk
 Salida:
+        Return ReturnErr
     End Function
 End Class
