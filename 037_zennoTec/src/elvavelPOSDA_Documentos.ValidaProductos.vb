@@ -68,7 +68,7 @@ Partial Public Class elvavelPOSDA_Documentos
         Else
             SelSQL = "SELECT p.Producto,  p.Glosa, p.TipoProducto, p.Vigente, p.Unidad, p.Decimales, " _
                      & "p.UnidadAlt, coalesce(p.DecimalesAlt,0) DecimalesAlt, coalesce(p.FactorAlt,0) FactorAlt, p.SERIE, p.LOTE, p.FECHAVCTO, p.CostoEstandar, " _
-                     & "p.Costo, p.PrecioVenta, p.ValidaStock, p.Compuesto,  FACTOR1, FACTOR2, " _
+                     & "p.Costo, p.PrecioVenta, p.ValidaStock, p.Compuesto, $LPFIELD$  FACTOR1, FACTOR2, " _
                      & "FACTOR3, FACTOR4, FACTOR5, FACTOR6, FACTOR7, FACTOR8, FACTOR9, FACTOR10, " _
                      & "FACTOR11, FACTOR12, FACTOR13, FACTOR14, FACTOR15, FACTOR16, FACTOR17, FACTOR18, " _
                      & "FACTOR19, FACTOR20 ,1 as 'factorUB',p.unidad as 'UnidadCB', p.KitVirtual, p.mascara,p.stockminimo, $AUXFIELD$ p.costeable  " _
@@ -89,7 +89,7 @@ Partial Public Class elvavelPOSDA_Documentos
             'Busca por el Id del ProductoCod Barras en la Tabla Producto Codbarras, sin Manejo de Cta Cte
             SelCBSQL = "SELECT p.Producto, p.Glosa, p.TipoProducto, p.Vigente, p.Unidad, p.Decimales, " _
                      & "p.UnidadAlt, coalesce(p.DecimalesAlt,0) DecimalesAlt, coalesce(p.FactorAlt,0) FactorAlt, p.SERIE, p.LOTE, p.FECHAVCTO, p.CostoEstandar, " _
-                     & "p.Costo, p.PrecioVenta, p.ValidaStock, p.Compuesto, " _
+                     & "p.Costo, p.PrecioVenta, p.ValidaStock, p.Compuesto, $LPFIELD$ " _
                      & "FACTOR1, FACTOR2, " _
                      & "FACTOR3, FACTOR4, FACTOR5, FACTOR6, FACTOR7, FACTOR8, FACTOR9, FACTOR10, " _
                      & "FACTOR11, FACTOR12, FACTOR13, FACTOR14, FACTOR15, FACTOR16, FACTOR17, FACTOR18, " _
@@ -117,12 +117,12 @@ Partial Public Class elvavelPOSDA_Documentos
             'Busca por el Id del ProductoCtaCte en la Tabla Producto 
             SelNR1SQL = "SELECT p.Producto, p.Glosa, p.TipoProducto, p.Vigente, p.Unidad, p.Decimales, " _
                           & "p.UnidadAlt, coalesce(p.DecimalesAlt,0) DecimalesAlt , coalesce(p.FactorAlt,0) FactorAlt, p.SERIE, p.LOTE, p.FECHAVCTO, p.CostoEstandar, " _
-                          & "p.Costo, b.precio as 'PrecioVenta', p.ValidaStock, p.Compuesto, " _
+                          & "p.Costo, b.precio as 'PrecioVenta', p.ValidaStock, p.Compuesto, $LPFIELD$ " _
                           & " FACTOR1, FACTOR2, " _
                           & "FACTOR3, FACTOR4, FACTOR5, FACTOR6, FACTOR7, FACTOR8, FACTOR9, FACTOR10, " _
                           & "FACTOR11, FACTOR12, FACTOR13, FACTOR14, FACTOR15, FACTOR16, FACTOR17, FACTOR18, " _
                           & "FACTOR19, FACTOR20,b.factor as 'factorUB',b.unidad as 'UnidadCB', p.KitVirtual, p.mascara,p.stockminimo , $AUXFIELD$ " _
-                          & " p.costeable FROM PRODUCTO p inner join relctacteprod b  on p.Empresa = b.Empresa and p.Producto = b.Producto and b.ctacte = '$CtaCtep$'    $TPFROM$ $LPFROM$" _
+                          & " p.costeable FROM PRODUCTO p inner join relctacteprod b  on p.Empresa = b.Empresa and p.Producto = b.Producto and b.ctacte = '$CtaCtep$'    $LPFROM$ $TPFROM$" _
                           & " WHERE b.EMPRESA = '$EMPRESA$' AND b.productoctacte = '$Producto$'   $TPWHERE$ $LPWHERE$ "
 
             'Busca el Id del Producto en la Tabla Producto si está definido en el ProductoCtaCte
@@ -201,7 +201,7 @@ Partial Public Class elvavelPOSDA_Documentos
         SelNRSQL = Replace(SelNRSQL, "$Empresa$", Me.Documento.Empresa)
         SelNRSQL = Replace(SelNRSQL, "$TipoDocto$", Me.Documento.TipoDocto)
 
-        If ManejaProdCtacte = True And appProductoXCtaCte = True And Not Me.Documento.IdCtacte = "" Then
+        If ManejaProdCtacte = True And appProductoXCtaCte = True And Not Me.Documento.IdCtacte = "" And Not Me.Documento.EsSap Then
 
             'Maneja por Cta Cte ProductoXCtaCte
             Rec = ConectarSQL(Me.Documento.ConexionGL, SelCtaCteFrom)
@@ -222,6 +222,11 @@ Partial Public Class elvavelPOSDA_Documentos
                 Exit Function
             Else
                 Rec.Close()
+
+                If Me.Documento.EsSap Then
+                    ValidaProductos = ReturnVac
+                    Exit Function
+                End If
 
                 ' No lo encontró por ProductoId Directo
                 Rec = ConectarSQL(Me.Documento.ConexionGL, SelCBWhere)
@@ -289,11 +294,13 @@ Partial Public Class elvavelPOSDA_Documentos
                                 ValidaProductos = ReturnOk
                                 Exit Function
                             Else
+                                Rec.Close()
                                 ValidaProductos = ReturnVac
                                 Exit Function
                             End If
                         Else
                             'Falló la ejecución del Comando.
+                            ValidaProductos = ReturnErr
                         End If
                     End If
                 Else
@@ -302,6 +309,7 @@ Partial Public Class elvavelPOSDA_Documentos
                 End If
             End If
         Else
+            ValidaProductos = ReturnErr
         End If
     End Function
 
