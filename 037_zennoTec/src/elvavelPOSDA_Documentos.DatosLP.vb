@@ -102,7 +102,16 @@ Partial Public Class elvavelPOSDA_Documentos
                 ActualizarDatosLP = Me.ReturnErr
             End If
         Else
-
+            Producto.DefProd.Prod_LPPrecio = 0
+            Producto.DefProd.Prod_LPMoneda = ""
+            Producto.DefProd.Prod_LPMaxDesc = 0
+            Producto.DefProd.Prod_LPMaxDesc1 = 0
+            Producto.DefProd.Prod_LPMaxDesc2 = 0
+            Producto.DefProd.Prod_LPMaxDesc3 = 0
+            Producto.DefProd.Prod_LPMaxDesc4 = 0
+            Producto.DefProd.Prod_LPMaxDesc5 = 0
+            Producto.DefProd.Prod_LPId = 0
+            ActualizarDatosLP = Me.ReturnErr
         End If
     End Function
 
