@@ -88,11 +88,12 @@ Partial Public Class elvavelPOSDA_Documentos
                                 Producto.Receta = IdProducto
                                 ' Slots 1 to 20 take Factor1 to Factor20. Slot 0 is never set and
                                 ' stays 0.
+                                Dato = New Integer(20) {}
                                 For N = 1 To 20
                                     Dato(N) = FuncGeneral.Sql2Vb(Row("Factor" & N), VariantType.Long)
                                 Next
-                                ' Dato is one array for the whole call, so every line matched here
-                                ' receives the same array instance.
+                                ' Dato is a new array for each matched line, so lines do not share
+                                ' an array instance.
                                 Producto.DefProd.Prod_Factor = Dato
 
                                 ' Each cost falls back on the other. If both are 0, both stay 0.
