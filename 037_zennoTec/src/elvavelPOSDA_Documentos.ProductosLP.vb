@@ -59,7 +59,7 @@ Partial Public Class elvavelPOSDA_Documentos
 				Producto.DefProd.Prod_LPMaxDesc3 = FuncGeneral.Sql2Vb(oReader("LPMaxDesc3"), VariantType.Double)
 				Producto.DefProd.Prod_LPMaxDesc4 = FuncGeneral.Sql2Vb(oReader("LPMaxDesc4"), VariantType.Double)
 				Producto.DefProd.Prod_LPMaxDesc5 = FuncGeneral.Sql2Vb(oReader("LPMaxDesc5"), VariantType.Double)
-				Producto.DefProd.Prod_LPId = Documento.ListaPrecioID
+				Producto.DefProd.Prod_LPId = IdListaprecio
 
 				Producto.DefProd.Prod_FechaVigenciaLp = FuncGeneral.Sql2Vb(oReader("FechaVigencia"), VariantType.Date)
 
