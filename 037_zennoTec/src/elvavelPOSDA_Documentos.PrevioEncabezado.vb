@@ -115,6 +115,10 @@ Partial Public Class elvavelPOSDA_Documentos
                         Documento.TipoCta = Sql2Vb(MyRow.Item("TipoCta"), Pon_String)
                     End If
 
+                    If Sql2Vb(MyRow.Item("ListaPrecio"), Pon_String) <> "" Then
+                        ListaP = Sql2Vb(MyRow.Item("ListaPrecio"), Pon_String)
+                    End If
+
 
                     ' Comentario and Glosa ignore the document type and BNuevo. They are filled
                     ' only when the current value is empty after trimming, so whitespace alone
