@@ -156,11 +156,12 @@ Partial Public Class elvavelPOSDA_Documentos
                 Producto.Analisis19 = FuncGeneral.Sql2Vb(r("Analisis19"), VariantType.String)
                 Producto.Analisis20 = FuncGeneral.Sql2Vb(r("Analisis20"), VariantType.String)
 
-                Producto.Exento = True
+                Producto.Exento = False
+                ReDim Factores(20)
                 For i = 1 To 20
 
                     Factores(i) = FuncGeneral.Sql2Vb(r("Factor" & i), VariantType.Long)
-                    If Factores(i) = 1 Then Producto.Exento = False
+                    If Factores(i) = 1 Then Producto.Exento = True
 
                 Next 'Obtencion de Factores
                 Producto.Factor = Factores
