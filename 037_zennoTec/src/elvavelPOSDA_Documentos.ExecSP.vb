@@ -151,19 +151,18 @@ Partial Public Class elvavelPOSDA_Documentos
                 If IsNothing(VSQL.oError) = False Then
                     Throw VSQL.oError
                 End If
-                If SP = "Proyectos_SP" Then
-                    If (Trim(DataReader(0)) = "") = False Then
-                        MsgError = Trim(DataReader(0))
-                        If InStr(1, MsgError, "monto proyectado", vbTextCompare) = 0 Then
-                            MsgErr = Trim(DataReader(0))
-                            Exec_SP_Comision = ReturnOk
-                            Exit Function
-                        End If
-                        Throw New System.Exception(MsgError)
-                    Else
+                Exec_SP_Comision = ReturnOk
+                Exit Function
+            ElseIf SP = "Proyectos_SP" Then
+                If DataReader.Read Then MsgError = Trim(DataReader(0)) Else MsgError = ""
+                DataReader.Close()
+                If (MsgError = "") = False Then
+                    If InStr(1, MsgError, "monto proyectado", vbTextCompare) = 0 Then
+                        MsgErr = MsgError
                         Exec_SP_Comision = ReturnOk
                         Exit Function
                     End If
+                    Throw New System.Exception(MsgError)
                 Else
                     Exec_SP_Comision = ReturnOk
                     Exit Function
@@ -295,6 +294,7 @@ Partial Public Class elvavelPOSDA_Documentos
                 sSQL = Replace(sSQL, "$FechaAprueba$", "")
             End If
             'Hay que hacer este update
+            mistring.Remove(0, mistring.Length)
             mistring.Append(sSQL)
             VSQL.tSql = mistring.ToString
             DataReader = VSQL.ExecuteSql(MsgErr)
