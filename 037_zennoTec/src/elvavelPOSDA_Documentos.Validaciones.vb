@@ -107,7 +107,7 @@ Partial Public Class elvavelPOSDA_Documentos
                 End If
             End If
         End If
-        myrs.Close()
+        If Not IsNothing(myrs) Then myrs.Close()
 
     End Function
 
@@ -288,7 +288,7 @@ Partial Public Class elvavelPOSDA_Documentos
         cls.tSql = myQuery.ToString()
         dr = cls.ExecuteSql(ErrMsg)
 
-        If dr.Read = True Then
+        If Not IsNothing(dr) AndAlso dr.Read = True Then
 
             Do While hay = False
                 ValidaRut = Not (dr("DigitoVerificador").ToString() = "")
@@ -299,7 +299,7 @@ Partial Public Class elvavelPOSDA_Documentos
             Loop
 
         End If
-        dr.Close()
+        If Not IsNothing(dr) Then dr.Close()
     End Function
 
     Public Function ValidaCtaCte(Optional ByRef msgErr As String = "") As Boolean
@@ -393,13 +393,13 @@ Partial Public Class elvavelPOSDA_Documentos
                 'verifica que el codigo encriptado sea el mismo que se ingreso
                 If Mid(PwdSupervisor, 1, 1) = "~" Then
                     PwdEncripta = Desencripta(Mid(PwdSupervisor, 2))
-                    If PwdEncripta = Pass Then
+                    If String.Equals(PwdEncripta, Pass, StringComparison.Ordinal) Then
                         dr.Close()
                         Return True
                     End If
                 Else
                     'si el codigo del supervisor es la misma que se ingreso
-                    If PwdSupervisor = Pass Then
+                    If String.Equals(PwdSupervisor, Pass, StringComparison.Ordinal) Then
                         dr.Close()
                         Return True
                     End If
@@ -411,7 +411,7 @@ Partial Public Class elvavelPOSDA_Documentos
                 Return False
             End If
         Else
-            dr.Close()
+            If Not IsNothing(dr) Then dr.Close()
             Return False
         End If
 
