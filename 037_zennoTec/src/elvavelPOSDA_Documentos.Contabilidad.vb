@@ -167,15 +167,19 @@ Partial Public Class elvavelPOSDA_Documentos
         sSql = Replace(sSql, "$TIPODOCTO$", Replace(Documento.TipoDocto, "'", "''"))
         ' Correlativo goes in unquoted, as a number.
         sSql = Replace(sSql, "$CORRELATIVO$", Documento.Correlativo.ToString)
+        sSql = Replace(sSql, "$TieneLote$", "")
+        sSql = Replace(sSql, "$WHEREBODEGA$", "")
+        sSql = Replace(sSql, "$WHEREUBIC$", "")
+        sSql = Replace(sSql, "$BodDestino$", "")
 
         sqlBuilder.Append(sSql)
         vsql.tSql = sqlBuilder.ToString
         dr = vsql.ExecuteSql("")
         If Not IsNothing(dr) Then
             If dr.Read Then
-                s = "Tipodocto=" & FuncGeneral.Sql2Vb(dr.Item("TIPODOCTO"), elvavelDatatype.dt_char)
-                s = s & ";Correlativo=" & FuncGeneral.Sql2Vb(dr.Item("CORRELATIVO"), elvavelDatatype.dt_entero)
-                s = s & ";numero=" & FuncGeneral.Sql2Vb(dr.Item("NUMERO"), elvavelDatatype.dt_char)
+                s = "Serie=" & FuncGeneral.Sql2Vb(dr.Item("SERIE"), elvavelDatatype.dt_char)
+                s = s & ";Lote=" & FuncGeneral.Sql2Vb(dr.Item("LOTE"), elvavelDatatype.dt_char)
+                s = s & ";Bodega=" & FuncGeneral.Sql2Vb(dr.Item("BODEGA"), elvavelDatatype.dt_char)
                 dr.Close()
                 Return CStr(True)
             Else
