@@ -128,12 +128,13 @@ Partial Public Class elvavelPOSDA_Documentos
                 Documento.Vendedor = Sql2Vb(dr.Item("Vendedor"), VariantType.String)
                 Documento.CentroCosto = Sql2Vb(dr.Item("CentroCosto"), VariantType.String)
                 ' When the document type requires a price list and the stored one is blank, the
-                ' loop stops with swValidaDocto False and swNoValidaEnc still True. The remaining
+                ' loop stops with swValidaDocto False and swNoValidaEnc set back to False. The remaining
                 ' header fields are not copied. The function still returns ReturnOk, so callers
                 ' can only see this outcome through swValidaDocto. The check is skipped when
                 ' LoadLp is set, because the list is replaced and checked again further down.
                 If Not LoadLp And Curtipodocto.ListaPrecio And Documento.ListaPrecio = "" Then
                     Documento.swValidaDocto = False
+                    Documento.swNoValidaEnc = False
                     Exit For
                 End If
 
