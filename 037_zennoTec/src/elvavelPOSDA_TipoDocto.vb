@@ -350,6 +350,7 @@ Public Class elvavelPOSDA_TipoDocto
                     .GlosaDocto = FuncDA.Sql2Vb(dr("GlosaDocto"), 8)
                     .KVirtual = FuncDA.Sql2Vb(dr("KitVirtual"), 11)
                     .Recalcular = FuncDA.Sql2Vb(dr("Recalcular"), 11)
+                    ReDim tFactor(20)
                     If .ImptoIncluido Then
                         ' Format(i, "") yields "1".."20", giving the columns Factor1..Factor20.
                         ' Slot 0 of tFactor is never used. These columns are read only for types
@@ -371,6 +372,8 @@ Public Class elvavelPOSDA_TipoDocto
         End If
 
         dr.Close()
+        If FinRecord Then Return ReturnOk
+        Return ReturnVac
 
     End Function
 
@@ -780,6 +783,7 @@ Public Class elvavelPOSDA_TipoDocto
                 .FormulaIntCompuesto = FuncDA.Sql2Vb(rf("InteresCompuesto"), 8)
                 .ClasificaDocto = FuncDA.Sql2Vb(rf("ClasificaDocto"), 8)
 
+                ReDim tFactor(20)
                 If .ImptoIncluido Then
                     For j = 1 To 20
                         tFactor(j) = FuncDA.Sql2Vb(rf("Factor" & Format(j, "")), 20)
@@ -981,9 +985,11 @@ Public Class elvavelPOSDA_TipoDocto
                 dr.Close()
 
             Catch ex As Exception
-                ' The loop repeats only while correlativo is 0, so a failure before a number is
-                ' read leads to another attempt.
-                RollbackTransaccion()
+                ' A failure rolls back any open transaction and ends the loop, leaving the error
+                ' text in MsgErr.
+                If Trans IsNot Nothing Then RollbackTransaccion()
+                MsgErr = ex.Message
+                Exit Do
             End Try
         Loop Until correlativo <> 0
 
