@@ -263,7 +263,8 @@ Public Function Ejecuta_SP_InformeRendimientos(ByRef Mensaje As String, ByVal St
             Return 0
         End If
     Catch ex As Exception
-
+        Mensaje = ex.Message
+        Return 2
     End Try
 
 End Function
@@ -364,14 +365,14 @@ Public Function CRProcessReportRecepcion(ByVal ConexionGL As SqlConnection, ByVa
         SQFIn = Replace(SQFIn, "$ADICIONAL1$", oParametros.AnalisisE1.Texto)
         SQFIn = Replace(SQFIn, "$ADICIONAL2$", oParametros.AnalisisE2.Texto)
         SQFIn = Replace(SQFIn, "$ADICIONAL3$", oParametros.AnalisisE3.Texto)
-        SQFIn = Replace(SQFIn, "$TIT.ENT$", oParametros.EntregadoPor.Texto1)
-        SQFIn = Replace(SQFIn, "$TIT.AD1$", oParametros.AnalisisE1.Texto1)
-        SQFIn = Replace(SQFIn, "$TIT.AD2$", oParametros.AnalisisE2.Texto1)
-        SQFIn = Replace(SQFIn, "$TIT.AD3$", oParametros.AnalisisE3.Texto1)
-        SQFIn = Replace(SQFIn, "$PATENTE$", oParametros.TituloSerie.Texto)
+        SQFIn = Replace(SQFIn, "$TIT.ENT$", Replace(oParametros.EntregadoPor.Texto1, "'", "''"))
+        SQFIn = Replace(SQFIn, "$TIT.AD1$", Replace(oParametros.AnalisisE1.Texto1, "'", "''"))
+        SQFIn = Replace(SQFIn, "$TIT.AD2$", Replace(oParametros.AnalisisE2.Texto1, "'", "''"))
+        SQFIn = Replace(SQFIn, "$TIT.AD3$", Replace(oParametros.AnalisisE3.Texto1, "'", "''"))
+        SQFIn = Replace(SQFIn, "$PATENTE$", Replace(oParametros.TituloSerie.Texto, "'", "''"))
         SQFIn = Replace(SQFIn, "$HORAINGRESO$", oParametros.HoraIngreso.Texto)
         SQFIn = Replace(SQFIn, "$AnalisisDetalle$", oParametros.AnalisisAdicional.Texto)
-        SQFIn = Replace(SQFIn, "$TIT.AnalisisDetalle$", oParametros.AnalisisAdicional.Descripcion)
+        SQFIn = Replace(SQFIn, "$TIT.AnalisisDetalle$", Replace(oParametros.AnalisisAdicional.Descripcion, "'", "''"))
         ' This runs after all substitutions, so every "@\" marker, including any inside a
         ' substituted value, becomes a line break.
         SQFIn = Replace(SQFIn, "@\", vbCrLf)
@@ -403,6 +404,7 @@ Public Function CRProcessReportRecepcion(ByVal ConexionGL As SqlConnection, ByVa
         End Select
 
     Catch e As Exception
+        Throw
     End Try
 
 End Function
