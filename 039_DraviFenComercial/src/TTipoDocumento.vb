@@ -1369,9 +1369,12 @@ Public Class TTipoDocumento
                 ' Add throw an ArgumentException.
                 oTipos.Add(oTipo, oTipo.TipoDocto)
             Loop
+            oReader.Close()
+            oSql.ConnectionClose()
             ' Returns the status of the read, not the number of types found.
             LoadTipos = iResult
         Catch e As Exception
+            oSql.ConnectionClose()
             Throw e
         End Try
     End Function
@@ -1449,6 +1452,11 @@ Public Class TTipoDocumento
                 If oReader.Read Then
                     ' The first column of the read-back is the counter value just incremented.
                     gCorrelativo = oReader.Item(0)
+                Else
+                    oReader.Close()
+                    oSql.Rollback()
+                    oSql.ConnectionClose()
+                    Return 0
                 End If
                 oReader.Close()
                 ' The increment is committed before the existence check. Every pass therefore
