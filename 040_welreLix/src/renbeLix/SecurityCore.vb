@@ -91,6 +91,9 @@ Namespace renbeLix
                 If Fo.IsCancel Then
                     _CalcelLogon = True
                     bRet = False
+                Else
+                    _Empresa = Fo.sEmpresa
+                    _User = Fo.sUser
                 End If
                 Fo.Dispose()
                 Fo = Nothing
