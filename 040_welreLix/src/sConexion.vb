@@ -93,6 +93,13 @@ Public Class sConexion
             ConexionODBC.Close()
 
         Catch ex As Exception
+            ConexionNET.Dispose()
+            If ConexionODBC IsNot Nothing Then
+                Try
+                    ConexionODBC.Close()
+                Catch
+                End Try
+            End If
             MsgBox("Error durante conexión", MsgBoxStyle.Information)
             Return False
         End Try
@@ -125,6 +132,13 @@ Public Class sConexion
 
 
         Catch ex As Exception
+            ConexionNetSecurity.Dispose()
+            If ConexionODBC IsNot Nothing Then
+                Try
+                    ConexionODBC.Close()
+                Catch
+                End Try
+            End If
             MsgBox("Error durante conexión de Seguridad", MsgBoxStyle.Information)
             Return False
         End Try
@@ -165,8 +179,9 @@ Public Class sConexion
                 StrParam = Reader("Parametro")
             End If
             Reader.Close()
+        Else
+            StrParam = ParamGeneralesSeguridadERP.ApPermisosParam
         End If
-        StrParam = ParamGeneralesSeguridadERP.ApPermisosParam
 
         If StrPermisos <> "" Then
             If Left(StrPermisos, 1) = "R" Then
@@ -292,7 +307,7 @@ Public Class sConexion
 
 
             'PME
-            If StrParam.IndexOf("ME") <> -1 Then
+            If StrParam.IndexOf("PME") <> -1 Then
                 ParamGeneralesSeguridadERP.PermisosAp.Parametros.Pme = True
             Else
                 ParamGeneralesSeguridadERP.PermisosAp.Parametros.Pme = False
@@ -489,7 +504,7 @@ Public Class sConexion
             Consulta.Parameters.AddWithValue("@HORAINICIO", Trim(hora))
             Consulta.Parameters.AddWithValue("@HORAFIN", Trim(hora))
             Consulta.Parameters.AddWithValue("@ACCION", Trim(Tipo))
-            Consulta.Parameters.AddWithValue("@OPCION", Trim(ParamGeneralesSeguridadERP.ApComponente))
+            Consulta.Parameters.AddWithValue("@OPCION", Trim(StrComponente))
             Consulta.Parameters.AddWithValue("@TEXTO", Trim(Texto))
 
             Consulta.CommandText = StrConsulta
