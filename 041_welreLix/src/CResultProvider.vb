@@ -290,7 +290,7 @@ Public Class CResultProvider
                 If iPosWhere = 0 Then
                     resWHERE = " WHERE 1=1 " & resWHERE
                 End If
-                iPosOrder = InStr(UCase(sSql), "ORDER")
+                iPosOrder = InStrRev(UCase(sSql), "ORDER BY")
 
                 If iPosOrder <> 0 Then
                     resBODY = Mid(sSql, 1, iPosOrder - 1)
@@ -302,11 +302,11 @@ Public Class CResultProvider
 
                 If paginar > 0 Then ' Si se está paginando
                     If InStr(UCase(sSql), "SELECT TOP") = 0 And iPosOrder <> 0 Then
-                        sSql = Replace(UCase(sSql), "SELECT ", "SELECT TOP " & Trim(paginar) & " ", 1, 1)
+                        sSql = Replace(sSql, "SELECT ", "SELECT TOP " & Trim(paginar) & " ", 1, 1, CompareMethod.Text)
                         If InStr(sSql.ToUpper(), "/*WHR-PAG*/") > 0 Then
-                            sSql = Replace(UCase(sSql), "/*WHR-PAG*/", clavePagina & " > " & claveAnterior & " AND ")
+                            sSql = Replace(sSql, "/*WHR-PAG*/", clavePagina & " > " & claveAnterior & " AND ", 1, -1, CompareMethod.Text)
                         Else
-                            sSql = Left(sSql, sSql.LastIndexOf("WHERE")) & Replace(UCase(sSql), "WHERE ", "WHERE " & clavePagina & " > " & claveAnterior & " AND ", sSql.LastIndexOf("WHERE"), 1)
+                            sSql = Left(sSql, UCase(sSql).LastIndexOf("WHERE")) & Replace(sSql, "WHERE ", "WHERE " & clavePagina & " > " & claveAnterior & " AND ", UCase(sSql).LastIndexOf("WHERE"), 1, CompareMethod.Text)
                         End If
 
 

@@ -828,7 +828,7 @@ Public Class frmAssistance : Inherits System.Windows.Forms.Form
 			If .Rows.Count > 0 Then
 				' The next page starts after the last row's ClavePagina cell, quoted: a last key
 				' of ABC gives 'ABC'. ClavePagina must name a grid column.
-				_ClaveAnterior = "'" & .Rows(.Rows.Count - 1).Cells(Trim(Me.ClavePagina)).Text & "'"
+				_ClaveAnterior = "'" & Replace(.Rows(.Rows.Count - 1).Cells(Trim(Me.ClavePagina)).Text, "'", "''") & "'"
 				Me.Consultar()
 				Me.GRLista.Focus()
 			End If

@@ -983,7 +983,7 @@ Partial Public Class frmAssistanceSE
             If .Rows.Count > 0 Then
                 ' The next page starts after the last shown row's key, wrapped in single quotes. A
                 ' key of 1050 gives "'1050'". ClavePagina must name a column of GRLista.
-                Me._ClaveAnterior = "'" & .Rows(.Rows.Count - 1).Cells(Me._ClavePagina).Text & "'"
+                Me._ClaveAnterior = "'" & Replace(.Rows(.Rows.Count - 1).Cells(Me._ClavePagina).Text, "'", "''") & "'"
                 Me.Consultar()
                 Me.GRLista.Focus()
             End If
