@@ -254,7 +254,9 @@ Public Class CtrlF8
                 oRowSelEspecifica = New DataTable
                 oRowSelEspecifica = oFormFullScreen.oRowSelEspecifica
             End If
-            Return oFormFullScreen.oRowSel
+            Dim oRowRes As DataRow = oFormFullScreen.oRowSel
+            oFa.Dispose()
+            Return oRowRes
 
         Else
 
@@ -294,7 +296,9 @@ Public Class CtrlF8
                 oRowSelEspecifica = oFormFullScreenSE.oRowSelEspecifica
             End If
 
-            Return oFormFullScreenSE.oRowSel
+            Dim oRowRes As DataRow = oFormFullScreenSE.oRowSel
+            oFaSE.Dispose()
+            Return oRowRes
 
         End If
 
