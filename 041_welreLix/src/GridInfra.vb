@@ -239,9 +239,9 @@ Public Class GridInfra
 
             _oRow = tblTypes.Rows.Find(Valor)
         Else
-            ' Without key columns the active row's index is used as the table position, and
+            ' Without key columns the data row bound to the active row is returned, and
             ' ActiveRow must be set.
-            _oRow = tblTypes.Rows(UltraGrid1.ActiveRow.Index)
+            _oRow = CType(UltraGrid1.ActiveRow.ListObject, Data.DataRowView).Row
         End If
 
 

@@ -331,7 +331,7 @@ namespace Infragistics.Win.UltraWinGrid
         }
         public UltraGridBand Band { get; private set; }
         public int Index { get; private set; }
-        internal readonly object ListObject;
+        public readonly object ListObject;
         public Appearance Appearance { get; set; }
         public CellsCollection Cells { get { return new CellsCollection(this); } }
 
