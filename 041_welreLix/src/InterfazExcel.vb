@@ -11,11 +11,11 @@ Public Class InterfazExcel
     ''' </summary>
     Public Function LeerExcel(ByRef msgErr As String) As Boolean
         Dim retVal As Boolean
+        Dim objExcel As Excel.Application = Nothing
         Try
             retVal = False
             msgErr = ""
 
-            Dim objExcel As Excel.Application
             Dim strRutaArchivo As String = rutaArchivoExcel 'RutaPlano
             objExcel = CreateObject("Excel.Application")
             objExcel.Workbooks.Open(strRutaArchivo)
@@ -30,7 +30,7 @@ Public Class InterfazExcel
 
             ' Row 1 holds the headers, read left to right until the first empty cell. Every column
             ' is String.
-            While objExcel.Worksheets(1).Cells(posr_excel, posc_excel).Value <> ""
+            While Not IsNothing(objExcel.Worksheets(1).Cells(posr_excel, posc_excel).Value) AndAlso objExcel.Worksheets(1).Cells(posr_excel, posc_excel).Value.ToString <> ""
                 dtFichero.Columns.Add(objExcel.Worksheets(1).Cells(posr_excel, posc_excel).Value.ToString, Type.GetType("System.String"))
                 posc_excel += 1
             End While
@@ -71,6 +71,11 @@ Public Class InterfazExcel
 
         Catch ex As Exception
             msgErr = ex.Message
+        Finally
+            If Not (objExcel Is Nothing) Then
+                objExcel.Quit()
+                objExcel = Nothing
+            End If
         End Try
 
         Return retVal
