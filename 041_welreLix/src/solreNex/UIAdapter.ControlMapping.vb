@@ -58,7 +58,7 @@ Namespace solreNex
 
             ' With no object there is nothing to match, so the controls are left exactly as they
             ' are.
-            If oObj Is Nothing Then Return 'Mas tarde intentará definir el oObj---
+            If oObj Is Nothing OrElse colControls Is Nothing Then Return 'Mas tarde intentará definir el oObj---
 
             Dim TypeObject As Type = oObj.GetType
 
@@ -153,7 +153,7 @@ Namespace solreNex
                         oTmp.Text = obj
                     End If
 
-                ElseIf sPropTypeName = "DATE" Then
+                ElseIf sPropTypeName = "DATE" OrElse sPropTypeName = "DATETIME" Then
                     If sCtlTypeName = "DATETIMEPICKER" Then
                         oTmp.Value = obj
                     Else
@@ -190,11 +190,11 @@ Namespace solreNex
                 obj = oTmp.Text
             End If
             If Not obj Is Nothing Then
-                ' The property is only set when its type name equals the read value's, so Text
-                ' reaches String properties, Checked Boolean ones and Value DateTime ones;
-                ' anything else is silently left alone.
-                If oPropInfo.PropertyType.Name = obj.GetType.Name Then
-                    oPropInfo.SetValue(oObj, ConvertToRuntimeType(obj, oPropInfo), Nothing)
+                ' The property is only set when its type name equals the read value's, or when
+                ' text goes to a numeric property, so Text reaches String and numeric properties,
+                ' Checked Boolean ones and Value DateTime ones; anything else is silently left alone.
+                If oPropInfo.PropertyType.Name = obj.GetType.Name OrElse (TypeOf obj Is String AndAlso Array.IndexOf(New String() {"BYTE", "INT16", "SINGLE", "INT32", "INT64", "DOUBLE", "DECIMAL"}, oPropInfo.PropertyType.Name.ToUpper) >= 0) Then
+                    oPropInfo.SetValue(oObj, Convert.ChangeType(ConvertToRuntimeType(obj, oPropInfo), oPropInfo.PropertyType), Nothing)
                 End If
             End If
         End Sub

@@ -132,7 +132,7 @@ Public Class UtilidadesTests
         Assert.Equal("C02", oCliente.CLICOD)
         Assert.False(oCliente.ACTIVO)
         Assert.Equal("A", oCliente.ESTADO)
-        ' Text reaches only String properties.
-        Assert.Equal(5, oCliente.CUPO)
+        ' Text reaches numeric properties too.
+        Assert.Equal(9, oCliente.CUPO)
     End Sub
 End Class
