@@ -402,7 +402,7 @@ Public Class frmAssistance : Inherits System.Windows.Forms.Form
 				End If
 			End If
 
-			AddHandler ctrTextBox.KeyPress, oEventHandler
+			If Not ctrTextBox Is txtField Then AddHandler ctrTextBox.KeyPress, oEventHandler
 
 			' Hidden parameters still get controls, only disabled.
 			ctrTextBox.Enabled = colParamDef.Visible
@@ -437,8 +437,8 @@ Public Class frmAssistance : Inherits System.Windows.Forms.Form
 			colParamDef = CType(_oResProv.colParams(i), ColParamDefStruct)
 
 			If colParamDef.Visible Then
-				' j counts visible parameters only.
-				ctrTextBox = CType(_colTexts(j), Control)
+				' Every parameter has its own box, at the same index i.
+				ctrTextBox = CType(_colTexts(i), Control)
 				colParamDef.value = ctrTextBox.Text.Trim
 				j += 1
 			End If
@@ -747,8 +747,9 @@ Public Class frmAssistance : Inherits System.Windows.Forms.Form
 	End Sub
 
 	Private Sub txtField_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtField.TextChanged
-		' Needs colParams with at least one entry. SetDisplayParams sets txtField.Text, which also
+		' Does nothing unless colParams has at least one entry. SetDisplayParams sets txtField.Text, which also
 		' fires this.
+		If _oResProv.colParams Is Nothing OrElse _oResProv.colParams.Count = 0 Then Exit Sub
 		Dim col As ColParamDefStruct = CType(_oResProv.colParams(0), ColParamDefStruct)
 		col.value = txtField.Text
 		_oResProv.colParams(0) = col
@@ -781,7 +782,7 @@ Public Class frmAssistance : Inherits System.Windows.Forms.Form
 		Select Case e.KeyCode
 
 			Case Keys.Space
-				SpaceSelection()
+				If _Tipo = "SE" Then SpaceSelection()
 
 			Case Keys.Delete
 				' Delete is swallowed so grid rows cannot be removed from the keyboard.
@@ -802,7 +803,7 @@ Public Class frmAssistance : Inherits System.Windows.Forms.Form
 				'Solo funciona si la grilla esta paginada.
 				If Not IsNothing(Me.GRLista.ActiveRow) Then
 					' PageDown on the last row asks for the next page, as Avanzar does.
-					If Me.GRLista.ActiveRow.Index = Me.GRLista.Rows.Count - 1 Then
+					If Me.GRLista.ActiveRow.Index = Me.GRLista.Rows.Count - 1 AndAlso _Paginar > 0 AndAlso cmdAvanzar.Enabled Then
 						Me.cmdAvanzar_Click(sender, e)
 					End If
 				End If
