@@ -38,7 +38,7 @@ Partial Public Class frmAssistanceSE
     Private _MsgShowWindow As Boolean = True
     Private _MsgError As String = ""
     ''' <summary>
-    ''' One delegate instance is built here and attached to every parameter box, so they all get the
+    ''' One delegate instance is built here and attached to every parameter box other than txtField, so they all get the
     ''' same Enter/Escape handling as txtField.
     ''' </summary>
     Private oEventHandler As New KeyPressEventHandler(AddressOf txtField_KeyPress)
@@ -297,7 +297,9 @@ Partial Public Class frmAssistanceSE
                 End If
             End If
 
-            AddHandler tx.KeyPress, oEventHandler
+            If tx IsNot Me.txtField Then
+                AddHandler tx.KeyPress, oEventHandler
+            End If
 
             ' Parameters with Visible False are shown but disabled, not hidden.
             tx.Enabled = oPar.Visible
@@ -335,7 +337,7 @@ Partial Public Class frmAssistanceSE
 
             oPar = _oResProv.colParams(i)
             If oPar.Visible Then
-                tx = _colTexts.Item(_txtidx)
+                tx = _colTexts.Item(i)
                 oPar.value = tx.Text.Trim
                 _txtidx = _txtidx + 1
             End If
@@ -819,8 +821,8 @@ Partial Public Class frmAssistanceSE
 
 
     Private Sub SeleccionarItem()
-        ' Nothing is captured while the second grid has no rows, whatever the Tipo.
-        If Me.GridListSelec.Rows.Count = 0 Then
+        ' In SE nothing is captured while the second grid has no rows.
+        If _Tipo = "SE" AndAlso Me.GridListSelec.Rows.Count = 0 Then
             Exit Sub
         End If
         CaptureSelection()
@@ -889,7 +891,8 @@ Partial Public Class frmAssistanceSE
     End Sub
     Private Sub txtField_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtField.TextChanged
         Dim cp As New ColParamDefStruct
-        ' Runs on every keystroke and assumes colParams has at least one entry.
+        ' Runs on every keystroke and does nothing unless colParams has at least one entry.
+        If _oResProv.colParams Is Nothing OrElse _oResProv.colParams.Count = 0 Then Exit Sub
         cp = _oResProv.colParams(0)
         cp.value = txtField.Text
         _oResProv.colParams(0) = cp
@@ -939,7 +942,7 @@ Partial Public Class frmAssistanceSE
     Private Sub GRLista_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles GRLista.KeyDown
         Select Case e.KeyCode
             Case Keys.Space
-                SpaceSelection()
+                If _Tipo = "SE" Then SpaceSelection()
             Case Keys.Delete
                 e.SuppressKeyPress = True
             Case Keys.Enter
@@ -952,9 +955,9 @@ Partial Public Class frmAssistanceSE
                 e.SuppressKeyPress = True
                 Me.cmdSalir.Focus()
             Case Keys.PageDown
-                ' Calls the handler directly, so PageDown on the last row fetches the next page
-                ' even when cmdAvanzar is disabled or hidden.
-                If Not IsNothing(GRLista.ActiveRow) Then
+                ' Calls the handler directly, so PageDown on the last row of a paged list fetches
+                ' the next page while cmdAvanzar is enabled.
+                If Not IsNothing(GRLista.ActiveRow) AndAlso Me._Paginar > 0 AndAlso Me.cmdAvanzar.Enabled Then
                     If GRLista.ActiveRow.Index = (GRLista.Rows.Count - 1) Then
                         cmdAvanzar_Click(sender, e)
                     End If
@@ -1057,10 +1060,10 @@ Partial Public Class frmAssistanceSE
                                 Next
                             End If
 
-                            ' Takes the table row at the grid index, so this relies on the grid
-                            ' showing rows in table order. Setting cell 0 to "False" unchecks the
+                            ' Takes the table row behind the grid row, so a sorted grid still
+                            ' copies the checked row. Setting cell 0 to "False" unchecks the
                             ' source row before it is copied.
-                            dr = oSeleccionado.Rows(i)
+                            dr = CType(.Rows(i).ListObject, DataRowView).Row
                             dr(0) = "False"
                             oSeleccionadoS.ImportRow(dr)
                         ElseIf Me.Text = "DIAS EFECTIVOS" Then
@@ -1081,7 +1084,7 @@ Partial Public Class frmAssistanceSE
                                 Next
                             End If
 
-                            dr = oSeleccionado.Rows(i)
+                            dr = CType(.Rows(i).ListObject, DataRowView).Row
                             dr(0) = "False"
                             oSeleccionadoS.ImportRow(dr)
                         Else
