@@ -603,7 +603,7 @@ Partial Class frmMain
         '
         'SaveFileDialog
         '
-        Me.SaveFileDialog.CheckFileExists = True
+        Me.SaveFileDialog.CheckFileExists = False
         Me.SaveFileDialog.Filter = "Archivos de texto (*.txt)|*.txt"
         '
         'cmdUGenerar
