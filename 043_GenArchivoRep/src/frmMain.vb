@@ -23,7 +23,7 @@ Public Class frmMain
                                                             ByVal hWnd As Integer, _
                                                             ByVal lpHelpFile As String, _
                                                             ByVal wCommand As Integer, _
-                                                            ByVal dwData As Long) As Long
+                                                            ByVal dwData As Integer) As Integer
     Private Sub Initialize()
         ' The form is disabled but shown before logging on, so the status text stays visible
         ' during the connection while the user cannot act on it.
