@@ -89,7 +89,7 @@ Partial Public Class InyectaDocumento_Core
                 value = ""
                 temp = New StringBuilder
                 For Each col As DataColumn In dtEncabezado.Columns
-                    temp.Append(value).Append(row(col.ColumnName))
+                    temp.Append(value).Append(CampoCSV(row(col.ColumnName), sepChar))
                     value = sepChar
                 Next
                 ' Line breaks inside values become spaces so each data row stays on one line.
@@ -103,10 +103,10 @@ Partial Public Class InyectaDocumento_Core
                 temp = New StringBuilder
                 For Each col As DataColumn In dtDetalle.Columns
                     If UCase(col.ColumnName) = "TIPO_DOCUMENTO" Then
-                        temp.Append(value).Append("" + row(col.ColumnName))
+                        temp.Append(value).Append(CampoCSV("" + row(col.ColumnName), sepChar))
                         value = sepChar
                     Else
-                        temp.Append(value).Append(row(col.ColumnName))
+                        temp.Append(value).Append(CampoCSV(row(col.ColumnName), sepChar))
                         value = sepChar
                     End If
                 Next
@@ -120,10 +120,10 @@ Partial Public Class InyectaDocumento_Core
                 temp = New StringBuilder
                 For Each col As DataColumn In dtPagos.Columns
                     If UCase(col.ColumnName) = "TIPO_DOCUMENTO" Then
-                        temp.Append(value).Append(row(col.ColumnName))
+                        temp.Append(value).Append(CampoCSV(row(col.ColumnName), sepChar))
                         value = sepChar
                     Else
-                        temp.Append(value).Append(row(col.ColumnName))
+                        temp.Append(value).Append(CampoCSV(row(col.ColumnName), sepChar))
                         value = sepChar
                     End If
                 Next
@@ -138,10 +138,10 @@ Partial Public Class InyectaDocumento_Core
                     If UCase(col.ColumnName) = "TIPO_DOCUMENTO" Then
                         ' Only the values rows get a leading space before TIPO_DOCUMENTO. The
                         ' column name is matched regardless of case.
-                        temp.Append(value).Append(" " + row(col.ColumnName))
+                        temp.Append(value).Append(CampoCSV(" " + row(col.ColumnName), sepChar))
                         value = sepChar
                     Else
-                        temp.Append(value).Append(row(col.ColumnName))
+                        temp.Append(value).Append(CampoCSV(row(col.ColumnName), sepChar))
                         value = sepChar
                     End If
                 Next
@@ -163,6 +163,15 @@ Partial Public Class InyectaDocumento_Core
             End If
         End Try
 
+    End Function
+
+    Private Function CampoCSV(campo As Object, sepChar As String) As String
+        Dim texto As String = Convert.ToString(campo)
+        texto = texto.Replace(vbCrLf, " ").Replace(vbCr, " ").Replace(vbLf, " ")
+        If (Not String.IsNullOrEmpty(sepChar) AndAlso texto.Contains(sepChar)) OrElse texto.Contains("""") Then
+            texto = """" & texto.Replace("""", """""") & """"
+        End If
+        Return texto
     End Function
 
 
