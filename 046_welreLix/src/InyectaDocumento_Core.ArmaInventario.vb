@@ -65,10 +65,15 @@ Partial Public Class InyectaDocumento_Core
         ' The workbook is opened and read before the Try. A bad path or sheet therefore raises to
         ' the caller instead of returning Err.
         conn.Open()
-        ExcelCommand.Connection = conn
-        da.SelectCommand = ExcelCommand
-        da.Fill(ds)
-        dt = ds.Tables(0)
+        Try
+            ExcelCommand.Connection = conn
+            da.SelectCommand = ExcelCommand
+            da.Fill(ds)
+            dt = ds.Tables(0)
+        Catch
+            conn.Close()
+            Throw
+        End Try
         bReqCtaCte = False
         bReqCtaCteDto = False
         bValidaCriterioStock = False
