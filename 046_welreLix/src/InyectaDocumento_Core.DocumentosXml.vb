@@ -78,7 +78,7 @@ Partial Public Class InyectaDocumento_Core
             For Each oMaster As XmlNode In xmlM
                 'obtengo el encabezado
                 Documento = New DraviFen.Comercial.GenDocumento(gEmpresa, gStrConexion, gTimeOut, gUsuario)
-                Dim oColXMLLinea As XmlNodeList
+                Dim oColXMLLinea As XmlNodeList = Nothing
                 ' Detail lines are read only when the header builds with Bien.
                 If ArmaEncabezado(Documento, oMaster.SelectSingleNode(lsHeader)) = DraviFen.AccesoDatos.SQL.Results.Bien Then
                     oColXMLLinea = oMaster.SelectNodes(lsDetails)
@@ -89,14 +89,16 @@ Partial Public Class InyectaDocumento_Core
                 End If
 
                 'obtengo el detalle
-                For Each oLin As XmlNode In oColXMLLinea
-                    DocumentoDetalle = New DraviFen.Comercial.TDocumentoDetalle(gEmpresa, gStrConexion, gTimeOut)
-                    If ArmaDetalle(DocumentoDetalle, oLin) = DraviFen.AccesoDatos.SQL.Results.Bien Then
-                        Documento.DetailsAdd(DocumentoDetalle)
-                    Else
-                        nResultado = DraviFen.AccesoDatos.SQL.Results.Error
-                    End If
-                Next
+                If Not IsNothing(oColXMLLinea) Then
+                    For Each oLin As XmlNode In oColXMLLinea
+                        DocumentoDetalle = New DraviFen.Comercial.TDocumentoDetalle(gEmpresa, gStrConexion, gTimeOut)
+                        If ArmaDetalle(DocumentoDetalle, oLin) = DraviFen.AccesoDatos.SQL.Results.Bien Then
+                            Documento.DetailsAdd(DocumentoDetalle)
+                        Else
+                            nResultado = DraviFen.AccesoDatos.SQL.Results.Error
+                        End If
+                    Next
+                End If
 
                 'obtengo el pago
                 Dim xmlPagos As XmlNodeList = oMaster.SelectNodes(Pagos)
