@@ -11,16 +11,14 @@ Partial Public Class InyectaDocumento_Core
     Private Function ArmaDetalle(ByRef oGen_DocumentoD As DraviFen.Comercial.TDocumentoDetalle _
                                , ByVal XNode As System.Xml.XmlNode) As Integer
 
-        ' TipoDocto and Correlativo are read before the Try. If either node is missing, the
-        ' NullReferenceException goes to the caller instead of being logged and turned into a
-        ' return of 2. Both are copied as raw text with no empty default.
-        oGen_DocumentoD.TipoDocto = XNode.SelectSingleNode(Me.DTipoDocto).InnerText
-        oGen_DocumentoD.Correlativo = XNode.SelectSingleNode(Me.DCorrelativo).InnerText
+        ' TipoDocto and Correlativo are copied as raw text with no empty default.
         ' Holds the XPath member of the field being read, so the Catch can name the field that
         ' failed. It is set on the same line just before each read. A new field must set it first,
         ' or its failure would be reported under the previous field's name.
         Dim tag As String
         Try
+            tag = Me.DTipoDocto : oGen_DocumentoD.TipoDocto = XNode.SelectSingleNode(Me.DTipoDocto).InnerText
+            tag = Me.DCorrelativo : oGen_DocumentoD.Correlativo = XNode.SelectSingleNode(Me.DCorrelativo).InnerText
             ' Every node selected below must exist under XNode. SelectSingleNode returns Nothing
             ' for a missing node, and reading InnerText then throws into the Catch. An element
             ' that is present but empty is accepted.
@@ -247,11 +245,12 @@ Partial Public Class InyectaDocumento_Core
             ' Builds the failure message from the tag of the field being read when the exception
             ' was thrown.
             Dim ofrmaviso As New welreLix.Advertencias
-            ' The correlative node was already read before the Try, so this read does not fail on
-            ' a missing node. The message is appended to whatever MensajeProceso already holds.
+            ' The correlative node may be missing; an empty correlative is used then. The message
+            ' is appended to whatever MensajeProceso already holds.
             ' Only the tag and the correlative go into it; the exception's own message is not
             ' included.
-            MensajeProceso += ofrmaviso.ErroresXML(tag, "Detalle", XNode.SelectSingleNode(Me.DCorrelativo).InnerText)
+            Dim nodoCorrelativo As System.Xml.XmlNode = XNode.SelectSingleNode(Me.DCorrelativo)
+            MensajeProceso += ofrmaviso.ErroresXML(tag, "Detalle", If(nodoCorrelativo Is Nothing, "", nodoCorrelativo.InnerText))
             ' 2 is the only failure code. Per the remarks, callers treat 1 as success and anything
             ' else as an error.
             ArmaDetalle = 2
