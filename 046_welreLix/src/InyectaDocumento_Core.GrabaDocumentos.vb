@@ -170,9 +170,10 @@ Partial Public Class InyectaDocumento_Core
 
         Dim objwriter As System.IO.StreamWriter = System.IO.File.CreateText(sArchivo)
 
+        Dim oSQL As DraviFen.AccesoDatos.SQL = Nothing
         Try
 
-            Dim oSQL As New DraviFen.AccesoDatos.SQL(gTimeOut)
+            oSQL = New DraviFen.AccesoDatos.SQL(gTimeOut)
 
             'Se abre la conexion el repositorio
             oSQL.ConnectionOpen(gStrConexion)
@@ -235,6 +236,7 @@ Partial Public Class InyectaDocumento_Core
         Catch exc As Exception
             ' Cerramos el archivo
             objwriter.Close()
+            DescartaTransaccion(oSQL)
             ' Any exception ends the run with Failed. The log file is closed, possibly empty.
             rResultado = DraviFen.AccesoDatos.SQL.Results.Failed
         End Try
@@ -275,9 +277,10 @@ Partial Public Class InyectaDocumento_Core
         Dim objwriter As System.IO.StreamWriter = System.IO.File.CreateText(sArchivo)
 
 
+        Dim oSQL As DraviFen.AccesoDatos.SQL = Nothing
         Try
 
-            Dim oSQL As New DraviFen.AccesoDatos.SQL(gTimeOut)
+            oSQL = New DraviFen.AccesoDatos.SQL(gTimeOut)
 
             'Se abre la conexion al sistema
             oSQL.ConnectionOpen(gStrConexion)
@@ -329,6 +332,7 @@ Partial Public Class InyectaDocumento_Core
         Catch exc As Exception
             ' Cerramos el archivo
             objwriter.Close()
+            DescartaTransaccion(oSQL)
             rResultado = DraviFen.AccesoDatos.SQL.Results.Failed
         End Try
 
@@ -349,6 +353,18 @@ Partial Public Class InyectaDocumento_Core
         Return r
     End Function
 
+    Private Sub DescartaTransaccion(ByVal oSQL As DraviFen.AccesoDatos.SQL)
+        If oSQL Is Nothing Then Return
+        Try
+            oSQL.Rollback()
+        Catch
+        End Try
+        Try
+            oSQL.ConnectionClose()
+        Catch
+        End Try
+    End Sub
+
     '-------------------------------------------------------------------------------------------------
     ''' <summary>
     ''' Retorna el arreglo de un documento para su visualización
@@ -366,6 +382,7 @@ Partial Public Class InyectaDocumento_Core
 
         'Se abre la conexion el repositorio
         oSQL.ConnectionOpen(gStrConexion)
+        oSQL.ConnectionClose()
         rResultado = DraviFen.AccesoDatos.SQL.Results.OK
 
         oDA = New InyectaDocumento_DA(gEmpresa, gStrConexion, gTimeOut, gUsuario)
