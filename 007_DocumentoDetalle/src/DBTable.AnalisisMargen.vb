@@ -78,7 +78,7 @@ Partial Public Class DBTable
                 "and t.factormonto <> 0 " & _
                 "and $USRRALTAREN$.DOCTORELDESTINO(dd.empresa, dd.tipodocto)=0 and  " & _
                 "\ " & _
-                "$USRRALTAREN$.DOCTORELDESTINO(dd.empresa, dd.tipodocto)=0 then 0 " & _
+                "$USRRALTAREN$.DOCTORELORIGEN(dd.empresa, dd.tipodocto)=0 then 0 " & _
                 "\ " & _
                 "else (case when   raltaren.doctomv (dd.empresa, dd.tipodocto) <> 0 THEN 0 " & _
                 "ELSE  sum(cantidad*dd.costo*t.factormonto)  end) END)   " & _
@@ -93,7 +93,7 @@ Partial Public Class DBTable
         sql = " case when t.clase = 'Devolucion (v)' and t.factormonto = 0 and t.sistema = 'Ventas' and isnull(t2.doctofiscal, 'N') = 'S' " & _
                 "then (sum(((dd.precio * cantidad)) + " & _
                 "((dd.precioajustado - dd.precio) * cantidad)) ) * -1 " & _
-                "else sum( ((dd.precio * cantidad) * t.factormonto) + ((dd.precioajustado-dd.precio)* cantidad) ) end as Margen, \" & _
+                "else sum( ((dd.precio * cantidad) * t.factormonto) + ((dd.precioajustado-dd.precio)* cantidad * t.factormonto) ) end as Margen, \" & _
             " " & _
                 "case when t.clase = 'Devolucion (v)' and t.factormonto = 0 and t.sistema = 'Ventas' and isnull(t2.doctofiscal, 'N') = 'S' " & _
                 "then (((sum((dd.precioajustado * cantidad) ) - " & _
@@ -152,7 +152,7 @@ Partial Public Class DBTable
         sql = " , isnull(t2.doctofiscal, 'N') DoctoFiscal , max(coalesce(dd.tipodoctoorigen,'')) tipodoctoorigen, max(coalesce(dd.correlativoorigen,'')) correlativoorigen, max(coalesce(dd.secuenciaorigen,'')) secuenciaorigen  , (select numero from documento where empresa ='$EMPRESA$' and tipodocto =max(coalesce(dd.tipodoctoorigen,'')) and correlativo =max(coalesce(dd.correlativoorigen,'')) ) as numeroorigen," & _
         " coalesce (dd.AUX_VALOR1,'') 'AUX_VALOR1', coalesce (dd.AUX_VALOR2,'') 'AUX_VALOR2', coalesce (dd.AUX_VALOR3,'') 'AUX_VALOR3', coalesce (dd.AUX_VALOR4,'') 'AUX_VALOR4', coalesce (dd.AUX_VALOR5,'') 'AUX_VALOR5', coalesce (dd.AUX_VALOR6,'') 'AUX_VALOR6', coalesce (dd.AUX_VALOR7,'') 'AUX_VALOR7', coalesce (dd.AUX_VALOR8,'') 'AUX_VALOR8', coalesce (dd.AUX_VALOR9,'') 'AUX_VALOR9', coalesce (dd.AUX_VALOR10,'') 'AUX_VALOR10', coalesce (dd.AUX_VALOR11,'') 'AUX_VALOR11', coalesce (dd.AUX_VALOR12,'') 'AUX_VALOR12', coalesce (dd.AUX_VALOR13,'') 'AUX_VALOR13', coalesce (dd.AUX_VALOR14,'') 'AUX_VALOR14', coalesce (dd.AUX_VALOR15,'') 'AUX_VALOR15', coalesce (dd.AUX_VALOR16,'') 'AUX_VALOR16', coalesce (dd.AUX_VALOR17,'') 'AUX_VALOR17', coalesce (dd.AUX_VALOR18,'') 'AUX_VALOR18', coalesce (dd.AUX_VALOR19,'') 'AUX_VALOR19', coalesce (dd.AUX_VALOR20,'') 'AUX_VALOR20'  " & _
           " FROM   documentod dd, Producto pr, documento d" & _
-          " LEFT JOIN cTACTE C ON d.Empresa = c.Empresa AND d.IdCtaCte = c.CtaCte" & _
+          " LEFT JOIN cTACTE C ON d.Empresa = c.Empresa AND d.IdCtaCte = c.CtaCte AND c.tipoctacte = 'CLIENTE'" & _
         " Inner join TipoDocumento t on " & _
           "  d.Empresa = T.Empresa AND d.tipodocto = t.tipodocto" & _
         " LEFT JOIN TipoDocumento t2 ON d.Empresa = t2.Empresa and t.TipodoctoAsociado=t2.TipoDocto " & _
@@ -179,7 +179,7 @@ Partial Public Class DBTable
         End If
 
         glTMPSQL = glTMPSQL & " and pr.empresa = dd.empresa And pr.producto = dd.producto \ " & _
-                  " and c.tipoctacte = 'CLIENTE' \"
+                  " \"
 
         If TipoProd <> "" Then glTMPSQL = glTMPSQL & " and Pr.tipoproducto='$TipoProd$' "
         If ProdIni <> "" Then glTMPSQL = glTMPSQL & " and Pr.producto>='$ProdIni$' "
@@ -195,7 +195,7 @@ Partial Public Class DBTable
         If EtiCentroCosto And CcostoIni <> "" Then
             glTMPSQL = glTMPSQL & " and  (coalesce(dd.Centrocosto,'') = '' or dd.Centrocosto >= '$CcostoIni$' ) "
         End If
-        If EtiCentroCosto And CcostoIni <> "" And CcostoFin <> "" Then
+        If EtiCentroCosto And CcostoFin <> "" Then
             glTMPSQL = glTMPSQL & " and  (coalesce(dd.Centrocosto,'') = '' or dd.Centrocosto <= '$CcostoFin$' ) "
         End If
 
