@@ -124,6 +124,35 @@ Public Class DocumentoDetalleTests
     End Sub
 
     <Fact>
+    Public Sub El_analisis_de_margen_trae_la_venta_sin_cliente_y_resta_el_ajuste_de_la_nota_de_credito()
+        ' An invoice on an account with no customer row, and a credit note whose adjusted price (90)
+        ' is below its list price (100).
+        Ejecutar("INSERT INTO producto (Empresa, Producto, Glosa, TipoProducto, Vigente, Unidad, Decimales, Factor1) VALUES ('01', 'PAJUSTE', 'Ajuste', 'PRODUCTO', 'S', 'UN', 0, 1)")
+        Ejecutar("INSERT INTO tipodocumento (Empresa, TipoDocto, Sistema, Clase, FactorMonto, FactorInventario, ImptoIncluido, DoctoFiscal, TipoDoctoAsociado) VALUES " &
+                 "('01', 'FACTURA AJUSTE', 'VENTAS', 'Factura (v)', 1, -1, 'N', 'S', ''), ('01', 'NCR AJUSTE', 'VENTAS', 'NCR (v)', -1, 1, 'N', 'S', '')")
+        Ejecutar("INSERT INTO TipoDocumentoSeg (Empresa, TipoDocto, Usr, Permisos) SELECT Empresa, TipoDocto, '*', 'r' FROM tipodocumento WHERE TipoDocto LIKE '% AJUSTE'")
+        For Each doc As Object() In {New Object() {"FACTURA AJUSTE", "SINCLI", 100}, New Object() {"NCR AJUSTE", "C001", 90}}
+            Ejecutar("INSERT INTO documento (Empresa, TipoDocto, Numero, Correlativo, Fecha, IdCtaCte, TipoCtaCte, Moneda, Vigencia) VALUES ('01', @p0, '1', 1, '2025-06-15', @p1, 'CLIENTE', 'PESO', 'S')", doc(0), doc(1))
+            Ejecutar("INSERT INTO documentod (Empresa, TipoDocto, Correlativo, Secuencia, Linea, Producto, Cantidad, Precio, PrecioAjustado, SubTotal, Neto, Total, Costo, Cup, Fecha) " &
+                     "VALUES ('01', @p0, 1, 1, 1, 'PAJUSTE', 1, 100, @p1, @p1, @p1, @p1, 60, 60, '2025-06-15')", doc(0), doc(2))
+        Next
+
+        Dim t As DBTable = Iniciar()
+        Assert.True(t.DBInitialize())
+        t.reportName = "Analisis Margen"
+        t.Leer_Rpt(t.reportName)
+        t.FechaIni = New Date(2025, 6, 1)
+        t.FechaFin = New Date(2025, 6, 30)
+        t.ProdIni = "PAJUSTE"
+        t.ProdFin = "PAJUSTE"
+        t.Vigencia = ""
+        Dim filas As DataRow() = FilasDelInforme(t).Rows.Cast(Of DataRow)().ToArray()
+        Assert.Contains(filas, Function(r) r("idctacte").ToString() = "SINCLI")
+        ' The credit note takes back what it was sold for: 90, not 100 plus the 10 off.
+        Assert.Equal(-90D, filas.Where(Function(r) r("idctacte").ToString() = "C001").Sum(Function(r) CDec(r("Margen"))))
+    End Sub
+
+    <Fact>
     Public Sub Las_compras_por_articulo_filtran_por_la_fecha_de_entrega_de_cada_linea()
         ' A purchase order with one delivery inside the range and one after it.
         Ejecutar("INSERT INTO documento (Empresa, TipoDocto, Numero, Correlativo, Fecha, IdCtaCte, TipoCtaCte, FactorMonto, Vigencia) VALUES ('01', 'OC', '7001', 7001, '2025-08-20', 2, 'PROVEEDOR', 1, 'S')")
