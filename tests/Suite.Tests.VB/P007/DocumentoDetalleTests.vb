@@ -174,6 +174,38 @@ Public Class DocumentoDetalleTests
     End Sub
 
     <Fact>
+    Public Sub Las_compras_por_articulo_suman_al_stock_la_apertura_igual_al_movimiento()
+        ' An opening of 5 units and a purchase of 5 more in the month: the two parts of the stock
+        ' table give the same row, and both count.
+        Ejecutar("INSERT INTO producto (Empresa, Producto, Glosa, TipoProducto, Vigente, Unidad, Decimales, Costeable, KitVirtual) VALUES ('01', 'PSTOCK', 'Stock', 'EXISTENCIA', 'S', 'UN', 0, 'S', 'N')")
+        For Each doc As Object() In {New Object() {"APERTURA", 7101, "2025-05-01"}, New Object() {"FACTURA COMPRA", 7102, "2025-05-10"}}
+            Ejecutar("INSERT INTO documento (Empresa, TipoDocto, Numero, Correlativo, Fecha, IdCtaCte, TipoCtaCte, FactorMonto, Vigencia) VALUES ('01', @p0, @p1, @p1, @p2, 'P001', 'PROVEEDOR', 1, 'S')", doc)
+            Ejecutar("INSERT INTO documentod (Empresa, TipoDocto, Correlativo, Secuencia, Linea, Producto, Cantidad, FactorInventario, Vigente, Fecha) VALUES ('01', @p0, @p1, 1, 1, 'PSTOCK', 5, 1, 'S', @p2)", doc)
+        Next
+
+        ' The opening window goes to the query as dates in text, as the program's culture writes them.
+        Dim cultura As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("es-CL")
+        Try
+            Dim t As DBTable = Iniciar()
+            t.reportName = "Compras por Articulo"
+            t.Leer_Rpt(t.reportName)
+            t.FechaIni = New Date(2025, 5, 1)
+            t.FechaFin = New Date(2025, 5, 31)
+            t.ProdIni = "PSTOCK"
+            t.Vigencia = ""
+            Dim compra As DataRow = FilasDelInforme(t).Rows.Cast(Of DataRow)().Single()
+            Assert.Equal(10D, CDec(compra("Stock")))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = cultura
+            ' The product would otherwise show in 049's stock reports.
+            Ejecutar("DELETE FROM documentod WHERE Producto = 'PSTOCK'")
+            Ejecutar("DELETE FROM documento WHERE Correlativo IN (7101, 7102)")
+            Ejecutar("DELETE FROM producto WHERE Producto = 'PSTOCK'")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Las_etiquetas_del_comentario_se_leen_por_clave_tras_punto_y_coma()
         Dim t As New DBTable
         Assert.Equal("cli", t.GetTextElementIi("etiproducto=prod;eticliente=cli", "eticliente"))
