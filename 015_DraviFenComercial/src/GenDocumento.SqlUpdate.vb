@@ -149,6 +149,7 @@ Partial Public Class GenDocumento
               "\@IdFolioSucursal='$IDFOLIOSUCURSAL$' " & _
               "\@Where empresa='$EMPRESA$' and tipodocto='$TIPODOCTO$' and correlativo=$CORRELATIVO$"
 
+        Sql = Sql.Replace("\@", vbCrLf)
         Sql = Sql.Replace("$EMPRESA$", Vb2Sql(gEmpresa, vbString))
         Sql = Sql.Replace("$TIPODOCTO$", Vb2Sql(gTipoDocto, vbString))
         Sql = Sql.Replace("$CORRELATIVO$", Vb2Sql(gCorrelativo, vbString))
@@ -291,8 +292,6 @@ Partial Public Class GenDocumento
         Sql = Sql.Replace("$ANALISISE59$", Vb2Sql(gAnalisisE59, vbString))
         Sql = Sql.Replace("$ANALISISE60$", Vb2Sql(gAnalisisE60, vbString))
         Sql = Sql.Replace("$IDFOLIOSUCURSAL$", Vb2Sql(gIdFolioSucursal, vbString))
-
-        Sql = Sql.Replace("\@", vbCrLf)
 
         'Respaldos para Update
         gSave_Fecha = gFecha
