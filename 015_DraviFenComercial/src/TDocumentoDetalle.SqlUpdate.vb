@@ -6,7 +6,7 @@ Partial Public Class TDocumentoDetalle
     ''' </summary>
     Public Function GetSqlUpdate() As String
         ' Each $NAME$ token is replaced by a formatted field value further down. Each \@ marker
-        ' becomes a line break at the end. Tokens for text and date columns sit inside single
+        ' becomes a line break first. Tokens for text and date columns sit inside single
         ' quotes here, and numeric tokens are bare. The VariantType passed for each field must
         ' match that quoting, so changing a column's type means editing both this template and its
         ' Replace line. A token with no matching Replace stays in the SQL as literal $NAME$ text.
@@ -15,6 +15,8 @@ Partial Public Class TDocumentoDetalle
         ' These four tokens appear only in the WHERE clause, so the update cannot change the row's
         ' key. The row is found by company, document type, correlative and sequence. If no row has
         ' that key, the statement updates nothing.
+        ' The "\@" markers become line breaks before any value is filled, so a "\@" inside a value stays.
+        Sql = Sql.Replace("\@", vbCrLf)
         Sql = Sql.Replace("$EMPRESA$", AccesoDatos.FuncionesSQL.Vb2Sql(gEmpresa, VariantType.String))
         Sql = Sql.Replace("$TIPODOCTO$", AccesoDatos.FuncionesSQL.Vb2Sql(gTipoDocto, VariantType.String))
         Sql = Sql.Replace("$CORRELATIVO$", AccesoDatos.FuncionesSQL.Vb2Sql(gCorrelativo, VariantType.Long))
@@ -227,10 +229,6 @@ Partial Public Class TDocumentoDetalle
         ' column must go before it or add the comma.
         Sql = Sql.Replace("$MONTOASIGNADO$", AccesoDatos.FuncionesSQL.Vb2Sql(gMontoAsignado, VariantType.Double))
 
-        ' This runs last so the template can stay one literal while the output gets line breaks
-        ' before the marked columns. The breaks fall between SET items and before WHERE, where SQL
-        ' treats them as whitespace.
-        Sql = Sql.Replace("\@", vbCrLf)
         ' The line is marked saved here, when the text is built, before the caller executes it. A
         ' statement that is never run, or that fails, still leaves the line marked.
         ActualizaSave()
