@@ -31,4 +31,27 @@ Public Class TGenTabCodTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Create_graba_el_codigo_y_sus_detalles_y_devuelve_exito()
+        Ejecutar("delete from gen_tabcod where empresa = @p0", "T011")
+        Dim oTab As New TGenTabCod("T011", "CONFIG.EMPRESA", "PAIS", TestDb.ConnectionString, 30)
+        Dim oDetalle As New TGenTabCodD("T011", TestDb.ConnectionString, "CONFIG.PAIS", "CL")
+        oDetalle.Texto = "C:\CHILE"
+        oDetalle.Valor1 = 1.5
+        oTab.DetailsAdd(oDetalle)
+        Dim oSql As New DraviFen.AccesoDatos.SQL(30)
+        Dim oCultura As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Try
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("es-CL")
+            oSql.ConnectionOpen(TestDb.ConnectionString)
+            Assert.Equal(1L, oTab.Create(oSql))
+            Assert.Equal("C:\CHILE", Ejecutar("select texto from gen_tabcod where empresa = @p0 and codigo = @p1", "T011", "CL"))
+            Assert.Equal(1.5, CDbl(Ejecutar("select valor1 from gen_tabcod where empresa = @p0 and codigo = @p1", "T011", "CL")))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = oCultura
+            oSql.ConnectionClose()
+            Ejecutar("delete from gen_tabcod where empresa = @p0", "T011")
+        End Try
+    End Sub
+
 End Class
