@@ -179,8 +179,7 @@ Public Class cExportaAscii
                 sCampoList &= IIf(sCampoList.Length > 0, ", ", "") & oCampo.Nombre
             End If
         Next
-        ' The table is always read from the raltaren schema.
-        sReturn = "Select " & sCampoList & " From raltaren." & oTbl.NombreFisico
+        sReturn = "Select " & sCampoList & " From " & IIf(UsrEsquema.Length > 0, UsrEsquema & ".", "") & oTbl.NombreFisico
         Return sReturn
     End Function
 
