@@ -1071,9 +1071,6 @@ CREATE TABLE raltaren.TipoDocumento (Empresa varchar(20), TipoDocto varchar(40),
     FactorInventario int, Vigencia varchar(1))
 CREATE TABLE raltaren.Gen_TabCod (Empresa varchar(20), Tipo varchar(20), Codigo varchar(20), Texto varchar(255))
 GO
--- cExportaXml.DatosImportacion joins this one without the schema.
-CREATE TABLE ATImportacionAir (idImportacion int, codRetAir varchar(5), valRetAir decimal(18,2))
-GO
 
 -- ===== Parts 015, 046 (document injector): the staging tables that GenDocumento.Create and its
 -- detail, payment and value lines insert into, and that GenDocumento.EXISTE reads =====
