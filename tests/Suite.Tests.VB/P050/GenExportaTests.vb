@@ -65,6 +65,31 @@ Public Class GenExportaTests
                         "<detalleImportaciones><idImportacion>2</idImportacion><Empresa>01</Empresa><idProv>33333333-3</idProv><valorCIF>700.00</valorCIF><montoIce>0.00</montoIce><air></air></detalleImportaciones></importaciones>", sXml)
     End Sub
 
+    ' Company 02 holds a specification and an import too; 01's name has an ampersand, and its sales go
+    ' out row by row (no grouping fields).
+    <Fact>
+    Public Sub Exportar_Xml_KeepsToTheCompanyAndEscapesItsData()
+        TestDb.Ejecutar("INSERT INTO raltaren.ATCodigos SELECT Linea + 100, '02', Area, Tag, Tabla, DatoSql, Campo_Destino, Tabla_Destino, Habilitado, Obligatorio FROM raltaren.ATCodigos")
+        TestDb.Ejecutar("INSERT INTO raltaren.ATImportacion VALUES (3, '02', '44444444-4', 900, 0)")
+        TestDb.Ejecutar("UPDATE raltaren.ATTiposDestino SET OrdenAgrupa = 0, OperAgrupa = 'N' WHERE Tabla = 'ATVentas'")
+        TestDb.Ejecutar("UPDATE raltaren.Gen_TabCod SET Texto = 'Perez & Cia' WHERE Empresa = '01' AND Codigo = 'RAZON'")
+        Try
+            Exportar(False)
+            Dim oXml As New cExportaXml
+            oXml.SetConfig(oConfig, "01", "", "")
+            oXml.Init(sDir, "", Path.Combine(sDir, "Salida.xml"), "", True, "|")
+            oXml.SetConfig(oConfig, "01", "", "")
+            Assert.True(oXml.GenerarXml(), oXml.Status)
+            Dim sXml As String = File.ReadAllText(Path.Combine(sDir, "Salida.xml"))
+            Assert.Contains("<razonSocial>Perez &amp; Cia</razonSocial>", sXml)
+            Assert.Equal(1, Regex.Matches(sXml, "<detalleCompras>").Count)
+            Assert.Equal(2, Regex.Matches(sXml, "<detalleVentas><idCliente>11111111-1</idCliente>").Count)
+            Assert.DoesNotContain("44444444-4", sXml)
+        Finally
+            TestDb.Ejecutar("UPDATE raltaren.Gen_TabCod SET Texto = 'Empresa de Prueba S.A.' WHERE Empresa = '01' AND Codigo = 'RAZON'")
+        End Try
+    End Sub
+
     <Fact>
     Public Sub Exportar_Ascii_WritesOneFilePerArea()
         Dim oGen As flGenSP = Exportar(True, "20123456789")
