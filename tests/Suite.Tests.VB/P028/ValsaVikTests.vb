@@ -52,6 +52,9 @@ Public Class ValsaVikTests
             Assert.False(IniFile.ErrorFound)
             Assert.Equal("def", IniFile.GetStringLin("Conexion", "Clave", "def", sFile & ".missing"))
             Assert.True(IniFile.ErrorFound)
+            ' A blank line inside the section does not end the search.
+            IO.File.WriteAllText(sFile, "[Conexion]" & vbCrLf & vbCrLf & "Server=srv" & vbCrLf)
+            Assert.Equal("srv", IniFile.GetStringLin("Conexion", "Server", "def", sFile))
         Finally
             IO.File.Delete(sFile)
         End Try
@@ -84,6 +87,7 @@ Public Class ValsaVikTests
         Assert.True(oTree.GetRoot(oNode, sKey))
         Assert.Equal("0", sKey)
         Assert.False(oTree.GetNodeByKey(Nothing, "Z"))
+        Assert.False(oTree.GetNodeByKey(oNode, "Z"))
 
         Dim oCopy As ITreeManager = New TreeManager
         Assert.True(oCopy.LoadXml(oTree.GetXml()))
