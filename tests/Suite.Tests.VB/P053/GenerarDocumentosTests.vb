@@ -32,13 +32,13 @@ Public Class GenerarDocumentosTests
     ''' <summary>
     ''' The pending orders between the two numbers, as Leer fills the documents grid.
     ''' </summary>
-    Private Shared Function Pendientes(ByVal cn As SqlConnection, ByVal c1 As Integer, ByVal c2 As Integer) As DataTable
+    Private Shared Function Pendientes(ByVal cn As SqlConnection, ByVal c1 As Integer, ByVal c2 As Integer, Optional ByVal dDesde As Date = #12/1/2026#) As DataTable
         Dim oDoctos As New elvavelComercial
         oDoctos.ConexionGL = cn
         oDoctos.Empresa = "01"
         oDoctos.DSimple = False
         oDoctos.DtGrDoctos = New DataTable
-        oDoctos.LeerDocumentosPendientes("ADMIN", oDoctos, Origen, #12/1/2026#, #12/31/2026#, "", CStr(c1), CStr(c2))
+        oDoctos.LeerDocumentosPendientes("ADMIN", oDoctos, Origen, dDesde, #12/31/2026#, "", CStr(c1), CStr(c2))
         Return oDoctos.DtGrDoctos
     End Function
 
@@ -56,7 +56,7 @@ Public Class GenerarDocumentosTests
         Return Tabla
     End Function
 
-    Private Shared Function Generar(ByVal cn As SqlConnection, ByVal Tabla As DataTable, ByVal sAgrupacion As String) As DataTable
+    Private Shared Function Generar(ByVal cn As SqlConnection, ByVal Tabla As DataTable, ByVal sAgrupacion As String, Optional ByVal bFechaDocto As Boolean = False) As DataTable
         Dim oCore As New WIntegracionCore.WIntegracionCore
         oCore.EmpresaGL = "01"
         oCore.Usuario = "ADMIN"
@@ -65,7 +65,7 @@ Public Class GenerarDocumentosTests
         oCore.ParamNoVentRespuesta = True
         ' By date: the chosen date lies in the open period 202612 of db/data.sql.
         FirmarCon("01", "ADMIN", New SqlConnectionStringBuilder(TestDb.ConnectionString).DataSource,
-                  Sub() oCore.GenerarDocumentos(Tabla, Origen, Destino, "(TODOS)", Fecha, False))
+                  Sub() oCore.GenerarDocumentos(Tabla, Origen, Destino, "(TODOS)", Fecha, bFechaDocto))
         Return oCore.DTRespuesta
     End Function
 
@@ -104,6 +104,33 @@ Public Class GenerarDocumentosTests
                     Assert.Equal(Fecha, CDate(Ejecutar("SELECT " & sFecha & " " & sDestino, 9531, 9532)).Date)
                 Next
                 Assert.Equal(0, Pendientes(cn, 9531, 9532).Rows.Count)
+            End Using
+        Finally
+            Thread.CurrentThread.CurrentCulture = oCultura
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Un_origen_en_periodo_cerrado_no_impide_generar_los_siguientes()
+        Dim oCultura As CultureInfo = Thread.CurrentThread.CurrentCulture
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("es-CL")
+        Try
+            Using cn As New SqlConnection(TestDb.ConnectionString)
+                cn.Open()
+                Preparar(cn, 9533, 9534)
+                ' The first order lies in November 2026, a period that db/data.sql does not open.
+                Ejecutar("UPDATE documento SET Fecha = '2026-11-16' WHERE Empresa = '01' AND TipoDocto = 'NOTA VENTA' AND Correlativo = @p0", 9533)
+                Ejecutar("UPDATE documentod SET Fecha = '2026-11-16' WHERE Empresa = '01' AND TipoDocto = 'NOTA VENTA' AND Correlativo = @p0", 9533)
+                Dim dtGrid As DataTable = Pendientes(cn, 9533, 9534, #11/1/2026#)
+                Assert.Equal(2, dtGrid.Rows.Count)
+
+                ' Each order its own batch, dated as its origin.
+                Dim dtResp As DataTable = Generar(cn, Seleccion(dtGrid), "SinAgrupar", True)
+
+                Assert.Equal(2, dtResp.Rows.Count)
+                Assert.StartsWith("No Creado - Fecha", dtResp.Select("Correlativo = '9533'")(0)("DoctoCreado").ToString)
+                Assert.Equal("Creado Correctamente", dtResp.Select("Correlativo = '9534'")(0)("DoctoCreado"))
+                Assert.Equal(1, CInt(Ejecutar("SELECT COUNT(*) FROM documentod WHERE Empresa = '01' AND TipoDocto = 'GUIA DESPACHO' AND CorrelativoOrigen = @p0", 9534)))
             End Using
         Finally
             Thread.CurrentThread.CurrentCulture = oCultura
