@@ -115,6 +115,15 @@ Public Class CalculosTests
     End Sub
 
     <Fact>
+    Public Sub Una_funcion_sirve_de_operando_en_una_expresion()
+        Dim x As New XEval
+        Dim codigo As Object = Nothing, valor As Object = Nothing
+        Assert.Equal(0L, x.Compile("MIN(2000, 1500) * 0.1", codigo))
+        Assert.Equal(0L, x.Execute(codigo, valor))
+        Assert.Equal(150.0, CDbl(valor))
+    End Sub
+
+    <Fact>
     Public Sub Sin_formulas_compiladas_no_se_calcula()
         Dim d = Documento({1, 100, 0, 1})
         d.CurTipoDocto.Calculate_List = Nothing
