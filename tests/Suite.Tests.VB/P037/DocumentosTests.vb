@@ -119,6 +119,56 @@ Public Class DocumentosTests
             Assert.Equal({0, 0}, {Contar(cn, "Documento"), Contar(cn, "DocumentoD")})
         End Using
     End Sub
+    <Fact>
+    Public Sub Los_pagos_con_tarjeta_y_los_de_efectivo_se_graban_todos()
+        Using cn = Abrir()
+            Dim d = Documento(cn)
+            Dim tarjeta = Ficticio.Nuevo(Of Doc.IDocumentoP)()
+            tarjeta.BNuevo = True : tarjeta.CodigoPago = "TC" : tarjeta.Tipopago = "TARJETA" : tarjeta.Monto = 500 : tarjeta.MontoIngreso = 500
+            tarjeta.FechaVcto = #3/5/2024# : tarjeta.FechaVctoDocto = #3/5/2024# : tarjeta.Linea = 2 : tarjeta.LineaTipo = 1
+            d.PagosT.Add(tarjeta)
+            Assert.True(Grabar(Acceso(d), cn))
+            Assert.Equal(2, Contar(cn, "DocumentoP"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Cada_linea_leida_guarda_los_factores_de_impuesto_de_su_producto()
+        Using cn = Abrir()
+            Ejecutar("INSERT INTO Producto (Empresa, Producto, Glosa, Unidad, Decimales, Factor1) VALUES (@p0, 'P2', 'Tuerca', 'UN', 0, 1)", Emp)
+            Dim d = Documento(cn)
+            Dim p2 = Linea(2, 1, 10)
+            p2.producto = "P2"
+            d.Productos.Add(p2)
+            Assert.True(Grabar(Acceso(d), cn))
+
+            Dim l = Ficticio.Nuevo(Of Doc.Idocumento)()
+            l.ConexionGL = cn : l.Empresa = Emp : l.TipoDocto = "FV" : l.ctacte = "C1" : l.Numero = "1007"
+            Dim da = Acceso(l)
+            Assert.Equal("1"c, da.LoadDocumento2())
+            l.Productos.Add(Linea(0, 0, 0)) : l.Productos.Add(Linea(0, 0, 0))
+            Assert.Equal("1"c, da.LoadProductos(False, "", "", ""))
+            da.CargarColeccionProductos(da.ReturnDS)
+            Dim l1 As Doc.IDocumentoD = l.Productos(1), l2 As Doc.IDocumentoD = l.Productos(2)
+            Assert.Equal({CObj("P1"), 0, CObj("P2"), 1}, New Object() {l1.producto, l1.Factor(1), l2.producto, l2.Factor(1)})
+        End Using
+    End Sub
+
+    ' Check_Credito adds the unposted balance and the projected one: equal amounts both count.
+    <Fact>
+    Public Sub El_saldo_de_credito_suma_lo_no_contabilizado_y_lo_proyectado()
+        Using cn = Abrir()
+            Ejecutar("INSERT INTO Documento (Empresa, TipoDocto, Correlativo, Numero, IdCtaCte, TipoCtaCte, Centraliza, Aprobacion, Vigencia, FactorMonto, FactorMontoProyectado, PorcentajeAsignado, Total) VALUES (@p0, 'FV', 1, '1', 'C1', 'Cliente', '', 'S', 'S', 1, 0, 0, 1000)", Emp)
+            Ejecutar("INSERT INTO Documento (Empresa, TipoDocto, Correlativo, Numero, IdCtaCte, TipoCtaCte, Centraliza, Aprobacion, Vigencia, FactorMonto, FactorMontoProyectado, PorcentajeAsignado, Total) VALUES (@p0, 'NV', 1, '1', 'C1', 'Cliente', '', 'S', 'S', 0, 1, 0, 1000)", Emp)
+            Dim cc As New elvavelPOSDA_Ctacte
+            cc.CtaCte = Ficticio.Nuevo(Of Doc.ICtaCte)()
+            cc.CtaCte.ConexionGL = cn : cc.CtaCte.Empresa = Emp : cc.CtaCte.Id = "C1"
+            Dim saldo As Double = 0
+            Assert.Equal("1"c, cc.Check_Credito("C1", "", 0, "FV", "999", saldo, #1/1/2024#))
+            Assert.Equal(2000.0, saldo)
+        End Using
+    End Sub
+
     ' As the business object's Program_Write_Previo runs it after the lines are saved: the origin
     ' line takes the quantity, and an origin with nothing left pending is closed.
     <Fact>
