@@ -30,4 +30,15 @@ Public Class TTipoDocumentoTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub FindCorrelativo_de_un_tipo_sin_fila_en_tipodocumento_devuelve_0()
+        Ejecutar("delete from tipodocumento where empresa = @p0", "T039")
+        Dim oTipo As New TTipoDocumento("T039", TestDb.ConnectionString, "FACTURA", 30)
+
+        Dim oTarea As Task(Of Long) = Task.Run(Function() oTipo.FindCorrelativo())
+
+        Assert.True(oTarea.Wait(20000), "FindCorrelativo no termina")
+        Assert.Equal(0L, oTarea.Result)
+    End Sub
+
 End Class
