@@ -72,4 +72,22 @@ Public Class ElvavelParamSeguridadERPTests
             Assert.False(.Parametros.Super)
         End With
     End Sub
+
+    <Fact>
+    Public Sub PermisosUsuario_sin_permisos_toma_los_parametros_de_seg_permiso()
+        Ejecutar("delete from seg_permiso where empresa='T40'")
+        Ejecutar("insert into seg_permiso (sistema,componente,empresa,usr,permisos,parametro) values ('COMERCIAL','INGDOCTO','T40','USR40','R---','anula')")
+        Dim oConexion As New sConexion
+        oConexion.ParamGeneralesSeguridadERP = NuevoParam()
+        oConexion.ParamGeneralesSeguridadERP.ApEmpresa = "T40"
+        oConexion.ParamGeneralesSeguridadERP.ApUsuario = "USR40"
+
+        Using cn As New SqlConnection(TestDb.ConnectionString)
+            cn.Open()
+            oConexion.PermisosUsuario(cn)
+        End Using
+
+        Assert.True(oConexion.ParamGeneralesSeguridadERP.PermisosAp.Leer)
+        Assert.True(oConexion.ParamGeneralesSeguridadERP.PermisosAp.Parametros.Anula)
+    End Sub
 End Class
