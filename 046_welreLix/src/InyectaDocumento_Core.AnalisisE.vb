@@ -41,9 +41,14 @@ Partial Public Class InyectaDocumento_Core
 
         Conex.Open()
 
-        Command.Connection = Conex
-        DAdp.SelectCommand = Command
-        DAdp.Fill(MyData)
+        Try
+            Command.Connection = Conex
+            DAdp.SelectCommand = Command
+            DAdp.Fill(MyData)
+        Catch
+            Conex.Close()
+            Throw
+        End Try
 
         TAble = MyData.Tables(0)
         Conex.Close()
@@ -276,9 +281,14 @@ SiguienteColumna:
 
         Conex.Open()
 
-        Command.Connection = Conex
-        DAdp.SelectCommand = Command
-        DAdp.Fill(MyData)
+        Try
+            Command.Connection = Conex
+            DAdp.SelectCommand = Command
+            DAdp.Fill(MyData)
+        Catch
+            Conex.Close()
+            Throw
+        End Try
 
         TAble = MyData.Tables(0)
 
