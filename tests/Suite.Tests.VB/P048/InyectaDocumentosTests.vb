@@ -64,6 +64,26 @@ Public Class InyectaDocumentosTests
         Assert.Equal(1, oCore.ValidaDocumentos(sArchivo, ";"))
     End Sub
 
+    <Fact>
+    Public Sub Plantilla_deja_en_su_columna_una_glosa_con_el_separador()
+        Ejecutar("insert into documento (Empresa, TipoDocto, Numero, Correlativo, Fecha, Vigencia, Glosa) values (@e, 'FACTURA', '48001', 48001, '2026-12-15', 'S', 'caja; 2 unidades')")
+        Dim oCore As New welreLix.InyectaDocumento_Core("01", TestDb.ConnectionString, 30, "P048")
+        Dim sArchivo As String = Path.Combine(Path.GetTempPath(), "p048_glosa.csv")
+
+        Assert.Equal(1, CInt(oCore.GetDocumento("FACTURA", "48001")))
+        Assert.Equal(1, CInt(oCore.DocumentoToCSV(sArchivo, ";")))
+
+        Using oLector As New FileIO.TextFieldParser(sArchivo)
+            oLector.SetDelimiters(";")
+            oLector.HasFieldsEnclosedInQuotes = True
+            Dim aNombres As String() = oLector.ReadFields()
+            For i As Integer = 1 To 3 : oLector.ReadFields() : Next
+            Dim aEncabezado As String() = oLector.ReadFields()
+            Assert.Equal(aNombres.Length, aEncabezado.Length)
+            Assert.Equal("caja; 2 unidades", aEncabezado(Array.IndexOf(aNombres, "glosa")))
+        End Using
+    End Sub
+
     ' A DOCUMENTO_LIST with one document: each element that InyectaDocumento_Core reads (its E, D, P and V names).
     Private Shared Function ArchivoXml(ByVal oCore As welreLix.InyectaDocumento_Core) As String
         Dim oNodos As New Dictionary(Of Char, Text.StringBuilder)
