@@ -29,9 +29,9 @@ Public Class InyectaDocumento_DA
     ''' True when con_ctacon holds at least one row for this alias in the current company.
     ''' </summary>
     Public Function ExisteCuenta(ByVal alias_cuenta As String) As Boolean
+        Dim oConsulta As DraviFen.AccesoDatos.SQL = Nothing
         Try
 
-            Dim oConsulta As DraviFen.AccesoDatos.SQL
             Dim strsql As String
             Dim ds As DataTable = Nothing
 
@@ -56,7 +56,8 @@ Public Class InyectaDocumento_DA
             Return ExisteCuenta
 
         Catch ex As Exception
-
+            If oConsulta IsNot Nothing Then oConsulta.ConnectionClose()
+            Throw ex
         End Try
 
     End Function
@@ -73,6 +74,7 @@ Public Class InyectaDocumento_DA
         ExisteTipoDocto = False
         oConsulta = New DraviFen.AccesoDatos.SQL(gTimeOut)
         oConsulta.ConnectionOpen(gStrConexion)
+        Try
         strsql = "SELECT TIPODOCTO " & _
                  "FROM TIPODOCUMENTO " & _
                  "WHERE EMPRESA='$EMPRESA$'  " & _
@@ -90,6 +92,10 @@ Public Class InyectaDocumento_DA
         oConsulta.ConnectionClose()
 
         Return ExisteTipoDocto
+        Catch ex As Exception
+            oConsulta.ConnectionClose()
+            Throw ex
+        End Try
     End Function
 
     ''' <summary>
@@ -120,6 +126,7 @@ Public Class InyectaDocumento_DA
             Return ind_tipdoc
 
         Catch ex As Exception
+            If oConex IsNot Nothing Then oConex.ConnectionClose()
             Throw ex
         End Try
 
@@ -153,6 +160,7 @@ Public Class InyectaDocumento_DA
             Return ind_tipdoc
 
         Catch ex As Exception
+            If oConex IsNot Nothing Then oConex.ConnectionClose()
             Throw ex
         End Try
 
@@ -294,7 +302,7 @@ Public Class InyectaDocumento_DA
             Return sistema
 
         Catch ex As Exception
-
+            If oConex IsNot Nothing Then oConex.ConnectionClose()
             Throw ex
 
         End Try
@@ -330,7 +338,7 @@ Public Class InyectaDocumento_DA
             Return ind_referencia
 
         Catch ex As Exception
-
+            If oConex IsNot Nothing Then oConex.ConnectionClose()
             Throw ex
 
         End Try
@@ -375,6 +383,7 @@ Public Class InyectaDocumento_DA
 
         Catch ex As Exception
             RequiereCtaCte = True
+            If oConex IsNot Nothing Then oConex.ConnectionClose()
             Throw ex
         End Try
 
@@ -417,6 +426,7 @@ Public Class InyectaDocumento_DA
 
         Catch ex As Exception
             DoctoRequiereCtaCte = True
+            If oConex IsNot Nothing Then oConex.ConnectionClose()
             Throw ex
         End Try
 
@@ -456,6 +466,7 @@ Public Class InyectaDocumento_DA
 
         Catch ex As Exception
             TipoCtaCte = ""
+            If oConex IsNot Nothing Then oConex.ConnectionClose()
             Throw ex
         End Try
 
@@ -501,6 +512,7 @@ Public Class InyectaDocumento_DA
 
         Catch ex As Exception
             DoctoProdSerie = False
+            If oConex IsNot Nothing Then oConex.ConnectionClose()
             Throw ex
         End Try
 
@@ -546,6 +558,7 @@ Public Class InyectaDocumento_DA
 
         Catch ex As Exception
             DoctoProdLote = False
+            If oConex IsNot Nothing Then oConex.ConnectionClose()
             Throw ex
         End Try
 
@@ -565,9 +578,9 @@ Public Class InyectaDocumento_DA
             oConex = New DraviFen.AccesoDatos.SQL(gTimeOut)
             oConex.ConnectionOpen(gStrConexion)
 
-            ' This reads the product's own serie flag, not the document type's. Unlike
-            ' DoctoProdSerie, the query does not coalesce the column.
-            strsql = "select serie " & _
+            ' This reads the product's own serie flag, not the document type's. As in
+            ' DoctoProdSerie, the query maps a NULL flag to 'N'.
+            strsql = "select coalesce(serie, 'N') 'serie' " & _
                      " from producto " & _
                      " where empresa='$EMPRESA$' and producto = '$Producto$'"
             strsql = strsql.Replace("$EMPRESA$", TextoSQL(gEmpresa))
@@ -591,6 +604,7 @@ Public Class InyectaDocumento_DA
 
         Catch ex As Exception
             ProdSerie = False
+            If oConex IsNot Nothing Then oConex.ConnectionClose()
             Throw ex
         End Try
 
@@ -611,9 +625,9 @@ Public Class InyectaDocumento_DA
             oConex = New DraviFen.AccesoDatos.SQL(gTimeOut)
             oConex.ConnectionOpen(gStrConexion)
 
-            ' This reads the product's own lote flag. Unlike DoctoProdLote, the column is not
-            ' coalesced in the query.
-            strsql = "select lote " & _
+            ' This reads the product's own lote flag. As in DoctoProdLote, the query maps a
+            ' NULL flag to 'N'.
+            strsql = "select coalesce(lote, 'N') 'lote' " & _
                      " from producto " & _
                      " where empresa='$EMPRESA$' and producto = '$Producto$'"
             strsql = strsql.Replace("$EMPRESA$", TextoSQL(gEmpresa))
@@ -637,6 +651,7 @@ Public Class InyectaDocumento_DA
 
         Catch ex As Exception
             ProdLote = False
+            If oConex IsNot Nothing Then oConex.ConnectionClose()
             Throw ex
         End Try
 
@@ -681,6 +696,7 @@ Public Class InyectaDocumento_DA
 
         Catch ex As Exception
             ExisteProducto = False
+            If oConex IsNot Nothing Then oConex.ConnectionClose()
             Throw ex
         End Try
 
@@ -721,6 +737,7 @@ Public Class InyectaDocumento_DA
             End If
 
         Catch ex As Exception
+            If oConex IsNot Nothing Then oConex.ConnectionClose()
             Throw ex
         End Try
 
@@ -748,7 +765,9 @@ Public Class InyectaDocumento_DA
             Dim cmd As New SqlClient.SqlCommand(strsql, oConex.oConexion)
             ' The scalar goes through CStr and is converted to Integer on assignment, so a stored
             ' factor such as -1 arrives as the whole number -1.
-            ds = CStr(cmd.ExecuteScalar)
+            Dim valor As Object = cmd.ExecuteScalar
+            If valor Is Nothing Then valor = 1
+            ds = CStr(valor)
 
             oConex.ConnectionClose()
             oConex = Nothing
@@ -761,6 +780,7 @@ Public Class InyectaDocumento_DA
 
         Catch ex As Exception
             FactorInventario = 1
+            If oConex IsNot Nothing Then oConex.ConnectionClose()
 
             Throw ex
         End Try
@@ -786,8 +806,12 @@ Public Class InyectaDocumento_DA
             strsql = strsql.Replace("$TipoDocto$", TextoSQL(TipoDocto))
 
             Dim cmd As New SqlClient.SqlCommand(strsql, oConex.oConexion)
-            ' Same string-to-Integer path as FactorInventario, applied to FactorInvProyectado.
-            ds = CStr(cmd.ExecuteScalar)
+            ' Same string-to-Integer path as FactorInventario, applied to FactorInvProyectado. A
+            ' NULL factor counts as 0, no projected movement.
+            Dim valor As Object = cmd.ExecuteScalar
+            If valor Is Nothing Then valor = 1
+            If IsDBNull(valor) Then valor = 0
+            ds = CStr(valor)
 
             oConex.ConnectionClose()
             oConex = Nothing
@@ -800,6 +824,7 @@ Public Class InyectaDocumento_DA
 
         Catch ex As Exception
             FactorInventarioProyectado = 1
+            If oConex IsNot Nothing Then oConex.ConnectionClose()
 
             Throw ex
         End Try
@@ -841,6 +866,7 @@ Public Class InyectaDocumento_DA
 
         Catch ex As Exception
             FactorImpto = 0
+            If oConex IsNot Nothing Then oConex.ConnectionClose()
 
             Throw ex
         End Try
@@ -867,7 +893,9 @@ Public Class InyectaDocumento_DA
 
             Dim cmd As New SqlClient.SqlCommand(strsql, oConex.oConexion)
             ' Same string-to-Integer path as FactorInventario, applied to factormonto.
-            ds = CStr(cmd.ExecuteScalar)
+            Dim valor As Object = cmd.ExecuteScalar
+            If valor Is Nothing Then valor = 1
+            ds = CStr(valor)
 
             oConex.ConnectionClose()
             oConex = Nothing
@@ -880,6 +908,7 @@ Public Class InyectaDocumento_DA
 
         Catch ex As Exception
             FactorMonto = 1
+            If oConex IsNot Nothing Then oConex.ConnectionClose()
 
             Throw ex
         End Try
@@ -906,7 +935,9 @@ Public Class InyectaDocumento_DA
 
             Dim cmd As New SqlClient.SqlCommand(strsql, oConex.oConexion)
             ' Same string-to-Integer path as FactorInventario, applied to FactorMontoProyectado.
-            ds = CStr(cmd.ExecuteScalar)
+            Dim valor As Object = cmd.ExecuteScalar
+            If valor Is Nothing Then valor = 1
+            ds = CStr(valor)
 
             oConex.ConnectionClose()
             oConex = Nothing
@@ -919,6 +950,7 @@ Public Class InyectaDocumento_DA
 
         Catch ex As Exception
             FactorMontoProyectado = 1
+            If oConex IsNot Nothing Then oConex.ConnectionClose()
 
             Throw ex
         End Try
@@ -937,6 +969,7 @@ Public Class InyectaDocumento_DA
 
         oConsulta = New DraviFen.AccesoDatos.SQL(gTimeOut)
         oConsulta.ConnectionOpen(gStrConexion)
+        Try
         ' Dates come back as text in style 103, day/month/year. fecha, fechavcto,
         ' fechacomprobante, fechaestado, fechamodif and fechaumodif are not coalesced and stay
         ' NULL when empty. fechacierre and fechaaprueba get a fixed default date instead.
@@ -988,6 +1021,10 @@ Public Class InyectaDocumento_DA
         oConsulta.ConnectionClose()
         oConsulta = Nothing
         Return ds
+        Catch ex As Exception
+            If oConsulta IsNot Nothing Then oConsulta.ConnectionClose()
+            Throw ex
+        End Try
     End Function
 
     ''' <summary>
@@ -1002,6 +1039,7 @@ Public Class InyectaDocumento_DA
 
         oConsulta = New DraviFen.AccesoDatos.SQL(gTimeOut)
         oConsulta.ConnectionOpen(gStrConexion)
+        Try
         strSQL = "SELECT " & _
                     "'D' tiporegistro, " & _
                     "Coalesce(empresa, '') empresa, " & _
@@ -1110,7 +1148,7 @@ Public Class InyectaDocumento_DA
                     "Coalesce(preciolistap, 0) preciolistap, " & _
                     "Coalesce(analisis1, '') analisis1, " & _
                     "Coalesce(analisis2, '') analisis2, " & _
-                    "Coalesce(analisis3, '') aalisis3, " & _
+                    "Coalesce(analisis3, '') analisis3, " & _
                     "Coalesce(analisis4, '') analisis4, " & _
                     "Coalesce(analisis5, '') analisis5, " & _
                     "Coalesce(analisis6, '') analisis6, " & _
@@ -1175,7 +1213,7 @@ Public Class InyectaDocumento_DA
                     "Coalesce(analisis22, '') analisis22, " & _
                     "Coalesce(analisis23, '') analisis23, " & _
                     "Coalesce(analisis24, '') analisis24, " & _
-                    "Coalesce(analisis24, '') analisis24, " & _
+                    "Coalesce(analisis25, '') analisis25, " & _
                     "Coalesce(analisis26, '') analisis26, " & _
                     "Coalesce(analisis27, '') analisis27, " & _
                     "Coalesce(analisis28, '') analisis28, " & _
@@ -1197,6 +1235,10 @@ Public Class InyectaDocumento_DA
         oConsulta.ConnectionClose()
         oConsulta = Nothing
         Return ds
+        Catch ex As Exception
+            If oConsulta IsNot Nothing Then oConsulta.ConnectionClose()
+            Throw ex
+        End Try
     End Function
 
     ''' <summary>
@@ -1209,6 +1251,7 @@ Public Class InyectaDocumento_DA
 
         oConsulta = New DraviFen.AccesoDatos.SQL(gTimeOut)
         oConsulta.ConnectionOpen(gStrConexion)
+        Try
         ' Only LineaTipo is coalesced here, so the other payment columns can hold DBNull. Rows
         ' come back ordered by linea.
         strSQL = "SELECT 'P' 'TipoRegistro', Empresa ,TipoDocto,	Correlativo,Linea ,	CodigoPago,	TipoPago,FechaVcto,	Monto,	MontoIngreso,TipoDoctoPago,	NroDoctoPago, Cuenta,	MontoBimoneda,	AjusteBimoneda,	Entidad,NumAutoriza,CuentaPago,	FechaVctoTarjeta,PropietarioTarjeta,FechaVctoDocto,  RutComprador, RutGirador, MonedaPago, MontoPago, ParidadPago, ValorGenerico, coalesce(LineaTipo, 0) 'LineaTipo' " & _
@@ -1217,6 +1260,10 @@ Public Class InyectaDocumento_DA
         oConsulta.ConnectionClose()
         oConsulta = Nothing
         Return ds
+        Catch ex As Exception
+            If oConsulta IsNot Nothing Then oConsulta.ConnectionClose()
+            Throw ex
+        End Try
     End Function
 
     ''' <summary>
@@ -1229,6 +1276,7 @@ Public Class InyectaDocumento_DA
         'Corregido select para reconocer nuevos campos v7.6
         oConsulta = New DraviFen.AccesoDatos.SQL(gTimeOut)
         oConsulta.ConnectionOpen(gStrConexion)
+        Try
         ' Every column is coalesced, so no field in the result holds DBNull. Rows come back
         ' ordered by orden.
         strSQL = "SELECT 'V' tiporegistro, Coalesce(empresa, '')empresa,Coalesce( tipodocto, '')tipodocto,Coalesce(correlativo,0)correlativo,Coalesce(nombre,'')nombre, Coalesce(orden,0)orden,Coalesce(factor,0)factor,Coalesce(monto,0)monto,Coalesce(montoingreso,0)montoingreso,Coalesce(ajuste,0)ajuste, Coalesce(ajusteingreso,0)ajusteingreso,Coalesce( texto,'')texto,Coalesce( porcentaje,0)porcentaje,Coalesce(montobimoneda,0)montobimoneda, Coalesce(ajustebimoneda,0)ajustebimoneda FROM   documentov WHERE  empresa = @EMPRESA AND tipodocto = @TIPODOCTO AND correlativo = @CORRELATIVO order by orden "
@@ -1236,6 +1284,10 @@ Public Class InyectaDocumento_DA
         oConsulta.ConnectionClose()
         oConsulta = Nothing
         Return ds
+        Catch ex As Exception
+            If oConsulta IsNot Nothing Then oConsulta.ConnectionClose()
+            Throw ex
+        End Try
     End Function
 
     ''' <summary>
@@ -1247,6 +1299,7 @@ Public Class InyectaDocumento_DA
         Dim ds As DataTable = Nothing
         oConsulta = New DraviFen.AccesoDatos.SQL(gTimeOut)
         oConsulta.ConnectionOpen(gStrConexion)
+        Try
         ' One row per distinct sistema that has at least one document type in the current company,
         ' sorted ascending.
         strSQL = "select distinct Sistema from tipodocumento where empresa='$EMPRESA$' order by sistema asc "
@@ -1255,6 +1308,10 @@ Public Class InyectaDocumento_DA
         oConsulta.ConnectionClose()
         oConsulta = Nothing
         Return ds
+        Catch ex As Exception
+            If oConsulta IsNot Nothing Then oConsulta.ConnectionClose()
+            Throw ex
+        End Try
     End Function
     ''' <summary>
     ''' Lists the document types of one system that the current user may write.
@@ -1265,6 +1322,7 @@ Public Class InyectaDocumento_DA
         Dim ds As DataTable = Nothing
         oConsulta = New DraviFen.AccesoDatos.SQL(gTimeOut)
         oConsulta.ConnectionOpen(gStrConexion)
+        Try
         ' A type is listed when it has a TipoDocumentoSeg row for the current user or for the
         ' wildcard user '*', and the first two characters of permisos are RW. The user comes from
         ' the constructor, not from a parameter of this method.
@@ -1277,6 +1335,10 @@ Public Class InyectaDocumento_DA
         oConsulta.ConnectionClose()
         oConsulta = Nothing
         Return ds
+        Catch ex As Exception
+            If oConsulta IsNot Nothing Then oConsulta.ConnectionClose()
+            Throw ex
+        End Try
     End Function
 
     ''' <summary>
