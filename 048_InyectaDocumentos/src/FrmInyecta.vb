@@ -79,7 +79,7 @@ Public Class FrmInyecta
     ''' <summary>
     ''' This is the ANSI entry point of hhctrl.ocx.
     ''' </summary>
-    Private Declare Ansi Function HTMLHelp_BaseCall Lib "hhctrl.ocx" Alias "HtmlHelpA" (ByVal hWnd As Integer, ByVal lpHelpFile As String, ByVal wCommand As Integer, ByVal dwData As Long) As Long
+    Private Declare Ansi Function HTMLHelp_BaseCall Lib "hhctrl.ocx" Alias "HtmlHelpA" (ByVal hWnd As Integer, ByVal lpHelpFile As String, ByVal wCommand As Integer, ByVal dwData As Integer) As Integer
 
     Private Sub FrmMain_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         CambioSkin()
@@ -154,6 +154,7 @@ Public Class FrmInyecta
 
         Catch ex As Exception
             MessageBox.Show(ex.Message, gTitleMsg, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return 2
         End Try
     End Function
 
@@ -161,7 +162,7 @@ Public Class FrmInyecta
 
         lResults = SetConecction()
         ' On cancel the process ends here. If the logon throws, SetConecction shows the message
-        ' and returns 0, so startup goes on with empty connection fields.
+        ' and also returns 2, so the process ends as well.
         If lResults = 2 Then End
 
         sta.Panels(0).Text = "Inicializando..."
@@ -229,6 +230,8 @@ Public Class FrmInyecta
         End If
 
         vDataReader.Close()
+        vComando.Dispose()
+        VUConexion.Close()
         ' The header analysis action is shown only when the company's PAIS text, uppercased, is
         ' PERU, PERÚ or ECUADOR. With no row it stays hidden.
         If gPais = "PERU" Or gPais = "PERÚ" Or gPais = "ECUADOR" Then
@@ -862,6 +865,7 @@ Public Class FrmInyecta
             ' Text shows the number, while Tag keeps the correlativo that the export uses.
             txtNumeroDocto.Tag = rTablaTmp("correlativo")
         End If
+        sql.Close()
     End Sub
 
     Private Sub txtNumeroDocto_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtNumeroDocto.TextChanged
