@@ -12,7 +12,7 @@ Public Class FrmMain
     Public DBTable As New DBTable
     Public Version As System.Version
 
-    Private Declare Function HTMLHelp_BaseCall Lib "hhctrl.ocx" Alias "HtmlHelpA" (ByVal hWnd As Integer, ByVal lpHelpFile As String, ByVal wCommand As Integer, ByVal dwData As Long) As Long
+    Private Declare Function HTMLHelp_BaseCall Lib "hhctrl.ocx" Alias "HtmlHelpA" (ByVal hWnd As Integer, ByVal lpHelpFile As String, ByVal wCommand As Integer, ByVal dwData As Integer) As Integer
     Private Shared oCambioFacing As cambioFacingCore
     Private Shared bCambiarSkin As Boolean = True
 
@@ -316,7 +316,7 @@ Public Class FrmMain
         End If
 
         If AsignaVal(DBTable.EtiPeriodo, DBTable.EtiPeriodoTxt, txtPeriodoF) Then
-            TxtPeriodo_LostFocus(sender, e)
+            TxtPeriodoF_LostFocus(sender, e)
         End If
 
         ' The product type lookup is switched off here and enabled again below only when the
@@ -568,7 +568,7 @@ Public Class FrmMain
         Const fhc_Periodof As Integer = 3
         '#########################
 
-        DBTable.Periodof = txtPeriodo.Text
+        DBTable.Periodof = txtPeriodoF.Text
 
     End Sub
 
@@ -726,7 +726,7 @@ Public Class FrmMain
 
         End If
 
-        System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.UpArrow
+        System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
 
     End Sub
 
@@ -895,7 +895,7 @@ Public Class FrmMain
 
         End If
 
-        System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.UpArrow
+        System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
 
     End Sub
 

@@ -86,4 +86,27 @@ Public Class StockProductoTests
         Assert.DoesNotContain(filas.Rows.Cast(Of DataRow)(), Function(r) r("producto").ToString() = "P002")
     End Sub
 
+    <Fact>
+    Public Sub El_periodo_final_que_el_informe_pone_en_la_casilla_vacia_es_el_del_informe()
+        Iniciar()
+        ' A report whose filter turns the period on with a preset value.
+        Dim rpt As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "reportes", "StockProductoNET", "Stock x Periodo.rpt")
+        IO.File.WriteAllText(rpt, "Comentario=EtiPeriodo=202603" & vbLf)
+        Dim f As Object = Activator.CreateInstance(Programa.GetType("DocumentoDetalle.FrmMain"))
+        Dim control = Function(nombre As String) CType(f.GetType().GetProperty(nombre, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), Control)
+        Try
+            ' The user has emptied the end-period box (its LostFocus empties Periodof), then picks the report.
+            control("txtPeriodoF").Text = ""
+            f.DBTable.Periodof = ""
+            Dim formato As ComboBox = control("DD_Format")
+            formato.Items.Add("Stock x Periodo")
+            formato.SelectedIndex = 0
+            Assert.Equal("202603", control("txtPeriodoF").Text)
+            Assert.Equal("202603", f.DBTable.Periodof)
+        Finally
+            f.Dispose()
+            IO.File.Delete(rpt)
+        End Try
+    End Sub
+
 End Class
