@@ -60,8 +60,8 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Declare Function HTMLHelp_BaseCall Lib "hhctrl.ocx" Alias "HtmlHelpA" (ByVal hWnd As Integer, ByVal lpHelpFile As String, _
-ByVal wCommand As Integer, ByVal dwData As Long) As Long
+    Private Declare Function HTMLHelp_BaseCall Lib "hhctrl.ocx" Alias "HtmlHelpA" (ByVal hWnd As IntPtr, ByVal lpHelpFile As String, _
+ByVal wCommand As Integer, ByVal dwData As IntPtr) As IntPtr
 
     Private Sub frmMain_Paint(sender As Object, e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
         CambioSkin()
@@ -718,17 +718,15 @@ ByVal wCommand As Integer, ByVal dwData As Long) As Long
     End Sub
 
     Private Sub btnArchivoRutaConfiguracion_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnArchivoRutaConfiguracion.Click
-        ' The dialog result is not checked. After Cancel, SelectedPath still holds the last
-        ' choice, and this dialog is shared with the backup folder button.
-        FolderBrowserDialog1.ShowDialog()
-        If FolderBrowserDialog1.SelectedPath.Trim <> "" Then
+        ' The path is taken only when the dialog is confirmed. After Cancel, SelectedPath still
+        ' holds the last choice, and this dialog is shared with the backup folder button.
+        If FolderBrowserDialog1.ShowDialog() = DialogResult.OK AndAlso FolderBrowserDialog1.SelectedPath.Trim <> "" Then
             txtRutaArchivosConfiguracion.Text = FolderBrowserDialog1.SelectedPath
         End If
     End Sub
 
     Private Sub btnArchivoRutaConfiguracionRespaldo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnArchivoRutaConfiguracionRespaldo.Click
-        FolderBrowserDialog1.ShowDialog()
-        If FolderBrowserDialog1.SelectedPath.Trim <> "" Then
+        If FolderBrowserDialog1.ShowDialog() = DialogResult.OK AndAlso FolderBrowserDialog1.SelectedPath.Trim <> "" Then
             txtRutaRespaldoArchivosConfiguracion.Text = FolderBrowserDialog1.SelectedPath
         End If
     End Sub
@@ -738,7 +736,7 @@ ByVal wCommand As Integer, ByVal dwData As Long) As Long
     End Sub
 
     Private Sub AyudaToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AyudaToolStripMenuItem.Click
-        Dim bRet As Long
+        Dim bRet As IntPtr
         Dim sPath As String
         ' Same cut as in Iniciar: the executable name must be 18 characters long for the result to
         ' end at its folder.
@@ -749,6 +747,6 @@ ByVal wCommand As Integer, ByVal dwData As Long) As Long
 
         ' A zero window handle gives the help window no owner form; the return value is not
         ' checked.
-        bRet = HTMLHelp_BaseCall(0, sPath & "comercial.chm", 15, 169)
+        bRet = HTMLHelp_BaseCall(IntPtr.Zero, sPath & "comercial.chm", 15, New IntPtr(169))
     End Sub
 End Class
