@@ -293,11 +293,11 @@ Public Class CResultProvider
 
             If paginar > 0 Then
                 If InStr(UCase(sSQL), "SELECT TOP") = 0 And iOrderBy <> 0 Then
-                    sSQL = Replace(UCase(sSQL), "SELECT ", "SELECT TOP " & Trim(paginar) & " ", 1, 1)
+                    sSQL = Replace(sSQL, "SELECT ", "SELECT TOP " & Trim(paginar) & " ", 1, 1, CompareMethod.Text)
 
-                    Dim ssqlinicio As String = Left(sSQL, sSQL.LastIndexOf("WHERE"))
+                    Dim ssqlinicio As String = Left(sSQL, sSQL.LastIndexOf("WHERE", StringComparison.OrdinalIgnoreCase))
 
-                    sSQL = ssqlinicio & Replace(UCase(sSQL), "WHERE ", "WHERE " & clavePagina & " > " & claveAnterior & " AND ", sSQL.LastIndexOf("WHERE"), 1)
+                    sSQL = ssqlinicio & Replace(sSQL, "WHERE ", "WHERE " & clavePagina & " > " & claveAnterior & " AND ", sSQL.LastIndexOf("WHERE", StringComparison.OrdinalIgnoreCase), 1, CompareMethod.Text)
                 End If
             End If
 
