@@ -165,6 +165,7 @@ Public Class CtrlF8
             End If
             rtn = .oRowSel
         End With
+        f.Dispose()
         Return rtn
     End Function
 End Class
