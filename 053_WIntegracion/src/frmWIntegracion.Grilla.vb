@@ -320,9 +320,8 @@ Partial Public Class frmWIntegracion
         dtpFDoctoHasta.Enabled = True
 
         dtpFDoctoHasta.Value = Now
-        ' The date is built as text in "01-month-year" form and converted implicitly, so it
-        ' depends on the current culture reading the day first.
-        dtpFDoctoDesde.Value = "01-" & Now.Month & "-" & Now.Year
+        ' The start date is the first day of the current month.
+        dtpFDoctoDesde.Value = New Date(Now.Year, Now.Month, 1)
 
     End Sub
 
@@ -499,8 +498,8 @@ Partial Public Class frmWIntegracion
         End If
 
         ' This parameter carries an SQL clause fragment, not a plain value. With no accounts
-        ' listed it is sent as "and C.ctacte in ()".
-        oAyuda.AddParametro("@CTACTE", "and C.ctacte in (" & Filtro & ")")
+        ' listed it is sent empty, so no account filter applies.
+        oAyuda.AddParametro("@CTACTE", If(Filtro = "", "", "and C.ctacte in (" & Filtro & ")"))
 
         oAyuda.sConexionGL = ConexionGL
         oAyuda.iIcono = Icon
@@ -538,7 +537,7 @@ Partial Public Class frmWIntegracion
 
         ' Same account filter as btnNumeroDesde_Click. Both must build it the same way so the from
         ' and to lookups offer the same documents.
-        oAyuda.AddParametro("@CTACTE", "and C.ctacte in (" & Filtro & ")")
+        oAyuda.AddParametro("@CTACTE", If(Filtro = "", "", "and C.ctacte in (" & Filtro & ")"))
 
         oAyuda.sConexionGL = ConexionGL
         oAyuda.iIcono = Icon
