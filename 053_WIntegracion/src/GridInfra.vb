@@ -64,6 +64,8 @@ Public Class GridInfra
     Public Sub GridClear()
         Arre = Nothing
         tblTypes = Nothing
+        ReDim keys(0)
+        ReDim skeys(0)
     End Sub
     Public Sub GridAddRow()
         tblTypes.Rows.Add(Arre)
@@ -143,7 +145,10 @@ Public Class GridInfra
             Next
             row = tblTypes.Rows.Find(strkey)
         Else
-            row = tblTypes.Rows(UltraGrid1.ActiveCell.Row.Index)
+            If IsNothing(UltraGrid1.ActiveRow) Then
+                Return Nothing
+            End If
+            row = DirectCast(UltraGrid1.ActiveRow.ListObject, DataRowView).Row
         End If
         Return row
     End Function
