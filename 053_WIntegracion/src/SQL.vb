@@ -51,7 +51,7 @@ Public Class SQL
     End Sub
 
     Public Sub New(ByVal tCon As String)
-        oError = New Exception
+        oError = Nothing
         oConexion = New SqlConnection
         oCommand = New SqlCommand
         Open(tCon)
