@@ -318,7 +318,7 @@ Public Class frmAssistance
             ' Disabled parameters are not read back from their boxes and keep the value the
             ' provider gave them.
             If oParam.Visible Then
-                oCtr = _colTexts(i)
+                oCtr = _colTexts(t)
                 oParam.value = oCtr.Text.Trim
                 i = i + 1
             End If
@@ -647,7 +647,7 @@ Public Class frmAssistance
 
     Private Sub GRLista_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles GRLista.KeyDown
         Select Case e.KeyCode
-            Case Keys.Space : SpaceSelection()
+            Case Keys.Space : If Me._Tipo = "SE" Then SpaceSelection()
             Case Keys.Delete
                 e.SuppressKeyPress = True
             Case Keys.Enter
