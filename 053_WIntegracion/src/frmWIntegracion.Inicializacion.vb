@@ -84,7 +84,7 @@ Partial Public Class frmWIntegracion
             If docfuentefin = 0 Then
                 DocumentoMG.PermisoDSLDesc = IIf(IsNumeric(Mid(cad, 1, Len(cad))), Mid(cad, 1, Len(cad)), 0)
             Else
-                DocumentoMG.PermisoDSLDesc = IIf(IsNumeric(Mid(cad, 1, docfuentefin)), Mid(cad, 1, docfuentefin), 0)
+                DocumentoMG.PermisoDSLDesc = IIf(IsNumeric(Mid(cad, 1, docfuentefin - 1)), Mid(cad, 1, docfuentefin - 1), 0)
             End If
         End If
         ParamgeneralMG = New elvavelBLPOSCore.ElvavelParamGenerales
