@@ -91,16 +91,15 @@ Public Class WIntegracionCore
             Direccion = InStr(ParamSeguridadERP.ApPermisosParam, "DSL")
 
             If Direccion <> 0 Then
-                ' Takes the text that follows "DSL". For "DSL15" this is "15". When a comma
-                ' follows, the part kept includes the comma itself. It is used only if IsNumeric
-                ' accepts it; otherwise 0 is stored.
+                ' Takes the text that follows "DSL", up to the next comma. For "DSL15" this is
+                ' "15". It is used only if IsNumeric accepts it; otherwise 0 is stored.
                 PermDSlDesc = Mid(ParamSeguridadERP.ApPermisosParam, Direccion + 3)
                 PosComa = InStr(PermDSlDesc, ",")
 
                 If PosComa = 0 Then
                     DocumentoMG.PermisoDSLDesc = IIf(IsNumeric(Mid(PermDSlDesc, 1, Len(PermDSlDesc))) = True, Mid(PermDSlDesc, 1, Len(PermDSlDesc)), 0)
                 Else
-                    DocumentoMG.PermisoDSLDesc = IIf(IsNumeric(Mid(PermDSlDesc, 1, PosComa)) = True, Mid(PermDSlDesc, 1, PosComa), 0)
+                    DocumentoMG.PermisoDSLDesc = IIf(IsNumeric(Mid(PermDSlDesc, 1, PosComa - 1)) = True, Mid(PermDSlDesc, 1, PosComa - 1), 0)
                 End If
             End If
 
@@ -997,7 +996,7 @@ Public Class WIntegracionCore
                 If PosComa = 0 Then
                     DocumentoMG.PermisoDSLDesc = IIf(IsNumeric(Mid(PermDSlDesc, 1, Len(PermDSlDesc))) = True, Mid(PermDSlDesc, 1, Len(PermDSlDesc)), 0)
                 Else
-                    DocumentoMG.PermisoDSLDesc = IIf(IsNumeric(Mid(PermDSlDesc, 1, PosComa)) = True, Mid(PermDSlDesc, 1, PosComa), 0)
+                    DocumentoMG.PermisoDSLDesc = IIf(IsNumeric(Mid(PermDSlDesc, 1, PosComa - 1)) = True, Mid(PermDSlDesc, 1, PosComa - 1), 0)
                 End If
             End If
 
