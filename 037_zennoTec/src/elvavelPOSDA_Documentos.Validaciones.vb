@@ -387,7 +387,7 @@ Partial Public Class elvavelPOSDA_Documentos
                     If iposComa = 0 Then
                         PorcentajeDSL = IIf(IsNumeric(Mid(istrPorcentajeDSL, 1, Len(istrPorcentajeDSL))), Mid(istrPorcentajeDSL, 1, Len(istrPorcentajeDSL)), 0)
                     Else
-                        PorcentajeDSL = IIf(IsNumeric(Mid(istrPorcentajeDSL, 1, iposComa)), Mid(istrPorcentajeDSL, 1, iposComa), 0)
+                        PorcentajeDSL = IIf(IsNumeric(Mid(istrPorcentajeDSL, 1, iposComa - 1)), Mid(istrPorcentajeDSL, 1, iposComa - 1), 0)
                     End If
                 End If
                 'verifica que el codigo encriptado sea el mismo que se ingreso
