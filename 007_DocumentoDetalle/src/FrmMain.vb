@@ -8,7 +8,7 @@ Partial Public Class FrmMain
     ''' A Declare with no Ansi or Unicode modifier marshals strings as ANSI, which matches the
     ''' HtmlHelpA entry point in hhctrl.ocx.
     ''' </summary>
-    Private Declare Function HTMLHelp_BaseCall Lib "hhctrl.ocx" Alias "HtmlHelpA" (ByVal hWnd As Integer, ByVal lpHelpFile As String, ByVal wCommand As Integer, ByVal dwData As Long) As Long
+    Private Declare Function HTMLHelp_BaseCall Lib "hhctrl.ocx" Alias "HtmlHelpA" (ByVal hWnd As Integer, ByVal lpHelpFile As String, ByVal wCommand As Integer, ByVal dwData As Integer) As Integer
     ''' <summary>
     ''' This is shared by all FrmMain instances. Each constructor replaces it with a new core
     ''' initialised for that instance, and CambioSkin uses whichever one was created last.
