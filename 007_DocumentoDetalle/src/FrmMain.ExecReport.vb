@@ -295,9 +295,9 @@ Partial Public Class FrmMain
             ' the viewer is closed.
             f.View.ReportSource = DBTable.Report
             f.ShowDialog()
-            Cursor.Current = Cursors.UpArrow
+            Cursor.Current = Cursors.Default
         Else
-            Cursor.Current = Cursors.UpArrow
+            Cursor.Current = Cursors.Default
             ' A code of -1 ends without a message; any other non-zero code is shown with its
             ' number.
             If ErrorCode <> -1 Then MsgBox("Error al ejecutar ProcessReport (" & ErrorCode & ")", MsgBoxStyle.Critical)
@@ -427,12 +427,12 @@ Partial Public Class FrmMain
                 DBTable.Report.PrintOptions.PrinterName = Buffer.PrinterName
                 ' Prints one copy, collated; start and end page 0 print every page.
                 DBTable.Report.PrintToPrinter(1, True, 0, 0)
-                Cursor.Current = Cursors.UpArrow
+                Cursor.Current = Cursors.Default
             Else
-                Cursor.Current = Cursors.UpArrow
+                Cursor.Current = Cursors.Default
             End If
         Else
-            Cursor.Current = Cursors.UpArrow
+            Cursor.Current = Cursors.Default
             If ErrorCode <> -1 Then MsgBox("Error al ejecutar ProcessReport (" & ErrorCode & ")", MsgBoxStyle.Critical)
         End If
     End Sub
