@@ -42,7 +42,7 @@ Partial Public Class frmWIntegracion
     ''' Alias "HtmlHelpA" binds the ANSI export of hhctrl.ocx, so lpHelpFile is marshalled as an
     ''' ANSI string in the system code page.
     ''' </summary>
-    Private Declare Function HTMLHelp_BaseCall Lib "hhctrl.ocx" Alias "HtmlHelpA" (ByVal hWnd As Integer, ByVal lpHelpFile As String, ByVal wCommand As Integer, ByVal dwData As Long) As Long
+    Private Declare Function HTMLHelp_BaseCall Lib "hhctrl.ocx" Alias "HtmlHelpA" (ByVal hWnd As Integer, ByVal lpHelpFile As String, ByVal wCommand As Integer, ByVal dwData As Integer) As Integer
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
