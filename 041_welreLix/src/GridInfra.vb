@@ -121,11 +121,13 @@ Public Class GridInfra
     End Sub
 
     ''' <summary>
-    ''' Key settings in keys and skeys are kept. The next column declared creates a new table.
+    ''' Key settings in keys and skeys are cleared too. The next column declared creates a new table.
     ''' </summary>
     Public Sub GridClear()
         Arre = Nothing
         tblTypes = Nothing
+        ReDim keys(0)
+        ReDim skeys(0)
     End Sub
 
     ''' <summary>
