@@ -365,7 +365,7 @@ Implements brimeMex.brimeMex.IVigencia           '21/08/2019
                 ' fills them from the same DataSet. This leaves the collection with one entry per
                 ' row.
                 For UIndex = 1 To NumProductos
-                    AgregarNuevoXXX(UIndex, Documento, Me.ParamG, Me.calc)
+                    AgregarNuevaLinea(UIndex, Documento, Me.ParamG, Me.calc)
                 Next
                 '14/09/2022
                 .Documento = Documento

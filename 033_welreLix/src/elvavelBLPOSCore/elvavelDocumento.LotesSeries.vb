@@ -162,7 +162,7 @@ Partial Public Class elvavelDocumento
     ''' Unlike the other adders, this reads Details(Row), so Row must already be the new line's
     ''' position. No product is set.
     ''' </summary>
-    Public Sub AgregarNuevoXXX(ByVal Row As Long, ByVal DocumentoMG As elvavelDocumento, ByVal paramgeneralMg As ElvavelParamGenerales, ByVal DbcalcMg As DBCAlc)
+    Public Sub AgregarNuevaLinea(ByVal Row As Long, ByVal DocumentoMG As elvavelDocumento, ByVal paramgeneralMg As ElvavelParamGenerales, ByVal DbcalcMg As DBCAlc)
         With Me
             Dim Producto1 As New elvavelDocumentoD
             .DetailsAdd()

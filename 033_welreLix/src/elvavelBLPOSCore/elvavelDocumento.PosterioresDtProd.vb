@@ -128,7 +128,7 @@ Partial Public Class elvavelDocumento
                 ' The loop bound is read once on entry, so reusing i is allowed. One empty line is
                 ' added per loaded row before the collection fills them by position.
                 For i = 1 To i
-                    Me.AgregarNuevoXXX(i, Documento, ParamG, Me.calc)
+                    Me.AgregarNuevaLinea(i, Documento, ParamG, Me.calc)
                 Next
                 ocp.ParamGeneral = ParamG
                 ocp.Documento = Documento
@@ -300,7 +300,7 @@ Partial Public Class elvavelDocumento
                 i = rsProductos.Tables(0).Rows.Count
 
                 For i = 1 To i
-                    Me.AgregarNuevoXXX(i, Documento, ParamG, Me.calc)
+                    Me.AgregarNuevaLinea(i, Documento, ParamG, Me.calc)
                 Next
                 ocp.Documento = Documento
                 ocp.CurtipoDocto = Me.CurTipoDocto

@@ -12,8 +12,8 @@ Partial Public Class elvavelDocumento : Implements Idocumento, IVigencia
         Dim i As Integer
         Dim monto As Double
         Dim vad As Double
-        Dim XXX As Double
-        Dim YYY As Boolean
+        Dim RestoPago As Double
+        Dim swDiferido As Boolean
         Dim NumPagos As Integer
         Dim x As Integer
         ' Linea is 1-based. Values below 1 recalculate from the first instalment.
@@ -54,8 +54,8 @@ Partial Public Class elvavelDocumento : Implements Idocumento, IVigencia
                 If Pagos(Linea).MonedaPago <> Moneda Then
                     ' The remainder is converted on its own so that MontoPago follows the
                     ' corrected MontoIngreso.
-                    XXX = FuncGeneral.RoundB((vad * Paridad) / IIf(Pagos(Linea).Paridadpago = 0, 1, Pagos(Linea).Paridadpago), 0)
-                    Pagos(Linea).MontoPago = FuncGeneral.RoundB(Pagos(Linea).MontoPago + XXX, 0)
+                    RestoPago = FuncGeneral.RoundB((vad * Paridad) / IIf(Pagos(Linea).Paridadpago = 0, 1, Pagos(Linea).Paridadpago), 0)
+                    Pagos(Linea).MontoPago = FuncGeneral.RoundB(Pagos(Linea).MontoPago + RestoPago, 0)
                 Else
                     Pagos(Linea).MontoPago = Pagos(Linea).MontoIngreso
                 End If
@@ -72,7 +72,7 @@ Partial Public Class elvavelDocumento : Implements Idocumento, IVigencia
             If DiaCuota <> 0 Then
                 lFechaVctoTmp = BuscarFecha(lFechaVctoTmp, DiaCuota)
             End If
-            YYY = False
+            swDiferido = False
             For x = Linea To Pagos.Count
                 NumPagos = Pagos(x).TabPago_Idx
                 ' The condition is read again for each instalment from its own payment code, so
@@ -85,13 +85,13 @@ Partial Public Class elvavelDocumento : Implements Idocumento, IVigencia
                 If CondPagoSel.DiasCuota <> 0 Then
                     ' A deferral is applied only once, to the first instalment that has one. The
                     ' value 31 means one calendar month, not 31 days.
-                    If CondPagoSel.Diferido <> 0 And Not YYY Then 'hay porcentaje de diferido
+                    If CondPagoSel.Diferido <> 0 And Not swDiferido Then 'hay porcentaje de diferido
                         If CondPagoSel.Diferido <> 31 Then
                             lFechaVctoTmp = DateAdd("d", CondPagoSel.Diferido, lFechaVctoTmp)
                         Else
                             lFechaVctoTmp = DateAdd("m", 1, lFechaVctoTmp)
                         End If
-                        YYY = True  ' si tiene diferido  solo ese tendra diferido
+                        swDiferido = True  ' si tiene diferido  solo ese tendra diferido
                     Else
                         ' The first recalculated instalment keeps the start date. Each later one
                         ' moves on by DiasCuota days, or by one month when DiasCuota is 31.
@@ -104,13 +104,13 @@ Partial Public Class elvavelDocumento : Implements Idocumento, IVigencia
                         End If
                     End If
                 Else
-                    If CondPagoSel.Diferido <> 0 And Not YYY And CondPagoSel.NroCuotas = 0 Then 'hay porcentaje de diferido
+                    If CondPagoSel.Diferido <> 0 And Not swDiferido And CondPagoSel.NroCuotas = 0 Then 'hay porcentaje de diferido
                         If CondPagoSel.Diferido <> 31 Then
                             lFechaVctoTmp = DateAdd("d", CondPagoSel.Diferido, lFechaVctoTmp)
                         Else
                             lFechaVctoTmp = DateAdd("m", 1, lFechaVctoTmp)
                         End If
-                        YYY = True  ' si tiene diferido  solo ese tendra diferido
+                        swDiferido = True  ' si tiene diferido  solo ese tendra diferido
                     Else
                         ' With DiaCuota from 1 to 28, each instalment moves on one month. With 0,
                         ' it keeps the same date.

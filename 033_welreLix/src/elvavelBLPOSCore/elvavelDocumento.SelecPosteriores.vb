@@ -83,7 +83,7 @@ Partial Public Class elvavelDocumento
                     ' One entry is added per returned row before
                     ' CargarColeccionProductosSelecPendientes reads the same DataSet.
                     For i = 1 To cantLin
-                        Me.AgregarNuevoXXX(i, Documento, ParamG, calc)
+                        Me.AgregarNuevaLinea(i, Documento, ParamG, calc)
                     Next
                     dbdoc.ParamGeneral = Me.ParamG
                     dbdoc.Documento = Documento
@@ -210,7 +210,7 @@ Partial Public Class elvavelDocumento
                 ds = dbdoc.ReturnDS
                 cantLin = ds.Tables(0).Rows.Count
                 For i = 1 To cantLin
-                    Me.AgregarNuevoXXX(i, Documento, ParamG, calc)
+                    Me.AgregarNuevaLinea(i, Documento, ParamG, calc)
                 Next
                 dbdoc.Documento = Documento
                 dbdoc.Curtipodocto = CurTipoDocto
@@ -299,20 +299,20 @@ Partial Public Class elvavelDocumento
     End Function
 
     Public Sub LeerImpuestosLP()
-        Dim dbdocxxx As New zennoTec.elvavelPOSDA_Documentos
+        Dim dbdoc As New zennoTec.elvavelPOSDA_Documentos
         Dim ds As DataSet
 
         ' Any exception is swallowed, so a failed load leaves Tab_ImptosLP and Impuestos
         ' unchanged.
         Try
 
-            dbdocxxx.Documento = Me 'Asigna AutoDocumento
-            dbdocxxx.loadImpuestosLP()
+            dbdoc.Documento = Me 'Asigna AutoDocumento
+            dbdoc.loadImpuestosLP()
 
-            ds = dbdocxxx.ReturnDS
+            ds = dbdoc.ReturnDS
             If Not ds Is Nothing Then
                 If ds.Tables(0).Rows.Count > 0 Then
-                    dbdocxxx.CargarColeccionImpuestosLP(ds, ParamG.Tab_ImptosLP, ParamG.Impuestos)
+                    dbdoc.CargarColeccionImpuestosLP(ds, ParamG.Tab_ImptosLP, ParamG.Impuestos)
                 End If
             End If
 

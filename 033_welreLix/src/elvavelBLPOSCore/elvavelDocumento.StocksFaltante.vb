@@ -129,13 +129,13 @@ SaleSinFoco:
 
     Private Function Buscarproducto(ByVal prod As String) As Boolean
         Dim pdoc1 As elvavelDocumentoD
-        Dim Lznuevo As Integer
+        Dim PosComa As Integer
 
         ' Keys can carry extra data after a comma, so only the part before it is compared. Option
         ' Compare Text makes the match case-insensitive.
-        Lznuevo = InStr(prod, ",", CompareMethod.Text)
-        If Lznuevo <> 0 Then
-            prod = Mid(prod, 1, Lznuevo - 1)
+        PosComa = InStr(prod, ",", CompareMethod.Text)
+        If PosComa <> 0 Then
+            prod = Mid(prod, 1, PosComa - 1)
         End If
         For Each pdoc1 In Me.Productos
             If prod = pdoc1.producto Then

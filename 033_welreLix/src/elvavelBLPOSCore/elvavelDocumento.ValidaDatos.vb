@@ -258,7 +258,7 @@ Partial Public Class elvavelDocumento
         Dim Det As elvavelCondpagoventas
         Dim CodPagoAnt As String
         Dim a As elvavelDocumentoP
-        Dim paac As Int32
+        Dim LineaPago As Int32
 
         ' With no Pagos, PagosT or PagosE lines, this returns at once and sets ValidaCredPago.
         If Pagos.Count = 0 And PagosT.Count = 0 And PagosE.Count = 0 Then
@@ -298,11 +298,11 @@ Partial Public Class elvavelDocumento
             End If
         End If
 
-        ' paac numbers Linea across Pagos, PagosT and PagosE in turn, while LineaTipo restarts at
+        ' LineaPago numbers Linea across Pagos, PagosT and PagosE in turn, while LineaTipo restarts at
         ' 1 in each list. Two cash lines and one card line give Linea 1, 2, 3. On failure,
         ' SysErrorTable 21, SysErrorRow and SysErrorCol 8 point to the cell with the problem.
-        paac = 1
-        Dim toto As Double
+        LineaPago = 1
+        Dim TotalPagos As Double
         Dim nn As Long = 0
         SysErrorTable = 21
         SysErrorRow = 0
@@ -313,7 +313,7 @@ Partial Public Class elvavelDocumento
         For Each a In Pagos()
             SysErrorRow += 1
             a.LineaTipo = SysErrorRow
-            a.Linea = paac
+            a.Linea = LineaPago
             a.Monto = Math.Round(a.MontoIngreso * Paridad, ParamG.DecimalesMonedaBase) 'Monto Moneda Base
             a.ValidaPagosSave(a, Me)
             If a.CkeckCredito Then ValidaCredPago = True
@@ -334,18 +334,18 @@ Partial Public Class elvavelDocumento
                     Return False
                 End If
             End If
-            toto = toto + a.MontoIngreso
-            paac += 1
+            TotalPagos = TotalPagos + a.MontoIngreso
+            LineaPago += 1
         Next
 
         SysErrorRow = 0
         For Each a In PagosT()
             SysErrorRow += 1
             a.LineaTipo = SysErrorRow
-            a.Linea = paac
+            a.Linea = LineaPago
             a.Monto = Math.Round(a.MontoIngreso * Paridad, ParamG.DecimalesMonedaBase) 'Monto Moneda Base
             a.ValidaPagosSave(a, Me)
-            toto = toto + a.MontoIngreso
+            TotalPagos = TotalPagos + a.MontoIngreso
             If EsSap Then
                 If a.ValorGenerico = "" Then
                     MsgBox("Debe ingresar Tipo de tarjeta de crédito", MsgBoxStyle.Exclamation, Me.NombreAPP)
@@ -360,19 +360,19 @@ Partial Public Class elvavelDocumento
             End If
 
             If a.CkeckCredito Then ValidaCredPago = True
-            paac += 1
+            LineaPago += 1
         Next
 
         SysErrorRow = 0
         For Each a In PagosE()
             SysErrorRow += 1
             a.LineaTipo = SysErrorRow
-            a.Linea = paac
+            a.Linea = LineaPago
             a.Monto = Math.Round(a.MontoIngreso * Paridad, ParamG.DecimalesMonedaBase) 'Monto Moneda Base
             If a.CkeckCredito Then ValidaCredPago = True
             a.ValidaPagosSave(a, Me)
-            toto = toto + a.MontoIngreso
-            paac += 1
+            TotalPagos = TotalPagos + a.MontoIngreso
+            LineaPago += 1
         Next
         If Pagos.Count = 0 And PagosE.Count = 0 And PagosT.Count = 0 Then
             ValidaCredPago = True

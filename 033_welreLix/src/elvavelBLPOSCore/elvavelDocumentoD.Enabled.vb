@@ -292,11 +292,11 @@ Namespace elvavelBLPOSCore
         End Function
         '===================================================================================
         Public Function ValidarUbicacion(ByVal Bodega As String, ByVal Ubicacion As String) As Boolean
-            Dim xxDataDocs As New zennoTec.elvavelPOSDA_Documentos
-            xxDataDocs.Documento = Documento
+            Dim daDocs As New zennoTec.elvavelPOSDA_Documentos
+            daDocs.Documento = Documento
             ' The data-access call takes the location first and the warehouse second, the reverse
             ' of this method's parameters.
-            If xxDataDocs.ValidaUbicacion(Ubicacion, Bodega) Then
+            If daDocs.ValidaUbicacion(Ubicacion, Bodega) Then
                 ValidarUbicacion = True
             Else
                 ' Shows a blocking message box from this layer, so it must run on the UI thread.
@@ -310,9 +310,9 @@ Namespace elvavelBLPOSCore
                                             sFechaVigenciaLp As DateTime) As Double
 
             Dim RetVal As Double = 0
-            Dim xxDataDocs As New zennoTec.elvavelPOSDA_Documentos
-            xxDataDocs.Documento = Documento
-            RetVal = xxDataDocs.LisPrecioObtieneTramo(producto, idListaPrecio, RecetaTramo, CantReal, PrecioLP, sFechaVigenciaLp)
+            Dim daDocs As New zennoTec.elvavelPOSDA_Documentos
+            daDocs.Documento = Documento
+            RetVal = daDocs.LisPrecioObtieneTramo(producto, idListaPrecio, RecetaTramo, CantReal, PrecioLP, sFechaVigenciaLp)
 
             Return RetVal
 
