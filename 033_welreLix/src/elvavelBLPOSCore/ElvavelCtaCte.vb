@@ -626,23 +626,23 @@ Public Class ElvavelCtaCte
                 CreditoAFavor = 0
                 For Each pago In documento.Pagos
                     If pago.CkeckCredito = True Then
-                        CreditoAFavor += CDbl(Math.Round(pago.MontoIngreso * documento.Paridad, 0)) * (documento.FactorMonto + documento.FactorMontoProyectado)
+                        CreditoAFavor += Math.Round(pago.MontoIngreso * documento.Paridad, 0) * (documento.FactorMonto + documento.FactorMontoProyectado)
                     End If
                 Next pago
                 For Each pago In documento.PagosE
                     If pago.CkeckCredito = True Then
-                        CreditoAFavor += CDbl(Math.Round(pago.MontoIngreso * documento.Paridad, 0)) * (documento.FactorMonto + documento.FactorMontoProyectado)
+                        CreditoAFavor += Math.Round(pago.MontoIngreso * documento.Paridad, 0) * (documento.FactorMonto + documento.FactorMontoProyectado)
                     End If
                 Next pago
                 For Each pago In documento.PagosT
                     If pago.CkeckCredito = True Then
-                        CreditoAFavor += CDbl(Math.Round(pago.MontoIngreso * documento.Paridad, 0)) * (documento.FactorMonto + documento.FactorMontoProyectado)
+                        CreditoAFavor += Math.Round(pago.MontoIngreso * documento.Paridad, 0) * (documento.FactorMonto + documento.FactorMontoProyectado)
                     End If
                 Next pago
             Else
                 ' For payment type "N", the whole document total counts, with the same conversion
                 ' and factor applied.
-                CreditoAFavor = CDbl(Math.Round(documento.calc.total * documento.Paridad, 0)) * (documento.FactorMonto + documento.FactorMontoProyectado)
+                CreditoAFavor = Math.Round(documento.calc.total * documento.Paridad, 0) * (documento.FactorMonto + documento.FactorMontoProyectado)
             End If
             ' Esta instruccion ajusta el monto por el tema de créditos parciales.
             If documento.FactorMontoProyectado <> 0 Then
@@ -846,21 +846,21 @@ Public Class ElvavelCtaCte
                                 ' Check_Credito rounds the same amounts to 0 decimals. When the
                                 ' base currency has decimals, the two figures can differ by the
                                 ' rounding.
-                                CreditoAFavor = CreditoAFavor + CDbl(Math.Round(PagoActual.MontoIngreso * Documento.Paridad, (ParamG.DecimalesMonedaBase))) * (Documento.FactorMonto + Documento.FactorMontoProyectado)
+                                CreditoAFavor = CreditoAFavor + Math.Round(PagoActual.MontoIngreso * Documento.Paridad, (ParamG.DecimalesMonedaBase)) * (Documento.FactorMonto + Documento.FactorMontoProyectado)
                             End If
                         Next PagoActual
                         For Each PagoActual In Documento.PagosE
                             If PagoActual.CkeckCredito = True Then
-                                CreditoAFavor = CreditoAFavor + CDbl(Math.Round(PagoActual.MontoIngreso * Documento.Paridad, (ParamG.DecimalesMonedaBase))) * (Documento.FactorMonto + Documento.FactorMontoProyectado)
+                                CreditoAFavor = CreditoAFavor + Math.Round(PagoActual.MontoIngreso * Documento.Paridad, (ParamG.DecimalesMonedaBase)) * (Documento.FactorMonto + Documento.FactorMontoProyectado)
                             End If
                         Next PagoActual
                         For Each PagoActual In Documento.PagosT
                             If PagoActual.CkeckCredito = True Then
-                                CreditoAFavor = CreditoAFavor + CDbl(Math.Round(PagoActual.MontoIngreso * Documento.Paridad, (ParamG.DecimalesMonedaBase))) * (Documento.FactorMonto + Documento.FactorMontoProyectado)
+                                CreditoAFavor = CreditoAFavor + Math.Round(PagoActual.MontoIngreso * Documento.Paridad, (ParamG.DecimalesMonedaBase)) * (Documento.FactorMonto + Documento.FactorMontoProyectado)
                             End If
                         Next PagoActual
                     Else
-                        CreditoAFavor = CDbl(Math.Round(Documento.calc.total * Documento.Paridad, (ParamG.DecimalesMonedaBase))) * (Documento.FactorMonto + Documento.FactorMontoProyectado)
+                        CreditoAFavor = Math.Round(Documento.calc.total * Documento.Paridad, (ParamG.DecimalesMonedaBase)) * (Documento.FactorMonto + Documento.FactorMontoProyectado)
 
                     End If
                     ' CreditoAFavor is passed unreduced because MuestraGrillaSaldoContab applies
@@ -1064,21 +1064,21 @@ Public Class ElvavelCtaCte
                     If Documento.CurTipoDocto.Tipopago <> "N" Then
                         For Each PagoActual In Documento.Pagos
                             If PagoActual.CkeckCredito = True Then
-                                CreditoAFavor = CreditoAFavor + CDbl(Math.Round(PagoActual.MontoIngreso * Documento.Paridad, (ParamG.DecimalesMonedaBase))) * (Documento.FactorMonto + Documento.FactorMontoProyectado)
+                                CreditoAFavor = CreditoAFavor + Math.Round(PagoActual.MontoIngreso * Documento.Paridad, (ParamG.DecimalesMonedaBase)) * (Documento.FactorMonto + Documento.FactorMontoProyectado)
                             End If
                         Next PagoActual
                         For Each PagoActual In Documento.PagosE
                             If PagoActual.CkeckCredito = True Then
-                                CreditoAFavor = CreditoAFavor + CDbl(Math.Round(PagoActual.MontoIngreso * Documento.Paridad, (ParamG.DecimalesMonedaBase))) * (Documento.FactorMonto + Documento.FactorMontoProyectado)
+                                CreditoAFavor = CreditoAFavor + Math.Round(PagoActual.MontoIngreso * Documento.Paridad, (ParamG.DecimalesMonedaBase)) * (Documento.FactorMonto + Documento.FactorMontoProyectado)
                             End If
                         Next PagoActual
                         For Each PagoActual In Documento.PagosT
                             If PagoActual.CkeckCredito = True Then
-                                CreditoAFavor = CreditoAFavor + CDbl(Math.Round(PagoActual.MontoIngreso * Documento.Paridad, (ParamG.DecimalesMonedaBase))) * (Documento.FactorMonto + Documento.FactorMontoProyectado)
+                                CreditoAFavor = CreditoAFavor + Math.Round(PagoActual.MontoIngreso * Documento.Paridad, (ParamG.DecimalesMonedaBase)) * (Documento.FactorMonto + Documento.FactorMontoProyectado)
                             End If
                         Next PagoActual
                     Else
-                        CreditoAFavor = CDbl(Math.Round(Documento.calc.total * Documento.Paridad, (ParamG.DecimalesMonedaBase))) * (Documento.FactorMonto + Documento.FactorMontoProyectado)
+                        CreditoAFavor = Math.Round(Documento.calc.total * Documento.Paridad, (ParamG.DecimalesMonedaBase)) * (Documento.FactorMonto + Documento.FactorMontoProyectado)
 
                     End If
 

@@ -845,7 +845,7 @@ ProcError:
             .OClass(1) = Str2Class(Left(OClass, 1))
             If Len(OClass) > 1 Then .OClass(2) = Str2Class(Mid(OClass, 2, 1))
             .desc = desc
-            .FHandle = CType(FHandle, Object)
+            .FHandle = FHandle
             If .FClass = 0 Or .OClass(1) = 0 Then
                 Err.Raise(XErcInternal, "XEval_LoadOperator", "Error en parámetros al cargar configuración de operador " & Id)
             End If
@@ -1296,14 +1296,14 @@ ProcError:
             Value = Int(Param(1).Value + 0.5)
         ElseIf i = xeFx_Type.xeFx_DATE2TEXT Then
             If UBound(Param) = 1 Then
-                j = -CType(DateToText(Param(1).Value, s, ""), Boolean)
+                j = -DateToText(Param(1).Value, s, "")
             Else
                 ' A mask starting with "hh" selects the time conversion. Otherwise the date
                 ' conversion is used, with the default date mask when none is given.
                 If LCase(Left(Param(2).Value, 2)) = "hh" Then
-                    j = -CType(TimeToText(Param(1).Value, s, Param(2).Value), Boolean)
+                    j = -TimeToText(Param(1).Value, s, Param(2).Value)
                 Else
-                    j = -CType(DateToText(Param(1).Value, s, Param(2).Value), Boolean)
+                    j = -DateToText(Param(1).Value, s, Param(2).Value)
                 End If
             End If
             If j Then
@@ -1313,12 +1313,12 @@ ProcError:
             End If
         ElseIf i = xeFx_Type.xeFx_TEXT2DATE Then
             If UBound(Param) = 1 Then
-                j = -CType(DateFromText(Value, Param(1).Value, ""), Boolean)
+                j = -DateFromText(Value, Param(1).Value, "")
             Else
                 If LCase(Left(Param(2).Value, 2)) = "hh" Then
-                    j = -CType(TimeFromText(Value, Param(1).Value, Param(2).Value), Boolean)
+                    j = -TimeFromText(Value, Param(1).Value, Param(2).Value)
                 Else
-                    j = -CType(DateFromText(Value, Param(1).Value, Param(2).Value), Boolean)
+                    j = -DateFromText(Value, Param(1).Value, Param(2).Value)
                 End If
             End If
             If Not j Then
@@ -1340,7 +1340,7 @@ ProcError:
             ' A vector with no vbLf at all is treated as one empty element, giving "" for string
             ' vectors and 0 for numeric ones.
             If InStr(Param(1).Value, vbLf) = 0 Then
-                Param(1).Value = CStr(vbLf)
+                Param(1).Value = vbLf
             End If
             If Param(1).Clase = (xeClass_Type.xeClass_String Or xeClass_Type.xeClass_BitVector) Then
                 Value = Mid(Param(1).Value, 1, InStr(Param(1).Value, vbLf) - 1)
@@ -1368,7 +1368,7 @@ ProcError:
             Clase = Param(1).Clase And ClassToScalar
         ElseIf i = xeFx_Type.xeFx_VMIN Then
             If InStr(Param(1).Value, vbLf) = 0 Then
-                Param(1).Value = CStr(vbLf)
+                Param(1).Value = vbLf
             End If
             If Param(1).Clase = (xeClass_Type.xeClass_String Or xeClass_Type.xeClass_BitVector) Then
                 Value = Mid(Param(1).Value, 1, InStr(Param(1).Value, vbLf) - 1)

@@ -23,10 +23,10 @@ Partial Public Class elvavelDocumento
 	Public Function Document_Unlock(Optional ByVal Prompt As Boolean = False) As Boolean
 
 		If Emitido Then
-			MsgBox(("Documento ya emitido, no se puede desbloquear").ToString(), vbExclamation, Nothing)
+			MsgBox("Documento ya emitido, no se puede desbloquear", vbExclamation, Nothing)
 			GoTo Salir
 		ElseIf Vigencia = "A" Then
-			MsgBox(("Documento anulado, no se puede desbloquear").ToString(), vbExclamation, Nothing)
+			MsgBox("Documento anulado, no se puede desbloquear", vbExclamation, Nothing)
 			GoTo Salir
 		End If
 		If Prompt Then
@@ -45,7 +45,7 @@ Salir:
 	Public Function Document_SetAprobacion(ByVal NewAprobacion As Object) As Boolean
 		
 		If NewAprobacion = "" Or InStr("SNP", NewAprobacion) = 0 Then
-			MsgBox(("Código de aprobación inválido").ToString(), MsgBoxStyle.Exclamation, Nothing)
+			MsgBox("Código de aprobación inválido", MsgBoxStyle.Exclamation, Nothing)
 			GoTo Salir
 		ElseIf (NewAprobacion <> Aprobacion) And SysAprobacion Then 
 			' Document types without approval always store "S".

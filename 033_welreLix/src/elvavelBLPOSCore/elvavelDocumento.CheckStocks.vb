@@ -223,7 +223,7 @@ Partial Public Class elvavelDocumento
                 ' Shortfall is the requested quantity minus the usable stock, rounded to 8
                 ' decimals to drop floating-point noise. For example, quantity 5 against stock 3
                 ' gives 2. Any value above 0 is a shortfall.
-                CantidadVal = Math.Round(item.cantidad() - CDbl(cantidad), 8)
+                CantidadVal = Math.Round(item.cantidad() - cantidad, 8)
                 If elimina Then
                     ' On delete only the usable stock matters. The result is positive only when
                     ' that stock is already negative, e.g. stock -2 gives 2.
@@ -286,7 +286,7 @@ Partial Public Class elvavelDocumento
                     cantidad = item.stockpfuturo
                     bEsProdFuturop = True
                 End If
-                CantidadVal = Math.Round(item.cantidad() - CDbl(cantidad), 8)
+                CantidadVal = Math.Round(item.cantidad() - cantidad, 8)
 
                 ' stoAntP is 0 here because it is reset per item, so any positive projected
                 ' shortfall is reported.

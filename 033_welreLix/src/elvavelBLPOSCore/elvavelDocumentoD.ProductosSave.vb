@@ -74,11 +74,11 @@ Partial Public Class elvavelDocumentoD
         ' A serial is required only when both the document type and the product ask for one. The
         ' same rule applies to the lot below.
         If Me.Serie = "" And documento.CurTipoDocto.ProdSerie And Me.DefProd.Prod_Serie Then
-            MsgBox("Debe ingresar número de Serie", CType(vbExclamation + vbOKOnly, MsgBoxStyle), "Ingreso de Movimientos de venta")
+            MsgBox("Debe ingresar número de Serie", vbExclamation + vbOKOnly, "Ingreso de Movimientos de venta")
             Return False
         End If
         If Me.Lote = "" And documento.CurTipoDocto.ProdLote And Me.DefProd.Prod_Lote Then
-            MsgBox("Debe ingresar número de Lote", CType(vbExclamation + vbOKOnly, MsgBoxStyle), "Ingreso de Movimientos de venta")
+            MsgBox("Debe ingresar número de Lote", vbExclamation + vbOKOnly, "Ingreso de Movimientos de venta")
             Return False
         End If
         ' A delivery date equal to the bare midnight value is treated as unset and takes the
