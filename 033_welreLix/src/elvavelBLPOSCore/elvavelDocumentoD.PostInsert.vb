@@ -165,7 +165,7 @@ Namespace elvavelBLPOSCore
                     If Documento.CurTipoDocto.ListaPrecio Then
                         Dim PrecioTmp As Double
                         ' Holds the price with its current discount before the list overwrites
-                        ' PrecioIngreso, so the discount can be worked back at 177.
+                        ' PrecioIngreso, so the discount can be worked back below.
                         PrecioTmp = PrecioIngreso * (1 + (PorcentajeDR1 / 100))
                         ' The volume tier applies only when the quantity is strictly greater than
                         ' Prod_LPCantVol.
@@ -216,7 +216,7 @@ Namespace elvavelBLPOSCore
 
 
                 ' Without an offer, the list values are applied again. isPrecioNeto is then False,
-                ' so the tax step at 213 does not add tax a second time.
+                ' so the tax step below does not add tax a second time.
                 If Documento.CurTipoDocto.ListaPrecio And DefProd.Prod_PrecioOferta = 0 Then
                     Call LPrecio_SetValues(PrecioIngreso,
                                            PorcentajeDR,
@@ -279,7 +279,7 @@ Namespace elvavelBLPOSCore
             Dim Msg As String
             Dim PorcentajeDRTmp As Double
             ' Any per-level maximum means the product sets its own discount limits, so the
-            ' no-discount check at 314 is skipped.
+            ' no-discount check below is skipped.
             Dim HandlePorcDRByProduct As Boolean = (DefProd.Prod_LPMaxDesc1 <> 0 Or DefProd.Prod_LPMaxDesc2 <> 0 Or DefProd.Prod_LPMaxDesc3 <> 0 Or DefProd.Prod_LPMaxDesc4 <> 0 Or DefProd.Prod_LPMaxDesc5 <> 0)
 
             With Documento.CurTipoDocto
@@ -417,7 +417,7 @@ Namespace elvavelBLPOSCore
                         End If
 
                         If swChangePrecioInGrid = 1 Or swChangeRecPrecioInGrid = 1 Then
-                            ' Resets to Prod_LPPrecio, not to Prod_LPPrecioI as compared at 345.
+                            ' Resets to Prod_LPPrecio, not to Prod_LPPrecioI as compared above.
                             PrecioIngreso = DefProd.Prod_LPPrecio
                         End If
 
