@@ -347,8 +347,7 @@ Partial Public Class elvavelDocumento
 
     Public Property SysAllowOpenClose() As Boolean
         Get
-            Dim allow = SysRecordEnabled And VigenciaLevel < VigenciaLevel_Case.VigenciaLevel_CloseSystem And Lock_Level < 3
-            Return allow
+            Return SysRecordEnabled And VigenciaLevel < VigenciaLevel_Case.VigenciaLevel_CloseSystem And Lock_Level < 3
         End Get
         Set(ByVal Value As Boolean)
 

@@ -47,10 +47,8 @@ Partial Public Class elvavelDocumento
     ''' </summary>
     Public Function GetNumeroRef(ByVal documento As elvavelDocumento) As String
         Dim elvavelSql As New elvavelPOSDA_Documentos
-        Dim Funcion As String
         elvavelSql.Documento = documento
-        Funcion = elvavelSql.ObtenerNumeroRef
-        Return Funcion
+        Return elvavelSql.ObtenerNumeroRef
     End Function
 
     ''' <summary>

@@ -309,12 +309,9 @@ Namespace elvavelBLPOSCore
                                             RecetaTramo As String, CantReal As Double, PrecioLP As Double, _
                                             sFechaVigenciaLp As DateTime) As Double
 
-            Dim RetVal As Double = 0
             Dim daDocs As New zennoTec.elvavelPOSDA_Documentos
             daDocs.Documento = Documento
-            RetVal = daDocs.LisPrecioObtieneTramo(producto, idListaPrecio, RecetaTramo, CantReal, PrecioLP, sFechaVigenciaLp)
-
-            Return RetVal
+            Return daDocs.LisPrecioObtieneTramo(producto, idListaPrecio, RecetaTramo, CantReal, PrecioLP, sFechaVigenciaLp)
 
         End Function
 
