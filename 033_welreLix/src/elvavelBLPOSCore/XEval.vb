@@ -2108,21 +2108,21 @@ ProcError:
 #End Region
 
 #Region "Eliminar Ceros"
-    Private Sub EliminarCeros(ByRef XX() As Byte)
-        Dim x(UBound(XX)) As Byte
+    Private Sub EliminarCeros(ByRef Bytes() As Byte)
+        Dim x(UBound(Bytes)) As Byte
         Dim iOut As Integer
         Dim iIn As Integer
         iOut = 0
-        For iIn = 0 To UBound(XX)
-            If XX(iIn) <> 0 Then
-                x(iOut) = XX(iIn)
+        For iIn = 0 To UBound(Bytes)
+            If Bytes(iIn) <> 0 Then
+                x(iOut) = Bytes(iIn)
                 iOut = iOut + 1
             End If
         Next iIn
         ' ReDim to iOut - 1 leaves only the non-zero bytes. Empty input gives an empty array,
         ' which Compile then pads with the sentinel.
         ReDim Preserve x(iOut - 1)
-        XX = x
+        Bytes = x
     End Sub
 #End Region
 
