@@ -93,10 +93,10 @@ Partial Public Class elvavelPOSDA_Documentos
         Dim dt As DataTable
         Dim da As SqlDataAdapter
         Dim dr As DataRow
-        Dim Ae As String
+        Dim NombreSP As String
         Dim MsgError As String
         'Obtengo el SP a ejecutar
-        Ae = ""
+        NombreSP = ""
 
         VSQL.Open(Documento.ConexionGL, Trans)
         VSQL.ClearParameter()
@@ -110,7 +110,7 @@ Partial Public Class elvavelPOSDA_Documentos
 
         If IsNothing(DataReader) = False Then
             If DataReader.Read = True Then
-                Ae = DataReader.Item(0)
+                NombreSP = DataReader.Item(0)
                 DataReader.Close()
             Else
                 DataReader.Close()
@@ -125,7 +125,7 @@ Partial Public Class elvavelPOSDA_Documentos
             Else
                 sSQL = "EXECUTE $Nombre_SP$ '$Empresa$', '$TipoDocto$', '$Correlativo$', '$Numero$', '$Fecha$', '$Vendedor$' "
             End If
-            sSQL = Replace(sSQL, "$Nombre_SP$", Ae)
+            sSQL = Replace(sSQL, "$Nombre_SP$", NombreSP)
             sSQL = Replace(sSQL, "$Empresa$", FuncGeneral.Vb2Sql(Documento.Empresa, 8))
             sSQL = Replace(sSQL, "$TipoDocto$", FuncGeneral.Vb2Sql(Documento.TipoDocto, 8))
             sSQL = Replace(sSQL, "$Correlativo$", FuncGeneral.Vb2Sql(Documento.Correlativo, 5))

@@ -103,7 +103,7 @@ Public Class elvavelPOSDA_TipoDocto
         Dim Listado As DataSet
         Dim ListadoSQL As String
         Dim Mystring As New System.Text.StringBuilder
-        Dim operesto As Boolean
+        Dim origenValido As Boolean
         Listado = New DataSet
         sql.Open(TipoDocumento.ConexionGL, Trans)
         sql.ClearParameter()
@@ -120,10 +120,10 @@ Public Class elvavelPOSDA_TipoDocto
         Listado = sql.GetDataSet()
         If Not IsNothing(Listado) AndAlso Listado.Tables(0).Rows.Count > 0 Then
             If Listado.Tables(0).Rows(0)(0) > 0 Then
-                operesto = True
+                origenValido = True
             End If
         End If
-        If operesto = False Then
+        If origenValido = False Then
             Return False
         End If
         sql.ClearParameter()
