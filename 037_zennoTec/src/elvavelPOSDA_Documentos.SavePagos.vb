@@ -19,7 +19,6 @@ Partial Public Class elvavelPOSDA_Documentos
         Dim SysStampExp, SysStamp As String
         Dim sqltext As String
         Dim MiReader As SqlClient.SqlDataReader
-        Dim uacpl0 As New elvavelPOSDA_Documentos
         Dim sb As New StringBuilder
         Dim fechaActual As String
 
@@ -188,7 +187,6 @@ Partial Public Class elvavelPOSDA_Documentos
         Dim OBD As New VSQL
         Dim sqltext As String
         Dim MiReader As System.Data.SqlClient.SqlDataReader
-        Dim uacpl0 As New elvavelPOSDA_Documentos
         Dim sb As New StringBuilder
 
         Dim line As Long
@@ -349,7 +347,6 @@ Partial Public Class elvavelPOSDA_Documentos
         Dim OBD As New VSQL
         Dim sqltext As String
         Dim MiReader As System.Data.SqlClient.SqlDataReader
-        Dim uacpl0 As New elvavelPOSDA_Documentos
         Dim sb As New StringBuilder
 
         Dim line As Long

@@ -21,7 +21,6 @@ Partial Public Class elvavelPOSDA_Documentos
         Dim kSql As String
         Dim instmt As String
         Dim tabla As String = ""
-        Dim Vardi As New elvavelPOSDA_Documentos
         Dim dtrupd As Boolean
 
         sqlExec.Open(Documento.ConexionGL, Trans)
