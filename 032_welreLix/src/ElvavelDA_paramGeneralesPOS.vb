@@ -88,16 +88,16 @@ Public Class ElvavelDA_paramGeneralesPOS
     Public Sub CargarColeccionFormaPagoImp(ByVal ds As DataSet)
         ParamGeneralesPOSERP.DtGrFormaPagoImp.Clear()
         Dim dRow As DataRow
-        Dim Agvt As DataTable
+        Dim dtFormaPago As DataTable
         Dim i As Integer
         Dim aItem As String()
         Dim CantidadFilas As Integer = 2
 
 
-        Agvt = ds.Tables(0)
+        dtFormaPago = ds.Tables(0)
         i = 1
-        If Agvt.Rows.Count > 0 Then
-            For Each dRow In Agvt.Rows
+        If dtFormaPago.Rows.Count > 0 Then
+            For Each dRow In dtFormaPago.Rows
                 ParametroCondPago = ParamGeneralesPOSERP.ImpresoraFiscalCondpago(i)
                 ParametroCondPago.Formapago = CStr(FunGeneral.Sql2Vb(dRow("FormaPago").ToString, 8))
                 ParametroCondPago.Descripcion = CStr(FunGeneral.Sql2Vb(dRow("Descripcion").ToString, 8))
@@ -127,7 +127,7 @@ Public Class ElvavelDA_paramGeneralesPOS
             Next
             ' Removes position 1 once for each loaded row. The counter only sets how many removals
             ' run.
-            For i = 1 To Agvt.Rows.Count()
+            For i = 1 To dtFormaPago.Rows.Count()
                 ParamGeneralesPOSERP.ImpresoraFiscalCondpago.Remove(1)
             Next
         End If
