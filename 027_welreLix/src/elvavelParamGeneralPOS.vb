@@ -67,7 +67,7 @@ Public Class elvavelParamGeneralPOS
     ''' empty.
     ''' </summary>
     Public Sub LeeCondPagoIF(ByVal ParamGeneralPos As elvavelParamGeneralPOS)
-        Dim mFord As Integer
+        Dim nFilas As Integer
         Dim poIFPagoAsignado As New elvavelFormaPagoIF
 
         Dim RaltaRenDAC As New ElvavelDA_paramGeneralesPOS
@@ -76,11 +76,11 @@ Public Class elvavelParamGeneralPOS
         RaltaRenDAC.LoadFormaPagoImpresora()
         dsImpresora = RaltaRenDAC.ReturnDS
         ParamGeneralPos.ImpresoraFiscalCondpago = New Collection
-        mFord = dsImpresora.Tables(0).Rows.Count
+        nFilas = dsImpresora.Tables(0).Rows.Count
 
         ' These entries already exist, one per row, when CargarColeccionFormaPagoImp receives the
         ' same dataset.
-        For i As Integer = 1 To mFord
+        For i As Integer = 1 To nFilas
             poIFPagoAsignado = New elvavelFormaPagoIF
             ParamGeneralPos.ImpresoraFiscalCondpago.Add(poIFPagoAsignado)
         Next i
