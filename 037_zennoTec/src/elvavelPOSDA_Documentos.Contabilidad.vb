@@ -33,7 +33,7 @@ Partial Public Class elvavelPOSDA_Documentos
         Dim dr As SqlDataReader
         Dim vsql As New VSQL
         Dim sqlBuilder As New System.Text.StringBuilder
-        vsql.Open(CType(Documento.ConexionGL, SqlConnection), Trans)
+        vsql.Open(Documento.ConexionGL, Trans)
         vsql.ClearParameter()
         sqlBuilder.Remove(0, sqlBuilder.Length)
         sSql = "Select Numero from Documento Where Empresa = '$Empresa$' and Tipodocto = '$TipoDoc$' " & _
@@ -70,7 +70,7 @@ Partial Public Class elvavelPOSDA_Documentos
         Dim s As String
         Dim vsql As New VSQL
         Dim sqlBuilder As New System.Text.StringBuilder
-        vsql.Open(CType(Documento.ConexionGL, SqlConnection), Trans)
+        vsql.Open(Documento.ConexionGL, Trans)
         vsql.ClearParameter()
         sqlBuilder.Remove(0, sqlBuilder.Length)
         ' COL is replaced before the query, so on failure the caller gets an empty collection
@@ -127,7 +127,7 @@ Partial Public Class elvavelPOSDA_Documentos
         Dim s As String
         Dim vsql As New VSQL
         Dim sqlBuilder As New System.Text.StringBuilder
-        vsql.Open(CType(Documento.ConexionGL, SqlConnection), Trans)
+        vsql.Open(Documento.ConexionGL, Trans)
         vsql.ClearParameter()
         sqlBuilder.Remove(0, sqlBuilder.Length)
 

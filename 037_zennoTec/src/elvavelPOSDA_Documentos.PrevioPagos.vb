@@ -25,7 +25,7 @@ Partial Public Class elvavelPOSDA_Documentos
             If valor.Length >= 2 AndAlso valor.StartsWith("'") AndAlso valor.EndsWith("'") Then
                 valor = valor.Substring(1, valor.Length - 2).Replace("''", "'")
             End If
-            partes.Add("'" & CStr(Me.FuncGeneral.Vb2Sql(valor, 8)) & "'")
+            partes.Add("'" & Me.FuncGeneral.Vb2Sql(valor, 8) & "'")
         Next
         Return String.Join(",", partes)
     End Function
@@ -41,7 +41,7 @@ Partial Public Class elvavelPOSDA_Documentos
         Dim sql As New StringBuilder
 
 
-        vsql.Open(CType(Documento.ConexionGL, SqlConnection), Me.Trans)
+        vsql.Open(Documento.ConexionGL, Me.Trans)
         vsql.ClearParameter()
 
 
@@ -107,7 +107,7 @@ Partial Public Class elvavelPOSDA_Documentos
         Dim sql As New StringBuilder
 
 
-        vsql.Open(CType(Documento.ConexionGL, SqlConnection), Me.Trans)
+        vsql.Open(Documento.ConexionGL, Me.Trans)
         vsql.ClearParameter()
 
         sql.Remove(0, sql.Length)
@@ -156,7 +156,7 @@ Partial Public Class elvavelPOSDA_Documentos
         Dim Where As String
         Dim sql As New StringBuilder
 
-        vsql.Open(CType(Documento.ConexionGL, SqlConnection), Me.Trans)
+        vsql.Open(Documento.ConexionGL, Me.Trans)
         vsql.ClearParameter()
 
         sql.Remove(0, sql.Length)
