@@ -58,7 +58,7 @@ Public Class ElvavelDA_paramGeneralesPOS
         Dim strSQL As New Text.StringBuilder
         Dim ds As New DataSet
 
-        DbSql.Open(ParamGeneralesPOSERP.ConexionGL, CType(Trans, SqlClient.SqlTransaction))
+        DbSql.Open(ParamGeneralesPOSERP.ConexionGL, Trans)
         DbSql.ClearParameter()
         strSQL.Remove(0, strSQL.Length)
 
@@ -108,7 +108,7 @@ Public Class ElvavelDA_paramGeneralesPOS
                 ParametroCondPago.Nuevo = False
                 ParametroCondPago.CondPagoFiscal = CType(IIf(dRow("PagoFiscal").ToString = "S", True, False), Boolean)
 
-                ParamGeneralesPOSERP.ImpresoraFiscalCondpago.Add(ParametroCondPago, CStr(ParametroCondPago.Formapago))
+                ParamGeneralesPOSERP.ImpresoraFiscalCondpago.Add(ParametroCondPago, ParametroCondPago.Formapago)
                 ' Saves the loaded values as the baseline that SysDoctoModif compares against.
                 PostRead()
 
@@ -142,7 +142,7 @@ Public Class ElvavelDA_paramGeneralesPOS
         Dim tSql As String
         Dim strSQL As New Text.StringBuilder
 
-        DbSql.Open(ParamGeneralesPOSERP.ConexionGL, CType(Trans, SqlClient.SqlTransaction))
+        DbSql.Open(ParamGeneralesPOSERP.ConexionGL, Trans)
         DbSql.ClearParameter()
 
         For Each ParametroCondPago In ParamGeneralesPOSERP.ImpresoraFiscalCondpago
@@ -201,7 +201,7 @@ Public Class ElvavelDA_paramGeneralesPOS
         Dim Rd As SqlClient.SqlDataReader
         Dim tSql As String
         Dim strSQL As New Text.StringBuilder
-        DbSql.Open(ParamGeneralesPOSERP.ConexionGL, CType(Trans, SqlClient.SqlTransaction))
+        DbSql.Open(ParamGeneralesPOSERP.ConexionGL, Trans)
         DbSql.ClearParameter()
 
 

@@ -346,7 +346,7 @@ Public Class elvavelDA_ParamGeneralesComercial
                             .PrecioPrecedente = FunGeneral.Sql2Vb(rdrConf("texto").ToString, eTipoDato.Boolean)
 
                         Case "TASAICOMPUESTO"
-                            .TasaInteresCompuesto = FunGeneral.Sql2Vb(CStr(rdrConf("valor1").ToString), eTipoDato.Entero)
+                            .TasaInteresCompuesto = FunGeneral.Sql2Vb(rdrConf("valor1").ToString, eTipoDato.Entero)
 
                         Case "FECHADOCTOCP"
                             .FechaDoctoCP = FunGeneral.Sql2Vb(rdrConf("texto").ToString, eTipoDato.Boolean)
@@ -727,11 +727,11 @@ Public Class elvavelDA_ParamGeneralesComercial
             ParametrosPagos.CuentaDeclaracion = FunGeneral.Sql2Vb(dr("CUENTADECLARACION").ToString, eTipoDato.String)
             ParametrosPagos.CuentaPago = FunGeneral.Sql2Vb(dr("CUENTAPAGO").ToString, eTipoDato.String)
             ParametrosPagos.Vigencia = FunGeneral.Sql2Vb(dr("VIGENCIA").ToString, eTipoDato.String)
-            ParametrosPagos.DiasCuota = FunGeneral.Sql2Vb(CStr(dr("DIASCUOTA").ToString), eTipoDato.Correlativo)
-            ParametrosPagos.NroCuotas = FunGeneral.Sql2Vb(CStr(dr("NROCUOTAS").ToString), eTipoDato.Correlativo)
-            ParametrosPagos.Porc = FunGeneral.Sql2Vb(CStr(dr("PORC").ToString), eTipoDato.decimales)
-            ParametrosPagos.Diferido = FunGeneral.Sql2Vb(CStr(dr("DIFERIDO").ToString), eTipoDato.Entero)
-            ParametrosPagos.DiaCuota = FunGeneral.Sql2Vb(CStr(dr("DIACUOTA").ToString), eTipoDato.Entero)
+            ParametrosPagos.DiasCuota = FunGeneral.Sql2Vb(dr("DIASCUOTA").ToString, eTipoDato.Correlativo)
+            ParametrosPagos.NroCuotas = FunGeneral.Sql2Vb(dr("NROCUOTAS").ToString, eTipoDato.Correlativo)
+            ParametrosPagos.Porc = FunGeneral.Sql2Vb(dr("PORC").ToString, eTipoDato.decimales)
+            ParametrosPagos.Diferido = FunGeneral.Sql2Vb(dr("DIFERIDO").ToString, eTipoDato.Entero)
+            ParametrosPagos.DiaCuota = FunGeneral.Sql2Vb(dr("DIACUOTA").ToString, eTipoDato.Entero)
             ParametrosPagos.Moneda = FunGeneral.Sql2Vb(dr("MONEDA").ToString, eTipoDato.String)
             ParametrosPagos.credito = FunGeneral.Sql2Vb(dr("CREDITO").ToString, eTipoDato.Boolean)
             ParametrosPagos.Bloqueado = FunGeneral.Sql2Vb(dr("BLOQUEADO").ToString, eTipoDato.Boolean)
@@ -861,7 +861,7 @@ Public Class elvavelDA_ParamGeneralesComercial
                         ReDim Preserve vfec(Cont + 20)
                     End If
 
-                    Valores(Cont) = FunGeneral.Sql2Vb(CStr(Reader("fecha").ToString), eTipoDato.String)
+                    Valores(Cont) = FunGeneral.Sql2Vb(Reader("fecha").ToString, eTipoDato.String)
                     vfec(Cont) = FunGeneral.Sql2Vb(Reader("valor"), eTipoDato.decimales)
 
                     Cont = Cont + 1
