@@ -40,7 +40,7 @@ Public Class cField
         Dim iRet As Short
         ' A length of 0 means "keep the stored length". Any other length replaces it.
         If iLen = 0 Then
-            iLen = CType(Me.FieldLen, Short)
+            iLen = Me.FieldLen
         Else
             Me.FieldLen = iLen
         End If
