@@ -151,7 +151,7 @@ Namespace valsaVik
             Try
                 ' The API returns the default when the key is missing. If the call throws, this
                 ' returns 0 rather than the default.
-                ret = CType(GetPrivateProfileInt(section, key, [default], strFilename), Integer)
+                ret = GetPrivateProfileInt(section, key, [default], strFilename)
             Catch e As Exception
                 _ErrorFound = True
                 _Status = e.Message
