@@ -146,10 +146,6 @@ Public Class ElvavelParametrosAP
             ppMe = value
         End Set
     End Property
-    ''' <summary>
-    ''' Backing field for Pme; like the other fields it sits after its property, which Visual Basic
-    ''' allows, and the order has no effect.
-    ''' </summary>
     Private ppMe As Boolean
 
 #End Region
