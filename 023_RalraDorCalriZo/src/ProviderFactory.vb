@@ -169,11 +169,9 @@ Friend Class ProviderFactory
     'Inicia una transaccion sobre la conexion
     '</summary>
     Public Shared Function GetTransaction(ByVal conn As IDbConnection, ByVal transisolationLevel As IsolationLevel) As IDbTransaction
-        Dim tx As IDbTransaction
         ' The connection must already be open. Each command must then be given this
         ' transaction itself.
-        tx = conn.BeginTransaction(transisolationLevel)
-        Return tx
+        Return conn.BeginTransaction(transisolationLevel)
     End Function
 
     '// <summary>
