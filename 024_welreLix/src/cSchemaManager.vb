@@ -194,10 +194,8 @@ Public Function GetTablaFuente(ByVal sNombre As String, ByRef oTabla As cTable) 
     Return bRet
 End Function
 Public Function GetTablaFuente(ByVal sNombre As String) As Boolean
-    Dim bRet As Boolean = False
     Dim oTabla As cTable
-    bRet = GetTablaFuente(sNombre, oTabla)
-    Return bRet
+    Return GetTablaFuente(sNombre, oTabla)
 End Function
 Public Function ClearTablasFuente() As Boolean
     With _oCollTablasFuente
