@@ -495,11 +495,6 @@ namespace Evtazo {
         ///Implements IDisposable.Dispose
         ///</summary>
         public void Dispose() {
-            // Runs the finalizer logic directly, so that cleanup happens now rather than when the
-            // object is collected.
-            typeof(object).GetMethod("Finalize", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(this, null);
-            // Suppressing finalization afterwards stops that same logic from running a second time
-            // during collection.
             System.GC.SuppressFinalize(this);
         }
     }
