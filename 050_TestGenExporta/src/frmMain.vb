@@ -94,9 +94,9 @@ ByVal wCommand As Integer, ByVal dwData As IntPtr) As IntPtr
         Dim strStatus As String = ""
         Dim sEmpresa As String = ""
         Dim bEstaConectado As Boolean
-        Dim strExportarAscii As Boolean
+        Dim bExportarAscii As Boolean
         Dim strPathAscii As String = ""
-        Dim bErrFnd As Boolean
+        Dim bOk As Boolean
         Dim sRUC As String = ""
         Dim sCadenaConexionUtilizada As String = ""
         Dim strValoresDeConexion As String
@@ -151,25 +151,24 @@ ByVal wCommand As Integer, ByVal dwData As IntPtr) As IntPtr
                             oConfig.SetValue("ConnectionString", strValoresDeConexion)
                         End If
 
-                        strExportarAscii = oConfig.GetBool("ExportaAscii")
+                        bExportarAscii = oConfig.GetBool("ExportaAscii")
                         bEsProcesoPDB = oConfig.GetBool("EsProcesoPDB")
 
                         sRUC = oConfig.GetString("RUC")
                         txtRUC.Text = sRUC
                         ActivarControlesPDB(bEsProcesoPDB)
 
-                        If strExportarAscii = True Then
+                        If bExportarAscii = True Then
                             strPathAscii = oConfig.GetString("RutaSalidaAscii")
                         End If
 
                         ' Year and month are zero at startup; ExportarDatos passes the real period
                         ' from the report date.
-                        .SetConfig(oConfig, sEmpresa, "", MiApp.conODBC.Connect, strExportarAscii, strPathAscii, bEsProcesoPDB, 0, 0)
+                        .SetConfig(oConfig, sEmpresa, "", MiApp.conODBC.Connect, bExportarAscii, strPathAscii, bEsProcesoPDB, 0, 0)
                         oEmpresa.SetContext(oGen)
-                        ' A False result stops startup before the area list is filled; bErrFnd
-                        ' holds True on success here.
-                        bErrFnd = oEmpresa.Load(sEmpresa)
-                        If Not bErrFnd Then
+                        ' A False result stops startup before the area list is filled.
+                        bOk = oEmpresa.Load(sEmpresa)
+                        If Not bOk Then
                             Me.Cursor = Cursors.Default
                             System.Windows.Forms.MessageBox.Show("No se pudo recuperar la información de la Empresa: " & oEmpresa.Codigo)
                             Exit Sub
@@ -307,10 +306,10 @@ ByVal wCommand As Integer, ByVal dwData As IntPtr) As IntPtr
 
     Private Sub ExportarDatos()
         Dim strStatus As String = ""
-        Dim bErrFnd As Boolean = True
+        Dim bOk As Boolean = True
         Dim sbStatus As New System.Text.StringBuilder()
         Dim item As String
-        Dim strExportarArchivosAscii As Boolean
+        Dim bExportarArchivosAscii As Boolean
         Dim strPathAsciiFullPath As String = ""
         Dim strValue As String = ""
         Dim bDatosExportados As Boolean = False
@@ -333,12 +332,12 @@ ByVal wCommand As Integer, ByVal dwData As IntPtr) As IntPtr
                     If Not oGen.ErrorFound Then
                         ' CType from String to Boolean accepts "True", "False" or a number; any
                         ' other text throws and ends up in the Catch below.
-                        strExportarArchivosAscii = CType(oConfig.GetString("ExportaAscii"), Boolean)
+                        bExportarArchivosAscii = CType(oConfig.GetString("ExportaAscii"), Boolean)
                         bEsProcesoPDB = oConfig.GetBool("EsProcesoPDB")
                         ' The report date supplies year and month. The text output path is still
                         ' empty here; it is read from RutaSalidaAscii only in the text branch
                         ' below.
-                        .SetConfig(oConfig, oEmpresa.Codigo, "", MiApp.conODBC.Connect, strExportarArchivosAscii, strPathAsciiFullPath, bEsProcesoPDB, dFechaInforme.Year(), dFechaInforme.Month)
+                        .SetConfig(oConfig, oEmpresa.Codigo, "", MiApp.conODBC.Connect, bExportarArchivosAscii, strPathAsciiFullPath, bEsProcesoPDB, dFechaInforme.Year(), dFechaInforme.Month)
                         ' The RUC from the text box, limited to 11 characters in the designer, is
                         ' passed only in PDB mode.
                         If .EsProcesoPDB Then
@@ -352,9 +351,9 @@ ByVal wCommand As Integer, ByVal dwData As IntPtr) As IntPtr
                             ' loop after the areas before it have already run. With no area
                             ' checked, nothing runs but the export below still proceeds.
                             For Each item In chLstAreas.CheckedItems
-                                bErrFnd = oGen.ExecuteSP(item, dFechaDesde, dFechaHasta, oEmpresa.Codigo)
+                                bOk = oGen.ExecuteSP(item, dFechaDesde, dFechaHasta, oEmpresa.Codigo)
                                 ' Success is judged by oGen.ErrorFound, not by the value returned
-                                ' into bErrFnd.
+                                ' into bOk.
                                 If oGen.ErrorFound Then
                                     Me.Cursor = Cursors.WaitCursor
                                     strValue = "Revise la especificación de Exportación y la consistencia de los datos con ella."
@@ -396,8 +395,8 @@ ByVal wCommand As Integer, ByVal dwData As IntPtr) As IntPtr
                         If Not oExportXml.ErrorFound Then
                             .SetConfig(oConfig, oEmpresa.Codigo, "", MiApp.conODBC.Connect)
                             Me.Cursor = Cursors.WaitCursor
-                            bErrFnd = .GenerarXml()
-                            If Not bErrFnd Then
+                            bOk = .GenerarXml()
+                            If Not bOk Then
                                 Me.Cursor = Cursors.WaitCursor
                                 txtStatusExport.Text = .Status
                                 Exit Sub
@@ -423,8 +422,8 @@ ByVal wCommand As Integer, ByVal dwData As IntPtr) As IntPtr
                             .IdEmpresa = oGen.RUC
                             .Sufijo = oGen.GetStringPeriodo()
 
-                            bErrFnd = .ExportarAreas()
-                            If Not bErrFnd Then
+                            bOk = .ExportarAreas()
+                            If Not bOk Then
                                 Me.Cursor = Cursors.WaitCursor
                                 txtStatusExport.Text = .Status
                                 Exit Sub
@@ -566,7 +565,7 @@ ByVal wCommand As Integer, ByVal dwData As IntPtr) As IntPtr
 
     Public Sub CargarArchivosConfiguracion()
         Dim sRuta As String = txtRutaArchivosConfiguracion.Text
-        Dim bErrFnd As Boolean
+        Dim bOk As Boolean
         ' A path of spaces only counts as empty.
         If sRuta.Trim.Length = 0 Then
             MessageBox.Show("Debe especificar la ruta de Archivos de Configuración")
@@ -575,43 +574,43 @@ ByVal wCommand As Integer, ByVal dwData As IntPtr) As IntPtr
 
         ' Tables load in this fixed order and stop at the first failure. Nothing here undoes
         ' tables already loaded, and the success message needs all three.
-        bErrFnd = CargarTabla(sRuta, "ATCodigos")
-        If bErrFnd Then
-            bErrFnd = CargarTabla(sRuta, "ATMapTDoctos")
+        bOk = CargarTabla(sRuta, "ATCodigos")
+        If bOk Then
+            bOk = CargarTabla(sRuta, "ATMapTDoctos")
         End If
-        If bErrFnd Then
-            bErrFnd = CargarTabla(sRuta, "ATTiposDestino")
+        If bOk Then
+            bOk = CargarTabla(sRuta, "ATTiposDestino")
         End If
 
-        If bErrFnd Then
+        If bOk Then
             MessageBox.Show("Archivos de Configuración Cargados en la Base de datos")
         End If
     End Sub
 
     Private Function GrabarArchivosConfiguracion() As Boolean
         Dim sRuta As String = txtRutaRespaldoArchivosConfiguracion.Text
-        Dim bErrFnd As Boolean
+        Dim bOk As Boolean
         If sRuta.Trim.Length = 0 Then
             MessageBox.Show("Debe especificar la ruta de Respaldo de Archivos de Configuración")
             Exit Function
         End If
 
         ' Same fixed order and stop-at-first-failure rule as loading.
-        bErrFnd = GrabarTabla(sRuta, "ATCodigos")
-        If bErrFnd Then
-            bErrFnd = GrabarTabla(sRuta, "ATMapTDoctos")
+        bOk = GrabarTabla(sRuta, "ATCodigos")
+        If bOk Then
+            bOk = GrabarTabla(sRuta, "ATMapTDoctos")
         End If
-        If bErrFnd Then
-            bErrFnd = GrabarTabla(sRuta, "ATTiposDestino")
+        If bOk Then
+            bOk = GrabarTabla(sRuta, "ATTiposDestino")
         End If
 
-        If bErrFnd Then
+        If bOk Then
             MessageBox.Show("Archivos de Configuración Respaldados")
         End If
     End Function
 
     Private Function CargarTabla(sRuta As String, sTbl As String) As Boolean
-        Dim bErrFnd As Boolean = False
+        Dim bOk As Boolean = False
         Dim sPath As String
         Dim sCarpetaPDB As String = ""
         If oGen.EsProcesoPDB Then
@@ -624,21 +623,21 @@ ByVal wCommand As Integer, ByVal dwData As IntPtr) As IntPtr
         ' A missing file is shown as a warning and counts as failure, so the later tables are not
         ' loaded.
         If elvavelUtils.FileExists(sPath) Then
-            bErrFnd = oGen.CargarTabla(sTbl, sPath, oEmpresa.Codigo)
-            If Not bErrFnd Then
+            bOk = oGen.CargarTabla(sTbl, sPath, oEmpresa.Codigo)
+            If Not bOk Then
                 System.Windows.Forms.MessageBox.Show(oGen.Status, "flGenExporta", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Stop)
                 Exit Function
             End If
         Else
             System.Windows.Forms.MessageBox.Show("No se encuentra el archivo: " & sPath, "flGenExporta", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Warning)
-            bErrFnd = False
+            bOk = False
         End If
 
-        Return bErrFnd
+        Return bOk
     End Function
 
     Private Function GrabarTabla(sRuta As String, sTbl As String) As Boolean
-        Dim bErrFnd As Boolean = False
+        Dim bOk As Boolean = False
         Dim sPath As String
         Dim sCarpetaPDB As String = ""
         If oGen.EsProcesoPDB Then
@@ -647,13 +646,13 @@ ByVal wCommand As Integer, ByVal dwData As IntPtr) As IntPtr
 
         ' Same file naming as CargarTabla, including the _PDB suffix.
         sPath = sRuta & "\" & sTbl & sCarpetaPDB & ".xml"
-        bErrFnd = oGen.GrabarTabla(sTbl, sPath, oEmpresa.Codigo)
-        If Not bErrFnd Then
+        bOk = oGen.GrabarTabla(sTbl, sPath, oEmpresa.Codigo)
+        If Not bOk Then
             System.Windows.Forms.MessageBox.Show(oGen.Status, "flGenExporta", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Stop)
             Exit Function
         End If
 
-        Return bErrFnd
+        Return bOk
     End Function
 
 
