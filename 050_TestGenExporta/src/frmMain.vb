@@ -135,7 +135,7 @@ ByVal wCommand As Integer, ByVal dwData As IntPtr) As IntPtr
                         ' "SERVER=s;UID=u;PWD=p;DATABASE=d;".
                         arrValoresDeConexion = MiApp.conODBC.Connect.Split(";"c)
                         For cont = 0 To arrValoresDeConexion.Length - 1 Step 1
-                            valor = CType(arrValoresDeConexion(cont), String)
+                            valor = arrValoresDeConexion(cont)
                             ' Contains is case-sensitive and matches anywhere in the part, values
                             ' included. So "server=s" is dropped, while any part whose value holds
                             ' one of these words is kept. Empty parts, as after a final ";", never
