@@ -402,9 +402,9 @@ Partial Public Class cSqlTemplate
 
                         oTbRelacionada.SetProps(sNombreTabla, sNombreTabla.Substring(0, iPos), oTable.NombreTablaDestino, "", oTable.Nombre, "")
 
-                        oTbRelacionada.SetTablasPadreOrigenAlias(CType(Me._oCollTablasCatalogo, Microsoft.VisualBasic.Collection))
+                        oTbRelacionada.SetTablasPadreOrigenAlias(Me._oCollTablasCatalogo)
                         oTbRelacionada.SetParent(Me._oParent)
-                        oTbRelacionada.SetCamposOrigenAlias(CType(Me._oCollTablasCatalogo, Microsoft.VisualBasic.Collection))
+                        oTbRelacionada.SetCamposOrigenAlias(Me._oCollTablasCatalogo)
                         If Not GetTabla(oTbRelacionada.Nombre, oColl) Then
                             oColl.Add(oTbRelacionada, oTbRelacionada.Nombre)
 
