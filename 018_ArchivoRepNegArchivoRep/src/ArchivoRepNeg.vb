@@ -25,12 +25,8 @@ Public Class ArchivoRepNeg
     ''' This must run first, because every other member dereferences oArchivoRepDat.
     ''' </summary>
     Function Initialize_AuxArchivoDat() As Boolean
-        Dim bResultado As Boolean = False
-
         oArchivoRepDat = New ArchivoRepDat.ArchivoRep.ArchivoRepDat(gEmpresa, gStrConexion, gTimeOut, gAplicacion, gTipoBD)
-        bResultado = oArchivoRepDat.Initialize_AuxArchivoDat()
-
-        Return bResultado
+        Return oArchivoRepDat.Initialize_AuxArchivoDat()
     End Function
 
     Function ListValue(ByVal fhc_Columns As Integer, Optional ByRef TablasResult As String = "")
@@ -43,21 +39,13 @@ Public Class ArchivoRepNeg
     End Function
 
     Function Check_Value(ByVal Chk As String, ByVal Value As Boolean) As Boolean
-        Dim bResultado As Boolean = False
-
-        bResultado = oArchivoRepDat.Check_Value(Chk, Value)
-
-        Return bResultado
+        Return oArchivoRepDat.Check_Value(Chk, Value)
     End Function
 
     Function SetPath(ByVal Path As String) As Boolean
-        Dim bResultado As Boolean = False
-
         ' The path is stored on the data object before SetPath runs.
         oArchivoRepDat.gPath = Path
-        bResultado = oArchivoRepDat.SetPath()
-
-        Return bResultado
+        Return oArchivoRepDat.SetPath()
     End Function
 
     Function Control_LostFocus(ByVal control As String, ByVal value As Object)
