@@ -64,10 +64,7 @@ Partial Public Class cSqlTemplate
     End Function
     Function GetCampoDestino(ByVal sNombre As String) As Boolean
         Dim oField As cCampo
-        Dim Result As Boolean = False
-
-        Result = GetCampoDestino(sNombre, oField)
-        Return Result
+        Return GetCampoDestino(sNombre, oField)
     End Function
     Function Prepare(ByVal sTablaDestino As String) As Boolean
         Dim Result As Boolean = True
@@ -242,20 +239,17 @@ Partial Public Class cSqlTemplate
     Function GetLogicExprParams(ByVal oTabla As cTable, ByVal aCampos As ArrayList, Optional ByVal sConector As String = "And", _
         Optional ByVal bPref As Boolean = True) As String
 
-        Dim Result As String = ""
         Dim aTablas As ArrayList
 
         aTablas = New ArrayList
 
         aTablas.Add(oTabla)
-        Result = GetLogicExprParams(aTablas, aCampos, sConector)
-        Return Result
+        Return GetLogicExprParams(aTablas, aCampos, sConector)
     End Function
     Function GetLogicExprParams(ByRef aTablas As ArrayList, ByVal aCampos As ArrayList, Optional ByVal sConector As String = "And") As String
 
         Dim oTable As cTable
         Dim oField As cCampo
-        Dim sRes As String = ""
         Dim sResTable As String = ""
         Dim sNombreCualificador As String
 
@@ -267,14 +261,12 @@ Partial Public Class cSqlTemplate
                 End If
             Next
         Next
-        sRes = sResTable
-        Return sRes
+        Return sResTable
     End Function
     Function GetLogicExprParamsPref(ByRef aTablas As ArrayList, ByVal aCampos As ArrayList, Optional ByVal sConector As String = "And", Optional ByVal sPref As String = "") As String
 
         Dim oTable As cTable
         Dim oField As cCampo
-        Dim sRes As String = ""
         Dim sResTable As String = ""
         Dim sNombreCualificador As String
 
@@ -288,8 +280,7 @@ Partial Public Class cSqlTemplate
                 End If
             Next
         Next
-        sRes = sResTable
-        Return sRes
+        Return sResTable
     End Function
     Function GetTabla(ByVal sNombre As String, ByRef oTabla As cTable) As Boolean
 

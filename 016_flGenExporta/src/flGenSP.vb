@@ -442,7 +442,6 @@ Public Class flGenSP
 
 
     Private Function GetColNames(ByVal oDt As DataTable) As String
-        Dim sColNames As String = ""
         Dim sSql As New StringBuilder
         Dim nI As Integer
         Dim oDc As DataColumn
@@ -452,12 +451,9 @@ Public Class flGenSP
             sSql.Append(IIf(sSql.Length > 0, ", ", "") & "[" & oDc.ColumnName.Replace("]", "]]") & "]")
         Next
 
-        sColNames = sSql.ToString
-
-        Return sColNames
+        Return sSql.ToString
     End Function
     Private Function GetValues(ByVal oDr As DataRow) As String
-        Dim sColVals As String = ""
         Dim sSql As New StringBuilder
         Dim nI As Integer
         Dim oDc As DataColumn
@@ -470,9 +466,7 @@ Public Class flGenSP
             sSql.Append(IIf(sSql.Length > 0, ", ", "") & sVal)
         Next
 
-        sColVals = sSql.ToString
-
-        Return sColVals
+        Return sSql.ToString
     End Function
 
     Public Function Validar() As Boolean
@@ -784,7 +778,6 @@ Public Class flGenSP
         Return sSelectCorr
     End Function
     Public Function GetDeclsCampos(ByVal oCollCampos As Collection, Optional sPref As String = "") As String
-        Dim sDeclCampos As String = ""
         Dim oCampo As cCampo
         Dim sSql As New StringBuilder
 
@@ -793,14 +786,11 @@ Public Class flGenSP
                         oCampo.DefTipo & System.Environment.NewLine)
 
         Next
-        sDeclCampos = sSql.ToString
-
-        Return sDeclCampos
+        Return sSql.ToString
     End Function
     '12. InsertSql (TablaX)
     Public Function GetInsertValuesCampos(ByVal lPos As Long, _
                                           ByVal oTabla As cTable) As String
-        Dim sInsertSql As String = ""
         Dim oCollCampos As Collection
         Dim oCampo As cCampo
         Dim oSqlTempl As cSqlTemplate
@@ -843,9 +833,7 @@ Public Class flGenSP
 
         sSql.Append(") " & System.Environment.NewLine)
 
-        sInsertSql = sSql.ToString
-
-        Return sInsertSql
+        Return sSql.ToString
 
     End Function
     Public Function GetDeleteTabla(ByVal oTabla As cTable) As String
@@ -863,8 +851,6 @@ Public Class flGenSP
 
 #Region "Inernals"
     Private Function GetHeaderSP(Optional ByVal sNombreSP As String = "") As String
-        Dim sEnc As String
-
         Dim sbCode As New System.Text.StringBuilder
         If sNombreSP.Length = 0 Then
             sNombreSP = Me._NombreSP
@@ -882,9 +868,7 @@ Public Class flGenSP
             .Append(GetSepStament())
         End With
 
-        sEnc = sbCode.ToString
-
-        Return sEnc
+        Return sbCode.ToString
     End Function
 
     Private Function GetSepStament() As String
@@ -1113,11 +1097,7 @@ Public Class flGenSP
     End Function
 
     Private Function CloseDeclSP() As String
-        Dim sCLose As String
-
-        sCLose = Me.GetSepStament
-
-        Return sCLose
+        Return Me.GetSepStament
     End Function
 
 #End Region
