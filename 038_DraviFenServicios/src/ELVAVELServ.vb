@@ -43,7 +43,7 @@ Public Class ElvavelConexion
             Dim LoginServer As String = ""
             Dim LoginBaseDedatos As String = ""
             Dim LoginUsuariodB As String = ""
-            Dim LoginxRDO As String = ""
+            Dim LoginPwd As String = ""
 
             Dim LoginDriver = ""
             Dim LoginNomApp As String = ""
@@ -91,7 +91,7 @@ Public Class ElvavelConexion
                 ElseIf Caracter.IndexOf("UID") >= 0 Then
                     LoginUsuariodB = Mid$(Caracter, (Caracter.IndexOf("=") + 2))
                 ElseIf Caracter.IndexOf("PWD") >= 0 Then
-                    LoginxRDO = Mid$(Caracter, (Caracter.IndexOf("=") + 2))
+                    LoginPwd = Mid$(Caracter, (Caracter.IndexOf("=") + 2))
                 ElseIf Caracter.IndexOf("DATABASE") >= 0 Then
                     LoginBaseDedatos = Mid$(Caracter, (Caracter.IndexOf("=") + 2))
                 ElseIf Caracter.IndexOf("DRIVER") >= 0 Then
@@ -106,8 +106,8 @@ Public Class ElvavelConexion
             ' This replaces the RDO string with a SqlClient-style one. The ODBC-style copy
             ' with driver, application and workstation goes to StrConexionReport for the
             ' reports.
-            StringConexion = "Server=" & LoginServer & ";Database=" & LoginBaseDedatos & ";uid=" & LoginUsuariodB & ";pwd=" & LoginxRDO & ";"
-            StrConexionReport = "DRIVER=" & LoginDriver & ";SERVER=" & LoginServer & ";UID=" & LoginUsuariodB & ";PWD=" & LoginxRDO & ";APP=" & LoginNomApp & ";WSID=" & LoginNomEstacion & ";DATABASE=" & LoginBaseDedatos
+            StringConexion = "Server=" & LoginServer & ";Database=" & LoginBaseDedatos & ";uid=" & LoginUsuariodB & ";pwd=" & LoginPwd & ";"
+            StrConexionReport = "DRIVER=" & LoginDriver & ";SERVER=" & LoginServer & ";UID=" & LoginUsuariodB & ";PWD=" & LoginPwd & ";APP=" & LoginNomApp & ";WSID=" & LoginNomEstacion & ";DATABASE=" & LoginBaseDedatos
 
 
             oFlex = Nothing
