@@ -620,9 +620,9 @@ Partial Public Class GenDocumento
     ''' cached in this object between calls.
     ''' </summary>
     Function AsignaNumero() As String
-        Dim rs As TTipoDocumento = New TTipoDocumento(gEmpresa, gStrConexion, gTipoDocto, gTimeOut)
-        rs.Load()
-        Return rs.AsignaNumero
+        Dim oTipoDoc As TTipoDocumento = New TTipoDocumento(gEmpresa, gStrConexion, gTipoDocto, gTimeOut)
+        oTipoDoc.Load()
+        Return oTipoDoc.AsignaNumero
     End Function
 
 
