@@ -370,10 +370,10 @@ namespace ComercialBC
             StringBuilder ResultadoProceso = new StringBuilder();
             DocumentoDC oDocumentoDC;
             string Numero = "", TipoDocto;
-            int iCorrelativo = 0, Producto, Contador = 1;
+            int iCorrelativo = 0, iDecimales, Contador = 1;
             int DiasVcto, DiasPagoPosterior;
             bool sVolverAProcesar = false; 
-            double ParidadPeso, ParidadDolar;
+            double dDiferenciaAjuste, dDiferenciaParidad;
 
             Msg = "";
             MsgIntegrador = "";
@@ -421,7 +421,7 @@ namespace ComercialBC
                         }
                         TipoDocto = oRow["NUEVOTIPODOCTO"].ToString();
 
-                        oGen_TabC.BuscaMoneda(out string Moneda, out Producto, out ParidadPeso, out ParidadDolar, out Msg);
+                        oGen_TabC.BuscaMoneda(out string Moneda, out iDecimales, out dDiferenciaAjuste, out dDiferenciaParidad, out Msg);
 
                         dt = oDocumentoDC.ExistTipoDocto(TipoDocto, sUsuario, out Msg);
                         if (Msg == "" && dt.Rows.Count == 0) Msg = "El tipo de documento: " + TipoDocto + " no está definido o vigente en Raltaren, o no tiene permisos de lectura y escritura para él.";

@@ -61,10 +61,10 @@ namespace ComercialBC
             int iCantDias = 1;
             int iFrecuencia;
             int iDiasPlazo;
-            double dMontoLineal;
+            double dDiferenciaParidad;
             double dDiferencia;
-            int iDecimales1;
-            double dDecimales2;
+            int iDecimales;
+            double dDiferenciaAjuste;
 
             double dSubTotalAcum = 0 ;
             double dSubTotalRecalc = 0;
@@ -101,7 +101,7 @@ namespace ComercialBC
                 }
 
                 //Buscar Moneda Base
-                oGenTabCodBC.BuscaMoneda(out sMonedaXDefecto, out iDecimales1, out dDecimales2, out dMontoLineal, out Msg);
+                oGenTabCodBC.BuscaMoneda(out sMonedaXDefecto, out iDecimales, out dDiferenciaAjuste, out dDiferenciaParidad, out Msg);
 
                 //Recorre Cabeceras
                  foreach (DataRow oWkRow in oDsFacturas.Tables["Encabezado"].Select("Check = 'True'"))
@@ -439,7 +439,7 @@ namespace ComercialBC
                                 // the base currency decimals.
                                 if (oDocumento.Moneda != sMonedaXDefecto)
                                 {  
-                                    otmpDocumentoD.PrecioIngreso = Math.Round(otmpDocumentoD.Precio, iDecimales1);
+                                    otmpDocumentoD.PrecioIngreso = Math.Round(otmpDocumentoD.Precio, iDecimales);
                                     otmpDocumentoD.SubTotalIngreso = otmpDocumentoD.SubTotal;
                                     otmpDocumentoD.TotalIngreso = otmpDocumentoD.Total;
                                     otmpDocumentoD.NetoIngreso = otmpDocumentoD.Neto;

@@ -39,7 +39,7 @@ namespace ComercialBC
                 int iDecimalesMonedaLocal;
                 int Numero;
                 int iDiasCreditoEntrega, iDiasCreditoVcto;
-                double nTipoCambio, nParidad, nPorcentaje;
+                double nDiferenciaAjuste, nParidad, nDiferenciaParidad;
                 string TipoDoctoAnterior = "", NumeroAnterior = "", Descripcion = "";
 
                 string sIdProductoAfecto;
@@ -60,7 +60,7 @@ namespace ComercialBC
                 DataTable dtProductos;
 
                 // Buscamos los parametros de Monedas
-                oGen_TabCodBC.BuscaMoneda(out sMonedaLocal, out iDecimalesMonedaLocal, out nTipoCambio, out nPorcentaje, out Msg);
+                oGen_TabCodBC.BuscaMoneda(out sMonedaLocal, out iDecimalesMonedaLocal, out nDiferenciaAjuste, out nDiferenciaParidad, out Msg);
 
                 sIdProductoAfecto = "";
                 sIdProductoExento = "";
@@ -395,13 +395,13 @@ namespace ComercialBC
                                 if (nDiferenciaOriginal != 0)
                                 {
                                     // A non-zero difference adds an adjustment only for
-                                    // foreign-currency orders or when the currency percentage is
+                                    // foreign-currency orders or when the parity difference is
                                     // positive. The adjustment is a surcharge (order 3, factor +1)
                                     // when the invoice exceeds the order and a discount (order 2,
                                     // factor -1) otherwise; the amount is always positive. For
                                     // example, a 1050 invoice against a 1000 order gives a
                                     // surcharge of 50.
-                                    if (sMonedaOrigen != sMonedaLocal || nPorcentaje > 0)
+                                    if (sMonedaOrigen != sMonedaLocal || nDiferenciaParidad > 0)
                                     {
                                         // Descuento por redondeo u otro facturado automaticamente
                                         List<Documento_V> ListaValores = new List<Documento_V>();

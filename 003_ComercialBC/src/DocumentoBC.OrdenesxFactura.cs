@@ -63,13 +63,13 @@ namespace ComercialBC
                 }
                 Gen_TabCodBC oMonedasBC = new Gen_TabCodBC(sConn, sEmpresa);
                 string sMonedaNacional;
-                int iCodMonedaNac;
+                int iDecimalesMonedaNac;
                 double dDiferenciaParidad;
                 double dDiferenciaTotal;
                 // dDiferenciaTotal is the tolerance for national-currency orders and
                 // dDiferenciaParidad the tolerance for orders in another currency. Both are used
                 // only when bDifParidadAjuste is true.
-                oMonedasBC.BuscaMoneda(out sMonedaNacional, out iCodMonedaNac, out dDiferenciaTotal, out dDiferenciaParidad, out Msg);
+                oMonedasBC.BuscaMoneda(out sMonedaNacional, out iDecimalesMonedaNac, out dDiferenciaTotal, out dDiferenciaParidad, out Msg);
 
                 DataTable oDtDatosOrdenCompra = oDocumentoDC.SelectDetalleOrden(oListTipoDocto, 0, oListRutExentos, "PROVEEDOR", false, out Msg, oDtColsAnalisisE);
                 // Marks order lines that have received an invoice in the first pass.

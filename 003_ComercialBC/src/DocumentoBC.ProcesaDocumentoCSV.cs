@@ -40,7 +40,7 @@ namespace ComercialBC
                 if (bg != null)
                     bg.ReportProgress(0, "Iniciando carga de valores");
                 Gen_TabCodBC oGen_TabCodBC = new Gen_TabCodBC(sConn, sEmpresa);
-                oGen_TabCodBC.BuscaMoneda(out string sMonedaLocal, out int iNumDecimalesL, out double nTasaCambioDolar, out double nTasaCambioEuro, out Msg);
+                oGen_TabCodBC.BuscaMoneda(out string sMonedaLocal, out int iNumDecimalesL, out double nDiferenciaAjuste, out double nDiferenciaParidad, out Msg);
 
                 StringBuilder sbMsg;
                 DataRow[] rowsFacturas;
