@@ -327,7 +327,7 @@ namespace ComercialBC
         /// </summary>
         private bool ValidaAnalisis(string Analisis, out string Msg)
         {
-            string prueba = "";
+            string sConfigAnalisis = "";
             Gen_TabCodBC oGen_TabC;
             bool ExistAnalisisE = false;
             Msg = "";
@@ -345,10 +345,10 @@ namespace ComercialBC
                 if (ExistAnalisisE)
                 {
                     oGen_TabC = new Gen_TabCodBC(sConn, sEmpresa);
-                    prueba = oGen_TabC.ConfigAnalisis(Analisis, out Msg);
+                    sConfigAnalisis = oGen_TabC.ConfigAnalisis(Analisis, out Msg);
                     if (Msg != "") throw new Exception(Msg);
                     // A matching name with empty setup counts as not existing.
-                    ExistAnalisisE = (prueba != "");
+                    ExistAnalisisE = (sConfigAnalisis != "");
                 }
             }
             catch (Exception ex)

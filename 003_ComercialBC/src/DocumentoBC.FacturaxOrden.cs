@@ -435,10 +435,10 @@ namespace ComercialBC
                                 if (Ret == false) throw new Exception(Msg);
 
                                 // INTEGRAMOS LOS DOCTOS.
-                                bool Msj = IntegradorDoctos(oCabecera.TipoDocto, oCabecera.Correlativo.ToString(), oCabecera.Numero, oCabecera.CtaCte, RutaComercial, out MsgProcesoLocal, out Msg);
+                                bool bIntegrado = IntegradorDoctos(oCabecera.TipoDocto, oCabecera.Correlativo.ToString(), oCabecera.Numero, oCabecera.CtaCte, RutaComercial, out MsgProcesoLocal, out Msg);
                                 // The acceptance date, assigned amounts and folio are only updated
                                 // when posting succeeds.
-                                if (Msj)
+                                if (bIntegrado)
                                 {
 
                                     // Actualizamos la aceptacion de los documentos

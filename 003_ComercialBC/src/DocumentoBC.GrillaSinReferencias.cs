@@ -44,23 +44,23 @@ namespace ComercialBC
                     // The first match counts as the active generation type. A row matches here
                     // only when its service flag equals whether the supplier's RUT appears in
                     // RutExentos, so exempt suppliers resolve to service definitions.
-                    List<TipoDocumentosFactura> t1 = oListTipoDocto.Where(t =>
+                    List<TipoDocumentosFactura> lstTipoAct = oListTipoDocto.Where(t =>
                        t.TipoDte == oDr["TIPODOC"].ToString() &&
                        t.TipoCompra.ToUpper() == oDr["TIPOCOMPRA"].ToString().ToUpper() &&
                        t.TipoDoctoServicio == RutExentos.Contains(oDr["RUTPROVEEDOR"].ToString())
                    ).ToList();
-                    if (t1.Count > 0)
-                        TipoDoctoAct = t1[0].TipoDoctoGeneracion;
+                    if (lstTipoAct.Count > 0)
+                        TipoDoctoAct = lstTipoAct[0].TipoDoctoGeneracion;
                     
                     // The service generation type is looked up regardless of the supplier, so a
                     // non-exempt supplier still has a service type to fall back on.
-                    List<TipoDocumentosFactura> t2 = oListTipoDocto.Where(t =>
+                    List<TipoDocumentosFactura> lstTipoServicio = oListTipoDocto.Where(t =>
                           t.TipoDte == oDr["TIPODOC"].ToString() &&
                           t.TipoCompra.ToUpper() == oDr["TIPOCOMPRA"].ToString().ToUpper() &&
                           t.TipoDoctoServicio == true
                            ).ToList();
-                    if (t2.Count > 0)
-                        TipoDoctoServi = t2[0].TipoDoctoGeneracion;
+                    if (lstTipoServicio.Count > 0)
+                        TipoDoctoServi = lstTipoServicio[0].TipoDoctoGeneracion;
 
                     // With neither generation type found, every later check is skipped and the row
                     // is listed as lacking a definition.
@@ -157,7 +157,7 @@ namespace ComercialBC
                         // rejected for a missing definition, an already-processed document or a
                         // missing current account always go to the unprocessed list, even when
                         // invoicing without a purchase order is allowed.
-                        if (bFacturarSinOrdenCompra && t2.Count > 0 && sErrorComercial == "No se han encontrado Órdenes para saldar con esta factura")
+                        if (bFacturarSinOrdenCompra && lstTipoServicio.Count > 0 && sErrorComercial == "No se han encontrado Órdenes para saldar con esta factura")
                         {
                             DataRow oDrFacturas = oDsFactDirecta.Tables["Encabezado"].NewRow();
                             // Column 0 of the direct invoice header is set to false on each new
@@ -172,8 +172,8 @@ namespace ComercialBC
                             oDrFacturas["FACT.SERVICIO"] = "SI";
                             oDrFacturas["COMENTARIO"] = sErrorComercial;
                             oDrFacturas["NUEVOTIPODOCTO"] = TipoDoctoServi;
-                            oDrFacturas["TIPOPAGO"] = t2[0].TipoPago;
-                            oDrFacturas["CLASIFICACION"] = t2[0].Clasificacion;
+                            oDrFacturas["TIPOPAGO"] = lstTipoServicio[0].TipoPago;
+                            oDrFacturas["CLASIFICACION"] = lstTipoServicio[0].Clasificacion;
                             
                             // The acceptance date is the acknowledgement date when one is present.
                             // Otherwise the document date is copied as it stands, without

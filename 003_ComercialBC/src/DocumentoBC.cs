@@ -35,15 +35,15 @@ namespace ComercialBC
         public bool ExisteDocumento(string TipoDocto, out string Msg)
         {
             DataTable dt;
-            DocumentoDC lm;
+            DocumentoDC oDocumentoDC;
             bool Existe = false;
             Msg = "";
             try
             {
                 // This empty table is replaced by the lookup result.
                 dt = new DataTable();
-                lm = new DocumentoDC(sConn, sEmpresa);
-                dt = lm.ExistTipoDocto(TipoDocto, sUsuario, out Msg);
+                oDocumentoDC = new DocumentoDC(sConn, sEmpresa);
+                dt = oDocumentoDC.ExistTipoDocto(TipoDocto, sUsuario, out Msg);
 
                 // A non-empty message from the data layer is rethrown so it ends in the catch
                 // below, which returns false with that message in Msg.
