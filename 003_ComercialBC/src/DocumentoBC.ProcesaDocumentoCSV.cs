@@ -24,7 +24,6 @@ namespace ComercialBC
             bool b_res = false;
             DataTable dtRecibido;
             var dtDoctosRaltaren = new DataTable();
-            bool b_Retorno = false;
             Msg = "";
             Validaciones = "";
             oDsFacturaDirecta = new DataSet();
@@ -687,8 +686,7 @@ namespace ComercialBC
                 // True is returned only when every step finished. Any exception ends up in Msg and
                 // the method returns false, with the output datasets left as they were at that
                 // point.
-                b_Retorno = true;
-                b_res = b_Retorno;
+                b_res = true;
             } catch (Exception e)
             {
                 Msg = e.Message;
