@@ -23,7 +23,6 @@ namespace ELVAVEL.Comunes.BC.Repositories
       // at oStatus for the error.
       IList<string> Ret = null;
 
-      IList<string> oRet = null;
       base.oStatus.Init("Al intentar obtener lista de encabezados de tablas virtuales");
       try
       {
@@ -48,8 +47,7 @@ namespace ELVAVEL.Comunes.BC.Repositories
         oStatus.SetException(ex, "");
       }
 
-      oRet = Ret;
-      return oRet;
+      return Ret;
     }
 
     #region Comprador
