@@ -859,7 +859,7 @@ namespace Importacion_Compras
                         strMensaje = "************************* Proceso Documentos Conciliados ********************************" + Environment.NewLine + Environment.NewLine;
                         
                         if (arrDrEncFilas.Count() > 0)
-                        comercialBc.GeneraFacturaDirecta(arrDrEncFilas, sRutEjecutable.ToString(), out sMens, out strMensajeUsuario);
+                        comercialBc.GeneraFacturaDirecta(arrDrEncFilas, sRutEjecutable, out sMens, out strMensajeUsuario);
                         else
                         strMensaje+= "    - No se han seleccionado filas a integrar" + Environment.NewLine + Environment.NewLine;
                     }
@@ -1012,8 +1012,7 @@ namespace Importacion_Compras
 
                 //Usamos este String[] para guardar los nombres de las columnas
 
-                string title = titulo;
-                string[] split = title.Split(';');
+                string[] split = titulo.Split(';');
 
                 //Se hace un Foreach para agregar el nombre de la variable, para despues realizar el seteo en bloque.
                 for (int contadorTitulo = 0; contadorTitulo < 27; contadorTitulo++)
@@ -1029,15 +1028,14 @@ namespace Importacion_Compras
                 //Las filas las creamos manuales
                 foreach (string sDatos in arrTitulos)
                 {
-                    string title2 = sDatos;
-                    arrDatos = title2.Split(';');
+                    arrDatos = sDatos.Split(';');
                     DataRow drFila = dtCsv.NewRow();
 
                     // Each row must split into at least 27 fields. A shorter line, including a
                     // trailing blank line, throws IndexOutOfRangeException and aborts the whole
                     // load. Fields beyond the 27th are discarded.
                     for (int i = 0; i < 27; i++)
-                        drFila[i] = arrDatos[i].ToString();
+                        drFila[i] = arrDatos[i];
                     dtCsv.Rows.Add(drFila);
                 }
 
@@ -1116,14 +1114,13 @@ namespace Importacion_Compras
                 // without a detail table, where Tables[1] would throw.
                 if (((DataSet)uGridOrdenFactura.DataSource).Tables.Count > 1)
                 {
-                    int i = ((DataSet)uGridOrdenFactura.DataSource).Tables[1].AsEnumerable()
+                    iCantidadFilas = ((DataSet)uGridOrdenFactura.DataSource).Tables[1].AsEnumerable()
     .Select(x => new
     {
         TipoDTE = x.Field<string>("TipoDTE"),
         Folio = x.Field<string>("Folio"),
         RUT = x.Field<string>("RUT")
     }).Distinct().ToList().Count();
-                    iCantidadFilas = i;
                 }
             }
 
@@ -1132,14 +1129,13 @@ namespace Importacion_Compras
 
                 if (((DataSet)uGridOrdenFactDif.DataSource).Tables.Count > 1)
                 {
-                    int i = ((DataSet)uGridOrdenFactDif.DataSource).Tables[1].AsEnumerable()
+                    iCantidadFilas = ((DataSet)uGridOrdenFactDif.DataSource).Tables[1].AsEnumerable()
     .Select(x => new
     {
         TipoDTE = x.Field<string>("TipoDTE"),
         Folio = x.Field<string>("Folio"),
         RUT = x.Field<string>("RUT")
     }).Distinct().ToList().Count();
-                    iCantidadFilas = i;
                 }
             }
             
