@@ -111,11 +111,11 @@ namespace Importacion_Compras
                 //Asigno en las variables globales los datos de Empresa y Usuario
                 sEmpresa = ParamSeguridadERP.ApEmpresa;
                 sUsuario = ParamSeguridadERP.ApUsuario;
-                ComunesBC.Gen_TabCodBC BuscaMoneda = new Gen_TabCodBC(sConn, sEmpresa);
+                ComunesBC.Gen_TabCodBC oGenTabCodBC = new Gen_TabCodBC(sConn, sEmpresa);
                 string sMens;
 
                 //Buscamos la Moneda en la que se trabaja
-                if (!BuscaMoneda.BuscaMoneda(out sMoneda, out iDecimales,out dDiferenciaIngresoAjuste, out dDiferenciaIngresoParidad, out sMens))
+                if (!oGenTabCodBC.BuscaMoneda(out sMoneda, out iDecimales,out dDiferenciaIngresoAjuste, out dDiferenciaIngresoParidad, out sMens))
                 {
                     MessageBox.Show(sMens, "Importación de Compras", MessageBoxButtons.OK,
                                     MessageBoxIcon.Error);
@@ -124,7 +124,7 @@ namespace Importacion_Compras
                     Application.Exit();
                 }
 
-                if (!BuscaMoneda.GetPeriodosComercial(true, out listPeriodos, out sMens))
+                if (!oGenTabCodBC.GetPeriodosComercial(true, out listPeriodos, out sMens))
                 {
                     MessageBox.Show(sMens, "Importación de Compras", MessageBoxButtons.OK,
                                     MessageBoxIcon.Error);
@@ -948,17 +948,17 @@ namespace Importacion_Compras
                 string strMensajeUsuario;
 
                 // The whole file is read into memory at once; the first line is the header and
-                // every later line is one data row. An empty file makes arrTitulos[0] throw, which
+                // every later line is one data row. An empty file makes arrLineas[0] throw, which
                 // lands in the catch below as a generic load error.
-                string[] arrTitulos = File.ReadAllLines(txtCSV.Text);
+                string[] arrLineas = File.ReadAllLines(txtCSV.Text);
                 string[] arrDatos;
-                string titulo = arrTitulos[0];
+                string titulo = arrLineas[0];
 
                 #region Barra Progreso
                 // Progress is sized at three steps per CSV line, header included.
                 // Bg_ProgressChanged adds one per report and stops at Maximum, so fewer reports
                 // leave the bar short until the "Finalizado" message fills it.
-                progressbar.Maximum = 3*arrTitulos.Count();
+                progressbar.Maximum = 3*arrLineas.Count();
                 progressbar.Value = 0;
                 #endregion
                 
@@ -1023,10 +1023,10 @@ namespace Importacion_Compras
                     dtCsv.Columns.Add(dtColCsv);
                 }
                 // The header line is dropped so the loop below sees only data rows.
-                arrTitulos = arrTitulos.Skip(1).ToArray();
+                arrLineas = arrLineas.Skip(1).ToArray();
 
                 //Las filas las creamos manuales
-                foreach (string sDatos in arrTitulos)
+                foreach (string sDatos in arrLineas)
                 {
                     arrDatos = sDatos.Split(';');
                     DataRow drFila = dtCsv.NewRow();
@@ -1043,7 +1043,7 @@ namespace Importacion_Compras
                 // processing starts.
                 titulo = null;
                 arrDatos = null;
-                arrTitulos = null;
+                arrLineas = null;
                 split = null;
 
                 dtRutExentos = new DataTable();
@@ -1280,8 +1280,8 @@ namespace Importacion_Compras
                 if (e.Cell.StyleResolved.ToString().ToUpper() == @"EDIT")
                 {
                     UltraGridRow ugrRowFactura = ((UltraGrid)sender).ActiveRow;
-                    string[] ordenCompras = ugrRowFactura.Cells["CANTLINEAS"].Value.ToString().Split(',');
-                    foreach (string sLinea in ordenCompras)
+                    string[] lineasDisponibles = ugrRowFactura.Cells["CANTLINEAS"].Value.ToString().Split(',');
+                    foreach (string sLinea in lineasDisponibles)
                     {
                         // The comparison is exact text, so "01" or " 1" does not match a listed
                         // "1".
