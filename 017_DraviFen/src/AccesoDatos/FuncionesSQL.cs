@@ -40,17 +40,17 @@ namespace DraviFen.AccesoDatos
                 switch (Information.VarType(RuntimeHelpers.GetObjectValue(VbValue))) {
                     case Microsoft.VisualBasic.VariantType.Empty:
                         // Texto
-                        VbType = 8;
+                        VbType = (int)VariantType.String;
                         break;
                     case Microsoft.VisualBasic.VariantType.Byte:
                         // Integrer
-                        VbType = 3;
+                        VbType = (int)VariantType.Integer;
                         break;
                     // Caso 1,3,4,x Falla enviado 87.02 double
                     case Microsoft.VisualBasic.VariantType.Single:
                     case Microsoft.VisualBasic.VariantType.Currency:
                     case Microsoft.VisualBasic.VariantType.Decimal:
-                        VbType = 5;
+                        VbType = (int)VariantType.Double;
                         break;
                     default:
                         VbType = (int)Information.VarType(RuntimeHelpers.GetObjectValue(VbValue));
