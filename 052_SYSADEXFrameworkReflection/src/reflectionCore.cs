@@ -291,9 +291,7 @@ namespace SYSADEX.Framework.Reflection
 
         public object Invoke(string sMethodName)
         {
-            object ret = null;
-
-            return ret;
+            return null;
         }
 
         /// <summary>
