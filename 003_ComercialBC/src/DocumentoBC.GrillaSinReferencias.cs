@@ -22,7 +22,7 @@ namespace ComercialBC
             DataSet myDataSet = new DataSet();
             DocumentoDC oDocumentoDC;
 
-            bool bAux = false;
+            bool bDocProcesado = false;
             string TipoDoctoAct = "", TipoDoctoServi = "";
 
             bool bSalir = true;
@@ -75,13 +75,13 @@ namespace ComercialBC
                         // The document counts as processed if it is found under either the active
                         // or the service generation type. Msg from the matching call becomes the
                         // row's reason.
-                        bAux = oDocumentoDC.SelectDocumentoProcesado(TipoDoctoAct, oDr["TIPODOC"].ToString(),
+                        bDocProcesado = oDocumentoDC.SelectDocumentoProcesado(TipoDoctoAct, oDr["TIPODOC"].ToString(),
                                                                      oDr["RUTPROVEEDOR"].ToString(), oDr["FOLIO"].ToString(), "TOTAL", out Msg);
-                        if (bAux == false)
-                            bAux = oDocumentoDC.SelectDocumentoProcesado(TipoDoctoServi, oDr["TIPODOC"].ToString(),
+                        if (bDocProcesado == false)
+                            bDocProcesado = oDocumentoDC.SelectDocumentoProcesado(TipoDoctoServi, oDr["TIPODOC"].ToString(),
                                                                      oDr["RUTPROVEEDOR"].ToString(), oDr["FOLIO"].ToString(), "TOTAL", out Msg);
 
-                        if (bAux == true)
+                        if (bDocProcesado == true)
                         {
                             bSalir = false;
                             sErrorComercial = Msg;
