@@ -315,8 +315,8 @@ Partial Public Class DBTable
             sql = sql & " ) Stock group by  empresa,producto "
             oComando.Parameters.Clear()
             oComando.Parameters.AddWithValue("@EMPRESA", MyAudit.empresa)
-            oComando.Parameters.AddWithValue("@FECHAINI", CDate(Me.FechaIni).Date)
-            oComando.Parameters.AddWithValue("@FECHAFIN", CDate(Me.FechaFin).Date)
+            oComando.Parameters.AddWithValue("@FECHAINI", Me.FechaIni.Date)
+            oComando.Parameters.AddWithValue("@FECHAFIN", Me.FechaFin.Date)
             ' $USER$ is replaced only after the whole statement is built, using the user name in
             ' upper case.
             sql = Replace(sql, "$USER$", UCase(MyAudit.Usuario))
@@ -423,8 +423,8 @@ Partial Public Class DBTable
             sql = sql & " ) StockP group by  empresa,producto "
             oComando.Parameters.Clear()
             oComando.Parameters.AddWithValue("@EMPRESA", MyAudit.empresa)
-            oComando.Parameters.AddWithValue("@FECHAINI", CDate(Me.FechaIni).Date)
-            oComando.Parameters.AddWithValue("@FECHAFIN", CDate(Me.FechaFin).Date)
+            oComando.Parameters.AddWithValue("@FECHAINI", Me.FechaIni.Date)
+            oComando.Parameters.AddWithValue("@FECHAFIN", Me.FechaFin.Date)
             sql = Replace(sql, "$USER$", UCase(MyAudit.Usuario))
             oComando.Parameters.AddWithValue("@PerIniApertura", PerIniApertura)
             oComando.Parameters.AddWithValue("@PerFinApertura", PerIniA)

@@ -15,7 +15,7 @@ Public Class Version
 
     Private Sub IniciarSkin()
         oCambioFacing = New SYSADEX.Framework.cambioFacingCore
-        oCambioFacing.Init(CType(Me, System.Windows.Forms.Form))
+        oCambioFacing.Init(Me)
     End Sub
 
     Private Sub CambioSkin()

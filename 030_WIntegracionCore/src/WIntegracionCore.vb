@@ -800,7 +800,7 @@ Public Class WIntegracionCore
         Dim Reader As SqlClient.SqlDataReader
         Dim sExec As String
 
-        VsqlFunc.Open(CType(ConexionGL, SqlClient.SqlConnection), Nothing)
+        VsqlFunc.Open(ConexionGL, Nothing)
         VsqlFunc.ClearParameter()
 
 
@@ -843,7 +843,7 @@ Public Class WIntegracionCore
         Dim Reader As SqlClient.SqlDataReader
         Dim sExec As String
 
-        VsqlFunc2.Open(CType(ConexionGL, SqlClient.SqlConnection), Nothing)
+        VsqlFunc2.Open(ConexionGL, Nothing)
         VsqlFunc2.ClearParameter()
 
         sExec = "select * from gen_tabcod " & _
@@ -1349,7 +1349,7 @@ Public Class WIntegracionCore
 
         Try
 
-            VsqlFunc.Open(CType(ConexionGL, SqlConnection), Nothing)
+            VsqlFunc.Open(ConexionGL, Nothing)
             VsqlFunc.ClearParameter()
 
             Dim sExec As String = "Select Numero, IdCtaCte "

@@ -262,15 +262,15 @@ Public Class CResultProvider
                                     resWHERE = resWHERE & " and " & Column.sourceColumn & "='" & EscapeSqlText(Column.value) & "'"
                                 End If
                             Case "NUMERIC"
-                                If Column.bMAYORNUMBERPARAM = CType("TRUE", Boolean) Then
-                                    If Column.bIGUALNUMBERPARAM = CType("TRUE", Boolean) Then
+                                If Column.bMAYORNUMBERPARAM = True Then
+                                    If Column.bIGUALNUMBERPARAM = True Then
                                         resWHERE = resWHERE & " and " & Column.sourceColumn & " >= " & SqlNumber(Column.value) & ""
                                     Else
                                         resWHERE = resWHERE & " and " & Column.sourceColumn & " > " & SqlNumber(Column.value) & ""
                                     End If
                                 Else
-                                    If Column.bMENORNUMBERPARAM = CType("TRUE", Boolean) Then
-                                        If Column.bIGUALNUMBERPARAM = CType("TRUE", Boolean) Then
+                                    If Column.bMENORNUMBERPARAM = True Then
+                                        If Column.bIGUALNUMBERPARAM = True Then
                                             resWHERE = resWHERE & " and " & Column.sourceColumn & "<=" & SqlNumber(Column.value) & ""
                                         Else
                                             resWHERE = resWHERE & " and " & Column.sourceColumn & "<" & SqlNumber(Column.value) & ""
