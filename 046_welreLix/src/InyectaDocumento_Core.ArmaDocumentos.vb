@@ -1120,7 +1120,7 @@ Partial Public Class InyectaDocumento_Core
 
             End Using
 
-            lResultado = 1
+            lResultado = DraviFen.AccesoDatos.SQL.Results.Correcto
 
         Catch oExc As Exception
 
@@ -1180,7 +1180,7 @@ Partial Public Class InyectaDocumento_Core
 
             ' Any exception ends the import with 2, including errors that are not field format
             ' problems.
-            lResultado = 2
+            lResultado = DraviFen.AccesoDatos.SQL.Results.Err
 
         End Try
 
