@@ -346,11 +346,9 @@ Partial Public Class InyectaDocumento_Core
     ''' "its 1.5". It always returns 3, and a Nothing argument throws on ToString.
     ''' </summary>
     Function validaComillas(ByVal cadenaUser As Object, ByRef out As Object) As Integer
-        Dim r As Integer = 0
         out = cadenaUser.ToString.Replace("'", "").Replace("""", "").Replace(",", ".")
 
-        r = 3 ' Proceso terminado satisfactoriamente
-        Return r
+        Return 3 ' Proceso terminado satisfactoriamente
     End Function
 
     Private Sub DescartaTransaccion(ByVal oSQL As DraviFen.AccesoDatos.SQL)

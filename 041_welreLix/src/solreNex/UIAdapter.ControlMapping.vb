@@ -7,8 +7,7 @@ Namespace solreNex
     Partial Public Class UIAdapter
 
         Public Shared Function GetCompoundFilterControl(ByVal oType As Type, ByVal sTypeBaseName As String) As UserControl
-            Dim oCtl As UserControl = CType(Activator.CreateInstance(oType), UserControl)
-            Return oCtl
+            Return CType(Activator.CreateInstance(oType), UserControl)
         End Function
 
         ''' <summary>
@@ -17,13 +16,11 @@ Namespace solreNex
         ''' </summary>
         Public Shared Function GetCompoundFilterControl(ByVal sNameSpaceUILib As String, ByVal sTypeBaseName As String) As UserControl
             Dim oType As Type
-            Dim oCtl As UserControl
             Dim sTypeName As String = sNameSpaceUILib & ".Filter" & sTypeBaseName
             ' Without an assembly-qualified name, Type.GetType only looks in the calling assembly
             ' and mscorlib.
             oType = Type.GetType(sTypeName)
-            oCtl = CType(Activator.CreateInstance(oType), UserControl)
-            Return oCtl
+            Return CType(Activator.CreateInstance(oType), UserControl)
         End Function
 
         ''' <summary>
