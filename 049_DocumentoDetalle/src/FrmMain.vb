@@ -924,11 +924,11 @@ Public Class FrmMain
 
         strHelpFile = Strings.Left(System.Reflection.Assembly.GetExecutingAssembly.Location, Len(System.Reflection.Assembly.GetExecutingAssembly.Location) - (Len(StrAplicacionExe) + 5))
 
-        Dim HH_DISPLAY_SEARCH As Long
+        Dim nRet As Long
         Dim lContext As Long
         Const HH_HELP_SEARCH As Integer = &H2
         lContext = Val(0)
-        HH_DISPLAY_SEARCH = HTMLHelp_BaseCall(0, strHelpFile & "\" & HelpFile, HH_HELP_SEARCH, lContext)
+        nRet = HTMLHelp_BaseCall(0, strHelpFile & "\" & HelpFile, HH_HELP_SEARCH, lContext)
 
     End Sub
 
@@ -938,11 +938,11 @@ Public Class FrmMain
 
         strHelpFile = Strings.Left(System.Reflection.Assembly.GetExecutingAssembly.Location, Len(System.Reflection.Assembly.GetExecutingAssembly.Location) - (Len(StrAplicacionExe) + 5))
 
-        Dim HH_HELP_ON_HELP As Long
+        Dim nRet As Long
         Dim lContext As Long
         Const HH_DISPLAY_TOPIC As Integer = &H0
         lContext = Val(0)
-        HH_HELP_ON_HELP = HTMLHelp_BaseCall(0, strHelpFile & "\" & HelpFile, HH_DISPLAY_TOPIC, lContext)
+        nRet = HTMLHelp_BaseCall(0, strHelpFile & "\" & HelpFile, HH_DISPLAY_TOPIC, lContext)
 
     End Sub
 
