@@ -24,7 +24,6 @@ namespace ComercialBC
             bool b_res = false;
             DataTable dtRecibido;
             var dtDoctosRaltaren = new DataTable();
-            bool b_Retorno = false;
             Msg = "";
             Validaciones = "";
             oDsFacturaDirecta = new DataSet();
@@ -40,7 +39,7 @@ namespace ComercialBC
                 if (bg != null)
                     bg.ReportProgress(0, "Iniciando carga de valores");
                 Gen_TabCodBC oGen_TabCodBC = new Gen_TabCodBC(sConn, sEmpresa);
-                oGen_TabCodBC.BuscaMoneda(out string sMonedaLocal, out int iNumDecimalesL, out double nTasaCambioDolar, out double nTasaCambioEuro, out Msg);
+                oGen_TabCodBC.BuscaMoneda(out string sMonedaLocal, out int iNumDecimalesL, out double nDiferenciaAjuste, out double nDiferenciaParidad, out Msg);
 
                 StringBuilder sbMsg;
                 DataRow[] rowsFacturas;
@@ -687,8 +686,7 @@ namespace ComercialBC
                 // True is returned only when every step finished. Any exception ends up in Msg and
                 // the method returns false, with the output datasets left as they were at that
                 // point.
-                b_Retorno = true;
-                b_res = b_Retorno;
+                b_res = true;
             } catch (Exception e)
             {
                 Msg = e.Message;

@@ -111,11 +111,11 @@ namespace Importacion_Compras
                 //Asigno en las variables globales los datos de Empresa y Usuario
                 sEmpresa = ParamSeguridadERP.ApEmpresa;
                 sUsuario = ParamSeguridadERP.ApUsuario;
-                ComunesBC.Gen_TabCodBC BuscaMoneda = new Gen_TabCodBC(sConn, sEmpresa);
+                ComunesBC.Gen_TabCodBC oGenTabCodBC = new Gen_TabCodBC(sConn, sEmpresa);
                 string sMens;
 
                 //Buscamos la Moneda en la que se trabaja
-                if (!BuscaMoneda.BuscaMoneda(out sMoneda, out iDecimales,out dDiferenciaIngresoAjuste, out dDiferenciaIngresoParidad, out sMens))
+                if (!oGenTabCodBC.BuscaMoneda(out sMoneda, out iDecimales,out dDiferenciaIngresoAjuste, out dDiferenciaIngresoParidad, out sMens))
                 {
                     MessageBox.Show(sMens, "Importación de Compras", MessageBoxButtons.OK,
                                     MessageBoxIcon.Error);
@@ -124,7 +124,7 @@ namespace Importacion_Compras
                     Application.Exit();
                 }
 
-                if (!BuscaMoneda.GetPeriodosComercial(true, out listPeriodos, out sMens))
+                if (!oGenTabCodBC.GetPeriodosComercial(true, out listPeriodos, out sMens))
                 {
                     MessageBox.Show(sMens, "Importación de Compras", MessageBoxButtons.OK,
                                     MessageBoxIcon.Error);
@@ -859,7 +859,7 @@ namespace Importacion_Compras
                         strMensaje = "************************* Proceso Documentos Conciliados ********************************" + Environment.NewLine + Environment.NewLine;
                         
                         if (arrDrEncFilas.Count() > 0)
-                        comercialBc.GeneraFacturaDirecta(arrDrEncFilas, sRutEjecutable.ToString(), out sMens, out strMensajeUsuario);
+                        comercialBc.GeneraFacturaDirecta(arrDrEncFilas, sRutEjecutable, out sMens, out strMensajeUsuario);
                         else
                         strMensaje+= "    - No se han seleccionado filas a integrar" + Environment.NewLine + Environment.NewLine;
                     }
@@ -948,17 +948,17 @@ namespace Importacion_Compras
                 string strMensajeUsuario;
 
                 // The whole file is read into memory at once; the first line is the header and
-                // every later line is one data row. An empty file makes arrTitulos[0] throw, which
+                // every later line is one data row. An empty file makes arrLineas[0] throw, which
                 // lands in the catch below as a generic load error.
-                string[] arrTitulos = File.ReadAllLines(txtCSV.Text);
+                string[] arrLineas = File.ReadAllLines(txtCSV.Text);
                 string[] arrDatos;
-                string titulo = arrTitulos[0];
+                string titulo = arrLineas[0];
 
                 #region Barra Progreso
                 // Progress is sized at three steps per CSV line, header included.
                 // Bg_ProgressChanged adds one per report and stops at Maximum, so fewer reports
                 // leave the bar short until the "Finalizado" message fills it.
-                progressbar.Maximum = 3*arrTitulos.Count();
+                progressbar.Maximum = 3*arrLineas.Count();
                 progressbar.Value = 0;
                 #endregion
                 
@@ -1012,8 +1012,7 @@ namespace Importacion_Compras
 
                 //Usamos este String[] para guardar los nombres de las columnas
 
-                string title = titulo;
-                string[] split = title.Split(';');
+                string[] split = titulo.Split(';');
 
                 //Se hace un Foreach para agregar el nombre de la variable, para despues realizar el seteo en bloque.
                 for (int contadorTitulo = 0; contadorTitulo < 27; contadorTitulo++)
@@ -1024,20 +1023,19 @@ namespace Importacion_Compras
                     dtCsv.Columns.Add(dtColCsv);
                 }
                 // The header line is dropped so the loop below sees only data rows.
-                arrTitulos = arrTitulos.Skip(1).ToArray();
+                arrLineas = arrLineas.Skip(1).ToArray();
 
                 //Las filas las creamos manuales
-                foreach (string sDatos in arrTitulos)
+                foreach (string sDatos in arrLineas)
                 {
-                    string title2 = sDatos;
-                    arrDatos = title2.Split(';');
+                    arrDatos = sDatos.Split(';');
                     DataRow drFila = dtCsv.NewRow();
 
                     // Each row must split into at least 27 fields. A shorter line, including a
                     // trailing blank line, throws IndexOutOfRangeException and aborts the whole
                     // load. Fields beyond the 27th are discarded.
                     for (int i = 0; i < 27; i++)
-                        drFila[i] = arrDatos[i].ToString();
+                        drFila[i] = arrDatos[i];
                     dtCsv.Rows.Add(drFila);
                 }
 
@@ -1045,7 +1043,7 @@ namespace Importacion_Compras
                 // processing starts.
                 titulo = null;
                 arrDatos = null;
-                arrTitulos = null;
+                arrLineas = null;
                 split = null;
 
                 dtRutExentos = new DataTable();
@@ -1116,14 +1114,13 @@ namespace Importacion_Compras
                 // without a detail table, where Tables[1] would throw.
                 if (((DataSet)uGridOrdenFactura.DataSource).Tables.Count > 1)
                 {
-                    int i = ((DataSet)uGridOrdenFactura.DataSource).Tables[1].AsEnumerable()
+                    iCantidadFilas = ((DataSet)uGridOrdenFactura.DataSource).Tables[1].AsEnumerable()
     .Select(x => new
     {
         TipoDTE = x.Field<string>("TipoDTE"),
         Folio = x.Field<string>("Folio"),
         RUT = x.Field<string>("RUT")
     }).Distinct().ToList().Count();
-                    iCantidadFilas = i;
                 }
             }
 
@@ -1132,14 +1129,13 @@ namespace Importacion_Compras
 
                 if (((DataSet)uGridOrdenFactDif.DataSource).Tables.Count > 1)
                 {
-                    int i = ((DataSet)uGridOrdenFactDif.DataSource).Tables[1].AsEnumerable()
+                    iCantidadFilas = ((DataSet)uGridOrdenFactDif.DataSource).Tables[1].AsEnumerable()
     .Select(x => new
     {
         TipoDTE = x.Field<string>("TipoDTE"),
         Folio = x.Field<string>("Folio"),
         RUT = x.Field<string>("RUT")
     }).Distinct().ToList().Count();
-                    iCantidadFilas = i;
                 }
             }
             
@@ -1284,8 +1280,8 @@ namespace Importacion_Compras
                 if (e.Cell.StyleResolved.ToString().ToUpper() == @"EDIT")
                 {
                     UltraGridRow ugrRowFactura = ((UltraGrid)sender).ActiveRow;
-                    string[] ordenCompras = ugrRowFactura.Cells["CANTLINEAS"].Value.ToString().Split(',');
-                    foreach (string sLinea in ordenCompras)
+                    string[] lineasDisponibles = ugrRowFactura.Cells["CANTLINEAS"].Value.ToString().Split(',');
+                    foreach (string sLinea in lineasDisponibles)
                     {
                         // The comparison is exact text, so "01" or " 1" does not match a listed
                         // "1".
