@@ -51,7 +51,12 @@ Public Class elvavelPOSDA_Ctacte
         sbSQL.Remove(0, sbSQL.Length)
 
         If CtaCte.EsSap Then
-            tSql = "  select ctacte, razonsocial, ciudad, comuna, pais, '' calle ,Limitecredito, '' Nombredireccion, '' region,'' rut, ' 'telefonoCliente1,'' telefonocliente2    from  Ctacte where ctacte = '$CodCliente$'"
+            ' The account gives only its name, place and credit limit; the other columns read below are blank.
+            tSql = "  select ctacte, razonsocial, ciudad, comuna, pais, '' calle ,Limitecredito, '' Nombredireccion, '' region,'' rut, ' 'telefonoCliente1,'' telefonocliente2, " & _
+                " '' codlegal, '' sigla, '' giro, '' direccion, '' telefono, '' fax, '' email, '' codpostal, '' modoenvio, '' comentario1, '' comentario2, '' comentario3, '' comentario4, " & _
+                " '' grupo, '' tipo, '' vigencia, '' direccionenvio, ciudad CiudadEnvio, comuna ComunaEnvio, '' EstadoEnvio, pais PaisEnvio, '' contacto, '' ejecutivo, '' listaprecio, " & _
+                " '' moneda, 'N' Bloqueado, '' comentariobloqueo, '' condpago, '' zona, null vigenciacredito, 0 retrasocredito, 0 porcdr1, 0 porcdr2, 0 porcdr3, 0 porcdr4 " & _
+                "   from  Ctacte where ctacte = '$CTACTE$'"
         Else
             ' The ship-to address is joined by DireccionEnvio, so city, comuna, state and country
             ' come from it and are NULL when no such address exists. Bloqueado is 'S' when

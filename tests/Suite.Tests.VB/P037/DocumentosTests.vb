@@ -20,7 +20,7 @@ Public Class DocumentosTests
     Private Shared Function Abrir() As SqlConnection
         Dim cn As New SqlConnection(TestDb.ConnectionString)
         cn.Open()
-        For Each t In {"DocumentoV", "DocumentoP", "DocumentoD", "Documento", "TipoDocumento", "Producto"}
+        For Each t In {"DocumentoV", "DocumentoP", "DocumentoD", "Documento", "TipoDocumento", "Producto", "CtaCte"}
             Ejecutar("DELETE FROM " & t & " WHERE Empresa = @p0", Emp)
         Next
         Ejecutar("INSERT INTO TipoDocumento (Empresa, TipoDocto, Emision) VALUES (@p0, 'FV', 'N')", Emp)
@@ -166,6 +166,19 @@ Public Class DocumentosTests
             Dim saldo As Double = 0
             Assert.Equal("1"c, cc.Check_Credito("C1", "", 0, "FV", "999", saldo, #1/1/2024#))
             Assert.Equal(2000.0, saldo)
+        End Using
+    End Sub
+
+    ' A SAP branch reads the account by its code alone, with what its account table holds.
+    <Fact>
+    Public Sub Una_cuenta_de_sucursal_Sap_se_lee_por_su_codigo()
+        Using cn = Abrir()
+            Ejecutar("INSERT INTO CtaCte (Empresa, TipoCtaCte, CtaCte, RazonSocial, Ciudad, LimiteCredito) VALUES (@p0, 'CLIENTE', 'S37', 'Ferreteria Sur', 'Temuco', 5000)", Emp)
+            Dim cc As New elvavelPOSDA_Ctacte
+            cc.CtaCte = Ficticio.Nuevo(Of Doc.ICtaCte)()
+            cc.CtaCte.ConexionGL = cn : cc.CtaCte.Empresa = Emp : cc.CtaCte.EsSap = True
+            Assert.Equal("1"c, cc.LoadCtaCte("S37", "CLIENTE"))
+            Assert.Equal({CObj("Ferreteria Sur"), "Temuco", 5000.0}, New Object() {cc.CtaCte.RazonSocial, cc.CtaCte.Ciudad, cc.CtaCte.LimiteCredito})
         End Using
     End Sub
 
