@@ -52,8 +52,10 @@ Public Class GenDocumentoTests
             End Using
             Assert.Equal({"1", "2", "20"}, {oLeida.VALOR1, oLeida.VALOR2, oLeida.VALOR20})
             Assert.False(oLeida.RecordModified)
+            Assert.False(oLeida.RecordModified2)
             oLeida.VALOR2 = "3"
             Assert.True(oLeida.RecordModified)
+            Assert.True(oLeida.RecordModified2)
         Finally
             Ejecutar("delete from documentod where empresa = @p0", "T15")
         End Try
