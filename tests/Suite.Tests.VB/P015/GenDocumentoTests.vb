@@ -56,6 +56,8 @@ Public Class GenDocumentoTests
             oLeida.VALOR2 = "3"
             Assert.True(oLeida.RecordModified)
             Assert.True(oLeida.RecordModified2)
+            oLeida.GetSqlUpdate()
+            Assert.False(oLeida.RecordModified)
         Finally
             Ejecutar("delete from documentod where empresa = @p0", "T15")
         End Try
