@@ -1369,8 +1369,8 @@ Public Function GenerarArchivoCSVExp(ByVal strNomArchivo As String) As Boolean
         Salida &= Sql2Vb(oDataReaderArch("DOCUMENTOD.FECHA"), 7) & separador
         Salida &= Sql2Vb(oDataReaderArch("DOCUMENTOD.BODEGA"), 8) & separador
         Salida &= Sql2Vb(oDataReaderArch("DOCUMENTO.NUMERO"), 8) & separador
-        Salida &= FormatNumber(IIf(oDataReaderArch("DOCUMENTOD.ENTRADA") > 0 And oDataReaderArch("CONTROL") <> "CABECERA", oDataReaderArch("DOCUMENTOD.ENTRADA"), 0), oArchivoRepBE.SysDecimalesC) & separador 'entrada
-        Salida &= FormatNumber(IIf(oDataReaderArch("DOCUMENTOD.ENTRADA") < 0 And oDataReaderArch("CONTROL") <> "CABECERA", Math.Abs(oDataReaderArch("DOCUMENTOD.ENTRADA")), 0), oArchivoRepBE.SysDecimalesC) & separador 'salidas
+        Salida &= FormatNumber(IIf(oDataReaderArch("DOCUMENTOD.ENTRADA") > 0 And oDataReaderArch("CONTROL") <> "CABECERA1", oDataReaderArch("DOCUMENTOD.ENTRADA"), 0), oArchivoRepBE.SysDecimalesC) & separador 'entrada
+        Salida &= FormatNumber(IIf(oDataReaderArch("DOCUMENTOD.ENTRADA") < 0 And oDataReaderArch("CONTROL") <> "CABECERA1", Math.Abs(oDataReaderArch("DOCUMENTOD.ENTRADA")), 0), oArchivoRepBE.SysDecimalesC) & separador 'salidas
         ' Running quantity, with a null ENTRADA counted as 0. For example, opening 10, a sale
         ' of -4 and a purchase of +6 give 10, 6 and 12.
         Saldoant = Saldoant + IIf(oDataReaderArch("DOCUMENTOD.ENTRADA") Is DBNull.Value, 0, oDataReaderArch("DOCUMENTOD.ENTRADA"))
@@ -1383,8 +1383,8 @@ Public Function GenerarArchivoCSVExp(ByVal strNomArchivo As String) As Boolean
         Salida &= FormatNumber(IIf(IIf(Saldoant = 0, 0, ValorEntradaTotal) = 0, 0, _
          IIf(IsDBNull(oDataReaderArch("DOCUMENTOD.CUP")), 0, oDataReaderArch("DOCUMENTOD.CUP"))), oArchivoRepBE.SysDecimalesC) & separador 'costo
 
-        Salida &= FormatNumber(IIf(oDataReaderArch("DOCUMENTOD.VALORENTRADA") > 0 And oDataReaderArch("CONTROL") <> "CABECERA", oDataReaderArch("DOCUMENTOD.VALORENTRADA"), 0), oArchivoRepBE.SysDecimalesC) & separador
-        Salida &= FormatNumber(IIf(oDataReaderArch("DOCUMENTOD.VALORENTRADA") < 0 And oDataReaderArch("CONTROL") <> "CABECERA", Math.Abs(oDataReaderArch("DOCUMENTOD.VALORENTRADA")), 0), oArchivoRepBE.SysDecimalesC) & separador
+        Salida &= FormatNumber(IIf(oDataReaderArch("DOCUMENTOD.VALORENTRADA") > 0 And oDataReaderArch("CONTROL") <> "CABECERA1", oDataReaderArch("DOCUMENTOD.VALORENTRADA"), 0), oArchivoRepBE.SysDecimalesC) & separador
+        Salida &= FormatNumber(IIf(oDataReaderArch("DOCUMENTOD.VALORENTRADA") < 0 And oDataReaderArch("CONTROL") <> "CABECERA1", Math.Abs(oDataReaderArch("DOCUMENTOD.VALORENTRADA")), 0), oArchivoRepBE.SysDecimalesC) & separador
 
         ' When the quantity balance is zero the printed value balance is 0, but
         ' ValorEntradaTotal keeps its accumulated amount for the next row.

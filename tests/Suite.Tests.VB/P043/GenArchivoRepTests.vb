@@ -89,8 +89,9 @@ Public Class GenArchivoRepTests
         Dim lineas() As String = File.ReadAllLines(Path.Combine(carpeta, "LibroMayorAux.csv"))
         Assert.Equal(4, lineas.Length)
         ' Opening row, dated the day before the start: the opening 10 units and the 30 bought in February,
-        ' valued 5,900 at an average cost of 147.5 (a division of decimals, 147 if it truncated), shown as 148.
-        Assert.Equal("PT1|Producto costeable|Saldo Inicial|28/02/2026|||40|0|40|0|148|5,900|0|5,900|", lineas(1))
+        ' valued 5,900 at an average cost of 147.5 (a division of decimals, 147 if it truncated), shown as 148;
+        ' they enter the balances only, not the in and debit columns.
+        Assert.Equal("PT1|Producto costeable|Saldo Inicial|28/02/2026|||0|0|40|0|148|0|0|5,900|", lineas(1))
         ' Column 4 is the date, as the opening row's; 7-9 are in, out and running quantity; 12-14 debit, credit and running value.
         Dim saldos = lineas.Skip(2).Select(Function(l) l.Split("|"c)).Select(Function(c) String.Join("|", c(3), c(6), c(7), c(8), c(11), c(12), c(13))).ToArray()
         Assert.Equal({"15/03/2026|10|0|50|1,600|0|7,500", "5/04/2026|0|20|30|0|3,000|4,500"}, saldos)
