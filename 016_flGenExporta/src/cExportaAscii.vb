@@ -134,7 +134,7 @@ Public Class cExportaAscii
                 bReturn = GetDataTable(dtBase, tblTabla)
                 If Not bReturn Then Exit For
                 ' Every table of the area is written to the same file name, built from the area
-                ' code, IdEmpresa, Sufijo and the extension.
+                ' code, IdEmpresa, Sufijo and the extension; the tables after the first are appended.
                 bReturn = WriteDataTable(dtBase, tblTabla, sPathSalida & "\" & GetFileNameArea(sAreaActual), sSep, bSepFinal)
                 If Not bReturn Then Exit For
             Next
@@ -192,8 +192,8 @@ Public Class cExportaAscii
 
         Try
             iFile = FreeFile()
-            ' Output mode creates the file or empties an existing one before writing.
-            FileOpen(iFile, sFileName, OpenMode.Output)
+            ' The area's first table creates the file or empties an existing one; the others append to it.
+            FileOpen(iFile, sFileName, IIf(oTbl Is colTablasActual(1), OpenMode.Output, OpenMode.Append))
             collFields = oTbl.GetCollCampos
             For Each oRow In oDt.Rows
                 strLine = GetStringLine(oRow, collFields, strSep)

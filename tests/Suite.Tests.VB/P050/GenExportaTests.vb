@@ -90,16 +90,28 @@ Public Class GenExportaTests
         End Try
     End Sub
 
+    ' VENTAS fills ATExportacion too: the rows of both its tables go to its one file.
     <Fact>
     Public Sub Exportar_Ascii_WritesOneFilePerArea()
-        Dim oGen As flGenSP = Exportar(True, "20123456789")
-        Dim oAscii As New cExportaAscii
-        oAscii.SetConfig(oConfig, "01", "", "", "txt", sDir, True)
-        oAscii.IdEmpresa = oGen.RUC
-        oAscii.Sufijo = oGen.GetStringPeriodo()
-        Assert.True(oAscii.ExportarAreas(), oAscii.Status)
-        Assert.Equal({"22222222-2|01|10/03/2026|1001|1000.00|190.00|0.00|0.00|"}, File.ReadAllLines(sDir & "\C20123456789202603.txt"))
-        Assert.Equal(2, File.ReadAllLines(sDir & "\V20123456789202603.txt").Length)
+        TestDb.Ejecutar("INSERT INTO raltaren.ATCodigos VALUES (19, '01', '*', '', '', '@@Correlativo', 'idExportacion', 'ATExportacion', 1, 'S'), " &
+                        "(20, '01', 'VENTAS', 'RUC', 'Documento', 'cc.Rut', 'idCliente', 'ATExportacion', 1, 'S'), (21, '01', 'VENTAS', 'TOTAL', 'Documento', 'd.Total', 'valorFOB', 'ATExportacion', 1, 'S')")
+        TestDb.Ejecutar("INSERT INTO raltaren.ATTiposDestino VALUES ('ATExportacion', 'idExportacion', 'Integer', 'int', 0, '', 1, -1, 0, 'N'), " &
+                        "('ATExportacion', 'idCliente', 'String', 'varchar(20)', 20, '', 0, 1, 0, 'N'), ('ATExportacion', 'valorFOB', 'Decimal', 'decimal(18,2)', 18, '', 0, 2, 0, 'N')")
+        Try
+            Dim oGen As flGenSP = Exportar(True, "20123456789")
+            Dim oAscii As New cExportaAscii
+            oAscii.SetConfig(oConfig, "01", "", "", "txt", sDir, True)
+            oAscii.IdEmpresa = oGen.RUC
+            oAscii.Sufijo = oGen.GetStringPeriodo()
+            Assert.True(oAscii.ExportarAreas(), oAscii.Status)
+            Assert.Equal({"22222222-2|01|10/03/2026|1001|1000.00|190.00|0.00|0.00|"}, File.ReadAllLines(sDir & "\C20123456789202603.txt"))
+            Dim sVentas() As String = File.ReadAllLines(sDir & "\V20123456789202603.txt")
+            Assert.Equal(4, sVentas.Length)
+            Assert.Contains("11111111-1|18|1|500.00|95.00|", sVentas)
+            Assert.Contains("11111111-1|595.00|", sVentas)
+        Finally
+            TestDb.Ejecutar("DELETE FROM raltaren.ATExportacion")
+        End Try
     End Sub
 
     ' Respaldar writes a table to its file; Reconfigurar loads it back for the signed-in company.
