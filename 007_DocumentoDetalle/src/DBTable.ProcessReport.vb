@@ -257,37 +257,39 @@ Err_Text2Vb:
             filtro = Replace(filtro, "$USER$", UCase(MyAudit.Usuario))
             filtro = Replace(filtro, "$EMPRESA$", MyAudit.empresa)
 
-            filtro = Replace(filtro, "$CliIni$", CliIni)
-            filtro = Replace(filtro, "$CliFin$", CliFin)
+            ' What the user types in the filter boxes goes to the query as parameters; the rest is
+            ' text that the program builds itself.
+            filtro = ParametroSql(filtro, cm, "CliIni", CliIni)
+            filtro = ParametroSql(filtro, cm, "CliFin", CliFin)
             filtro = Replace(filtro, "$CliProv$", CliProv)
-            filtro = Replace(filtro, "$ProvIni$", ProvIni)
-            filtro = Replace(filtro, "$ProvFin$", ProvFin)
-            filtro = Replace(filtro, "$CcostoIni$", CcostoIni)
-            filtro = Replace(filtro, "$CcostoFin$", CcostoFin)
-            filtro = Replace(filtro, "$VendIni$", VendIni)
-            filtro = Replace(filtro, "$VendFin$", VendFin)
-            filtro = Replace(filtro, "$CompraIni$", CompraIni)
-            filtro = Replace(filtro, "$CompraFin$", CompraFin)
-            filtro = Replace(filtro, "$LocalIni$", LocalIni)
-            filtro = Replace(filtro, "$LocalFin$", LocalFin)
-            filtro = Replace(filtro, "$ZonaIni$", ZonaIni)
-            filtro = Replace(filtro, "$ZonaFin$", ZonaFin)
+            filtro = ParametroSql(filtro, cm, "ProvIni", ProvIni)
+            filtro = ParametroSql(filtro, cm, "ProvFin", ProvFin)
+            filtro = ParametroSql(filtro, cm, "CcostoIni", CcostoIni)
+            filtro = ParametroSql(filtro, cm, "CcostoFin", CcostoFin)
+            filtro = ParametroSql(filtro, cm, "VendIni", VendIni)
+            filtro = ParametroSql(filtro, cm, "VendFin", VendFin)
+            filtro = ParametroSql(filtro, cm, "CompraIni", CompraIni)
+            filtro = ParametroSql(filtro, cm, "CompraFin", CompraFin)
+            filtro = ParametroSql(filtro, cm, "LocalIni", LocalIni)
+            filtro = ParametroSql(filtro, cm, "LocalFin", LocalFin)
+            filtro = ParametroSql(filtro, cm, "ZonaIni", ZonaIni)
+            filtro = ParametroSql(filtro, cm, "ZonaFin", ZonaFin)
             filtro = Replace(filtro, "$FechaEntregaIni$", FechaEntregaIni)
             filtro = Replace(filtro, "$FechaEntregaFin$", FechaEntregaFin)
             filtro = Replace(filtro, "$AnalIni$", AnalIni)
 
             filtro = Replace(filtro, "$Periodo$", myPeriod)
-            filtro = Replace(filtro, "$PeriodoIni$", Periodo)
-            filtro = Replace(filtro, "$PeriodoFin$", Periodof)
-            filtro = Replace(filtro, "$TipoDocto$", TipoDocto)
+            filtro = ParametroSql(filtro, cm, "PeriodoIni", Periodo)
+            filtro = ParametroSql(filtro, cm, "PeriodoFin", Periodof)
+            filtro = ParametroSql(filtro, cm, "TipoDocto", TipoDocto)
             filtro = Replace(filtro, "$Sistema$", Producto)
-            filtro = Replace(filtro, "$NroDoctoIni$", NroDoctoIni)
-            filtro = Replace(filtro, "$NroDoctoFin$", NroDoctoFin)
+            filtro = ParametroSql(filtro, cm, "NroDoctoIni", NroDoctoIni)
+            filtro = ParametroSql(filtro, cm, "NroDoctoFin", NroDoctoFin)
 
-            filtro = Replace(filtro, "$TipoProd$", TipoProd)
-            filtro = Replace(filtro, "$ClaseDocto$", ClaseDocto)
-            filtro = Replace(filtro, "$ProdIni$", ProdIni)
-            filtro = Replace(filtro, "$ProdFin$", ProdFin)
+            filtro = ParametroSql(filtro, cm, "TipoProd", TipoProd)
+            filtro = ParametroSql(filtro, cm, "ClaseDocto", ClaseDocto)
+            filtro = ParametroSql(filtro, cm, "ProdIni", ProdIni)
+            filtro = ParametroSql(filtro, cm, "ProdFin", ProdFin)
             filtro = Replace(filtro, "$Producto$", Replace(Producto, "&", ""))
             filtro = Replace(filtro, "$FiltroA$", myFiltroA)
             filtro = Replace(filtro, "$USRRALTAREN$", UsrRaltaren)
@@ -304,7 +306,10 @@ Err_Text2Vb:
             cn = New ADODB.Connection
             cn.CommandTimeout = 0
             cn.Open(conODBC.Connect)
-            rs = cn.Execute(filtro)
+            cm.CommandText = filtro
+            cm.Connection = oConexion
+            cm.CommandTimeout = 0
+            Call New SqlDataAdapter(cm).Fill(rs)
             'Se crea objeto dt como Nuevo DataTable
             dt = New DataTable("Recordset")
             da = New System.Data.OleDb.OleDbDataAdapter
@@ -342,6 +347,16 @@ Err_Text2Vb:
             If Not cn Is Nothing AndAlso cn.State <> ADODB.ObjectStateEnum.adStateClosed Then cn.Close()
         End Try
 
+    End Function
+
+    ''' <summary>
+    ''' Puts a typed filter value into the command as parameter @nombre in place of its quoted token
+    ''' '$nombre$', so a quote or SQL text in it stays a value.
+    ''' </summary>
+    Private Function ParametroSql(ByVal sql As String, ByVal cm As SqlCommand, ByVal nombre As String, ByVal valor As String) As String
+        If InStr(sql, "'$" & nombre & "$'") = 0 Then Return sql
+        cm.Parameters.AddWithValue("@" & nombre, If(valor, ""))
+        Return Replace(sql, "'$" & nombre & "$'", "@" & nombre & " ")
     End Function
 
 End Class

@@ -87,6 +87,10 @@ Public Class DocumentoDetalleTests
         t.ProvFin = "P001"
         Dim compra As DataRow = FilasDelInforme(t).Rows.Cast(Of DataRow)().Single()
         Assert.Equal("1001", compra("Numero").ToString())
+
+        ' A bound typed with an apostrophe is a value like any other: P001 comes after O'HIGGINS.
+        t.ProdIni = "O'HIGGINS"
+        Assert.Equal("1001", FilasDelInforme(t).Rows.Cast(Of DataRow)().Single()("Numero").ToString())
     End Sub
 
     <Fact>
