@@ -107,7 +107,7 @@ Namespace elvavelBLPOSCore
                                     End If
                                 End If
                             Else
-                                If SecuenciaOrigen = 0 Then PorcentajeDR = 0
+                                If SecuenciaOrigen = 0 Then PorcentajeDR1 = 0
                             End If
                             swPrecioLista = True
                         End If

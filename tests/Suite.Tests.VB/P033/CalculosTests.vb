@@ -69,6 +69,21 @@ Public Class CalculosTests
         Assert.Equal(-10.0, l.PorcentajeDR)
     End Sub
 
+    ' The price list gives -2% for each whole 10 units, at most -10%; below 10 units, none.
+    <Fact>
+    Public Sub El_descuento_por_intervalo_sigue_a_la_cantidad_de_la_linea()
+        Dim d = Documento({35, 100, 0, 1})
+        Dim l As elvavelDocumentoD = d.Productos(1)
+        l.DefProd.Prod_LpIntervalo = 10 : l.DefProd.Prod_LPPorcInt = -2 : l.DefProd.Prod_LPMaxDesc = -10
+        l.Calc_Update(l, d, d.calc, False)
+        Assert.Equal(-6.0, l.PorcentajeDR1)
+        Assert.Equal(3290.0, l.SubTotalIngreso)
+        l.swValidaProd = True : l.CantidadIngreso = 5
+        l.Calc_Update(l, d, d.calc, False)
+        Assert.Equal(0.0, l.PorcentajeDR1)
+        Assert.Equal(500.0, l.SubTotalIngreso)
+    End Sub
+
     <Fact>
     Public Sub Las_formulas_se_calculan_en_el_orden_de_sus_referencias_y_suman_al_total()
         Dim d = Documento({2, 500, 0, 1}, {1, 1000, 0, 1})
