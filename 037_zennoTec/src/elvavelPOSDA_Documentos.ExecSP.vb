@@ -55,6 +55,7 @@ Partial Public Class elvavelPOSDA_Documentos
             sSQL = Replace(sSQL, "$Empresa$", Replace(sEmpresa, "'", "''"))
             sSQL = Replace(sSQL, "$TipoDocto$", Replace(sTipodocto, "'", "''"))
             sSQL = Replace(sSQL, "$Corr$", lCorrelativo.ToString)
+            mistring.Remove(0, mistring.Length)
             mistring.Append(sSQL)
             VSQL.tSql = mistring.ToString
             DataReader = VSQL.ExecuteSql(MsgErr)
