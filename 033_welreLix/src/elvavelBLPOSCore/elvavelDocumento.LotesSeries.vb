@@ -367,7 +367,7 @@ Partial Public Class elvavelDocumento
 
         If Len(MascaraSerie) > 0 Then
 
-            Return Hex(CLng(CDbl(Base2Dec(Pserie, 16)) + i))
+            Return Dec2Base(CDbl(Base2Dec(Pserie, 16)) + i, 16)
         Else
 
 
@@ -409,7 +409,7 @@ Partial Public Class elvavelDocumento
     ''' Converts by repeated division, taking digits from a 16-character table, so bases above 16
     ''' are not supported. 33 in base 16 gives "21". 0 never enters the loop and yields Nothing.
     ''' </summary>
-    Public Function Dec2Base(ByVal DecNum As VariantType, Optional ByVal BaseX As Integer = 16) As String
+    Public Function Dec2Base(ByVal DecNum As Double, Optional ByVal BaseX As Integer = 16) As String
         Dim AuxDecNum As Double
 
         While DecNum <> 0

@@ -106,4 +106,21 @@ Public Class DocumentoTests
             Assert.Equal(3.0, CDbl(Ejecutar("SELECT Cantidad FROM DocumentoD WHERE Empresa = @p0 and TipoDocto = 'FV' and Correlativo = 20", Emp)))
         End Using
     End Sub
+    ' A line of a product with a serial mask opened into one row a unit: the serials follow the
+    ' source's in hexadecimal, also past the 32-bit range.
+    <Fact>
+    Public Sub Una_serie_con_mascara_se_abre_en_filas_con_las_series_hexadecimales_siguientes()
+        Using cn As New SqlConnection(TestDb.ConnectionString)
+            cn.Open()
+            Preparar(cn)
+            Dim d = Documento(cn)
+            d.ctacte = "C1" : d.IdCtacte = "C1" : d.Numero = "1007"
+            Assert.True(d.DBRead(False))
+            Dim l As elvavelDocumentoD = d.Productos(1)
+            l.DefProd.Prod_MascaraSerie = "HHHHHHHH"
+            l.Serie = "7FFFFFFF" : l.CantidadIngreso = 3
+            d.AbrirLoteSerie("Serie", 0, d, d.ParamG, d.calc, "", "", 0, 0, 0)
+            Assert.Equal({"7FFFFFFF", "80000000", "80000001"}, d.Productos.Cast(Of elvavelDocumentoD).Select(Function(p) p.Serie).ToArray())
+        End Using
+    End Sub
 End Class
