@@ -1,4 +1,5 @@
 Imports System.Data.SqlClient
+Imports System.Windows.Forms
 Imports Xunit
 Imports welreLix
 Imports welreLix.elvavelBLPOSCore
@@ -121,6 +122,34 @@ Public Class DocumentoTests
             l.Serie = "7FFFFFFF" : l.CantidadIngreso = 3
             d.AbrirLoteSerie("Serie", 0, d, d.ParamG, d.calc, "", "", 0, 0, 0)
             Assert.Equal({"7FFFFFFF", "80000000", "80000001"}, d.Productos.Cast(Of elvavelDocumentoD).Select(Function(p) p.Serie).ToArray())
+        End Using
+    End Sub
+    ' Grouped sources whose lines cannot be read (the server refuses the connection) give an
+    ' error, not a document without lines. The message box it shows is closed once on screen.
+    <Fact>
+    Public Sub Una_seleccion_agrupada_cuyas_lineas_no_se_leen_da_error()
+        Using cn As New SqlConnection(TestDb.ConnectionString)
+            cn.Open()
+            Preparar(cn)
+            Dim d = Documento(cn)
+            Assert.True(d.DBRead(True))
+            Dim sel As New DataTable
+            sel.Columns.Add("TipoDocto") : sel.Columns.Add("Correlativo") : sel.Columns.Add("IdCtaCte")
+            sel.Rows.Add("NV", "1", "C1") : sel.Rows.Add("NV", "2", "C1")
+            d.ConexionGL = New SqlConnection(New SqlConnectionStringBuilder(TestDb.ConnectionString) With {.Password = "-"}.ConnectionString)
+            Dim titulos As New List(Of String)
+            Dim cerrar As EventHandler = Sub(s, e)
+                                             For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible).ToArray()
+                                                 titulos.Add(f.Text) : f.Close()
+                                             Next
+                                         End Sub
+            AddHandler Application.Idle, cerrar
+            Try
+                Assert.Equal("2"c, d.LeerDocumentosSelecPosteriores(New DataTable, d, sel, True, False))
+            Finally
+                RemoveHandler Application.Idle, cerrar
+            End Try
+            Assert.Equal({"Personal"}, titulos)
         End Using
     End Sub
 End Class
