@@ -1046,7 +1046,7 @@ Public Function GenerarArchivoCSV() As Boolean
         SQL = SQL + "  '' Analisis21, '' Analisis22, '' Analisis23, '' Analisis24, '' Analisis25, '' Analisis26, '' Analisis27, '' Analisis28, '' Analisis29, '' Analisis30, '' as 'TIPODOCUMENTO.CLASE' "
 
         If Me.oArchivoRepBE.Tabla3_Peru <> "" Then
-            SQL = SQL & " ,producto.$TABLA2$ 'PERU_TABLA3' "
+            SQL = SQL & " ,producto.$TABLA3$ 'PERU_TABLA3' "
         End If
         If Me.oArchivoRepBE.Tabla2_Peru <> "" Then
             SQL = SQL & ",producto.$TABLA2$ 'PERU_TABLA2' "

@@ -98,6 +98,22 @@ Public Class GenArchivoRepTests
     End Sub
 
     <Fact>
+    Public Sub LibroMayorAuxiliar_sale_con_el_tipo_de_existencia_configurado_y_sin_la_unidad()
+        ' GEN_TIPOEXISTENCIA names the product column of PERU_TABLA3; GEN_UNIDADPERU stays unset.
+        Ejecutar("insert into gen_tabcod (Empresa, Tipo, Codigo, Texto) values (@p0, 'CONFIG.TABDOC', 'Familia', 'GEN_TIPOEXISTENCIA')", Empresa)
+        Dim oNeg = Preparar("Libro Mayor Auxiliar", New Date(2026, 3, 1), New Date(2026, 12, 31))
+        oNeg.ListValue(22, "")
+
+        ' A failed query is answered with a message box, which would wait for a click.
+        Dim bOk As Boolean
+        Dim hilo As New Thread(Sub() bOk = oNeg.GenerarArchivo("LibroMayorAux.csv", 0, 0)) With {.IsBackground = True, .CurrentCulture = Thread.CurrentThread.CurrentCulture}
+        hilo.Start()
+        Assert.True(hilo.Join(TimeSpan.FromMinutes(2)), "GenerarArchivo no terminó: espera en un mensaje")
+        Assert.True(bOk)
+        Assert.Equal(4, File.ReadAllLines(Path.Combine(carpeta, "LibroMayorAux.csv")).Length)
+    End Sub
+
+    <Fact>
     Public Sub InformeCostosDAOT_declara_solo_a_quien_llega_a_Cantidad_por_Monto_UIT()
         Ejecutar("insert into gen_tabcod (Empresa, Tipo, Codigo) values (@p0, 'DAOT_COSTOS', 'TOTAL')", Empresa)
         ' PRV1 is a natural person ('01'): declared by the name parts of its CON_PROVEE entry, joined with '+'.
