@@ -199,8 +199,9 @@ Public Class GridInfra
                 For Each row In tblTypes.Rows
                     Valor = ""
                     For y = 0 To UBound(skeys)
-                        ' Key values are joined with no separator, for example "AB" and "7" give
-                        ' "AB7".
+                        ' Key values are joined with "|" between them, for example "AB" and "7"
+                        ' give "AB|7" and "A" and "B7" give "A|B7".
+                        If y > 0 Then Valor += "|"
                         Valor += row.Item(skeys(y)).ToString
                     Next
                     row.Item("IDULTRAGRID_KEY") = Valor
@@ -233,6 +234,7 @@ Public Class GridInfra
         If Not IsNothing(keys(0)) Then
             For i = 0 To UBound(skeys)
                 If Not IsNothing(UltraGrid1.ActiveRow) Then
+                    If i > 0 Then Valor = Valor & "|"
                     Valor = Valor & UltraGrid1.ActiveRow.Cells(skeys(i)).Value
                 Else
                     Return Nothing
@@ -270,8 +272,8 @@ Public Class GridInfra
 
     Public Sub UpdateCellGridKey(item As String, StrKey As String, valor As String)
         If Not IsNothing(keys(0)) Then
-            ' StrKey is the joined key. If no row matches, Find returns Nothing and the assignment
-            ' throws.
+            ' StrKey is the joined key, "|" between its values. If no row matches, Find returns
+            ' Nothing and the assignment throws.
             Dim FilaId = tblTypes.Rows.Find(StrKey)
             FilaId(item) = valor
         End If

@@ -31,7 +31,8 @@ Public Class CtrlF8Tests
         Dim sColumnas As String = String.Format(COLUMNA, "Codigo", "TRUE") & String.Format(COLUMNA, "Descripcion", "FALSE")
         IO.File.WriteAllText(Path.Combine(sDir, "P041.xml"),
             "<P041>" & String.Format(CONSULTA, "CODIGOS", "Codigo", sColumnas) &
-            String.Format(CONSULTA, "GLOSAS", "Descripcion", sColumnas) & "</P041>")
+            String.Format(CONSULTA, "GLOSAS", "Descripcion", sColumnas) &
+            String.Format(CONSULTA, "CLAVES", "Codigo", String.Format(COLUMNA, "Codigo", "TRUE") & String.Format(COLUMNA, "Descripcion", "TRUE")) & "</P041>")
         oCnn.Open()
         Call New SqlCommand("DELETE FROM gen_tabcod WHERE Empresa = 'T41F'", oCnn).ExecuteNonQuery()
         For Each sFila As String In {"A1,Cero", "B1,Uno", "B10,Diez", "C1,Tres"}
@@ -102,6 +103,27 @@ Public Class CtrlF8Tests
         Assert.Equal("", oF8.MsgError)
         Assert.Equal({2, 2}, aPaginas)
         Assert.Equal("B10", oFila("Codigo"))
+    End Sub
+
+    <Fact>
+    Public Sub F8_con_clave_de_dos_columnas_distingue_filas_cuyas_partes_unidas_coinciden()
+        ' "B1" & "0Diez" and "B10" & "Diez" give the same text once joined.
+        Call New SqlCommand("DELETE FROM gen_tabcod WHERE Empresa = 'T41F'", oCnn).ExecuteNonQuery()
+        Call New SqlCommand("INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion) VALUES ('T41F', 'LIX', 'B1', '0Diez')", oCnn).ExecuteNonQuery()
+        Call New SqlCommand("INSERT INTO gen_tabcod (Empresa, Tipo, Codigo, Descripcion) VALUES ('T41F', 'LIX', 'B10', 'Diez')", oCnn).ExecuteNonQuery()
+        Dim iFilas As Integer
+        AlMostrar(Of solreNex.frmAssistance)(
+            Sub(f)
+                iFilas = Control(Of Infragistics.Win.UltraWinGrid.UltraGrid)(f, "GRLista").Rows.Count
+                Control(Of Button)(f, "cmdSalir").PerformClick()
+            End Sub)
+
+        Dim oF8 As CtrlF8 = Ayuda("F8")
+        Dim oFila As DataRow = oF8.Mostrar("P041", "CLAVES")
+
+        Assert.Equal("", oF8.MsgError)
+        Assert.Equal(2, iFilas)
+        Assert.Equal("0Diez", oFila("Descripcion"))
     End Sub
 
     <Fact>
