@@ -170,7 +170,7 @@ namespace syneNia
             }
         }
 
-        public double Read(string sSql, SqlDataReader oDataReader)
+        public double Read(string sSql, out SqlDataReader oDataReader)
         {
             try
             {

@@ -1,4 +1,5 @@
 using System.Data;
+using System.Data.SqlClient;
 using syneNia;
 using Xunit;
 
@@ -34,6 +35,25 @@ namespace Suite.Tests.CS.P042
             {
                 double filas;
                 sq.Write("DELETE FROM gen_tabcod WHERE Empresa = 'T42'", out filas);
+                sq.ConnectionClose();
+            }
+        }
+
+        [Fact]
+        public void Read_con_lector_lo_entrega_al_llamador_con_las_filas()
+        {
+            SQL sq = new SQL();
+            sq.ConnectionOpen(TestDb.ConnectionString);
+            try
+            {
+                SqlDataReader rd;
+                sq.Read("SELECT Texto FROM gen_tabcod WHERE Empresa = '01' AND Tipo = 'CONFIG.EMPRESA' AND Codigo = 'RAZON'", out rd);
+                Assert.True(rd.Read());
+                Assert.Equal("Empresa de Prueba S.A.", rd.GetString(0));
+                rd.Close();
+            }
+            finally
+            {
                 sq.ConnectionClose();
             }
         }
