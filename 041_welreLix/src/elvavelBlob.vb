@@ -474,7 +474,7 @@ Public Class elvavelBlob
             Case vbLong, VariantType.Long
                 Return Format(VbValue, "")
             Case vbDate
-                If VbValue = 0 Then
+                If VarType(VbValue) <> vbDate AndAlso VbValue = 0 Then
                     Return ""
                 Else
                     VbValue = Format(VbValue, "dd\/MM\/yyyy")
@@ -502,7 +502,7 @@ Public Class elvavelBlob
                 Return CLng(Val(SqlValue))
             Case vbDate
                 If VarType(SqlValue) = vbNull Then SqlValue = 0
-                If SqlValue = DateSerial(1900, 1, 1) Then SqlValue = 0 'nuevo
+                If VarType(SqlValue) <> vbInteger AndAlso SqlValue = DateSerial(1900, 1, 1) Then SqlValue = 0 'nuevo
                 Return SqlValue
             Case vbBoolean
                 If VarType(SqlValue) = vbNull Then SqlValue = ""

@@ -968,7 +968,7 @@ Public Class valsaVik
                 End If
                 ' The DateSerial(1900, 1, 1) sentinel is treated the same as a database null and
                 ' returned as 0.
-                If SqlValue = DateSerial(1900, 1, 1) Then
+                If VarType(SqlValue) <> VariantType.Integer AndAlso SqlValue = DateSerial(1900, 1, 1) Then
                     SqlValue = 0
                 End If
                 Return SqlValue
@@ -1017,7 +1017,8 @@ Public Class valsaVik
             Case VariantType.Integer, VariantType.Long
                 Return Format(VbValue, "")
             Case VariantType.Date
-                If VbValue = 0 Then
+                ' The 0 that Sql2Vb gives for a missing date becomes ""; a Date value is formatted.
+                If VarType(VbValue) <> VariantType.Date AndAlso VbValue = 0 Then
                     Return ""
                 Else
                     ' The escaped slashes are literal, so the output stays dd/MM/yyyy whatever the

@@ -31,6 +31,8 @@ Public Class ValsaVikTests
         Assert.Equal("'it''s'", valsaVik.GetQVal("it's"))
         Assert.Equal("7", valsaVik.GetQVal(7))
         Assert.Equal("'7'", valsaVik.GetQVal(7, "STRING"))
+        Assert.Equal("05/03/2024", valsaVik.Vb2Sql(New Date(2024, 3, 5)))
+        Assert.Equal("", valsaVik.Vb2Sql(valsaVik.Sql2Vb(DBNull.Value, VariantType.Date), VariantType.Date))
     End Sub
 
     <Fact>

@@ -49,4 +49,11 @@ Public Class ElvavelBlobTests
         End Using
         Directory.Delete(sDir, True)
     End Sub
+
+    <Fact>
+    Public Sub Una_clave_de_fecha_pasa_a_literal_sql_y_la_fecha_nula_a_vacio()
+        Dim oBlob As New elvavelBlob
+        Assert.Equal("CONVERT(Datetime,'05/03/2024',103)", oBlob.Vb2Sql(New Date(2024, 3, 5), vbDate))
+        Assert.Equal("", oBlob.Vb2Sql(oBlob.Sql2Vb(DBNull.Value, vbDate), vbDate))
+    End Sub
 End Class
