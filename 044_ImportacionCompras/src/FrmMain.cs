@@ -826,6 +826,7 @@ namespace Importacion_Compras
             string strMensaje = "";
             string sMens="";
             string sRutEjecutable = "";
+            bool bGenerado = true;
             try
             {
                 // When sRuta already contains "IntegraDoctos", sRutEjecutable stays empty.
@@ -884,9 +885,12 @@ namespace Importacion_Compras
                     // The order tabs pass the whole DataSet, so row selection is decided inside
                     // GeneraFacturaxOrden rather than here.
                     if (uGridOrdenFactura.Rows.Count > 0)
-                        comercialBc.GeneraFacturaxOrden((DataSet)uGridOrdenFactura.DataSource, sRutEjecutable, out sMens, out strMensajeUsuario);
+                        bGenerado = comercialBc.GeneraFacturaxOrden((DataSet)uGridOrdenFactura.DataSource, sRutEjecutable, out sMens, out strMensajeUsuario);
                     if (sMens != "")
                         strMensaje += "******************* Proceso Facturas en Ordenes ***********************" + Environment.NewLine + Environment.NewLine + sMens;
+                    // A run that fails returns false with its error in strMensajeUsuario.
+                    if (!bGenerado && strMensajeUsuario != "")
+                        strMensaje += Environment.NewLine + Environment.NewLine + "Error al procesar: " + strMensajeUsuario + Environment.NewLine + Environment.NewLine;
 
                 }
 
@@ -894,9 +898,11 @@ namespace Importacion_Compras
                 if (tabControl1.SelectedTab.Name == "tbOrdenFactDif")
                 {
                     if (uGridOrdenFactDif.Rows.Count > 0)
-                        comercialBc.GeneraFacturaxOrden((DataSet)uGridOrdenFactDif.DataSource, sRutEjecutable, out sMens, out strMensajeUsuario);
+                        bGenerado = comercialBc.GeneraFacturaxOrden((DataSet)uGridOrdenFactDif.DataSource, sRutEjecutable, out sMens, out strMensajeUsuario);
                     if (sMens != "")
                         strMensaje += "**************** Proceso Facturas en Ordenes (Diferencias Paridad o Ajuste) ******************" + Environment.NewLine + Environment.NewLine + sMens;
+                    if (!bGenerado && strMensajeUsuario != "")
+                        strMensaje += Environment.NewLine + Environment.NewLine + "Error al procesar: " + strMensajeUsuario + Environment.NewLine + Environment.NewLine;
                 }
                 
 
