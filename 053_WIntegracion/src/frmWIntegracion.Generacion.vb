@@ -209,6 +209,7 @@ System.Reflection.Assembly.GetExecutingAssembly.Location)
             If NumDoctoOrigen = "" Then
                 MsgBox("No se ha podido identificar la informacion del Documento", MsgBoxStyle.OkOnly, Nothing)
                 Application.Exit()
+                Exit Sub
             End If
 
             iRow(0) = TipoDoctoOrigen
