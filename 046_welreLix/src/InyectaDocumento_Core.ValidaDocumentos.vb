@@ -212,15 +212,15 @@ Partial Public Class InyectaDocumento_Core
                             sCadena1 = sCadena1 & "----------------------------------------------------------" & vbCrLf
                             sCadena1 = sCadena1 & "VALORES" & vbCrLf
                             sCadena1 = sCadena1 & "----------------------------------------------------------" & vbCrLf
+                        End If
 
-                            'Validacion longitud del documento Valores
-                            iLargo = ValidaLargo(sLineas)
+                        'Validacion longitud del documento Valores
+                        iLargo = ValidaLargo(sLineas)
 
-                            If iLargo <> 15 Then
-                                sCadenaLog = sCadenaLog & "******************************************************************************" & vbCrLf
-                                sCadenaLog = sCadenaLog & "Linea : " & iNumLinea & "  Tipo de registro : V tiene " & iLargo & " de 14 Columnas " & vbCrLf
-                                iResultadoValidacion = 0
-                            End If
+                        If iLargo <> 15 Then
+                            sCadenaLog = sCadenaLog & "******************************************************************************" & vbCrLf
+                            sCadenaLog = sCadenaLog & "Linea : " & iNumLinea & "  Tipo de registro : V tiene " & iLargo & " de 14 Columnas " & vbCrLf
+                            iResultadoValidacion = 0
                         End If
 
 

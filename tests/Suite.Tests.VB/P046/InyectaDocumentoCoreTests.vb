@@ -32,6 +32,7 @@ Public Class InyectaDocumentoCoreTests
             Case "detalle corto" : sD = Registro("D", 184, "01", "FACTURA", "46")
             Case "pago corto" : sP = Registro("P", 27, "01", "FACTURA", "46")
             Case "valores corto" : sV = Registro("V", 14, "01", "FACTURA", "46")
+            Case "segundo valores corto" : sV &= vbCrLf & Registro("V", 14, "01", "FACTURA", "46")
             Case "sin empresa" : sE = Registro("E", 119, "", "FACTURA", "46")
             Case "otra empresa" : sE = Registro("E", 119, "99", "FACTURA", "46")
             Case "tipo inexistente" : sE = Registro("E", 119, "01", "NOEXISTE", "46")
@@ -51,6 +52,7 @@ Public Class InyectaDocumentoCoreTests
     <InlineData("detalle corto", 0, "Tipo de registro : D tiene 184 de 184 Columnas")>
     <InlineData("pago corto", 0, "Tipo de registro : P tiene 27 de 27 Columnas")>
     <InlineData("valores corto", 0, "Tipo de registro : V tiene 14 de 14 Columnas")>
+    <InlineData("segundo valores corto", 0, "Linea : 5  Tipo de registro : V tiene 14 de 14 Columnas")>
     <InlineData("sin empresa", 0, "Debe ingresar código de empresa")>
     <InlineData("otra empresa", 0, "Código de empresa: 99 no corresponde a la empresa")>
     <InlineData("tipo inexistente", 0, "Tipo de documento: NOEXISTE, no existe")>
