@@ -1107,10 +1107,12 @@ Partial Public Class InyectaDocumento_Core
                         oCDoc.ValoresAdd(oCDoVa)
                     End If
                     ' The last document has no following E line to commit it, so it is added once
-                    ' the final line has been mapped. If its key is already in the collection,
-                    ' Collection.Add throws and the Catch handles it like any other error on this
-                    ' line.
+                    ' the final line has been mapped. A repeated key stops the import as above.
                     If FlatTms.EndOfData Then
+                        If oCollDocumentos.Contains(oCDoc.Empresa & oCDoc.TipoDocto & oCDoc.Correlativo) Then
+                            MsgBox("El Correlativo " & oCDoc.Correlativo & " se encuentra asignado a más de un documento " & oCDoc.TipoDocto & " en el archivo.")
+                            Exit Function
+                        End If
                         oCollDocumentos.Add(oCDoc, oCDoc.Empresa & oCDoc.TipoDocto & oCDoc.Correlativo)
                     End If
 

@@ -1,5 +1,6 @@
 Imports System.Data.SqlClient
 Imports System.IO
+Imports System.Windows.Forms
 Imports Xunit
 
 Public Class InyectaDocumentoCoreTests
@@ -39,6 +40,7 @@ Public Class InyectaDocumentoCoreTests
             Case "detalle de otro correlativo" : sD = Registro("D", 185, "01", "FACTURA", "47")
             Case "pago de otro tipo" : sP = Registro("P", 28, "01", "OC", "46")
             Case "valores sin correlativo" : sV = Registro("V", 15, "01", "FACTURA", "0")
+            Case "documento repetido" : sV &= vbCrLf & String.Join(vbCrLf, {sE, sD, sP, sV})
             Case "archivo inexistente" : Return Path.Combine(Path.GetTempPath(), "p046_no_existe.csv")
         End Select
         Dim sArchivo As String = Path.Combine(Path.GetTempPath(), "p046.csv")
@@ -103,6 +105,24 @@ Public Class InyectaDocumentoCoreTests
         Dim oCore As New welreLix.InyectaDocumento_Core("01", TestDb.ConnectionString, 30, "ANA")
         Assert.Equal(iEsperado, oCore.ValidaDocumentosxml(ArchivoXml(caso), ";"))
         Assert.Contains(sMensaje, oCore.MensajeProceso)
+    End Sub
+
+    <Fact>
+    Public Sub ArmaDocumentos_detiene_un_documento_repetido_al_final_del_archivo()
+        ' ArmaDocumentos avisa con MsgBox: se cierra en cuanto está en pantalla.
+        Dim oCerrar As EventHandler = Sub(s, e)
+                                          For Each oForm As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible).ToList()
+                                              oForm.Close()
+                                          Next
+                                      End Sub
+        AddHandler Application.Idle, oCerrar
+        Try
+            Dim oCore As New welreLix.InyectaDocumento_Core("01", TestDb.ConnectionString, 30, "ANA")
+            Assert.Equal(0, oCore.ArmaDocumentos(ArchivoCsv("documento repetido"), ";"))
+            Assert.Equal(1, oCore.oCollDocumentos.Count)
+        Finally
+            RemoveHandler Application.Idle, oCerrar
+        End Try
     End Sub
 
     <Fact>
