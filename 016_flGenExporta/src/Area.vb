@@ -88,8 +88,8 @@ Public Class Area
             Tabla = "ATExportacionAir"
         End If
 
-        sSql = "Select Count(*) as Cantidad from " & IIf(flGenSP.UsrEsquema.Length > 0, flGenSP.UsrEsquema & ".", "") & Tabla
-        sSql = sSql.Replace("$EMPRESA$", pCodEmpresa)
+        sSql = "Select Count(*) as Cantidad from " & IIf(flGenSP.UsrEsquema.Length > 0, flGenSP.UsrEsquema & ".", "") & Tabla & " Where Empresa='$EMPRESA$'"
+        sSql = sSql.Replace("$EMPRESA$", pCodEmpresa.Replace("'", "''"))
         oReader = _oDAL.ExecDataReader(sSql, CommandType.Text)
         If Not oReader Is Nothing Then
             oReader.Read()

@@ -66,7 +66,7 @@ Public Class GenExportaTests
     End Sub
 
     ' Company 02 holds a specification and an import too; 01's name has an ampersand, and its sales go
-    ' out row by row (no grouping fields).
+    ' out row by row (no grouping fields). The count of an area's records is 01's alone.
     <Fact>
     Public Sub Exportar_Xml_KeepsToTheCompanyAndEscapesItsData()
         TestDb.Ejecutar("INSERT INTO raltaren.ATCodigos SELECT Linea + 100, '02', Area, Tag, Tabla, DatoSql, Campo_Destino, Tabla_Destino, Habilitado, Obligatorio FROM raltaren.ATCodigos")
@@ -74,7 +74,12 @@ Public Class GenExportaTests
         TestDb.Ejecutar("UPDATE raltaren.ATTiposDestino SET OrdenAgrupa = 0, OperAgrupa = 'N' WHERE Tabla = 'ATVentas'")
         TestDb.Ejecutar("UPDATE raltaren.Gen_TabCod SET Texto = 'Perez & Cia' WHERE Empresa = '01' AND Codigo = 'RAZON'")
         Try
-            Exportar(False)
+            Dim oArea As New Area()
+            Dim lRegs As Long
+            oArea.SetContext(Exportar(False))
+            oArea.Load("IMPORTACIONES", "01")
+            oArea.GetNumRegs(lRegs)
+            Assert.Equal(2L, lRegs)
             Dim oXml As New cExportaXml
             oXml.SetConfig(oConfig, "01", "", "")
             oXml.Init(sDir, "", Path.Combine(sDir, "Salida.xml"), "", True, "|")
