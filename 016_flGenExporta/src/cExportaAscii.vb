@@ -173,10 +173,12 @@ Public Class cExportaAscii
 
         oColl = oTbl.GetCollCampos
         For Each oCampo In oColl
-            ' Only stored fields go into the query: fields with an Eval expression or marked
-            ' virtual are left out.
+            ' Stored fields go into the query by name, and a field with an Eval expression as that
+            ' expression named by itself, the name GetStringLine reads; a virtual one without it is left out.
             If oCampo.Eval.Trim.Length = 0 And Not oCampo.IsVirtual Then
                 sCampoList &= IIf(sCampoList.Length > 0, ", ", "") & oCampo.Nombre
+            ElseIf oCampo.Eval.Trim.Length > 0 Then
+                sCampoList &= IIf(sCampoList.Length > 0, ", ", "") & oCampo.Eval & " As [" & oCampo.Eval.Replace("]", "]]") & "]"
             End If
         Next
         sReturn = "Select " & sCampoList & " From " & IIf(UsrEsquema.Length > 0, UsrEsquema & ".", "") & oTbl.NombreFisico

@@ -95,9 +95,11 @@ Public Class GenExportaTests
         End Try
     End Sub
 
-    ' VENTAS fills ATExportacion too: the rows of both its tables go to its one file.
+    ' VENTAS fills ATExportacion too: the rows of both its tables go to its one file. A purchase's
+    ' type and number is a field with an Eval expression.
     <Fact>
     Public Sub Exportar_Ascii_WritesOneFilePerArea()
+        TestDb.Ejecutar("INSERT INTO raltaren.ATTiposDestino VALUES ('ATCompras', 'documento', 'String', 'varchar(30)', 30, 'tipoComprobante+''-''+secuencial', 0, 9, 0, 'N')")
         TestDb.Ejecutar("INSERT INTO raltaren.ATCodigos VALUES (19, '01', '*', '', '', '@@Correlativo', 'idExportacion', 'ATExportacion', 1, 'S'), " &
                         "(20, '01', 'VENTAS', 'RUC', 'Documento', 'cc.Rut', 'idCliente', 'ATExportacion', 1, 'S'), (21, '01', 'VENTAS', 'TOTAL', 'Documento', 'd.Total', 'valorFOB', 'ATExportacion', 1, 'S')")
         TestDb.Ejecutar("INSERT INTO raltaren.ATTiposDestino VALUES ('ATExportacion', 'idExportacion', 'Integer', 'int', 0, '', 1, -1, 0, 'N'), " &
@@ -109,7 +111,7 @@ Public Class GenExportaTests
             oAscii.IdEmpresa = oGen.RUC
             oAscii.Sufijo = oGen.GetStringPeriodo()
             Assert.True(oAscii.ExportarAreas(), oAscii.Status)
-            Assert.Equal({"22222222-2|01|10/03/2026|1001|1000.00|190.00|0.00|0.00|"}, File.ReadAllLines(sDir & "\C20123456789202603.txt"))
+            Assert.Equal({"22222222-2|01|10/03/2026|1001|1000.00|190.00|0.00|0.00|01-1001|"}, File.ReadAllLines(sDir & "\C20123456789202603.txt"))
             Dim sVentas() As String = File.ReadAllLines(sDir & "\V20123456789202603.txt")
             Assert.Equal(4, sVentas.Length)
             Assert.Contains("11111111-1|18|1|500.00|95.00|", sVentas)
