@@ -72,11 +72,13 @@ Public Class cExportaXml
     Private _oConfig As Settings
 
     Public Sub SetConfig(oConf As Settings,
-                         Optional sEmpresa As String = "", Optional sUsuario As String = "", Optional sCnn As String = "")
+                         Optional sEmpresa As String = "", Optional sUsuario As String = "", Optional sCnn As String = "", Optional iAgnoPeriodo As Int32 = 0, Optional iMesPeriodo As Int32 = 0)
 
         _oConfig = oConf
         TEmpresa = sEmpresa
         _Usuario = sUsuario
+        AnoInformado = CStr(iAgnoPeriodo)
+        MesInformado = Format(iMesPeriodo, "00")
 
         _oDAL.SetConfig(_oConfig)
         ' The connection string passed in is used only when the settings leave the connection
@@ -488,10 +490,9 @@ Public Class cExportaXml
             cadenaIdentificacion &= "<tpIdRepre>C</tpIdRepre>"
             cadenaIdentificacion &= "<idRepre>" & System.Security.SecurityElement.Escape(idRepLegal) & "</idRepre>"
             cadenaIdentificacion &= "<rucContador>" & System.Security.SecurityElement.Escape(RucContador) & "</rucContador>"
-            ' The period is written from these literals. AnoInformado and MesInformado are not
-            ' read here.
-            cadenaIdentificacion &= "<anio>2006</anio>"
-            cadenaIdentificacion &= "<mes>11</mes>"
+            ' The period is the one that SetConfig was given.
+            cadenaIdentificacion &= "<anio>" & AnoInformado & "</anio>"
+            cadenaIdentificacion &= "<mes>" & MesInformado & "</mes>"
 
 
             MsgErr = ""

@@ -387,13 +387,13 @@ ByVal wCommand As Integer, ByVal dwData As IntPtr) As IntPtr
                         .IncluirImportaciones = True
                         .IncluirExportaciones = True
                         ' Unlike at startup, the company argument to Init is empty here and
-                        ' imports are included too; the company reaches the exporter through
-                        ' SetConfig.
+                        ' imports are included too; the company and the report's period reach the
+                        ' exporter through SetConfig.
                         .Init(oConfig.GetString("RutaTemplateXml"), _
                                         oConfig.GetString("ArchivoTemplateXml"), _
                                         oConfig.GetString("SalidaXml"), "", True, "|")
                         If Not oExportXml.ErrorFound Then
-                            .SetConfig(oConfig, oEmpresa.Codigo, "", MiApp.conODBC.Connect)
+                            .SetConfig(oConfig, oEmpresa.Codigo, "", MiApp.conODBC.Connect, dFechaInforme.Year(), dFechaInforme.Month)
                             Me.Cursor = Cursors.WaitCursor
                             bOk = .GenerarXml()
                             If Not bOk Then

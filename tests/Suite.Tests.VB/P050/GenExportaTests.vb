@@ -54,10 +54,11 @@ Public Class GenExportaTests
         Dim oXml As New cExportaXml
         oXml.SetConfig(oConfig, "01", "", "")
         oXml.Init(sDir, "", Path.Combine(sDir, "Salida.xml"), "", True, "|")
-        oXml.SetConfig(oConfig, "01", "", "")
+        oXml.SetConfig(oConfig, "01", "", "", 2026, 3)
         Assert.True(oXml.GenerarXml(), oXml.Status)
         Dim sXml As String = File.ReadAllText(Path.Combine(sDir, "Salida.xml"))
         Assert.Contains("<numeroRuc>99999999-9</numeroRuc>", sXml)
+        Assert.Contains("<anio>2026</anio><mes>03</mes>", sXml)
         Assert.Matches("<detalleCompras><idProv>22222222-2</idProv><tipoComprobante>01</tipoComprobante><fechaRegistro>10/03/2026</fechaRegistro><secuencial>1001</secuencial><baseImponible>1000\.00</baseImponible><montoIva>190\.00</montoIva><valorRetServicios>0\.00</valorRetServicios><air></air><MontoTituloGratuito>0\.00</MontoTituloGratuito></detalleCompras></compras>", sXml)
         Assert.Matches("<idCliente>11111111-1</idCliente><tipoComprobante>18</tipoComprobante><numeroComprobantes>2</numeroComprobantes><baseImponible>800(\.0+)?</baseImponible><montoIva>152(\.0+)?</montoIva>", sXml)
         Assert.Contains("<importaciones><detalleImportaciones><idImportacion>1</idImportacion><Empresa>01</Empresa><idProv>33333333-3</idProv><valorCIF>2500.50</valorCIF><montoIce>12.00</montoIce><air>" &
