@@ -63,4 +63,23 @@ Public Class GenDocumentoTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Delete_borra_la_cabecera_y_sus_lineas_y_da_el_resultado()
+        Dim oDoc As New GenDocumento("T15", TestDb.ConnectionString, "30", "ANA")
+        oDoc.TipoDocto = "FACTURA"
+        oDoc.Correlativo = 15
+        Ejecutar("insert into documento (empresa, tipodocto, correlativo) values (@p0, 'FACTURA', 15)", "T15")
+        Ejecutar(Linea(oDoc).GetSqlInsert().Replace("insert into gen_documentod", "insert into documentod"))
+        Dim oSql As New DraviFen.AccesoDatos.SQL(30)
+        Try
+            oSql.ConnectionOpen(TestDb.ConnectionString)
+            Assert.Equal("1", oDoc.Delete(oSql))
+            Assert.Equal(0, CInt(Ejecutar("select count(*) from documento where empresa = @p0", "T15")) + CInt(Ejecutar("select count(*) from documentod where empresa = @p0", "T15")))
+        Finally
+            oSql.ConnectionClose()
+            Ejecutar("delete from documento where empresa = @p0", "T15")
+            Ejecutar("delete from documentod where empresa = @p0", "T15")
+        End Try
+    End Sub
+
 End Class
