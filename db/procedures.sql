@@ -48,21 +48,51 @@ BEGIN
 END
 GO
 
--- 037 elvavelPOSDA_TipoDocto.Ejecuta_GenDocLpDD (WIntegracion, one document per provider): one
--- row per pending line of the listed origin documents, with the provider of its product (the
--- predetermined one in RelCtaCteProd, '' when none) and Doc numbering the providers from 1.
+-- 037 elvavelPOSDA_TipoDocto.Ejecuta_GenDocLpDD (WIntegracion, "Asignar Proveedor con mejor precio"):
+-- the pending lines of the listed origin documents that the destination type takes, in the columns
+-- that 037's CargarColeccionProductosSelecPendientes reads (as LoadProductosSelecPendientes gives
+-- them), each with the supplier whose price list (ctacte.ListaPrecio) has the lowest price for its
+-- product on @Fec (dd-mm-yyyy): Prov, lp and that list's values, '' when no list has the product.
+-- TipoDoctoOrigen, CorrelativoOrigen and SecuenciaOrigen are the origin line itself, Bod the origin's
+-- warehouse, Precio and PrecioIngreso that price, total (and its Ingreso and Bimoneda forms) the
+-- pending quantity at it, and Doc numbers from 1 the documents to generate, one per supplier and
+-- warehouse.
 CREATE PROCEDURE SP_GenDocLp_DD @Empresa varchar(20), @Origen varchar(20), @Destino varchar(20), @Corr varchar(8000), @Fec varchar(10)
 AS
 BEGIN
-    SELECT DENSE_RANK() OVER (ORDER BY COALESCE(r.CtaCte, '')) Doc, COALESCE(r.CtaCte, '') Prov,
-        d.TipoDocto TipoDoctoOrigen, d.Correlativo CorrelativoOrigen, h.Numero NumeroOrigen,
-        d.Secuencia SecuenciaOrigen, d.Producto, d.Cantidad - d.CantidadAsignada Saldo
+    DECLARE @Fecha datetime
+    SET @Fecha = CONVERT(datetime, @Fec, 105)
+    SELECT d.*, h.Paridad, h.Numero NumeroOrigen, d.Cantidad - d.CantidadAsignada SaldoOrigen, d.Serie SerieOrigen, d.Lote LoteOrigen,
+        p.Glosa Descripcion, p.FechaVcto BFechaVcto, p.Unidad Prod_Unidad, p.Decimales Prod_Decimales, p.CostoEstandar Prod_CostoEstandar, p.Costo Prod_Costo,
+        p.PrecioVenta Prod_PrecioVenta, p.UnidadAlt Prod_UnidadAlt, p.FactorAlt Prod_FactorAlt, p.DecimalesAlt Prod_DecimalesAlt, p.Serie Prod_Serie,
+        p.Lote Prod_Lote, p.FechaVcto Prod_FechaVcto, p.ValidaStock Prod_ValidaStock,
+        p.Factor1, p.Factor2, p.Factor3, p.Factor4, p.Factor5, p.Factor6, p.Factor7, p.Factor8, p.Factor9, p.Factor10,
+        p.Factor11, p.Factor12, p.Factor13, p.Factor14, p.Factor15, p.Factor16, p.Factor17, p.Factor18, p.Factor19, p.Factor20, p.KitVirtual,
+        COALESCE(c.CtaCte, '') Prov, COALESCE(c.ListaPrecio, '') lp, COALESCE(h.Bodega, '') Bod,
+        COALESCE(v.Valor, 0) LPPrecio, COALESCE(v.Moneda, '') LPMoneda, COALESCE(v.PorcMaxDesc, 0) LPMaxDesc, COALESCE(v.PorcMaxDesc1, 0) LPMaxDesc1,
+        COALESCE(v.PorcMaxDesc2, 0) LPMaxDesc2, COALESCE(v.PorcMaxDesc3, 0) LPMaxDesc3, COALESCE(v.PorcMaxDesc4, 0) LPMaxDesc4, COALESCE(v.PorcMaxDesc5, 0) LPMaxDesc5,
+        COALESCE(v.Intervalo, 0) Intervalo, COALESCE(v.PorcentajeInt, 0) PorcentajeInt, COALESCE(v.Cantidad, 0) CantidadVol, COALESCE(v.Tipo, '') TipoVol,
+        COALESCE(v.ValorC, 0) ValorCVol, COALESCE(v.Tipo, '') TipoTramo, COALESCE(v.TipoTramoDif, '') TipoTramoDif
+    INTO #GenDocLp
     FROM DocumentoD d
     INNER JOIN Documento h ON h.Empresa = d.Empresa AND h.TipoDocto = d.TipoDocto AND h.Correlativo = d.Correlativo
-    LEFT JOIN RelCtaCteProd r ON r.Empresa = d.Empresa AND r.Producto = d.Producto AND r.Predeterminado = 'S'
-    WHERE d.Empresa = @Empresa AND d.TipoDocto = @Origen AND d.Secuencia > 0 AND d.Cantidad > d.CantidadAsignada
+    INNER JOIN Producto p ON p.Empresa = d.Empresa AND p.Producto = d.Producto
+    INNER JOIN TipoDocumentoProd x ON x.Empresa = d.Empresa AND x.TipoProducto = p.TipoProducto AND x.TipoDocto = @Destino
+    LEFT JOIN CtaCte c ON c.Empresa = d.Empresa AND c.TipoCtaCte = 'PROVEEDOR' AND c.CtaCte = (SELECT TOP 1 s.CtaCte FROM CtaCte s
+        INNER JOIN ListaPrecio sl ON sl.Empresa = s.Empresa AND sl.LisPrecio = s.ListaPrecio
+        INNER JOIN ListaPrecioD sd ON sd.Empresa = sl.Empresa AND sd.IdLisPrecio = sl.IdLisPrecio AND sd.Producto = d.Producto
+        WHERE s.Empresa = d.Empresa AND s.TipoCtaCte = 'PROVEEDOR' AND sd.FechaVigencia = (SELECT MAX(w.FechaVigencia) FROM ListaPrecioD w
+            WHERE w.Empresa = sd.Empresa AND w.IdLisPrecio = sd.IdLisPrecio AND w.Producto = sd.Producto AND w.FechaVigencia <= @Fecha)
+        ORDER BY sd.Valor, s.CtaCte)
+    LEFT JOIN ListaPrecio l ON l.Empresa = c.Empresa AND l.LisPrecio = c.ListaPrecio
+    LEFT JOIN ListaPrecioD v ON v.Empresa = l.Empresa AND v.IdLisPrecio = l.IdLisPrecio AND v.Producto = d.Producto
+        AND v.FechaVigencia = (SELECT MAX(w.FechaVigencia) FROM ListaPrecioD w WHERE w.Empresa = v.Empresa AND w.IdLisPrecio = v.IdLisPrecio
+            AND w.Producto = v.Producto AND w.FechaVigencia <= @Fecha)
+    WHERE d.Empresa = @Empresa AND d.TipoDocto = @Origen AND d.Secuencia >= 0 AND d.Cantidad > d.CantidadAsignada
         AND ',' + @Corr + ',' LIKE '%,' + CAST(d.Correlativo AS varchar(20)) + ',%'
-    ORDER BY Doc, d.Correlativo, d.Secuencia
+    UPDATE #GenDocLp SET TipoDoctoOrigen = TipoDocto, CorrelativoOrigen = Correlativo, SecuenciaOrigen = Secuencia,
+        Precio = LPPrecio, PrecioIngreso = LPPrecio, Total = SaldoOrigen * LPPrecio, TotalIngreso = SaldoOrigen * LPPrecio, TotalBimoneda = SaldoOrigen * LPPrecio
+    SELECT DENSE_RANK() OVER (ORDER BY Prov, Bod) Doc, * FROM #GenDocLp ORDER BY Doc, Correlativo, Linea
 END
 GO
 

@@ -32,13 +32,13 @@ Public Class GenerarDocumentosTests
     ''' <summary>
     ''' The pending orders between the two numbers, as Leer fills the documents grid.
     ''' </summary>
-    Private Shared Function Pendientes(ByVal cn As SqlConnection, ByVal c1 As Integer, ByVal c2 As Integer, Optional ByVal dDesde As Date = #12/1/2026#) As DataTable
+    Private Shared Function Pendientes(ByVal cn As SqlConnection, ByVal c1 As Integer, ByVal c2 As Integer, Optional ByVal dDesde As Date = #12/1/2026#, Optional ByVal sOrigen As String = Origen) As DataTable
         Dim oDoctos As New elvavelComercial
         oDoctos.ConexionGL = cn
         oDoctos.Empresa = "01"
         oDoctos.DSimple = False
         oDoctos.DtGrDoctos = New DataTable
-        oDoctos.LeerDocumentosPendientes("ADMIN", oDoctos, Origen, dDesde, #12/31/2026#, "", CStr(c1), CStr(c2))
+        oDoctos.LeerDocumentosPendientes("ADMIN", oDoctos, sOrigen, dDesde, #12/31/2026#, "", CStr(c1), CStr(c2))
         Return oDoctos.DtGrDoctos
     End Function
 
@@ -56,16 +56,18 @@ Public Class GenerarDocumentosTests
         Return Tabla
     End Function
 
-    Private Shared Function Generar(ByVal cn As SqlConnection, ByVal Tabla As DataTable, ByVal sAgrupacion As String, Optional ByVal bFechaDocto As Boolean = False) As DataTable
+    Private Shared Function Generar(ByVal cn As SqlConnection, ByVal Tabla As DataTable, ByVal sAgrupacion As String, Optional ByVal bFechaDocto As Boolean = False,
+                                    Optional ByVal sOrigen As String = Origen, Optional ByVal sDestino As String = Destino, Optional ByVal bProvLp As Boolean = False) As DataTable
         Dim oCore As New WIntegracionCore.WIntegracionCore
         oCore.EmpresaGL = "01"
         oCore.Usuario = "ADMIN"
         oCore.ConexionGL = cn
         oCore.ParamAgrupacion = sAgrupacion
         oCore.ParamNoVentRespuesta = True
+        oCore.ProvLp = bProvLp
         ' By date: the chosen date lies in the open period 202612 of db/data.sql.
         FirmarCon("01", "ADMIN", New SqlConnectionStringBuilder(TestDb.ConnectionString).DataSource,
-                  Sub() oCore.GenerarDocumentos(Tabla, Origen, Destino, "(TODOS)", Fecha, bFechaDocto))
+                  Sub() oCore.GenerarDocumentos(Tabla, sOrigen, sDestino, "(TODOS)", Fecha, bFechaDocto))
         Return oCore.DTRespuesta
     End Function
 
@@ -131,6 +133,69 @@ Public Class GenerarDocumentosTests
                 Assert.StartsWith("No Creado - Fecha", dtResp.Select("Correlativo = '9533'")(0)("DoctoCreado").ToString)
                 Assert.Equal("Creado Correctamente", dtResp.Select("Correlativo = '9534'")(0)("DoctoCreado"))
                 Assert.Equal(1, CInt(Ejecutar("SELECT COUNT(*) FROM documentod WHERE Empresa = '01' AND TipoDocto = 'GUIA DESPACHO' AND CorrelativoOrigen = @p0", 9534)))
+            End Using
+        Finally
+            Thread.CurrentThread.CurrentCulture = oCultura
+        End Try
+    End Sub
+    ''' <summary>
+    ''' "Asignar Proveedor con mejor precio": a purchase request (a purchase type of no supplier)
+    ''' with two lines becomes one order per supplier, each line going to the supplier whose price
+    ''' list has its product cheapest, at that price.
+    ''' </summary>
+    <Fact>
+    Public Sub Con_proveedor_de_mejor_precio_genera_una_orden_por_proveedor()
+        Dim oCultura As CultureInfo = Thread.CurrentThread.CurrentCulture
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("es-CL")
+        Try
+            Using cn As New SqlConnection(TestDb.ConnectionString)
+                cn.Open()
+                For Each sTabla As String In {"documentop", "documentod", "documento", "TipoDocumentoSeg", "TipoDocumentoProd", "tipodocumento"}
+                    Ejecutar("DELETE FROM " & sTabla & " WHERE Empresa = '01' AND TipoDocto IN ('SOLICITUD LP', 'OC LP')")
+                Next
+                Ejecutar("DELETE FROM TipoDocumentoRel WHERE Empresa = '01' AND TipoDoctoOrigen = 'SOLICITUD LP'")
+                Ejecutar("DELETE FROM ctacte WHERE Empresa = '01' AND CtaCte IN ('PLP1', 'PLP2')")
+                Ejecutar("DELETE FROM producto WHERE Empresa = '01' AND Producto = 'PLP3'")
+                Ejecutar("DELETE FROM ListaPrecio WHERE Empresa = '01' AND Idlisprecio IN (9541, 9542)")
+                Ejecutar("DELETE FROM ListaPrecioD WHERE Empresa = '01' AND Idlisprecio IN (9541, 9542)")
+                For Each sTipo As String In {"SOLICITUD LP", "OC LP"}
+                    Ejecutar("INSERT INTO tipodocumento (Empresa, TipoDocto, Descripcion, Sistema, Clase, Cliente, Proveedor, TipoCtaCte, CorrelativoActual, AsignaNumero, DoctoPropio, FactorMonto, FactorMontoProyectado, " &
+                             "FactorInventario, FactorInvProyectado, LargoNumero, LargoSerie, Aprobacion, vigente, DetalleSimple, CentroCosto, ProdCentroCosto, Vendedor, Comprador, Local, Zona) " &
+                             "VALUES ('01', @p0, @p0, 'COMPRAS', @p0, 'N', @p1, @p2, 0, 'S', 'N', 0, 0, 0, 0, 0, 0, 'S', 'S', 'N', 'N', 'N', 'N', 'N', 'N', 'N')", sTipo, If(sTipo = "OC LP", "S", "N"), If(sTipo = "OC LP", "PROVEEDOR", ""))
+                    Ejecutar("INSERT INTO TipoDocumentoSeg (Empresa, TipoDocto, Usr, Permisos) VALUES ('01', @p0, '*', 'rw')", sTipo)
+                    Ejecutar("INSERT INTO TipoDocumentoProd (Empresa, TipoDocto, TipoProducto) VALUES ('01', @p0, 'PRODUCTO')", sTipo)
+                Next
+                Ejecutar("INSERT INTO TipoDocumentoRel (Empresa, TipoDoctoOrigen, TipoDoctoDestino) VALUES ('01', 'SOLICITUD LP', 'OC LP')")
+                Ejecutar("INSERT INTO producto (Empresa, Producto, Glosa, TipoProducto, Vigente, Unidad, Decimales) VALUES ('01', 'PLP3', 'Producto de lista', 'PRODUCTO', 'S', 'UN', 0)")
+                ' Supplier PLP1's list sells P001 at 900 and PLP3 at 300; PLP2's sells P001 at 850.
+                For Each sProv As String In {"PLP1", "PLP2"}
+                    Dim nLista As Integer = If(sProv = "PLP1", 9541, 9542)
+                    Ejecutar("INSERT INTO ctacte (Empresa, TipoCtaCte, CtaCte, IdCtaCte, RazonSocial, Vigencia, ListaPrecio, CondPago, Ejecutivo) VALUES ('01', 'PROVEEDOR', @p0, @p1, @p0, 'S', @p2, 'CONTADO', 'CP01')", sProv, nLista, "LP" & nLista)
+                    Ejecutar("INSERT INTO ListaPrecio (Empresa, Idlisprecio, Lisprecio) VALUES ('01', @p0, @p1)", nLista, "LP" & nLista)
+                    Ejecutar("INSERT INTO ListaPrecioD (Empresa, Idlisprecio, Producto, Fechavigencia, Valor, Moneda) VALUES ('01', @p0, 'P001', '2026-01-01', @p1, 'PESO')", nLista, If(sProv = "PLP1", 900, 850))
+                Next
+                Ejecutar("INSERT INTO ListaPrecioD (Empresa, Idlisprecio, Producto, Fechavigencia, Valor, Moneda) VALUES ('01', 9541, 'PLP3', '2026-01-01', 300, 'PESO')")
+                Ejecutar("INSERT INTO documento (Empresa, TipoDocto, CtaCte, Numero, Correlativo, Fecha, IdCtaCte, TipoCtaCte, Bodega, Moneda, Paridad, Neto, SubTotal, Total, Vigencia, Aprobacion, PeriodoLibro, FactorMonto) " &
+                         "VALUES ('01', 'SOLICITUD LP', '', '9541', 9541, '2026-12-02', '', '', 'B01', 'PESO', 1, 0, 0, 0, 'S', 'S', '202612', 0)")
+                For Each nLinea As Integer In {1, 2}
+                    Ejecutar("INSERT INTO documentod (Empresa, TipoDocto, Correlativo, Secuencia, Linea, Producto, UnidadIngreso, Cantidad, CantidadIngreso, Precio, SubTotal, Neto, Total, CantidadAsignada, MontoAsignado, Vigente, Fecha, Bodega) " &
+                             "VALUES ('01', 'SOLICITUD LP', 9541, @p0, @p0, @p1, 'UN', @p2, @p2, 0, 0, 0, 0, 0, 0, 'S', '2026-12-02', 'B01')", nLinea, If(nLinea = 1, "P001", "PLP3"), 6 - nLinea)
+                Next
+                Dim dtGrid As DataTable = Pendientes(cn, 9541, 9541, , "SOLICITUD LP")
+                Assert.Equal(1, dtGrid.Rows.Count)
+
+                Dim dtResp As DataTable = Generar(cn, Seleccion(dtGrid), "", False, "SOLICITUD LP", "OC LP", True)
+
+                Assert.Equal({"Creado Correctamente", "Creado Correctamente"}, dtResp.Rows.Cast(Of DataRow).Select(Function(dr) dr("DoctoCreado").ToString).ToArray())
+                ' Each line in the order of the supplier that sells it cheapest, at that price.
+                Dim sLinea As String = "SELECT MAX(@c) FROM documento d INNER JOIN documentod l ON l.Empresa = d.Empresa AND l.TipoDocto = d.TipoDocto AND l.Correlativo = d.Correlativo " &
+                                       "WHERE d.Empresa = '01' AND d.TipoDocto = 'OC LP' AND l.CorrelativoOrigen = 9541 AND l.Producto = @p0"
+                Assert.Equal("PLP2", Ejecutar(sLinea.Replace("@c", "d.IdCtaCte"), "P001"))
+                Assert.Equal(850.0, CDbl(Ejecutar(sLinea.Replace("@c", "l.Precio"), "P001")))
+                Assert.Equal(4250.0, CDbl(Ejecutar(sLinea.Replace("@c", "d.Total"), "P001")))
+                Assert.Equal("PLP1", Ejecutar(sLinea.Replace("@c", "d.IdCtaCte"), "PLP3"))
+                Assert.Equal(300.0, CDbl(Ejecutar(sLinea.Replace("@c", "l.Precio"), "PLP3")))
+                Assert.Equal(0, Pendientes(cn, 9541, 9541, , "SOLICITUD LP").Rows.Count)
             End Using
         Finally
             Thread.CurrentThread.CurrentCulture = oCultura
