@@ -399,9 +399,10 @@ Public Class WIntegracionCore
 
                                 'Agregamos los documentos destino
 
-                                If DocumentoMG.LeerDocumentosSelecPosteriores(dtMaxGen, DocumentoMG, DTError, IIf(Agrupar = "S", True, False), todoBien, False) = "0" Then
-                                    ' A reply of "0" makes the call fall through to the generic
-                                    ' failure rows, which carry MsgErrorInt.
+                                If DocumentoMG.LeerDocumentosSelecPosteriores(dtMaxGen, DocumentoMG, DTError, IIf(Agrupar = "S", True, False), todoBien, False) <> "1" Then
+                                    ' A reply of "0" (nothing to add) or "2" (a read failed) makes the
+                                    ' call fall through to the generic failure rows, which carry
+                                    ' MsgErrorInt.
                                     PrimeraVuelta = True
                                 Else
 
@@ -496,7 +497,7 @@ Public Class WIntegracionCore
 
                                     ' Skips the generic failure block below. That block is reached
                                     ' only when no provider was found, DBRead failed, or
-                                    ' LeerDocumentosSelecPosteriores replied "0".
+                                    ' LeerDocumentosSelecPosteriores replied "0" or "2".
                                     Continue For
 
                                 End If
@@ -613,11 +614,11 @@ Public Class WIntegracionCore
                             End If
 
                             'Cargamos el datatable con los DT
-                            If DocumentoMG.LeerDocumentosSelecPosteriores(DocumentoMG, DTError, IIf(Agrupar = "S", True, False), todoBien, False) = "0" Then
+                            If DocumentoMG.LeerDocumentosSelecPosteriores(DocumentoMG, DTError, IIf(Agrupar = "S", True, False), todoBien, False) <> "1" Then
                                 PrimeraVuelta = True
                             End If
 
-                            ' When LeerDocumentosSelecPosteriores replies "0", nothing is saved.
+                            ' When LeerDocumentosSelecPosteriores replies "0" or "2", nothing is saved.
                             ' No response row is written for this batch before DTError is cleared.
                             If PrimeraVuelta = False Then
                                 If DocumentoMG.CurTipoDocto.TipoCtaCte = "CLIENTE" Then
@@ -1205,7 +1206,7 @@ Public Class WIntegracionCore
                 'Cargamos el datatable con los datos elaborados en el otro dt
                 'Agregamos los documentos destino
 
-                If DocumentoMG.LeerDocumentosSelecPosteriores(DocumentoMG, dtKardex, False, True, VolverPrecCosBas) = "0" Then
+                If DocumentoMG.LeerDocumentosSelecPosteriores(DocumentoMG, dtKardex, False, True, VolverPrecCosBas) <> "1" Then
                     EsOrigen = True
                 End If
 
@@ -1290,7 +1291,7 @@ Public Class WIntegracionCore
                     End If
 
                 Else
-                    ' A reply of "0" from LeerDocumentosSelecPosteriores is reported without a
+                    ' A reply of "0" or "2" from LeerDocumentosSelecPosteriores is reported without a
                     ' further reason.
                     DoctoCreado = "No Creado  "
                     TipoDoctoResp = "Error"

@@ -1,6 +1,7 @@
 Imports System.Data.SqlClient
 Imports System.Globalization
 Imports System.Threading
+Imports System.Windows.Forms
 Imports Xunit
 Imports welreLix
 
@@ -196,6 +197,43 @@ Public Class GenerarDocumentosTests
                 Assert.Equal("PLP1", Ejecutar(sLinea.Replace("@c", "d.IdCtaCte"), "PLP3"))
                 Assert.Equal(300.0, CDbl(Ejecutar(sLinea.Replace("@c", "l.Precio"), "PLP3")))
                 Assert.Equal(0, Pendientes(cn, 9541, 9541, , "SOLICITUD LP").Rows.Count)
+            End Using
+        Finally
+            Thread.CurrentThread.CurrentCulture = oCultura
+        End Try
+    End Sub
+    ''' <summary>
+    ''' An order whose header can't be read (here the server lacks the price-list table that the
+    ''' read joins) gives 033's error reply "2": nothing is saved and the order stays pending. The
+    ''' message box it shows is closed once on screen.
+    ''' </summary>
+    <Fact>
+    Public Sub Un_origen_que_no_se_puede_leer_no_genera_documento()
+        Dim oCultura As CultureInfo = Thread.CurrentThread.CurrentCulture
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("es-CL")
+        Dim titulos As New List(Of String)
+        Dim cerrar As EventHandler = Sub(s, e)
+                                         For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible).ToArray()
+                                             titulos.Add(f.Text) : f.Close()
+                                         Next
+                                     End Sub
+        Try
+            Using cn As New SqlConnection(TestDb.ConnectionString)
+                cn.Open()
+                Preparar(cn, 9535, 9536)
+                Dim dtGrid As DataTable = Pendientes(cn, 9535, 9535)
+                Assert.Equal(1, dtGrid.Rows.Count)
+                AddHandler Application.Idle, cerrar
+                Ejecutar("ALTER TABLE ListaPrecio RENAME TO ListaPrecio_T53")
+                Try
+                    Generar(cn, Seleccion(dtGrid), "SinAgrupar")
+                Finally
+                    Ejecutar("ALTER TABLE ListaPrecio_T53 RENAME TO ListaPrecio")
+                    RemoveHandler Application.Idle, cerrar
+                End Try
+                Assert.Equal({"Personal"}, titulos)
+                Assert.Equal(0, CInt(Ejecutar("SELECT COUNT(*) FROM documentod WHERE Empresa = '01' AND TipoDocto = 'GUIA DESPACHO' AND CorrelativoOrigen = @p0", 9535)))
+                Assert.Equal(1, Pendientes(cn, 9535, 9535).Rows.Count)
             End Using
         Finally
             Thread.CurrentThread.CurrentCulture = oCultura
