@@ -598,6 +598,8 @@ System.Reflection.Assembly.GetExecutingAssembly.Location)
         Else
             chkProvLP.Enabled = False
         End If
+        ' A box left ticked while it is disabled is cleared, so it is not sent with another pair.
+        If Not chkProvLP.Enabled Then chkProvLP.Checked = False
 
     End Sub
 #End Region
