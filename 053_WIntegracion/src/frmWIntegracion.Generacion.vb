@@ -209,6 +209,7 @@ System.Reflection.Assembly.GetExecutingAssembly.Location)
             If NumDoctoOrigen = "" Then
                 MsgBox("No se ha podido identificar la informacion del Documento", MsgBoxStyle.OkOnly, Nothing)
                 Application.Exit()
+                Exit Sub
             End If
 
             iRow(0) = TipoDoctoOrigen
@@ -597,6 +598,8 @@ System.Reflection.Assembly.GetExecutingAssembly.Location)
         Else
             chkProvLP.Enabled = False
         End If
+        ' A box left ticked while it is disabled is cleared, so it is not sent with another pair.
+        If Not chkProvLP.Enabled Then chkProvLP.Checked = False
 
     End Sub
 #End Region

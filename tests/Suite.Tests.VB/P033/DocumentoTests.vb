@@ -1,4 +1,5 @@
 Imports System.Data.SqlClient
+Imports System.Windows.Forms
 Imports Xunit
 Imports welreLix
 Imports welreLix.elvavelBLPOSCore
@@ -104,6 +105,51 @@ Public Class DocumentoTests
             Assert.Equal(5.0, CDbl(Ejecutar("SELECT CantidadAsignada FROM DocumentoD WHERE Empresa = @p0 and TipoDocto = 'NV' and Correlativo = 1", Emp)))
             Assert.Equal("N", Ejecutar("SELECT Vigencia FROM Documento WHERE Empresa = @p0 and TipoDocto = 'NV' and Correlativo = 1", Emp))
             Assert.Equal(3.0, CDbl(Ejecutar("SELECT Cantidad FROM DocumentoD WHERE Empresa = @p0 and TipoDocto = 'FV' and Correlativo = 20", Emp)))
+        End Using
+    End Sub
+    ' A line of a product with a serial mask opened into one row a unit: the serials follow the
+    ' source's in hexadecimal, also past the 32-bit range.
+    <Fact>
+    Public Sub Una_serie_con_mascara_se_abre_en_filas_con_las_series_hexadecimales_siguientes()
+        Using cn As New SqlConnection(TestDb.ConnectionString)
+            cn.Open()
+            Preparar(cn)
+            Dim d = Documento(cn)
+            d.ctacte = "C1" : d.IdCtacte = "C1" : d.Numero = "1007"
+            Assert.True(d.DBRead(False))
+            Dim l As elvavelDocumentoD = d.Productos(1)
+            l.DefProd.Prod_MascaraSerie = "HHHHHHHH"
+            l.Serie = "7FFFFFFF" : l.CantidadIngreso = 3
+            d.AbrirLoteSerie("Serie", 0, d, d.ParamG, d.calc, "", "", 0, 0, 0)
+            Assert.Equal({"7FFFFFFF", "80000000", "80000001"}, d.Productos.Cast(Of elvavelDocumentoD).Select(Function(p) p.Serie).ToArray())
+        End Using
+    End Sub
+    ' Grouped sources whose lines cannot be read (the server refuses the connection) give an
+    ' error, not a document without lines. The message box it shows is closed once on screen.
+    <Fact>
+    Public Sub Una_seleccion_agrupada_cuyas_lineas_no_se_leen_da_error()
+        Using cn As New SqlConnection(TestDb.ConnectionString)
+            cn.Open()
+            Preparar(cn)
+            Dim d = Documento(cn)
+            Assert.True(d.DBRead(True))
+            Dim sel As New DataTable
+            sel.Columns.Add("TipoDocto") : sel.Columns.Add("Correlativo") : sel.Columns.Add("IdCtaCte")
+            sel.Rows.Add("NV", "1", "C1") : sel.Rows.Add("NV", "2", "C1")
+            d.ConexionGL = New SqlConnection(New SqlConnectionStringBuilder(TestDb.ConnectionString) With {.Password = "-"}.ConnectionString)
+            Dim titulos As New List(Of String)
+            Dim cerrar As EventHandler = Sub(s, e)
+                                             For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible).ToArray()
+                                                 titulos.Add(f.Text) : f.Close()
+                                             Next
+                                         End Sub
+            AddHandler Application.Idle, cerrar
+            Try
+                Assert.Equal("2"c, d.LeerDocumentosSelecPosteriores(New DataTable, d, sel, True, False))
+            Finally
+                RemoveHandler Application.Idle, cerrar
+            End Try
+            Assert.Equal({"Personal"}, titulos)
         End Using
     End Sub
 End Class

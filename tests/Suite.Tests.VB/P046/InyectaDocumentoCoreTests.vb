@@ -1,5 +1,6 @@
 Imports System.Data.SqlClient
 Imports System.IO
+Imports System.Windows.Forms
 Imports Xunit
 
 Public Class InyectaDocumentoCoreTests
@@ -32,12 +33,14 @@ Public Class InyectaDocumentoCoreTests
             Case "detalle corto" : sD = Registro("D", 184, "01", "FACTURA", "46")
             Case "pago corto" : sP = Registro("P", 27, "01", "FACTURA", "46")
             Case "valores corto" : sV = Registro("V", 14, "01", "FACTURA", "46")
+            Case "segundo valores corto" : sV &= vbCrLf & Registro("V", 14, "01", "FACTURA", "46")
             Case "sin empresa" : sE = Registro("E", 119, "", "FACTURA", "46")
             Case "otra empresa" : sE = Registro("E", 119, "99", "FACTURA", "46")
             Case "tipo inexistente" : sE = Registro("E", 119, "01", "NOEXISTE", "46")
             Case "detalle de otro correlativo" : sD = Registro("D", 185, "01", "FACTURA", "47")
             Case "pago de otro tipo" : sP = Registro("P", 28, "01", "OC", "46")
             Case "valores sin correlativo" : sV = Registro("V", 15, "01", "FACTURA", "0")
+            Case "documento repetido" : sV &= vbCrLf & String.Join(vbCrLf, {sE, sD, sP, sV})
             Case "archivo inexistente" : Return Path.Combine(Path.GetTempPath(), "p046_no_existe.csv")
         End Select
         Dim sArchivo As String = Path.Combine(Path.GetTempPath(), "p046.csv")
@@ -51,6 +54,7 @@ Public Class InyectaDocumentoCoreTests
     <InlineData("detalle corto", 0, "Tipo de registro : D tiene 184 de 184 Columnas")>
     <InlineData("pago corto", 0, "Tipo de registro : P tiene 27 de 27 Columnas")>
     <InlineData("valores corto", 0, "Tipo de registro : V tiene 14 de 14 Columnas")>
+    <InlineData("segundo valores corto", 0, "Linea : 5  Tipo de registro : V tiene 14 de 14 Columnas")>
     <InlineData("sin empresa", 0, "Debe ingresar código de empresa")>
     <InlineData("otra empresa", 0, "Código de empresa: 99 no corresponde a la empresa")>
     <InlineData("tipo inexistente", 0, "Tipo de documento: NOEXISTE, no existe")>
@@ -101,6 +105,24 @@ Public Class InyectaDocumentoCoreTests
         Dim oCore As New welreLix.InyectaDocumento_Core("01", TestDb.ConnectionString, 30, "ANA")
         Assert.Equal(iEsperado, oCore.ValidaDocumentosxml(ArchivoXml(caso), ";"))
         Assert.Contains(sMensaje, oCore.MensajeProceso)
+    End Sub
+
+    <Fact>
+    Public Sub ArmaDocumentos_detiene_un_documento_repetido_al_final_del_archivo()
+        ' ArmaDocumentos avisa con MsgBox: se cierra en cuanto está en pantalla.
+        Dim oCerrar As EventHandler = Sub(s, e)
+                                          For Each oForm As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible).ToList()
+                                              oForm.Close()
+                                          Next
+                                      End Sub
+        AddHandler Application.Idle, oCerrar
+        Try
+            Dim oCore As New welreLix.InyectaDocumento_Core("01", TestDb.ConnectionString, 30, "ANA")
+            Assert.Equal(0, oCore.ArmaDocumentos(ArchivoCsv("documento repetido"), ";"))
+            Assert.Equal(1, oCore.oCollDocumentos.Count)
+        Finally
+            RemoveHandler Application.Idle, oCerrar
+        End Try
     End Sub
 
     <Fact>

@@ -54,10 +54,11 @@ Public Class GenExportaTests
         Dim oXml As New cExportaXml
         oXml.SetConfig(oConfig, "01", "", "")
         oXml.Init(sDir, "", Path.Combine(sDir, "Salida.xml"), "", True, "|")
-        oXml.SetConfig(oConfig, "01", "", "")
+        oXml.SetConfig(oConfig, "01", "", "", 2026, 3)
         Assert.True(oXml.GenerarXml(), oXml.Status)
         Dim sXml As String = File.ReadAllText(Path.Combine(sDir, "Salida.xml"))
         Assert.Contains("<numeroRuc>99999999-9</numeroRuc>", sXml)
+        Assert.Contains("<anio>2026</anio><mes>03</mes>", sXml)
         Assert.Matches("<detalleCompras><idProv>22222222-2</idProv><tipoComprobante>01</tipoComprobante><fechaRegistro>10/03/2026</fechaRegistro><secuencial>1001</secuencial><baseImponible>1000\.00</baseImponible><montoIva>190\.00</montoIva><valorRetServicios>0\.00</valorRetServicios><air></air><MontoTituloGratuito>0\.00</MontoTituloGratuito></detalleCompras></compras>", sXml)
         Assert.Matches("<idCliente>11111111-1</idCliente><tipoComprobante>18</tipoComprobante><numeroComprobantes>2</numeroComprobantes><baseImponible>800(\.0+)?</baseImponible><montoIva>152(\.0+)?</montoIva>", sXml)
         Assert.Contains("<importaciones><detalleImportaciones><idImportacion>1</idImportacion><Empresa>01</Empresa><idProv>33333333-3</idProv><valorCIF>2500.50</valorCIF><montoIce>12.00</montoIce><air>" &
@@ -66,7 +67,7 @@ Public Class GenExportaTests
     End Sub
 
     ' Company 02 holds a specification and an import too; 01's name has an ampersand, and its sales go
-    ' out row by row (no grouping fields).
+    ' out row by row (no grouping fields). The count of an area's records is 01's alone.
     <Fact>
     Public Sub Exportar_Xml_KeepsToTheCompanyAndEscapesItsData()
         TestDb.Ejecutar("INSERT INTO raltaren.ATCodigos SELECT Linea + 100, '02', Area, Tag, Tabla, DatoSql, Campo_Destino, Tabla_Destino, Habilitado, Obligatorio FROM raltaren.ATCodigos")
@@ -74,7 +75,12 @@ Public Class GenExportaTests
         TestDb.Ejecutar("UPDATE raltaren.ATTiposDestino SET OrdenAgrupa = 0, OperAgrupa = 'N' WHERE Tabla = 'ATVentas'")
         TestDb.Ejecutar("UPDATE raltaren.Gen_TabCod SET Texto = 'Perez & Cia' WHERE Empresa = '01' AND Codigo = 'RAZON'")
         Try
-            Exportar(False)
+            Dim oArea As New Area()
+            Dim lRegs As Long
+            oArea.SetContext(Exportar(False))
+            oArea.Load("IMPORTACIONES", "01")
+            oArea.GetNumRegs(lRegs)
+            Assert.Equal(2L, lRegs)
             Dim oXml As New cExportaXml
             oXml.SetConfig(oConfig, "01", "", "")
             oXml.Init(sDir, "", Path.Combine(sDir, "Salida.xml"), "", True, "|")
@@ -90,9 +96,11 @@ Public Class GenExportaTests
         End Try
     End Sub
 
-    ' VENTAS fills ATExportacion too: the rows of both its tables go to its one file.
+    ' VENTAS fills ATExportacion too: the rows of both its tables go to its one file. A purchase's
+    ' type and number is a field with an Eval expression.
     <Fact>
     Public Sub Exportar_Ascii_WritesOneFilePerArea()
+        TestDb.Ejecutar("INSERT INTO raltaren.ATTiposDestino VALUES ('ATCompras', 'documento', 'String', 'varchar(30)', 30, 'tipoComprobante+''-''+secuencial', 0, 9, 0, 'N')")
         TestDb.Ejecutar("INSERT INTO raltaren.ATCodigos VALUES (19, '01', '*', '', '', '@@Correlativo', 'idExportacion', 'ATExportacion', 1, 'S'), " &
                         "(20, '01', 'VENTAS', 'RUC', 'Documento', 'cc.Rut', 'idCliente', 'ATExportacion', 1, 'S'), (21, '01', 'VENTAS', 'TOTAL', 'Documento', 'd.Total', 'valorFOB', 'ATExportacion', 1, 'S')")
         TestDb.Ejecutar("INSERT INTO raltaren.ATTiposDestino VALUES ('ATExportacion', 'idExportacion', 'Integer', 'int', 0, '', 1, -1, 0, 'N'), " &
@@ -104,7 +112,7 @@ Public Class GenExportaTests
             oAscii.IdEmpresa = oGen.RUC
             oAscii.Sufijo = oGen.GetStringPeriodo()
             Assert.True(oAscii.ExportarAreas(), oAscii.Status)
-            Assert.Equal({"22222222-2|01|10/03/2026|1001|1000.00|190.00|0.00|0.00|"}, File.ReadAllLines(sDir & "\C20123456789202603.txt"))
+            Assert.Equal({"22222222-2|01|10/03/2026|1001|1000.00|190.00|0.00|0.00|01-1001|"}, File.ReadAllLines(sDir & "\C20123456789202603.txt"))
             Dim sVentas() As String = File.ReadAllLines(sDir & "\V20123456789202603.txt")
             Assert.Equal(4, sVentas.Length)
             Assert.Contains("11111111-1|18|1|500.00|95.00|", sVentas)
