@@ -1,9 +1,11 @@
 ' Test helper: the connection string of the database stand-in (stubs/SqlServer), read from its
 ' appsettings.json (port, first SQL login, database), always on this machine's loopback address,
-' Ejecutar, which runs one statement on it, and FirmarCon, which signs in through the Flex32 stand-in.
+' Ejecutar, which runs one statement on it, FirmarCon, which signs in through the Flex32 stand-in, and
+' CerrandoMensajes, which closes the message boxes a job shows.
 Imports System.Data.SqlClient
 Imports System.IO
 Imports System.Text.RegularExpressions
+Imports System.Windows.Forms
 
 Public Module TestDb
     Public ReadOnly ConnectionString As String = Build()
@@ -42,6 +44,25 @@ Public Module TestDb
             File.Delete(sIni)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Runs oJob closing each form (a message box) once it is on screen, and gives their titles.
+    ''' </summary>
+    Public Function CerrandoMensajes(oJob As Action) As List(Of String)
+        Dim titulos As New List(Of String)
+        Dim cerrar As EventHandler = Sub(s, e)
+                                         For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible).ToArray()
+                                             titulos.Add(f.Text) : f.Close()
+                                         Next
+                                     End Sub
+        AddHandler Application.Idle, cerrar
+        Try
+            oJob()
+        Finally
+            RemoveHandler Application.Idle, cerrar
+        End Try
+        Return titulos
+    End Function
 
     Private Function Build() As String
         Dim dir As String = AppDomain.CurrentDomain.BaseDirectory

@@ -1,5 +1,4 @@
 Imports System.Data.SqlClient
-Imports System.Windows.Forms
 Imports Xunit
 Imports welreLix
 Imports welreLix.elvavelBLPOSCore
@@ -137,18 +136,7 @@ Public Class DocumentoTests
             sel.Columns.Add("TipoDocto") : sel.Columns.Add("Correlativo") : sel.Columns.Add("IdCtaCte")
             sel.Rows.Add("NV", "1", "C1") : sel.Rows.Add("NV", "2", "C1")
             d.ConexionGL = New SqlConnection(New SqlConnectionStringBuilder(TestDb.ConnectionString) With {.Password = "-"}.ConnectionString)
-            Dim titulos As New List(Of String)
-            Dim cerrar As EventHandler = Sub(s, e)
-                                             For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible).ToArray()
-                                                 titulos.Add(f.Text) : f.Close()
-                                             Next
-                                         End Sub
-            AddHandler Application.Idle, cerrar
-            Try
-                Assert.Equal("2"c, d.LeerDocumentosSelecPosteriores(New DataTable, d, sel, True, False))
-            Finally
-                RemoveHandler Application.Idle, cerrar
-            End Try
+            Dim titulos As List(Of String) = CerrandoMensajes(Sub() Assert.Equal("2"c, d.LeerDocumentosSelecPosteriores(New DataTable, d, sel, True, False)))
             Assert.Equal({"Personal"}, titulos)
         End Using
     End Sub

@@ -1,6 +1,5 @@
 Imports System.Data.SqlClient
 Imports System.IO
-Imports System.Windows.Forms
 Imports Xunit
 
 Public Class InyectaDocumentoCoreTests
@@ -110,19 +109,9 @@ Public Class InyectaDocumentoCoreTests
     <Fact>
     Public Sub ArmaDocumentos_detiene_un_documento_repetido_al_final_del_archivo()
         ' ArmaDocumentos avisa con MsgBox: se cierra en cuanto está en pantalla.
-        Dim oCerrar As EventHandler = Sub(s, e)
-                                          For Each oForm As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible).ToList()
-                                              oForm.Close()
-                                          Next
-                                      End Sub
-        AddHandler Application.Idle, oCerrar
-        Try
-            Dim oCore As New welreLix.InyectaDocumento_Core("01", TestDb.ConnectionString, 30, "ANA")
-            Assert.Equal(0, oCore.ArmaDocumentos(ArchivoCsv("documento repetido"), ";"))
-            Assert.Equal(1, oCore.oCollDocumentos.Count)
-        Finally
-            RemoveHandler Application.Idle, oCerrar
-        End Try
+        Dim oCore As New welreLix.InyectaDocumento_Core("01", TestDb.ConnectionString, 30, "ANA")
+        CerrandoMensajes(Sub() Assert.Equal(0, oCore.ArmaDocumentos(ArchivoCsv("documento repetido"), ";")))
+        Assert.Equal(1, oCore.oCollDocumentos.Count)
     End Sub
 
     <Fact>

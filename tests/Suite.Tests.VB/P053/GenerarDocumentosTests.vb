@@ -1,7 +1,6 @@
 Imports System.Data.SqlClient
 Imports System.Globalization
 Imports System.Threading
-Imports System.Windows.Forms
 Imports Xunit
 Imports welreLix
 
@@ -211,25 +210,18 @@ Public Class GenerarDocumentosTests
     Public Sub Un_origen_que_no_se_puede_leer_no_genera_documento()
         Dim oCultura As CultureInfo = Thread.CurrentThread.CurrentCulture
         Thread.CurrentThread.CurrentCulture = New CultureInfo("es-CL")
-        Dim titulos As New List(Of String)
-        Dim cerrar As EventHandler = Sub(s, e)
-                                         For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible).ToArray()
-                                             titulos.Add(f.Text) : f.Close()
-                                         Next
-                                     End Sub
         Try
             Using cn As New SqlConnection(TestDb.ConnectionString)
                 cn.Open()
                 Preparar(cn, 9535, 9536)
                 Dim dtGrid As DataTable = Pendientes(cn, 9535, 9535)
                 Assert.Equal(1, dtGrid.Rows.Count)
-                AddHandler Application.Idle, cerrar
+                Dim titulos As List(Of String)
                 Ejecutar("ALTER TABLE ListaPrecio RENAME TO ListaPrecio_T53")
                 Try
-                    Generar(cn, Seleccion(dtGrid), "SinAgrupar")
+                    titulos = CerrandoMensajes(Sub() Generar(cn, Seleccion(dtGrid), "SinAgrupar"))
                 Finally
                     Ejecutar("ALTER TABLE ListaPrecio_T53 RENAME TO ListaPrecio")
-                    RemoveHandler Application.Idle, cerrar
                 End Try
                 Assert.Equal({"Personal"}, titulos)
                 Assert.Equal(0, CInt(Ejecutar("SELECT COUNT(*) FROM documentod WHERE Empresa = '01' AND TipoDocto = 'GUIA DESPACHO' AND CorrelativoOrigen = @p0", 9535)))
