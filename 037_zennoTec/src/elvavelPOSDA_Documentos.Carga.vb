@@ -24,7 +24,7 @@ Partial Public Class elvavelPOSDA_Documentos
                "p.DecimalesAlt Prod_DecimalesAlt, p.Serie Prod_Serie, p.Lote Prod_Lote, p.FechaVcto Prod_FechaVcto, p.ValidaStock Prod_ValidaStock, " &
                "p.Factor1, p.Factor2, p.Factor3, p.Factor4, p.Factor5, p.Factor6, p.Factor7, p.Factor8, p.Factor9, p.Factor10, " &
                "p.Factor11, p.Factor12, p.Factor13, p.Factor14, p.Factor15, p.Factor16, p.Factor17, p.Factor18, p.Factor19, p.Factor20, p.KitVirtual, $LPFIELD$ $AUXFIELD$ " &
-               "coalesce(o.Numero,'') NumeroOrigen, coalesce(od.Linea,0) LineaOrigen, coalesce(od.Serie,'') SerieOrigen, coalesce(od.Lote,'') LoteOrigen, " &
+               "coalesce(o.Numero,'') NumeroOrigen, coalesce(od.Linea,0) LineaOrigen, coalesce(od.Serie,'') SerieOrigen, coalesce(od.Lote,'') LoteOrigen, od.FechaVcto FechaVctoOrigen, " &
                "coalesce(od.Cantidad - od.CantidadAsignada,0) SaldoOrigen " &
                "FROM $DOCUMENTOD$ d INNER JOIN Producto p ON p.Empresa = d.Empresa and p.Producto = d.Producto " &
                "LEFT JOIN $DOCUMENTO$ o ON o.Empresa = d.Empresa and o.TipoDocto = d.TipoDoctoOrigen and o.Correlativo = d.CorrelativoOrigen " &

@@ -108,7 +108,7 @@ Partial Public Class elvavelPOSDA_Documentos
                 Producto.SaldoOrigen = Sql2Vb(dr("SaldoOrigen"), Tipo.Double)
                 Producto.SerieOrigen = Sql2Vb(dr("SerieOrigen"), Tipo.StringT)
                 Producto.LoteOrigen = Sql2Vb(dr("LoteOrigen"), Tipo.StringT)
-                Producto.FechaVctoOrigen = Sql2Vb(dr("FechaVcto"), Tipo.Datetime)
+                Producto.FechaVctoOrigen = Sql2Vb(dr("FechaVctoOrigen"), Tipo.Datetime)
                 Producto.Bodega = Sql2Vb(dr("Bodega"), Tipo.StringT)
                 Producto.Ubicacion = Sql2Vb(dr("Ubicacion"), Tipo.StringT)
                 Producto.Cuenta = Sql2Vb(dr("cuenta"), Tipo.StringT)

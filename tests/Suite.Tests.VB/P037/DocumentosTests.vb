@@ -206,4 +206,26 @@ Public Class DocumentosTests
             End Using
         End Using
     End Sub
+
+    ' A line read back takes its origin's expiry date from the origin line, not its own.
+    <Fact>
+    Public Sub Una_linea_leida_toma_el_vencimiento_de_su_linea_de_origen()
+        Using cn = Abrir()
+            Ejecutar("INSERT INTO DocumentoD (Empresa, TipoDocto, Correlativo, Secuencia, Producto, Cantidad, CantidadAsignada, FechaVcto) VALUES (@p0, 'NV', 1, 1, 'P1', 5, 0, @p1)", Emp, #6/30/2024#)
+            Dim d = Documento(cn)
+            Dim p As Doc.IDocumentoD = d.Productos(1)
+            p.TipodoctoOrigen = "NV" : p.CorrelativoOrigen = 1 : p.SecuenciaOrigen = 1
+            Assert.True(Grabar(Acceso(d), cn))
+
+            Dim l = Ficticio.Nuevo(Of Doc.Idocumento)()
+            l.ConexionGL = cn : l.Empresa = Emp : l.TipoDocto = "FV" : l.ctacte = "C1" : l.Numero = "1007"
+            Dim da = Acceso(l)
+            Assert.Equal("1"c, da.LoadDocumento2())
+            l.Productos.Add(Linea(0, 0, 0))
+            Assert.Equal("1"c, da.LoadProductos(False, "", "", ""))
+            da.CargarColeccionProductos(da.ReturnDS)
+            Dim r As Doc.IDocumentoD = l.Productos(1)
+            Assert.Equal({#3/5/2024#, #6/30/2024#}, {r.FechaVcto, r.FechaVctoOrigen})
+        End Using
+    End Sub
 End Class
