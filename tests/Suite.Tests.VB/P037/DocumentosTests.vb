@@ -228,4 +228,21 @@ Public Class DocumentosTests
             Assert.Equal({#3/5/2024#, #6/30/2024#}, {r.FechaVcto, r.FechaVctoOrigen})
         End Using
     End Sub
+
+    ' SaveProductosKit writes a stored line that was modified.
+    <Fact>
+    Public Sub Grabar_el_kit_actualiza_las_lineas_modificadas()
+        Using cn = Abrir()
+            Dim d = Documento(cn)
+            Assert.True(Grabar(Acceso(d), cn))
+            Dim p As Doc.IDocumentoD = d.Productos(1)
+            d.BNuevo = False : p.bnuevo = False : p.SysProductosModif = True
+            p.Cantidad = 4 : p.Subtotal = 2000 : p.Total = 2000
+            Dim da = Acceso(d), msg As String = ""
+            da.BeginTransaccion(cn)
+            Assert.Equal("1"c, da.SaveProductosKit(msg))
+            da.CommitTransaccion()
+            Assert.Equal({4.0, 2000.0}, {CDbl(Ejecutar("SELECT Cantidad FROM DocumentoD WHERE Empresa = @p0", Emp)), CDbl(Ejecutar("SELECT SubTotal FROM DocumentoD WHERE Empresa = @p0", Emp))})
+        End Using
+    End Sub
 End Class
