@@ -245,4 +245,17 @@ Public Class DocumentosTests
             Assert.Equal({4.0, 2000.0}, {CDbl(Ejecutar("SELECT Cantidad FROM DocumentoD WHERE Empresa = @p0", Emp)), CDbl(Ejecutar("SELECT SubTotal FROM DocumentoD WHERE Empresa = @p0", Emp))})
         End Using
     End Sub
+
+    ' A stamp that no longer matches (another user saved the document since) writes nothing.
+    <Fact>
+    Public Sub Anular_con_un_sello_viejo_no_toca_las_lineas()
+        Using cn = Abrir()
+            Dim d = Documento(cn)
+            Assert.True(Grabar(Acceso(d), cn))
+            d.BNuevo = False : d.Vigencia = "A" : d.SysStamp = "2000-01-01 00:00:00.000"
+            Dim msg As String = ""
+            Assert.Equal("2"c, Acceso(d).Program_Write_Locked(msg, True))
+            Assert.Equal({CObj("El documento fue modificado por otro usuario"), "S"}, {msg, Ejecutar("SELECT Vigente FROM DocumentoD WHERE Empresa = @p0", Emp)})
+        End Using
+    End Sub
 End Class
