@@ -258,4 +258,15 @@ Public Class DocumentosTests
             Assert.Equal({CObj("El documento fue modificado por otro usuario"), "S"}, {msg, Ejecutar("SELECT Vigente FROM DocumentoD WHERE Empresa = @p0", Emp)})
         End Using
     End Sub
+
+    ' A product with stock in a lot: the lot's row is read and the reader closed.
+    <Fact>
+    Public Sub Los_lotes_con_stock_se_leen()
+        Using cn = Abrir()
+            Ejecutar("INSERT INTO DocumentoD (Empresa, TipoDocto, Correlativo, Secuencia, Producto, Cantidad, CantidadAsignada, FactorInventario, Lote, Bodega, Vigente, Fecha) VALUES (@p0, 'GR', 1, 1, 'P1', 5, 0, 1, 'L7', 'B1', 'S', @p1)", Emp, #3/1/2024#)
+            Dim da = Acceso(Documento(cn))
+            Assert.Equal("True", da.ObtenerLotes(0, "P1"))
+            Assert.Equal(1, Contar(cn, "DocumentoD"))
+        End Using
+    End Sub
 End Class
