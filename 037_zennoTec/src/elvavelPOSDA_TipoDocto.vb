@@ -364,6 +364,7 @@ Public Class elvavelPOSDA_TipoDocto
                 TipoDocumento.DBTipoDoctos.Add(TipoDocumentoX, TipoDocumentoX.TipoDocto)
 
                 TipoDocumentoX = TipoDocumentoX2
+                TipoDocumentoX2 = Activator.CreateInstance(TipoDocumentoX2.GetType())
 
                 If dr.Read = False Then
                     FinRecord = True
