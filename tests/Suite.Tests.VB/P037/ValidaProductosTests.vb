@@ -44,4 +44,13 @@ Public Class ValidaProductosTests
             Assert.Equal({"0"c, "1"c}, {Buscar(da, "X9", False), Buscar(da, "P1", False)})
         End Using
     End Sub
+
+    ' A SAP branch reads its product table by code alone, also where accounts manage products.
+    <Fact>
+    Public Sub Un_producto_Sap_se_busca_solo_por_su_codigo()
+        Using cn = Abrir()
+            Dim da = Acceso(cn, True)
+            Assert.Equal({"1"c, "0"c}, {Buscar(da, "P1", True), Buscar(da, "X9", False)})
+        End Using
+    End Sub
 End Class
