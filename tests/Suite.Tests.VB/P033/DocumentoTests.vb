@@ -140,4 +140,24 @@ Public Class DocumentoTests
             Assert.Equal({"Personal"}, titulos)
         End Using
     End Sub
+    ' The next document of an order under a correlativo already taken: its header is not written,
+    ' and the save says so and leaves no transaction open on the connection for the next save.
+    <Fact>
+    Public Sub Una_cabecera_que_no_se_graba_deshace_la_transaccion()
+        Using cn As New SqlConnection(TestDb.ConnectionString)
+            cn.Open()
+            Preparar(cn)
+            Dim d = Documento(cn)
+            Assert.True(d.DBRead(True))
+            d.FechaSel = #3/10/2024#
+            Dim sel As New DataTable
+            sel.Columns.Add("TipoDocto") : sel.Columns.Add("Correlativo") : sel.Columns.Add("IdCtaCte")
+            sel.Rows.Add("NV", "1", "C1")
+            Assert.Equal("1"c, d.LeerDocumentosSelecPosteriores(d, sel, False, True, False))
+            d.Numero = "2001" : d.Correlativo = 7
+            Dim titulos As List(Of String) = CerrandoMensajes(Sub() Assert.False(d.SaveDocumento(d)))
+            Assert.Equal({"Ingreso de movimientos de venta"}, titulos)
+            cn.BeginTransaction().Rollback()
+        End Using
+    End Sub
 End Class
