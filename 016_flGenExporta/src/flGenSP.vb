@@ -73,6 +73,7 @@ Public Class flGenSP
 
 #Region "Internos"
     Private _oDAL As New elvavelDAL.DataAccess
+    Private _oTrans As SqlClient.SqlTransaction
     Private _oConfig As ElvavelConfig.Settings
     Private Shared _UsrEsquema As String = "raltaren"
 
@@ -315,6 +316,7 @@ Public Class flGenSP
         Dim sColNames As String
         Dim nRegs As Integer
         Dim oDr As DataRow
+        Dim oCnn As New SqlClient.SqlConnection
 
         Me._ErrorFound = CStr(False)
         Me._Status = ""
@@ -322,7 +324,10 @@ Public Class flGenSP
             dstData.ReadXml(sArchivo)
             nRegs = 0
 
-            'Borrar la Tabla.
+            'Borrar la Tabla y grabar sus filas en una transacción: si una fila falla, la tabla queda como estaba.
+            oCnn.ConnectionString = Me._oDAL.ConnectionString
+            oCnn.Open()
+            Me._oTrans = oCnn.BeginTransaction()
             bOk = DeleteDataTbl(sTbl)
 
             If Not bOk Then
@@ -343,6 +348,7 @@ Public Class flGenSP
                     Throw New Exception("No pudo grabarse la fila " & nRegs)
                 End If
             Next
+            Me._oTrans.Commit()
 
         Catch ex As Exception
             Me._ErrorFound = CStr(True)
@@ -351,6 +357,8 @@ Public Class flGenSP
                          & ex.ToString & vbCrLf & Me._Status
 
         End Try
+        'Cerrar la conexión deshace lo que no se confirmó.
+        oCnn.Close()
 
         Return bOk
 
@@ -404,7 +412,7 @@ Public Class flGenSP
                 .Append(")")
             End With
 
-            Me._oDAL.ExecNonQuery(sSql.ToString, CommandType.Text)
+            Call New SqlClient.SqlCommand(sSql.ToString, Me._oTrans.Connection, Me._oTrans).ExecuteNonQuery()
 
         Catch ex As Exception
             Me._ErrorFound = CStr(True)
@@ -427,7 +435,7 @@ Public Class flGenSP
 
             sSql.Append("Delete from " & sTbl)
 
-            Me._oDAL.ExecNonQuery(sSql.ToString, CommandType.Text)
+            Call New SqlClient.SqlCommand(sSql.ToString, Me._oTrans.Connection, Me._oTrans).ExecuteNonQuery()
 
         Catch ex As Exception
             Me._ErrorFound = CStr(True)

@@ -137,6 +137,19 @@ Public Class GenExportaTests
         Assert.Equal("@Area='COMPRAS'", oRows(3)("DatoSql"))
     End Sub
 
+    ' Reconfigurar from a file whose rows carry a field the table lacks: no row can be written, and the
+    ' table keeps the rows it had.
+    <Fact>
+    Public Sub Reconfigurar_KeepsTheTableWhenARowCannotBeWritten()
+        Dim oGen As New flGenSP
+        Dim sFile As String = Path.Combine(sDir, "ATCodigos.xml")
+        File.WriteAllText(sFile, "<NewDataSet><Table><Linea>1</Linea><Empresa>01</Empresa><Area>*</Area></Table>" &
+                          "<Table><Linea>2</Linea><Empresa>01</Empresa><Area>*</Area><Nota>x</Nota></Table></NewDataSet>")
+        oGen.SetConfig(oConfig, "01", "", "", False, "", False, 0, 0)
+        Assert.False(oGen.CargarTabla("ATCodigos", sFile, "01"))
+        Assert.Equal(18, CInt(TestDb.Ejecutar("SELECT COUNT(*) FROM raltaren.ATCodigos")))
+    End Sub
+
     ' Editar Especificación: Grabar a new row (next Linea), Grabar it changed, Eliminar it.
     <Fact>
     Public Sub SaveATDataMap_InsertsUpdatesAndDeletesARow()
