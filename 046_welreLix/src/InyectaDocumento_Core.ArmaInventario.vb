@@ -458,8 +458,8 @@ Partial Public Class InyectaDocumento_Core
                 ' A document is closed when this row is the last one or the next row starts a new
                 ' header. All six total fields get the running Total, and the document is added to
                 ' oCollDocumentos under the key TipoDocto plus Correlativo. Any exception here,
-                ' such as a repeated key, is swallowed: that document is left out of the
-                ' collection, the import goes on, and it can still return OK.
+                ' such as a repeated key, is passed on, so the import ends with Err instead of
+                ' leaving that document out. A blank next row is read as "", not compared as DBNull.
                 Try
                     If i = dt.Rows.Count - 1 Then
                         GenDocumento.Neto = Total
@@ -470,7 +470,7 @@ Partial Public Class InyectaDocumento_Core
                         GenDocumento.TotalIngreso = Total
                         oCollDocumentos.Add(GenDocumento, GenDocumento.TipoDocto + GenDocumento.Correlativo)
                         Total = 0
-                    ElseIf dt.Rows(i + 1).Item(0) = "E" And Not GenDocumento Is Nothing Then
+                    ElseIf dt.Rows(i + 1).Item(0).ToString = "E" And Not GenDocumento Is Nothing Then
                         GenDocumento.Neto = Total
                         GenDocumento.Subtotal = Total
                         GenDocumento.Total = Total
@@ -481,7 +481,7 @@ Partial Public Class InyectaDocumento_Core
                         Total = 0
                     End If
                 Catch ex As Exception
-
+                    Throw
                 End Try
 
             Next
