@@ -175,6 +175,7 @@ System.Reflection.Assembly.GetExecutingAssembly.Location)
             If Environment.GetCommandLineArgs.Length < 4 Then
                 MsgBox("No hay parámetros suficientes para identificar el tipo documento de destino y la llave del docto de origen", MsgBoxStyle.Information, "Generar Docto Siguiente")
                 Application.Exit()
+                Exit Sub
             End If
 
             Tabla = New System.Data.DataTable
@@ -237,7 +238,7 @@ System.Reflection.Assembly.GetExecutingAssembly.Location)
             Application.Exit()
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Information, "Generar Docto Siguiente")
         End Try
 
 
