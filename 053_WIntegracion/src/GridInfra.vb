@@ -110,10 +110,10 @@ Public Class GridInfra
                 Dim strkey As String = ""
                 For Each row As DataRow In tblTypes.Rows
                     strkey = ""
-                    ' The key is the key cells joined with no separator. For example, "A1" and
-                    ' "23" give "A123", so different rows must still produce different joined
-                    ' strings.
+                    ' The key is the key cells joined with "|" between them. For example, "A1"
+                    ' and "23" give "A1|23", and "A" and "123" give "A|123".
                     For ind = 0 To UBound(skeys)
+                        If ind > 0 Then strkey &= "|"
                         strkey &= row.Item(skeys(ind)).ToString
                     Next
                     row.Item("IDULTRAGRID_KEY") = strkey
@@ -138,6 +138,7 @@ Public Class GridInfra
         If Not IsNothing(keys(0)) Then
             For ind = 0 To UBound(skeys)
                 If Not IsNothing(UltraGrid1.ActiveRow) Then
+                    If ind > 0 Then strkey &= "|"
                     strkey &= UltraGrid1.ActiveRow.Cells(skeys(ind)).Value
                 Else
                     Return Nothing
