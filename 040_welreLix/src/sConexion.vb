@@ -23,7 +23,7 @@ Public Class sConexion
     ''' <summary>
     ''' Logs on twice: first for this application's system, component and version, then with "*"
     ''' for the security database. Any exception shows a message and returns False. A refused
-    ''' first logon returns False with no message.
+    ''' logon returns False with no message.
     ''' </summary>
     Public Function conect() As Boolean
         Dim ConexionNET As New SqlClient.SqlConnection
@@ -128,6 +128,8 @@ Public Class sConexion
 
                 ConexionODBC.Close()
 
+            Else
+                Return False
             End If
 
 

@@ -54,6 +54,21 @@ Public Class ElvavelParamSeguridadERPTests
     End Sub
 
     <Fact>
+    Public Sub Conect_con_la_base_de_seguridad_rechazada_no_firma()
+        Dim oConexion As New sConexion
+        oConexion.ParamGeneralesSeguridadERP = NuevoParam()
+
+        ' The stand-in refuses the "*" logon when its settings name no BaseDatosSeguridad.
+        FirmarCon("T40", "USR40", New SqlConnectionStringBuilder(TestDb.ConnectionString).DataSource,
+                  Sub()
+                      Dim sIni As String = Environment.GetEnvironmentVariable("FLEX32_INI")
+                      IO.File.WriteAllLines(sIni, IO.File.ReadAllLines(sIni).Where(Function(s) Not s.StartsWith("BaseDatosSeguridad=")).ToArray())
+                      Assert.False(oConexion.conect())
+                  End Sub)
+        oConexion.ParamGeneralesSeguridadERP.BdConexionNet.Close()
+    End Sub
+
+    <Fact>
     Public Sub PermisosUsuario_lee_las_letras_por_posicion_y_los_parametros_por_texto()
         Dim oConexion As New sConexion
         oConexion.ParamGeneralesSeguridadERP = NuevoParam()
