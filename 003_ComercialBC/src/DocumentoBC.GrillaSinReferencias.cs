@@ -27,6 +27,7 @@ namespace ComercialBC
 
             bool bSalir = true;
             string sErrorComercial = "";
+            string sMsgDC = "";
 
             Msg = "";
 
@@ -73,18 +74,18 @@ namespace ComercialBC
                     if (bSalir)
                     {
                         // The document counts as processed if it is found under either the active
-                        // or the service generation type. Msg from the matching call becomes the
-                        // row's reason.
+                        // or the service generation type. The matching call's message becomes the
+                        // row's reason; Msg keeps to a failure of the run.
                         bDocProcesado = oDocumentoDC.SelectDocumentoProcesado(TipoDoctoAct, oDr["TIPODOC"].ToString(),
-                                                                     oDr["RUTPROVEEDOR"].ToString(), oDr["FOLIO"].ToString(), "TOTAL", out Msg);
+                                                                     oDr["RUTPROVEEDOR"].ToString(), oDr["FOLIO"].ToString(), "TOTAL", out sMsgDC);
                         if (bDocProcesado == false)
                             bDocProcesado = oDocumentoDC.SelectDocumentoProcesado(TipoDoctoServi, oDr["TIPODOC"].ToString(),
-                                                                     oDr["RUTPROVEEDOR"].ToString(), oDr["FOLIO"].ToString(), "TOTAL", out Msg);
+                                                                     oDr["RUTPROVEEDOR"].ToString(), oDr["FOLIO"].ToString(), "TOTAL", out sMsgDC);
 
                         if (bDocProcesado == true)
                         {
                             bSalir = false;
-                            sErrorComercial = Msg;
+                            sErrorComercial = sMsgDC;
                         }
                     }
 
@@ -93,7 +94,7 @@ namespace ComercialBC
                         #region Cuenta Corriente
 
                         DataTable myDtCta;
-                        myDtCta = oDocumentoDC.SelectCtaCte(oDr["RUTPROVEEDOR"].ToString(), "PROVEEDOR", true, out Msg);
+                        myDtCta = oDocumentoDC.SelectCtaCte(oDr["RUTPROVEEDOR"].ToString(), "PROVEEDOR", true, out sMsgDC);
                         // A supplier with no current-account rows cannot be invoiced, so the order
                         // checks are skipped.
                         if (myDtCta.Rows.Count <= 0)

@@ -679,6 +679,7 @@ namespace ComercialBC
                 // The unmatched grid is built from the untouched copy together with the result
                 // sets built so far. It must run after the direct table is filled.
                 oDsFacturaSnProcesar = GrillaSinReferencias(dtRecibido, oDsFacturaDirecta, oDsFacturaConRef, oDsOrdenFactura, oDsOrdenFactDif, lstTiposFactura, sRutsExcentos, out Msg, bFacturarSinOrdenCompra);
+                if (Msg != "") throw new Exception(Msg);
 
                 if (bg != null)
                     bg.ReportProgress(0, "Finalizado");

@@ -47,6 +47,8 @@ namespace Suite.Tests.CS.P003
                 Compras.Csv("33;76123456-7;501;100000;119000", sFactura), oDsConfig, oGen.Rutexentos(out sMsg), out sValidaciones,
                 out oDsDirecta, out oDsConRef, out oDsSn, out oDsOrden, out oDsDif, out sMsg, ref bg, bFacturarSinOC,
                 oDsConfig.Tables["IMP.COM.ANALISISE.OC"]), sValidaciones + sMsg);
+            // A row's reason is no failure of the run.
+            Assert.Equal("", sMsg);
 
             DataTable oDirecta = oDsDirecta.Tables["Encabezado"], oSn = oDsSn.Tables["Encabezado"];
             Assert.Equal("501", oDirecta.Rows[0]["Folio"]);
