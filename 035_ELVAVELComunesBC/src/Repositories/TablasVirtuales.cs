@@ -275,8 +275,8 @@ namespace ELVAVEL.Comunes.BC.Repositories
         {
             bool bRet = true;
             oStatus.Init("Al tratar de eliminar una tabla virtual");
-            // The transaction opens before the try, so a session or validation failure leaves it
-            // open: the catch only records the error and never rolls back.
+            // The transaction opens before the try; any failure inside it is rolled back in the
+            // catch.
             _oGenRep.UnitOfWork.BeginTransaction();
             try
             {
@@ -288,6 +288,7 @@ namespace ELVAVEL.Comunes.BC.Repositories
             }
             catch (Exception ex)
             {
+                _oGenRep.UnitOfWork.RollbackTransaction();
                 bRet = false;
                 oStatus.SetException(ex);
             }
