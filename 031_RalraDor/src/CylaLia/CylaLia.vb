@@ -455,7 +455,8 @@ Public Class CylaLia
 
             Select Case strTypeVal
 
-                Case "STRING"
+                ' DbValue is DBNull here, so its type name is DBNULL: it gets the blank string.
+                Case "STRING", "DBNULL"
                     GetDbVal = ""
 
                 Case "INTEGER", "LONG", "DOUBLE"
