@@ -227,6 +227,7 @@ CREATE TABLE tipodocumento (
     LeeRapido varchar(100),
     GlosaDocto varchar(100),
     KitVirtual varchar(100),
+    Recalcular varchar(100),
     TipoPorcentajeDr2 varchar(100),
     TipoPorcentajeDr3 varchar(100),
     TipoPorcentajeDr4 varchar(100),

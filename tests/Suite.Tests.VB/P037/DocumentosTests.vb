@@ -277,11 +277,6 @@ Public Class DocumentosTests
             Ejecutar("INSERT INTO TipoDocumento (Empresa, TipoDocto, Clase) VALUES (@p0, 'NV', 'Nota de Venta'), (@p0, 'GD', 'Guia')", Emp)
             Dim td As New welreLix.elvavelBLPOSCore.ElvavelTipoDocumento
             td.ConexionGL = cn : td.Empresa = Emp
-            ' It reads a Recalcular column that db/ lacks: added here unless an earlier run did.
-            Try
-                Ejecutar("ALTER TABLE TipoDocumento ADD Recalcular char(1)")
-            Catch ex As SqlException
-            End Try
             td.LeerTipoDoctos2(td)
             Assert.Equal({"FV", "NV", "GD", "Guia"}, {td.DBTipoDoctos("FV").TipoDocto, td.DBTipoDoctos("NV").TipoDocto, td.DBTipoDoctos("GD").TipoDocto, td.DBTipoDoctos("GD").Clase})
         End Using
