@@ -1062,6 +1062,8 @@ namespace Importacion_Compras
                 // Bg_ProgressChanged. The chkFacturarSinOC state is read here, at load time, so
                 // changing the box later has no effect until the file is loaded again.
                 comercialBc.ProcesaDocumentoCSV(dtCsv, dataSetConfig, dtRutExentos, out strMensajeUsuario, out defEncabezadoDir, out defEncabezado, out defEncabezadoSN, out defDetalle, out defEncabezadoDif, out strMensaje, ref bg, chkFacturarSinOC.Checked, daGridDif);
+                if (strMensaje != "")
+                    throw new Exception(strMensaje);
 
                 // A non-empty user message means processing found problems. The grids keep their
                 // previous data sources and the layout is not reapplied.
