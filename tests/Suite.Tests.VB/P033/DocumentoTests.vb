@@ -43,6 +43,19 @@ Public Class DocumentoTests
         Ejecutar("INSERT INTO DocumentoV (Empresa, TipoDocto, Correlativo, Nombre, Orden, Factor, Monto, MontoIngreso) VALUES (@p0, 'FV', 7, 'IVA', 1, 1, 190, 190)", Emp)
     End Sub
 
+    ' The next document of order NV 1, read with the lines still pending in it.
+    Private Shared Function Posterior(cn As SqlConnection) As elvavelDocumento
+        Preparar(cn)
+        Dim d = Documento(cn)
+        Assert.True(d.DBRead(True))
+        d.FechaSel = #3/10/2024#
+        Dim sel As New DataTable
+        sel.Columns.Add("TipoDocto") : sel.Columns.Add("Correlativo") : sel.Columns.Add("IdCtaCte")
+        sel.Rows.Add("NV", "1", "C1")
+        Assert.Equal("1"c, d.LeerDocumentosSelecPosteriores(d, sel, False, True, False))
+        Return d
+    End Function
+
     ' The sequence of the integration: external classes, company parameters, data, type.
     Private Shared Function Documento(cn As SqlConnection) As elvavelDocumento
         Dim d As New elvavelDocumento
@@ -89,14 +102,7 @@ Public Class DocumentoTests
     Public Sub Un_documento_posterior_toma_lo_pendiente_del_origen_y_lo_asigna_al_grabar()
         Using cn As New SqlConnection(TestDb.ConnectionString)
             cn.Open()
-            Preparar(cn)
-            Dim d = Documento(cn)
-            Assert.True(d.DBRead(True))
-            d.FechaSel = #3/10/2024#
-            Dim sel As New DataTable
-            sel.Columns.Add("TipoDocto") : sel.Columns.Add("Correlativo") : sel.Columns.Add("IdCtaCte")
-            sel.Rows.Add("NV", "1", "C1")
-            Assert.Equal("1"c, d.LeerDocumentosSelecPosteriores(d, sel, False, True, False))
+            Dim d = Posterior(cn)
             Assert.Equal(1, d.Productos.Count)
             Assert.Equal(3.0, CType(d.Productos(1), elvavelDocumentoD).Cantidad)
             d.Numero = "2001" : d.Correlativo = 20
@@ -146,14 +152,7 @@ Public Class DocumentoTests
     Public Sub Una_cabecera_que_no_se_graba_deshace_la_transaccion()
         Using cn As New SqlConnection(TestDb.ConnectionString)
             cn.Open()
-            Preparar(cn)
-            Dim d = Documento(cn)
-            Assert.True(d.DBRead(True))
-            d.FechaSel = #3/10/2024#
-            Dim sel As New DataTable
-            sel.Columns.Add("TipoDocto") : sel.Columns.Add("Correlativo") : sel.Columns.Add("IdCtaCte")
-            sel.Rows.Add("NV", "1", "C1")
-            Assert.Equal("1"c, d.LeerDocumentosSelecPosteriores(d, sel, False, True, False))
+            Dim d = Posterior(cn)
             d.Numero = "2001" : d.Correlativo = 7
             Dim titulos As List(Of String) = CerrandoMensajes(Sub() Assert.False(d.SaveDocumento(d)))
             Assert.Equal({"Ingreso de movimientos de venta"}, titulos)
