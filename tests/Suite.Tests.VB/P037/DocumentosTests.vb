@@ -206,4 +206,79 @@ Public Class DocumentosTests
             End Using
         End Using
     End Sub
+
+    ' A line read back takes its origin's expiry date from the origin line, not its own.
+    <Fact>
+    Public Sub Una_linea_leida_toma_el_vencimiento_de_su_linea_de_origen()
+        Using cn = Abrir()
+            Ejecutar("INSERT INTO DocumentoD (Empresa, TipoDocto, Correlativo, Secuencia, Producto, Cantidad, CantidadAsignada, FechaVcto) VALUES (@p0, 'NV', 1, 1, 'P1', 5, 0, @p1)", Emp, #6/30/2024#)
+            Dim d = Documento(cn)
+            Dim p As Doc.IDocumentoD = d.Productos(1)
+            p.TipodoctoOrigen = "NV" : p.CorrelativoOrigen = 1 : p.SecuenciaOrigen = 1
+            Assert.True(Grabar(Acceso(d), cn))
+
+            Dim l = Ficticio.Nuevo(Of Doc.Idocumento)()
+            l.ConexionGL = cn : l.Empresa = Emp : l.TipoDocto = "FV" : l.ctacte = "C1" : l.Numero = "1007"
+            Dim da = Acceso(l)
+            Assert.Equal("1"c, da.LoadDocumento2())
+            l.Productos.Add(Linea(0, 0, 0))
+            Assert.Equal("1"c, da.LoadProductos(False, "", "", ""))
+            da.CargarColeccionProductos(da.ReturnDS)
+            Dim r As Doc.IDocumentoD = l.Productos(1)
+            Assert.Equal({#3/5/2024#, #6/30/2024#}, {r.FechaVcto, r.FechaVctoOrigen})
+        End Using
+    End Sub
+
+    ' SaveProductosKit writes a stored line that was modified.
+    <Fact>
+    Public Sub Grabar_el_kit_actualiza_las_lineas_modificadas()
+        Using cn = Abrir()
+            Dim d = Documento(cn)
+            Assert.True(Grabar(Acceso(d), cn))
+            Dim p As Doc.IDocumentoD = d.Productos(1)
+            d.BNuevo = False : p.bnuevo = False : p.SysProductosModif = True
+            p.Cantidad = 4 : p.Subtotal = 2000 : p.Total = 2000
+            Dim da = Acceso(d), msg As String = ""
+            da.BeginTransaccion(cn)
+            Assert.Equal("1"c, da.SaveProductosKit(msg))
+            da.CommitTransaccion()
+            Assert.Equal({4.0, 2000.0}, {CDbl(Ejecutar("SELECT Cantidad FROM DocumentoD WHERE Empresa = @p0", Emp)), CDbl(Ejecutar("SELECT SubTotal FROM DocumentoD WHERE Empresa = @p0", Emp))})
+        End Using
+    End Sub
+
+    ' A stamp that no longer matches (another user saved the document since) writes nothing.
+    <Fact>
+    Public Sub Anular_con_un_sello_viejo_no_toca_las_lineas()
+        Using cn = Abrir()
+            Dim d = Documento(cn)
+            Assert.True(Grabar(Acceso(d), cn))
+            d.BNuevo = False : d.Vigencia = "A" : d.SysStamp = "2000-01-01 00:00:00.000"
+            Dim msg As String = ""
+            Assert.Equal("2"c, Acceso(d).Program_Write_Locked(msg, True))
+            Assert.Equal({CObj("El documento fue modificado por otro usuario"), "S"}, {msg, Ejecutar("SELECT Vigente FROM DocumentoD WHERE Empresa = @p0", Emp)})
+        End Using
+    End Sub
+
+    ' A product with stock in a lot: the lot's row is read and the reader closed.
+    <Fact>
+    Public Sub Los_lotes_con_stock_se_leen()
+        Using cn = Abrir()
+            Ejecutar("INSERT INTO DocumentoD (Empresa, TipoDocto, Correlativo, Secuencia, Producto, Cantidad, CantidadAsignada, FactorInventario, Lote, Bodega, Vigente, Fecha) VALUES (@p0, 'GR', 1, 1, 'P1', 5, 0, 1, 'L7', 'B1', 'S', @p1)", Emp, #3/1/2024#)
+            Dim da = Acceso(Documento(cn))
+            Assert.Equal("True", da.ObtenerLotes(0, "P1"))
+            Assert.Equal(1, Contar(cn, "DocumentoD"))
+        End Using
+    End Sub
+
+    ' LeerTipoDoctos2 keeps each document type of the company in its own object.
+    <Fact>
+    Public Sub Cada_tipo_de_documento_leido_guarda_sus_valores()
+        Using cn = Abrir()
+            Ejecutar("INSERT INTO TipoDocumento (Empresa, TipoDocto, Clase) VALUES (@p0, 'NV', 'Nota de Venta'), (@p0, 'GD', 'Guia')", Emp)
+            Dim td As New welreLix.elvavelBLPOSCore.ElvavelTipoDocumento
+            td.ConexionGL = cn : td.Empresa = Emp
+            td.LeerTipoDoctos2(td)
+            Assert.Equal({"FV", "NV", "GD", "Guia"}, {td.DBTipoDoctos("FV").TipoDocto, td.DBTipoDoctos("NV").TipoDocto, td.DBTipoDoctos("GD").TipoDocto, td.DBTipoDoctos("GD").Clase})
+        End Using
+    End Sub
 End Class
