@@ -1886,6 +1886,7 @@ Public Function ColumnDefLoad()
     Dim cn As New SqlConnection
     Dim bquit, bfound As Boolean
     Dim iRpt, iCol As Integer
+    Dim TipoAnt As String = ""
 
     Clean_Cols()
 
@@ -1918,7 +1919,13 @@ Public Function ColumnDefLoad()
         cTmp2 = Sql2Vb(oDataReaderArch("codigo"), 8)
         cTmp1 = Mid(cTmp2, 1, InStr(cTmp2, ".") + 3)
         LineFields = ""
-        i = 0
+        ' The rows of one Tipo are the lines of one report slot; the next Tipo starts the next
+        ' slot at line 0.
+        If i > 0 And Tipo <> TipoAnt Then
+            iRpt += 1
+            i = 0
+        End If
+        TipoAnt = Tipo
 
 
         cTmp2 = Sql2Vb(oDataReaderArch("codigo"), 8)
@@ -1978,7 +1985,6 @@ Public Function ColumnDefLoad()
         Else
             bquit = True ' no estoy seguro que esto se ejecute algun dia
         End If
-        iRpt += 1
     Loop
     oDataReaderArch.Close()
     Return RptCols

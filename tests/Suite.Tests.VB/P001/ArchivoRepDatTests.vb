@@ -56,6 +56,25 @@ Public Class ArchivoRepDatTests
     End Sub
 
     <Fact>
+    Public Sub ColumnDefLoad_lleva_las_filas_de_un_informe_a_sus_lineas_y_el_siguiente_a_otro_informe()
+        CargarConfiguracion("T001C")
+        Try
+            ' Each code is the report (before the dot) and its line; with no program, the settings are the library's.
+            Dim sCfg As String = "CFG.ArchivoRepDatArchivoRep"
+            For Each fila In {({"DAOT.001", "VENTA", "1"}), ({"DAOT.002", "NC", "-1"}), ({"LIBRO.001", "NETO", "1"})}
+                Ejecutar("insert into gen_tabcod (empresa, tipo, codigo, texto, texto1) values ('T001C', @p0, @p1, @p2, @p3)", sCfg, fila(0), fila(1), fila(2))
+            Next
+            Dim oNeg As New ArchivoRepNeg.ArchivoRep.ArchivoRepNeg("T001C", TestDb.ConnectionString, 30, "Prueba", "SQLSERVER")
+            Assert.True(oNeg.Initialize_AuxArchivoDat())
+            oNeg.ColumnDefLoad()
+
+            Assert.Equal({"VENTA (+)", "NC (-)", "NETO (+)"}, {oNeg.ColumnDef(0, 0, 0), oNeg.ColumnDef(0, 0, 1), oNeg.ColumnDef(1, 0, 0)})
+        Finally
+            Ejecutar("delete from gen_tabcod where empresa = @p0", "T001C")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Vb2Sql_y_Sql2Vb_convierten_los_valores_como_los_leen_las_sentencias()
         Dim oDat As New ArchivoRepDat.ArchivoRep.ArchivoRepDat("T001", "", 30, "Prueba", "SQLSERVER")
         Assert.Equal("03/05/2024", oDat.Vb2Sql(New Date(2024, 3, 5, 10, 45, 0), 7))
