@@ -1841,6 +1841,7 @@ Public Sub ColumnDefUpdate(ByVal iRpt As Integer, ByVal iCol As Integer, ByVal p
             pStr = Mid(pStr, InStr(pStr, ",") + 1)
         Else
             cNombre = pStr
+            pStr = ""
         End If
         RptCols(iRpt, iCol, i, 0) = gFormato
         ' Removes the last four characters, so "VENTA (-)" becomes "VENTA". Any "#" prefix is

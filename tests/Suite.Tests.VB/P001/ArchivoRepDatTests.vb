@@ -75,6 +75,15 @@ Public Class ArchivoRepDatTests
     End Sub
 
     <Fact>
+    Public Sub ColumnDefUpdate_termina_en_la_ultima_formula_sin_coma_y_nombra_la_columna_del_informe()
+        Dim oDat As New ArchivoRepDat.ArchivoRep.ArchivoRepDat("T001", "", 30, "Prueba", "SQLSERVER")
+        oDat.gFormato = "Informe Costos (DAOT)"
+        oDat.ColumnDefUpdate(0, 0, "VENTA (+),NC (-)")
+
+        Assert.Equal(0, oDat.GetReportIdx("Informe Costos (DAOT)"))
+    End Sub
+
+    <Fact>
     Public Sub Vb2Sql_y_Sql2Vb_convierten_los_valores_como_los_leen_las_sentencias()
         Dim oDat As New ArchivoRepDat.ArchivoRep.ArchivoRepDat("T001", "", 30, "Prueba", "SQLSERVER")
         Assert.Equal("03/05/2024", oDat.Vb2Sql(New Date(2024, 3, 5, 10, 45, 0), 7))
