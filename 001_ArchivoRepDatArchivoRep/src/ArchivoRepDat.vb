@@ -892,6 +892,7 @@ Public Function GenerarArchivoExpDAOT(ByVal strNomArchivo As String) As Boolean
     ' WriteAllText is called with append set to True, so generating twice into the same file
     ' name adds the lines again. Path comes from SetPath.
     FileIO.FileSystem.WriteAllText(Archivo, Salida, True)
+    Return True
 End Function
 
 Public Function GenerarArchivoCSV() As Boolean
@@ -1400,6 +1401,7 @@ Public Function GenerarArchivoCSVExp(ByVal strNomArchivo As String) As Boolean
 
     ' The file is appended to, not overwritten.
     FileIO.FileSystem.WriteAllText(Archivo_Salida, builder.ToString, True)
+    Return True
 End Function
 #End Region
 

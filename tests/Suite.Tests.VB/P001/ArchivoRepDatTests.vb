@@ -84,6 +84,46 @@ Public Class ArchivoRepDatTests
     End Sub
 
     <Fact>
+    Public Sub GenerarArchivoExpDAOT_y_GenerarArchivoCSVExp_responden_True_al_escribir_el_archivo()
+        CargarConfiguracion("T001E")
+        Dim carpeta As String = IO.Path.Combine(IO.Path.GetTempPath(), "P001_" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(carpeta)
+        Try
+            ' One purchase of 4 units of PT1 from PRV1, worth 100, in warehouse B1.
+            Dim sTabCod As String = "insert into gen_tabcod (empresa, tipo, codigo, descripcion, texto, texto2) values ('T001E', @p0, @p1, @p2, @p3, @p4)"
+            For Each fila In {({"CONFIG.EMPRESA", "CODLEGAL", "", "20999999991", ""}), ({"GEN_TIPDOCFOR", "01", "FACCOMP", "", "DAOT_COSTOS"}), ({"DAOT_COSTOS", "TOTAL", "", "", ""}),
+                              ({"CONFIG.TABDOC", "BODEGA", "", "T001E_BOD", ""}), ({"T001E_BOD", "B1", "Bodega", "", ""})}
+                Ejecutar(sTabCod, fila(0), fila(1), fila(2), fila(3), fila(4))
+            Next
+            Ejecutar("insert into tipodocumento (empresa, tipodocto, sistema, clase, factormonto, factorinventario) values ('T001E', 'FACCOMP', 'COMPRAS', 'Factura (c)', -1, 1)")
+            Ejecutar("insert into ctacte (empresa, tipoctacte, ctacte, razonsocial, codlegal, analisisctacte1, analisisctacte2, analisisctacte3) values ('T001E', 'PROVEEDOR', 'PRV1', 'Proveedor Uno', '20100000001', '6', '02', '02')")
+            Ejecutar("insert into producto (empresa, producto, glosa, costeable, unidad) values ('T001E', 'PT1', 'Producto', 'S', 'UN')")
+            Ejecutar("insert into documento (empresa, tipodocto, numero, correlativo, fecha, idctacte, bodega, aprobacion, vigencia) values ('T001E', 'FACCOMP', '1', 1, @p0, 'PRV1', 'B1', 'S', 'S')", New Date(2024, 6, 6))
+            Ejecutar("insert into documentod (empresa, tipodocto, correlativo, secuencia, linea, producto, cantidad, precio, costo, cup, bodega, factorinventario, fecha, vigente) values ('T001E', 'FACCOMP', 1, 1, 1, 'PT1', 4, 25, 25, 25, 'B1', 1, @p0, 'S')", New Date(2024, 6, 6))
+            Ejecutar("insert into documentov (empresa, tipodocto, correlativo, nombre, monto) values ('T001E', 'FACCOMP', 1, 'TOTAL', 100)")
+            Dim oDat As New ArchivoRepDat.ArchivoRep.ArchivoRepDat("T001E", TestDb.ConnectionString, 30, "Prueba", "SQLSERVER")
+            Assert.True(oDat.Initialize_AuxArchivoDat())
+            oDat.gPath = carpeta
+            oDat.SetPath()
+            oDat.Control_LostFocus("dtpFechaFin", New Date(2024, 12, 12))
+            oDat.Control_LostFocus("dtpFechaIni", New Date(2024, 1, 1))
+
+            oDat.Control_LostFocus("cboFormato", "Informe Costos (DAOT)")
+            Assert.True(oDat.GenerarArchivoDAOT(0, 0))
+            Assert.True(oDat.GenerarArchivoExpDAOT("Costos.txt"))
+            oDat.Control_LostFocus("cboFormato", "Libro Mayor Auxiliar")
+            Assert.True(oDat.GenerarArchivoCSV())
+            Assert.True(oDat.GenerarArchivoCSVExp("Libro.csv"))
+            Assert.Equal({1, 2}, {IO.File.ReadAllLines(IO.Path.Combine(carpeta, "Costos.txt")).Length, IO.File.ReadAllLines(IO.Path.Combine(carpeta, "Libro.csv")).Length})
+        Finally
+            For Each tabla As String In {"gen_tabcod", "tipodocumento", "ctacte", "producto", "documento", "documentod", "documentov"}
+                Ejecutar("delete from " & tabla & " where empresa = 'T001E'")
+            Next
+            IO.Directory.Delete(carpeta, True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Vb2Sql_y_Sql2Vb_convierten_los_valores_como_los_leen_las_sentencias()
         Dim oDat As New ArchivoRepDat.ArchivoRep.ArchivoRepDat("T001", "", 30, "Prueba", "SQLSERVER")
         Assert.Equal("03/05/2024", oDat.Vb2Sql(New Date(2024, 3, 5, 10, 45, 0), 7))
