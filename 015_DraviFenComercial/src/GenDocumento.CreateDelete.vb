@@ -162,14 +162,14 @@ Partial Public Class GenDocumento
     End Function
 
     ''' <summary>
-    ''' Dates are reset to 1900-01-01 as the empty date. "01/01/1900" parses to the same day under
-    ''' day-first and month-first cultures. Only the detail list is emptied here; payments and
-    ''' values keep their entries.
+    ''' Dates are reset to the Date default and amounts to 0, the empty values that RecordNull
+    ''' looks for; Vb2Sql still writes such a date as 01/01/1900. Only the detail list is emptied
+    ''' here; payments and values keep their entries.
     ''' </summary>
     Sub Clear()
-        Dim MyFechaNula As Date = CDate("01/01/1900")
+        Dim MyFechaNula As Date
         Try
-            gCorrelativo = ""
+            gCorrelativo = 0
             gNumero = ""
             gCtaCte = ""
 
@@ -192,18 +192,18 @@ Partial Public Class GenDocumento
 
             gTipoCta = ""
             gMoneda = ""
-            gParidad = ""
+            gParidad = 0
             gRefTipoDocto = ""
 
-            gRefCorrelativo = ""
+            gRefCorrelativo = 0
             gReferenciaExterna = ""
-            gNeto = ""
-            gSubTotal = ""
+            gNeto = 0
+            gSubTotal = 0
 
-            gTotal = ""
-            gNetoIngreso = ""
-            gSubTotalIngreso = ""
-            gTotalIngreso = ""
+            gTotal = 0
+            gNetoIngreso = 0
+            gSubTotalIngreso = 0
+            gTotalIngreso = 0
 
             gCentraliza = ""
             gValoriza = ""
@@ -211,12 +211,12 @@ Partial Public Class GenDocumento
             gAprobacion = ""
 
             gTipoComprobante = ""
-            gNroComprobante = ""
+            gNroComprobante = 0
             gFechaComprobante = MyFechaNula.Date
-            gPeriodoLibro = ""
+            gPeriodoLibro = 0
 
-            gFactorMonto = ""
-            gFactorMontoProyectado = ""
+            gFactorMonto = 0
+            gFactorMontoProyectado = 0
             gTipoCtaCte = ""
             gIdCtaCte = ""
 
@@ -228,11 +228,11 @@ Partial Public Class GenDocumento
             gComentario4 = ""
             gEstado = ""
             gFechaEstado = MyFechaNula.Date
-            gNroMensaje = ""
+            gNroMensaje = 0
 
             gVigencia = ""
             gEmitido = ""
-            gPorcentajeAsignado = ""
+            gPorcentajeAsignado = 0
             gAdjuntos = ""
 
             gDireccion = ""
@@ -246,28 +246,28 @@ Partial Public Class GenDocumento
             gFechaUModif = MyFechaNula.Date
 
             gUsuarioModif = ""
-            gComisionCantidad = ""
-            gComisionLPrecio = ""
-            gComisionMonto = ""
+            gComisionCantidad = 0
+            gComisionLPrecio = 0
+            gComisionMonto = 0
 
             gHora = ""
             gCaja = ""
-            gPago = ""
-            gDonacion = ""
+            gPago = 0
+            gDonacion = 0
 
-            gIdApertura = ""
-            gDrCondPago = ""
-            gPorcDr1 = ""
-            gPorcDr2 = ""
+            gIdApertura = 0
+            gDrCondPago = 0
+            gPorcDr1 = 0
+            gPorcDr2 = 0
 
-            gPorcDr3 = ""
-            gPorcDr4 = ""
+            gPorcDr3 = 0
+            gPorcDr4 = 0
             gMultipagina = ""
-            gParidadAdic = ""
-            gNetoBimoneda = ""
-            gSubtotalBimoneda = ""
-            gTotalBimoneda = ""
-            gParidadBimoneda = ""
+            gParidadAdic = 0
+            gNetoBimoneda = 0
+            gSubtotalBimoneda = 0
+            gTotalBimoneda = 0
+            gParidadBimoneda = 0
             gAnalisisE1 = ""
             gAnalisisE2 = ""
             gAnalisisE3 = ""

@@ -34,6 +34,16 @@ Public Class GenDocumentoTests
     End Sub
 
     <Fact>
+    Public Sub Clear_deja_la_cabecera_vacia_como_la_lee_RecordNull()
+        Dim oDoc As New GenDocumento("T15", TestDb.ConnectionString, "30", "ANA")
+        oDoc.Numero = "15"
+        oDoc.Fecha = #3/14/2024#
+        oDoc.Total = "1190"
+        oDoc.Clear()
+        Assert.True(oDoc.RecordNull)
+    End Sub
+
+    <Fact>
     Public Sub Load_deja_cada_valor_de_la_linea_en_su_campo_y_la_linea_sin_cambios()
         Dim oDoc As New GenDocumento("T15", TestDb.ConnectionString, "30", "ANA")
         oDoc.TipoDocto = "FACTURA"
