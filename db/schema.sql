@@ -820,6 +820,7 @@ CREATE TABLE ProdBodegas (
     Empresa varchar(100),
     Bodega varchar(100),
     Producto varchar(100),
+    Ubicacion varchar(100),
     Stockminimo float
 )
 GO

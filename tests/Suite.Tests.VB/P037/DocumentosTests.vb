@@ -20,7 +20,7 @@ Public Class DocumentosTests
     Private Shared Function Abrir() As SqlConnection
         Dim cn As New SqlConnection(TestDb.ConnectionString)
         cn.Open()
-        For Each t In {"DocumentoV", "DocumentoP", "DocumentoD", "Documento", "TipoDocumento", "Producto", "CtaCte"}
+        For Each t In {"DocumentoV", "DocumentoP", "DocumentoD", "Documento", "TipoDocumento", "Producto", "CtaCte", "ProdBodegas"}
             Ejecutar("DELETE FROM " & t & " WHERE Empresa = @p0", Emp)
         Next
         Ejecutar("INSERT INTO TipoDocumento (Empresa, TipoDocto, Emision) VALUES (@p0, 'FV', 'N')", Emp)
@@ -279,6 +279,20 @@ Public Class DocumentosTests
             td.ConexionGL = cn : td.Empresa = Emp
             td.LeerTipoDoctos2(td)
             Assert.Equal({"FV", "NV", "GD", "Guia"}, {td.DBTipoDoctos("FV").TipoDocto, td.DBTipoDoctos("NV").TipoDocto, td.DBTipoDoctos("GD").TipoDocto, td.DBTipoDoctos("GD").Clase})
+        End Using
+    End Sub
+
+    ' With parameters kept per warehouse, LeerTipoDoctos loads where each product lies in its warehouse.
+    <Fact>
+    Public Sub Con_parametros_por_bodega_se_leen_las_ubicaciones_de_los_productos()
+        Using cn = Abrir()
+            Ejecutar("INSERT INTO ProdBodegas (Empresa, Bodega, Producto, Ubicacion) VALUES (@p0, 'B1', 'P1', 'A1')", Emp)
+            Dim td As New welreLix.elvavelBLPOSCore.ElvavelTipoDocumento
+            td.ConexionGL = cn : td.Empresa = Emp
+            td.ParamGeneral = New welreLix.elvavelBLPOSCore.ElvavelParamGenerales
+            td.ParamGeneral.ParamXBodega = True : td.ParamGeneral.TipoDoctoUbic = "UB"
+            td.LeerTipoDoctos(td, "ana")
+            Assert.Equal("A1", td.UbicacionesBodega("UB/999/B1/P1").Ubicacion)
         End Using
     End Sub
 End Class
