@@ -624,8 +624,8 @@ Public Class elvavelPOSDA_TipoDocto
     ''' <summary>
     ''' Same fill, re-add and remove scheme for UbicacionesBodega. The key is
     ''' Tipodocto/Correlativo/Bodega/ProdBodega, for example "TR/999/B1/P7" for a row from
-    ''' prodbodegas. Ubicacion and Secuencia are not part of the key, so rows that differ only in
-    ''' those fields share a key.
+    ''' prodbodegas. Ubicacion and Secuencia are not part of the key, so of rows that differ only in
+    ''' those fields the first is kept.
     ''' </summary>
     Public Sub CargarColeccionUbicacionesBodega(ByVal ds As DataSet)
         Dim rf As DataRow
@@ -647,7 +647,7 @@ Public Class elvavelPOSDA_TipoDocto
 
                 key = .Tipodocto & "/" & .Correlativo & "/" & .Bodega & "/" & .ProdBodega
             End With
-            TipoDocumento.UbicacionesBodega.Add(Ubicaciones, key)
+            If Not TipoDocumento.UbicacionesBodega.Contains(key) Then TipoDocumento.UbicacionesBodega.Add(Ubicaciones, key)
             i = i + 1
         Next
         For i = 1 To DatosP.Rows.Count

@@ -295,4 +295,24 @@ Public Class DocumentosTests
             Assert.Equal("A1", td.UbicacionesBodega("UB/999/B1/P1").Ubicacion)
         End Using
     End Sub
+
+    ' A location document that lists a product twice in one warehouse gives it one location.
+    <Fact>
+    Public Sub Un_producto_en_dos_lineas_de_un_documento_de_ubicaciones_tiene_una_ubicacion()
+        Using cn = Abrir()
+            Ejecutar("INSERT INTO TipoDocumento (Empresa, TipoDocto, Clase) VALUES (@p0, 'UB', 'Ubicaciones (i)')", Emp)
+            Ejecutar("INSERT INTO Documento (Empresa, TipoDocto, Correlativo, Numero) VALUES (@p0, 'UB', 1, '1')", Emp)
+            Ejecutar("INSERT INTO DocumentoD (Empresa, TipoDocto, Correlativo, Secuencia, Producto, Bodega, Ubicacion) VALUES (@p0, 'UB', 1, 1, 'P1', 'B1', 'A1'), (@p0, 'UB', 1, 2, 'P1', 'B1', 'A1')", Emp)
+            Dim td As New welreLix.elvavelBLPOSCore.ElvavelTipoDocumento
+            td.ConexionGL = cn : td.Empresa = Emp
+            Dim da As New elvavelPOSDA_TipoDocto
+            da.TipoDocumento = td
+            Assert.Equal("1"c, da.LoadUbicacionesBodega(False, "UB"))
+            ' One empty location a row, as LeerTipoDoctos hands the collection to the load.
+            td.UbicacionesBodega.Add(New welreLix.elvavelBLPOSCore.ElvavelUbicacionesBodega)
+            td.UbicacionesBodega.Add(New welreLix.elvavelBLPOSCore.ElvavelUbicacionesBodega)
+            da.CargarColeccionUbicacionesBodega(da.ReturnDS)
+            Assert.Equal({CObj(1), "A1"}, New Object() {td.UbicacionesBodega.Count, td.UbicacionesBodega("UB/1/B1/P1").Ubicacion})
+        End Using
+    End Sub
 End Class
