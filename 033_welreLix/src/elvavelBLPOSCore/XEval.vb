@@ -195,7 +195,7 @@ Public Class XEval
     Public Event GetVarHandle(ByVal IdVar As String, ByRef Handle As Object, ByRef Classe As xeClass_Type, ByRef erc As Long)
     Public Event GetVarValue(ByVal Handle As Object, ByRef Classe As xeClass_Type, ByRef Value As Object, ByRef erc As Long)
 
-    Public Event CustomEval(ByVal FHandle As VariantType, ByVal Param As Object, ByRef Value As VariantType, ByRef Classe As xeClass_Type, ByRef erc As Long, ByRef Msg As String)
+    Public Event CustomEval(ByVal FHandle As Object, ByVal Param As Object, ByRef Value As Object, ByRef Classe As xeClass_Type, ByRef erc As Long, ByRef Msg As String)
 
 #Region "Compilador"
     Public Function Compile(ByVal Expr As String, ByRef CompiledCode As Object) As Long
@@ -772,9 +772,6 @@ ProcError:
         If (Id = "") Or Len(OClass) < 1 Or nOperMin < 1 Or nOperMin > Len(OClass) Or Len(OClass) > 100 Then
             Err.Raise(XErcInternal, "XEval_LoadFunction", "Error en parámetros al cargar configuración de función " & Id)
         End If
-        ' When no handle is given, the Id becomes the handle. A handle that matches no built-in
-        ' code is then sent to CustomEval.
-        If FHandle = VariantType.Empty Then FHandle = Id
 
         If nXTabFx >= UBound(XTabFx) Then
             ReDim Preserve XTabFx(nXTabFx + 1)
@@ -787,7 +784,9 @@ ProcError:
             .nOperMin = nOperMin
             .nOperMax = Len(OClass)
             .desc = desc
-            .FHandle = FHandle
+            ' When no handle is given, the Id becomes the handle. A handle that matches no
+            ' built-in code is then sent to CustomEval.
+            .FHandle = IIf(FHandle = VariantType.Empty, Id, FHandle)
             If .FClass = 0 Then
                 Err.Raise(XErcInternal, "XEval_LoadFunction", "Clase resultante inválido en función " & Id)
             End If
@@ -825,7 +824,6 @@ ProcError:
         If Len(OClass) = 2 And Not Mid(OClass, 1, 1) = Mid(OClass, 2, 1) Then
             Err.Raise(XErcInternal, "XEval_LoadOperator", "Error en parámetros al cargar configuración de operador " & Id)
         End If
-        If FHandle = VariantType.Empty Then FHandle = Id
 
         If nXTabFx >= UBound(XTabFx) Then
             ReDim Preserve XTabFx(nXTabFx + 100)
@@ -845,7 +843,7 @@ ProcError:
             .OClass(1) = Str2Class(Left(OClass, 1))
             If Len(OClass) > 1 Then .OClass(2) = Str2Class(Mid(OClass, 2, 1))
             .desc = desc
-            .FHandle = FHandle
+            .FHandle = IIf(FHandle = VariantType.Empty, Id, FHandle)
             If .FClass = 0 Or .OClass(1) = 0 Then
                 Err.Raise(XErcInternal, "XEval_LoadOperator", "Error en parámetros al cargar configuración de operador " & Id)
             End If
@@ -1106,7 +1104,7 @@ ProcError:
 #Region "FunctionValidate"
     Private Sub FunctionValidate(ByVal FHandle As Object, ByVal Param() As xeClass_Type, ByRef Clase As xeClass_Type, ByRef erc As Long)
         Dim i As Object
-        i = FHandle
+        If Not TypeOf FHandle Is String Then i = FHandle
 
         ' The comparison operators, MIN and MAX require both operands to have the same class. IIF
         ' requires the same class for its two value branches.
@@ -1145,7 +1143,7 @@ ProcError:
         Dim j As Boolean
         erc = 0
         Msg = ""
-        i = FHandle
+        If Not TypeOf FHandle Is String Then i = FHandle
 
         If i = xeFx_Type.xeFx_AND Then
             Value = Param(1).Value And Param(2).Value

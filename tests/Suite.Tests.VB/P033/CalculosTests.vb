@@ -139,6 +139,21 @@ Public Class CalculosTests
     End Sub
 
     <Fact>
+    Public Sub Funcion_y_operador_propios_sin_handle_los_calcula_el_host_por_su_nombre()
+        Dim x As New XEval
+        AddHandler x.CustomEval, Sub(h, p, ByRef v, ByRef c, ByRef e, ByRef m)
+                                     If h = "DOBLE" Then v = p(1) * 2 : e = 0
+                                     If h = "VECES" Then v = p(1) * p(2) : e = 0
+                                 End Sub
+        x.LoadFunction("DOBLE", "n", "n", 1, "Propia;Doble(Valor);El doble")
+        x.LoadOperator("VECES", "n", "nn", 3, "Propia;Valor Veces Valor;Producto")
+        Dim codigo As Object = Nothing, valor As Object = Nothing
+        Assert.Equal(0L, x.Compile("DOBLE(2.5) VECES 3 + 1", codigo))
+        Assert.Equal(0L, x.Execute(codigo, valor))
+        Assert.Equal(16.0, CDbl(valor))
+    End Sub
+
+    <Fact>
     Public Sub Sin_formulas_compiladas_no_se_calcula()
         Dim d = Documento({1, 100, 0, 1})
         d.CurTipoDocto.Calculate_List = Nothing
