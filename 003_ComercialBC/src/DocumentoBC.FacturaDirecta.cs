@@ -519,9 +519,9 @@ namespace ComercialBC
                                     oPago.Correlativo = iCorrelativo;
                                     oPago.TipoDoctoPago = TipoDocto;
                                     oPago.NroDoctoPago = Numero;
-                                    // Each installment is given the full document total, not a
-                                    // share of it.
-                                    oPago.MontoPago = oDocumento.Total;
+                                    // Each installment keeps its own amount, its share of the
+                                    // document total.
+                                    oPago.MontoPago = oPago.Monto;
                                     oPago.MonedaPago = oDocumento.Moneda;
                                     // The first installment falls due DiasPagoPosterior days after
                                     // the document date, and installment n falls due at DiasVcto ×

@@ -105,5 +105,28 @@ UPDATE gen_tabcod SET Texto3 = '' WHERE Empresa = @e AND Tipo = 'IMP.COM.FACTURA
             Assert.Equal("3", oFila["CorrelativoDoctoFlex"]);
             Assert.Equal("PRJ1", oFila["ANALISISE1"]);
         }
+
+        // The invoice generated from a matched order takes over the order's installments, each with its own share.
+        [Fact]
+        public void Una_factura_directa_lleva_cada_cuota_de_la_orden_con_su_monto()
+        {
+            Compras.ConfigurarIntegrador();
+            Compras.Ejecutar(@"UPDATE documentop SET Monto = 70000, MontoIngreso = 70000 WHERE Empresa = @e AND TipoDocto = 'OC' AND Correlativo = 1
+INSERT INTO documentop (Empresa, TipoDocto, Correlativo, Linea, CodigoPago, TipoPago, FechaVcto, Monto, MontoIngreso) VALUES (@e, 'OC', 1, 2, 'CONTADO', 'S', '2026-12-31', 49000, 49000)");
+            var oBC = new DocumentoBC(TestDb.ConnectionString, Compras.Empresa, "ADMIN") { PeriodoLibro = "202612" };
+            var oGen = new Gen_TabCodBC(TestDb.ConnectionString, Compras.Empresa);
+            string sMsg, sValidaciones, sMsgIntegrador;
+            DataSet oDsConfig = oGen.TipoDoctoFactura(out sMsg);
+            DataSet oDsDirecta, oDsConRef, oDsSn, oDsOrden, oDsDif;
+            BackgroundWorker bg = null;
+            Assert.True(oBC.ProcesaDocumentoCSV(Compras.Csv("33;76123456-7;501;100000;119000"), oDsConfig, oGen.Rutexentos(out sMsg), out sValidaciones,
+                out oDsDirecta, out oDsConRef, out oDsSn, out oDsOrden, out oDsDif, out sMsg, ref bg, false, oDsConfig.Tables["IMP.COM.ANALISISE.OC"]), sValidaciones + sMsg);
+            Assert.Single(oDsDirecta.Tables["Encabezado"].Rows.Cast<DataRow>())[0] = true;
+
+            oBC.GeneraFacturaDirecta(oDsDirecta.Tables["Encabezado"].Select("check = 'True'"), Compras.Integrador, out sMsgIntegrador, out sMsg);
+            Assert.Equal("", sMsg);
+            Assert.Equal(new[] { 70000.0, 49000.0 }, Compras.Leer("SELECT MontoPago FROM documentop WHERE Empresa = @e AND TipoDocto = 'FACTURA COMPRA' ORDER BY Linea")
+                .Rows.Cast<DataRow>().Select(r => Convert.ToDouble(r[0])));
+        }
     }
 }
