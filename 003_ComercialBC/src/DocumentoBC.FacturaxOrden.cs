@@ -369,11 +369,12 @@ namespace ComercialBC
                                     pDocumento_P.FechaVcto = iSecuencia == 1 ? (oDocumentoA.Fecha).AddDays(iDiasV1) : (oDocumentoA.Fecha).AddDays(iDias * iSecuencia);
                                     pDocumento_P.FechaVctoDocto = oPago.FechaVcto;
                                     pDocumento_P.FechaVctoTarjeta = "";
-                                    // Each payment carries the full amount, not a share. An order
-                                    // with two payments therefore creates two payments of the
-                                    // whole total.
-                                    pDocumento_P.MontoIngreso = lstDocDetalle.Count > 0 ? lstDocDetalle[0].Total : oDocumento.Total;
-                                    pDocumento_P.MontoPago = lstDocDetalle.Count > 0 ? lstDocDetalle[0].Total : oDocumento.Total;
+                                    // Each payment carries its installment's share of what is
+                                    // billed: the whole order, the installment's own amount; one
+                                    // line, the line total in the installment's proportion of the
+                                    // order total (an order of total 0 leaves the line total).
+                                    pDocumento_P.MontoIngreso = lstDocDetalle.Count > 0 ? (oDocumento.Total != 0 ? Math.Round(lstDocDetalle[0].Total * oPago.Monto / oDocumento.Total, iDecimalesMonedaLocal) : lstDocDetalle[0].Total) : oPago.Monto;
+                                    pDocumento_P.MontoPago = pDocumento_P.MontoIngreso;
                                     // This replaces the order currency assigned a few lines above;
                                     // every payment is in local currency at parity 1.
                                     pDocumento_P.MonedaPago = sMonedaLocal;

@@ -124,6 +124,32 @@ namespace Suite.Tests.CS.P044
             Assert.Equal(35700m, Convert.ToDecimal(oDoc["Total"]));
         }
 
+        // Each payment taken over from the order's installments carries the installment's share of what is billed:
+        // for the whole order (OC 1) its own amount, for one line (OC 2) the line's total in the installment's proportion.
+        [Fact]
+        public void Generar_por_orden_lleva_cada_cuota_de_la_orden_con_su_parte_de_lo_facturado()
+        {
+            Compras.Ejecutar(@"UPDATE documentop SET Monto = 70000, MontoIngreso = 70000 WHERE Empresa = @e AND TipoDocto = 'OC' AND Correlativo = 1
+UPDATE documentop SET Monto = 39667, MontoIngreso = 39667 WHERE Empresa = @e AND TipoDocto = 'OC' AND Correlativo = 2
+INSERT INTO documentop (Empresa, TipoDocto, Correlativo, Linea, CodigoPago, TipoPago, FechaVcto, Monto, MontoIngreso) VALUES (@e, 'OC', 1, 2, 'CONTADO', 'S', '2026-12-31', 49000, 49000)
+INSERT INTO documentop (Empresa, TipoDocto, Correlativo, Linea, CodigoPago, TipoPago, FechaVcto, Monto, MontoIngreso) VALUES (@e, 'OC', 2, 2, 'CONTADO', 'S', '2026-12-31', 19833, 19833)");
+            var oBC = new DocumentoBC(TestDb.ConnectionString, Compras.Empresa, "ADMIN") { PeriodoLibro = "202612" };
+            DataSet oDsSn, oDsOrden, oDsDif;
+            Cargar(oBC, Compras.Csv("33;76123456-7;505;30000;35700", "33;76123456-7;507;100003;119003"), out oDsSn, out oDsOrden, out oDsDif);
+            foreach (DataSet oDs in new[] { oDsOrden, oDsDif })
+                foreach (DataTable oTabla in oDs.Tables)
+                    Assert.Single(oTabla.Rows.Cast<DataRow>())[0] = true;
+            oDsOrden.Tables["Detalle"].Rows[0]["Linea"] = "1";
+
+            string sMsgProceso, sMsg;
+            Assert.True(oBC.GeneraFacturaxOrden(oDsOrden, Compras.Integrador, out sMsgProceso, out sMsg), sMsg);
+            Assert.True(oBC.GeneraFacturaxOrden(oDsDif, Compras.Integrador, out sMsgProceso, out sMsg), sMsg);
+            DataTable oPagos = Compras.Leer("SELECT d.Numero, p.MontoIngreso, p.MontoPago FROM documentop p INNER JOIN documento d ON d.Empresa = p.Empresa AND d.TipoDocto = p.TipoDocto " +
+                                            "AND d.Correlativo = p.Correlativo WHERE p.Empresa = @e AND p.TipoDocto = 'FACTURA COMPRA' ORDER BY d.Numero, p.Linea");
+            Assert.Equal(new[] { "505 20000 20000", "505 10000 10000", "507 70000 70000", "507 49000 49000" },
+                oPagos.Rows.Cast<DataRow>().Select(r => r[0] + " " + Convert.ToDouble(r[1]) + " " + Convert.ToDouble(r[2])));
+        }
+
         [Fact]
         public void Generar_por_diferencia_de_total_factura_la_orden_entera_con_el_total_de_sus_lineas()
         {
