@@ -892,6 +892,7 @@ Public Function GenerarArchivoExpDAOT(ByVal strNomArchivo As String) As Boolean
     ' WriteAllText is called with append set to True, so generating twice into the same file
     ' name adds the lines again. Path comes from SetPath.
     FileIO.FileSystem.WriteAllText(Archivo, Salida, True)
+    Return True
 End Function
 
 Public Function GenerarArchivoCSV() As Boolean
@@ -1400,6 +1401,7 @@ Public Function GenerarArchivoCSVExp(ByVal strNomArchivo As String) As Boolean
 
     ' The file is appended to, not overwritten.
     FileIO.FileSystem.WriteAllText(Archivo_Salida, builder.ToString, True)
+    Return True
 End Function
 #End Region
 
@@ -1841,6 +1843,7 @@ Public Sub ColumnDefUpdate(ByVal iRpt As Integer, ByVal iCol As Integer, ByVal p
             pStr = Mid(pStr, InStr(pStr, ",") + 1)
         Else
             cNombre = pStr
+            pStr = ""
         End If
         RptCols(iRpt, iCol, i, 0) = gFormato
         ' Removes the last four characters, so "VENTA (-)" becomes "VENTA". Any "#" prefix is
@@ -1886,6 +1889,7 @@ Public Function ColumnDefLoad()
     Dim cn As New SqlConnection
     Dim bquit, bfound As Boolean
     Dim iRpt, iCol As Integer
+    Dim TipoAnt As String = ""
 
     Clean_Cols()
 
@@ -1918,7 +1922,13 @@ Public Function ColumnDefLoad()
         cTmp2 = Sql2Vb(oDataReaderArch("codigo"), 8)
         cTmp1 = Mid(cTmp2, 1, InStr(cTmp2, ".") + 3)
         LineFields = ""
-        i = 0
+        ' The rows of one Tipo are the lines of one report slot; the next Tipo starts the next
+        ' slot at line 0.
+        If i > 0 And Tipo <> TipoAnt Then
+            iRpt += 1
+            i = 0
+        End If
+        TipoAnt = Tipo
 
 
         cTmp2 = Sql2Vb(oDataReaderArch("codigo"), 8)
@@ -1978,7 +1988,6 @@ Public Function ColumnDefLoad()
         Else
             bquit = True ' no estoy seguro que esto se ejecute algun dia
         End If
-        iRpt += 1
     Loop
     oDataReaderArch.Close()
     Return RptCols
