@@ -56,6 +56,15 @@ Public Class DocumentoTests
         Return d
     End Function
 
+    ' Invoice FV 1007 of C1, read back.
+    Private Shared Function Leido(cn As SqlConnection) As elvavelDocumento
+        Preparar(cn)
+        Dim d = Documento(cn)
+        d.ctacte = "C1" : d.IdCtacte = "C1" : d.Numero = "1007"
+        Assert.True(d.DBRead(False))
+        Return d
+    End Function
+
     ' The sequence of the integration: external classes, company parameters, data, type.
     Private Shared Function Documento(cn As SqlConnection) As elvavelDocumento
         Dim d As New elvavelDocumento
@@ -79,10 +88,7 @@ Public Class DocumentoTests
     Public Sub Un_documento_leido_cambiado_y_grabado_queda_con_sus_nuevos_valores()
         Using cn As New SqlConnection(TestDb.ConnectionString)
             cn.Open()
-            Preparar(cn)
-            Dim d = Documento(cn)
-            d.ctacte = "C1" : d.IdCtacte = "C1" : d.Numero = "1007"
-            Assert.True(d.DBRead(False))
+            Dim d = Leido(cn)
             Assert.Equal(7L, d.Correlativo)
             Assert.Equal(1, d.Productos.Count)
             Assert.Equal(1190.0, d.calc.total)
@@ -118,10 +124,7 @@ Public Class DocumentoTests
     Public Sub Una_serie_con_mascara_se_abre_en_filas_con_las_series_hexadecimales_siguientes()
         Using cn As New SqlConnection(TestDb.ConnectionString)
             cn.Open()
-            Preparar(cn)
-            Dim d = Documento(cn)
-            d.ctacte = "C1" : d.IdCtacte = "C1" : d.Numero = "1007"
-            Assert.True(d.DBRead(False))
+            Dim d = Leido(cn)
             Dim l As elvavelDocumentoD = d.Productos(1)
             l.DefProd.Prod_MascaraSerie = "HHHHHHHH"
             l.Serie = "7FFFFFFF" : l.CantidadIngreso = 3
